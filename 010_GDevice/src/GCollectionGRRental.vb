@@ -1,0 +1,7 @@
+''' <summary>
+''' Typed collection of GRRental; adds no members of its own.
+''' </summary>
+Public Class GCollectionGRRental
+    Inherits GBasic.GGenericCollection(Of GRRental)
+
+End Class

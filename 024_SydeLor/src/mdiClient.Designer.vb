@@ -1,0 +1,61 @@
+Partial Class mdiClient
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents GComboIdentity As GXCombo.GCombo
+    Public WithEvents lblIdentityType As System.Windows.Forms.Label
+    Public WithEvents lblIdentityNum As System.Windows.Forms.Label
+    Public WithEvents fraIdentity As System.Windows.Forms.GroupBox
+    Public WithEvents _SSTab_TabPage1 As System.Windows.Forms.TabPage
+    Public WithEvents cmdCreate As System.Windows.Forms.Button
+    Public WithEvents cmdUpdate As System.Windows.Forms.Button
+    Public WithEvents cmdAllocate As System.Windows.Forms.Button
+    Public WithEvents cmdBlock As System.Windows.Forms.Button
+    Public WithEvents cmdClone As System.Windows.Forms.Button
+    Public WithEvents _SSTab_TabPage2 As System.Windows.Forms.TabPage
+    Public WithEvents lblTTC As System.Windows.Forms.Label
+    Public WithEvents lblHT As System.Windows.Forms.Label
+    Public WithEvents lblTTCValue As System.Windows.Forms.Label
+    Public WithEvents lblTHValue As System.Windows.Forms.Label
+    Public WithEvents lblTVA As System.Windows.Forms.Label
+    Public WithEvents lblTVAValue As System.Windows.Forms.Label
+    Public WithEvents lblAccDate As System.Windows.Forms.Label
+    Public WithEvents lblOpeDate As System.Windows.Forms.Label
+    Public WithEvents lblNumCard As System.Windows.Forms.Label
+    Public WithEvents cboNumBadge As AxMSComctlLib.AxImageCombo
+    Public WithEvents GEcboTaxCrit As GXECombo.GECombo
+    Public WithEvents GComboTax As GXCombo.GCombo
+    Public WithEvents GEcboAccCrit As GXECombo.GECombo
+    Public WithEvents mskOpeDate As GXMask.GMask
+    Public WithEvents mskAccDate As GXMask.GMask
+    Public WithEvents TDBGridSale As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Public WithEvents GEcboOpeCrit As GXECombo.GECombo
+    Public WithEvents cmdList As System.Windows.Forms.Button
+    Public WithEvents cmdClean As System.Windows.Forms.Button
+    Public WithEvents ImageList1 As AxMSComctlLib.AxImageList
+    Public WithEvents _SSTab_TabPage3 As System.Windows.Forms.TabPage
+    Public WithEvents lblSerialNum As System.Windows.Forms.Label
+    Public WithEvents lblNumCtrl As System.Windows.Forms.Label
+    Public WithEvents lblCashdesk As System.Windows.Forms.Label
+    Public WithEvents mskCashdesk As GXMask.GMask
+    Public WithEvents cboNumCard As AxMSComctlLib.AxImageCombo
+    Public WithEvents cmdUsing As System.Windows.Forms.Button
+    Public WithEvents cmdPeriod As System.Windows.Forms.Button
+    Public WithEvents mskDateDeb As GXMask.GMask
+    Public WithEvents mskDateEnd As GXMask.GMask
+    Public WithEvents lblDeb As System.Windows.Forms.Label
+    Public WithEvents lblEnd As System.Windows.Forms.Label
+    Public WithEvents fraPeriod As System.Windows.Forms.GroupBox
+    Public WithEvents cmdConso As System.Windows.Forms.Button
+    Public WithEvents mskNumCtrl As GXMask.GMask
+    Public WithEvents _SSTab_TabPage4 As System.Windows.Forms.TabPage
+    Public WithEvents SSTab As System.Windows.Forms.TabControl
+    Friend WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+
+End Class
