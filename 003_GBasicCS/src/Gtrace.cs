@@ -253,7 +253,7 @@ namespace GBasicCS
                     {
                         if (value is int || value is uint)
                         {
-                            ret = (TraceLevel)value;
+                            ret = (TraceLevel)Convert.ToInt32(value);
                         }
                     }
                 }
@@ -884,7 +884,8 @@ namespace GBasicCS
             // Example: "1234", narrow=1, wide=3 gives 9*4 + 2 + 6 + 3 + 2 = 49 pixels. The drawn
             // elements take 45 pixels, so the rest stays white on the right.
             int width = ((3 * narrowPixels) + (2 * widePixels)) * data.Length + (2 * narrowPixels) + (2 * widePixels) + widePixels + (2 * narrowPixels);
-            Bitmap ret = new Bitmap(width, height, System.Drawing.Imaging.PixelFormat.Format16bppRgb555);
+            // 24 bits: Mono's GDI+ (libgdiplus) cannot draw on a 16-bit RGB555 bitmap.
+            Bitmap ret = new Bitmap(width, height, System.Drawing.Imaging.PixelFormat.Format24bppRgb);
             Graphics g = Graphics.FromImage(ret);
 
             g.Clear(Color.White);

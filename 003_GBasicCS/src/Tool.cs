@@ -13,7 +13,7 @@ namespace GBasicCS
     /// <summary>
     /// Some tools can be use in this program.
     /// </summary>
-    public static class Tool
+    public static partial class Tool
     {
         /// <summary>
         /// The predefined handle value for HKEY_LOCAL_MACHINE, for use with the native registry
@@ -22,26 +22,43 @@ namespace GBasicCS
         static UIntPtr HKEY_LOCAL_MACHINE = (UIntPtr)0x80000002;
         const int KEY_READ = 0x20019;
 
-        [DllImport("advapi32.dll", EntryPoint = "RegQueryValueExW", CharSet = CharSet.Unicode, SetLastError = true)]
-        static extern int RegQueryValueEx(
+        // advapi32's RegQueryValueExW/RegOpenKeyEx/RegCloseKey, done with Microsoft.Win32.Registry:
+        // a key handle is a GCHandle of the open RegistryKey.
+        static int RegQueryValueEx(
                 UIntPtr hKey,
                 string lpValueName,
                 int lpReserved,
                 out uint lpType,
                 System.Text.StringBuilder lpData,
-                ref uint lpcbData);
+                ref uint lpcbData)
+        {
+            object value = ((RegistryKey)GCHandle.FromIntPtr(new IntPtr((long)hKey.ToUInt64())).Target).GetValue(lpValueName);
+            lpType = 1; // REG_SZ
+            if (value == null) return 2; // ERROR_FILE_NOT_FOUND
+            lpData.Append(value);
+            return 0;
+        }
 
-        [DllImport("advapi32.dll", CharSet = CharSet.Auto)]
-        static extern int RegOpenKeyEx(
+        static int RegOpenKeyEx(
                 UIntPtr hKey,
                 string subKey,
                 int lpReserved,
                 int samDesired,
-                out UIntPtr hkResult);
+                out UIntPtr hkResult)
+        {
+            RegistryKey key = RegistryKey.OpenBaseKey((RegistryHive)(int)hKey.ToUInt32(), RegistryView.Default).OpenSubKey(subKey);
+            hkResult = key == null ? UIntPtr.Zero : new UIntPtr((ulong)GCHandle.ToIntPtr(GCHandle.Alloc(key)).ToInt64());
+            return key == null ? 2 : 0;
+        }
 
-        [DllImport("advapi32.dll", SetLastError = true)]
-        static extern int RegCloseKey(
-                UIntPtr hKey);
+        static int RegCloseKey(
+                UIntPtr hKey)
+        {
+            GCHandle handle = GCHandle.FromIntPtr(new IntPtr((long)hKey.ToUInt64()));
+            ((RegistryKey)handle.Target).Close();
+            handle.Free();
+            return 0;
+        }
 
         static string ReadRegKey(UIntPtr rootKey, string keyPath, string valueName)
         {
