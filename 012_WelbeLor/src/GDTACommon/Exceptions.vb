@@ -57,7 +57,7 @@ Public Class BCException
         End Select
 
         ' Throw exception
-        throwErrorMessageFromCode(msg, IDBridge, sec, command, fmtLayout)
+        GSD.MDBTable.throwErrorMessageFromCode(msg, IDBridge, sec, command, fmtLayout)
 
     End Sub
 

@@ -1,0 +1,30 @@
+' The classes of the DTA contract's messages (v9_1) that the message classes use and that the
+' repository lacks. No file reads or sets a member of theirs, and their members are not in the
+' repository: each is written with its XML namespace and its place in the type tree (OrderItem is
+' the base of TicketOrderItem and PackageOrderItem).
+Namespace FENDEVOCommon
+
+    ''' <summary>Base of the order lines; a line read through this type is a TicketOrderItem or a PackageOrderItem, by xsi:type.</summary>
+    <System.SerializableAttribute(), _
+    System.Xml.Serialization.XmlIncludeAttribute(GetType(TicketOrderItem)), _
+    System.Xml.Serialization.XmlIncludeAttribute(GetType(PackageOrderItem)), _
+    System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.torvozo.com/contractor/dtaservice/v9_1/sales")> _
+    Public MustInherit Class OrderItem
+    End Class
+
+    <System.SerializableAttribute(), _
+    System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.torvozo.com/contractor/dtaservice/v9_1/sales")> _
+    Public Class Contact
+    End Class
+
+    <System.SerializableAttribute(), _
+    System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.torvozo.com/contractor/dtaservice/v9_1/sales")> _
+    Public Class OrderStateHistory
+    End Class
+
+    <System.SerializableAttribute(), _
+    System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.torvozo.com/contractor/dtaservice/v9_1/permission")> _
+    Public Class ValueInfo
+    End Class
+
+End Namespace
