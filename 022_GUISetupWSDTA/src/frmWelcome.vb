@@ -44,7 +44,7 @@ Public Class frmWelcome
 
         ' Must be set before the first Trace call, because Trace writes to this log.
         logFile = New GLogFile(Path.Combine(GetG7RootPath, "Log"), "GUISetupWSDTA.log")
-        commandRunIISConfig = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.System), "InetSrv\InetMgr.exe")
+        commandRunIISConfig = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.System), "InetSrv", "InetMgr.exe")
         ' Sysnative lets a 32-bit process on 64-bit Windows reach the real System32, which file
         ' system redirection would otherwise map to SysWOW64.
         commandRunIISConfig64 = Path.Combine(System.Environment.ExpandEnvironmentVariables("%systemroot%\Sysnative"), "InetSrv\InetMgr.exe")
@@ -98,9 +98,10 @@ Public Class frmWelcome
 
     ''' <summary>
     ''' Windows major version 6 and later ship IIS 7 or newer; older systems use the IIS 6 script.
+    ''' Elsewhere (Mono on Linux) the version is the kernel's, and only the IIS 7 API is there.
     ''' </summary>
     Private Function IsIIS_7_Or_Greater() As Boolean
-        Return Environment.OSVersion.Version.Major >= 6
+        Return Environment.OSVersion.Platform <> PlatformID.Win32NT OrElse Environment.OSVersion.Version.Major >= 6
     End Function
 
     ''' <summary>
@@ -185,7 +186,7 @@ Public Class frmWelcome
                 ' web.config is copied only when absent, so an update keeps the site's existing
                 ' settings.
                 overwrite = Not srcFile.Equals("web.config", StringComparison.OrdinalIgnoreCase)
-                CopyFile(srcFilePath, GetWebServicePath() + "\" + srcFile, overwrite)
+                CopyFile(srcFilePath, Path.Combine(GetWebServicePath(), srcFile), overwrite)
             Next
 
             For Each srcFilePath As String In Directory.GetFiles(Me.SrcWSBinDir)
@@ -228,14 +229,14 @@ Public Class frmWelcome
                     ' The template holds the default port 1980, which is rewritten below.
                     CopyRessource("ContractorService.url", folder)
 
-                    Dim sr As New StreamReader(folder + "\ContractorService.url")
+                    Dim sr As New StreamReader(Path.Combine(folder, "ContractorService.url"))
 
                     Dim content As String = sr.ReadToEnd
                     sr.Close()
 
                     ' replace port number in the url file
                     content = content.Replace("http://localhost:1980", "http://localhost:" & newPort)
-                    Dim sw As New StreamWriter(folder + "\ContractorService.url")
+                    Dim sw As New StreamWriter(Path.Combine(folder, "ContractorService.url"))
                     sw.Write(content)
                     sw.Close()
 
@@ -359,10 +360,11 @@ Public Class frmWelcome
     End Sub
 
     ''' <summary>
-    ''' Every install path derives from this fixed root.
+    ''' Every install path derives from this fixed root: C:\Ixnorel7, or /Ixnorel7 where paths have no
+    ''' drive letter (Mono on Linux).
     ''' </summary>
     Private Function GetG7RootPath() As String
-        Return "C:\Ixnorel7"
+        Return If(Path.DirectorySeparatorChar = "\"c, "C:\Ixnorel7", "/Ixnorel7")
     End Function
 
     Private Function GetG7BinPath() As String
@@ -370,11 +372,11 @@ Public Class frmWelcome
     End Function
 
     Private Function GetWebSitePath() As String
-        Return Me.GetG7RootPath + "\WebSite"
+        Return Path.Combine(Me.GetG7RootPath, "WebSite")
     End Function
 
     Private Function GetWebServicePath() As String
-        Return Path.Combine(Me.GetWebSitePath, WebServiceRelativePath)
+        Return Path.Combine(Me.GetWebSitePath, WebServiceRelativePath.Replace("\"c, Path.DirectorySeparatorChar))
     End Function
 
     Private Function GetWebServiceBinPath() As String
@@ -424,7 +426,7 @@ Public Class frmWelcome
         Dim srcFilePath As String
         Dim destFilePath As String
 
-        srcFilePath = Path.Combine(Me.CurrentPath, "Ressources\" + resname)
+        srcFilePath = Path.Combine(Me.CurrentPath, "Ressources", resname)
         destFilePath = Path.Combine(destPath, resname)
         CopyFile(srcFilePath, destFilePath, True)
     End Sub
