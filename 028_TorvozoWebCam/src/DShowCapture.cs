@@ -33,8 +33,13 @@ namespace Torvozo.WebCam
         /// <summary>
         /// Copies Length bytes from the native frame buffer into our own buffer.
         /// </summary>
-        [DllImport("Kernel32.dll", EntryPoint = "RtlMoveMemory")]
-        private static extern void CopyMemory(IntPtr Destination, IntPtr Source, [MarshalAs(UnmanagedType.U4)] int Length);
+        // Kernel32 RtlMoveMemory, mended at its declaration with the managed copy (no Kernel32 here).
+        private static void CopyMemory(IntPtr Destination, IntPtr Source, int Length)
+        {
+            byte[] bytes = new byte[Length];
+            Marshal.Copy(Source, bytes, 0, Length);
+            Marshal.Copy(bytes, 0, Destination, Length);
+        }
 
         /// <summary>
         /// Static, so every instance raises the same event; the sender is always null and the level
@@ -206,7 +211,7 @@ namespace Torvozo.WebCam
                         // The bitmap above only wraps m_ipBuffer, which the finally block frees,
                         // so its pixels are copied into a bitmap that owns its own memory before
                         // returning.
-                        Bitmap resultBitmap = new Bitmap(bitmap);
+                        Bitmap resultBitmap = bitmap.Clone(new Rectangle(Point.Empty, bitmap.Size), bitmap.PixelFormat);
                         return resultBitmap;
                     }
                 }
@@ -765,19 +770,19 @@ namespace Torvozo.WebCam
             {
                 // This release also covers mediaControl, videoWindow and mediaEventEx, which are
                 // the same object.
-                Marshal.ReleaseComObject(graphBuilder);
+                if (Marshal.IsComObject(graphBuilder)) Marshal.ReleaseComObject(graphBuilder);
             }
             graphBuilder = null;
 
             if (captureGraphBuilder != null)
             {
-                Marshal.ReleaseComObject(captureGraphBuilder);
+                if (Marshal.IsComObject(captureGraphBuilder)) Marshal.ReleaseComObject(captureGraphBuilder);
             }
             captureGraphBuilder = null;
 
             if (videoDeviceFilter != null)
             {
-                Marshal.ReleaseComObject(videoDeviceFilter);
+                if (Marshal.IsComObject(videoDeviceFilter)) Marshal.ReleaseComObject(videoDeviceFilter);
             }
             videoDeviceFilter = null;
 
@@ -887,19 +892,19 @@ namespace Torvozo.WebCam
 
                             // QueryPinInfo adds a reference to the filter, so it is released for
                             // every connected pin.
-                            Marshal.ReleaseComObject(pInfo.filter);
-                            Marshal.ReleaseComObject(pinTo);
+                            if (Marshal.IsComObject(pInfo.filter)) Marshal.ReleaseComObject(pInfo.filter);
+                            if (Marshal.IsComObject(pinTo)) Marshal.ReleaseComObject(pinTo);
                         }
 
                         // And release the pin
-                        Marshal.ReleaseComObject(oPins[0]);
+                        if (Marshal.IsComObject(oPins[0])) Marshal.ReleaseComObject(oPins[0]);
                     }
 
                     // Clean up
                 } while (hr == 0);
 
                 // Release the enumerator
-                Marshal.ReleaseComObject(iePins);
+                if (Marshal.IsComObject(iePins)) Marshal.ReleaseComObject(iePins);
                 iePins = null;
             }
         }

@@ -11,8 +11,26 @@ namespace WebCamTestApp
 	public partial class Form1 : Form
 	{
 		private IWebCam cam;
-		[DllImport("user32.dll")]
-		static extern int GetGuiResources(IntPtr hProcess, GetGuiResources_Flag flags);
+		// user32 GetGuiResources, mended at its declaration (no user32 here): USER objects are the window
+		// handles of the open forms and their controls, GDI objects the process's handle count.
+		static int GetGuiResources(IntPtr hProcess, GetGuiResources_Flag flags)
+		{
+			if (flags == GetGuiResources_Flag.GR_GDIOBJECTS)
+				using (Process proc = Process.GetCurrentProcess())
+					return proc.HandleCount;
+			int count = 0;
+			foreach (Form form in Application.OpenForms)
+				count += CountWindows(form);
+			return count;
+		}
+
+		static int CountWindows(Control control)
+		{
+			int count = control.IsHandleCreated ? 1 : 0;
+			foreach (Control child in control.Controls)
+				count += CountWindows(child);
+			return count;
+		}
 
 
 		enum GetGuiResources_Flag
