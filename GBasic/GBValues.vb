@@ -154,16 +154,5 @@ End Class
 
 ''' <summary>An enum value kept as its number in the database.</summary>
 Public Class GBEnum
-    Public Property Value As Integer
-
-    Public ReadOnly Property VBtoSQL() As String
-        Get
-            Return Value.ToString(CultureInfo.InvariantCulture)
-        End Get
-    End Property
-
-    Public Sub SQLToVB(ByVal Column As Object)
-        Dim v As Object = SQLValue.Of(Column)
-        Value = If(v Is Nothing, 0, Convert.ToInt32(v, CultureInfo.InvariantCulture))
-    End Sub
+    Inherits GBInteger
 End Class
