@@ -120,7 +120,7 @@ Public Class GDSupport
     ''' print list.
     ''' </summary>
     Public Shared Sub SaveAll(ByVal supports As GDSupport(), ByVal type As GDeclaration.SupportTypeEnum)
-        If type = GDeclaration.SupportTypeEnum.Cancel Then
+        If type = GDeclaration.SupportTypeEnum.ECancelSupport Then
             _cancelSupports = New List(Of GDSupport)(supports)
         Else
             _printSupports = New List(Of GDSupport)(supports)
@@ -131,7 +131,7 @@ Public Class GDSupport
     ''' Returns a copy, so changes to the array do not reach the stored list.
     ''' </summary>
     Public Shared Function GetAll(ByVal type As GDeclaration.SupportTypeEnum) As GDSupport()
-        If type = GDeclaration.SupportTypeEnum.Cancel Then
+        If type = GDeclaration.SupportTypeEnum.ECancelSupport Then
             Return _cancelSupports.ToArray()
         End If
         Return _printSupports.ToArray()
@@ -181,10 +181,10 @@ Public Class GDSupport
         For Indice = 1 To NbCompany
             ' Reads the sections Company1..CompanyN, or CancelCompany1..CancelCompanyN for cancel
             ' supports.
-            strCompanyCode = IIf(type = GDeclaration.SupportTypeEnum.Cancel, "CancelCompany", "Company") & Indice
+            strCompanyCode = IIf(type = GDeclaration.SupportTypeEnum.ECancelSupport, "CancelCompany", "Company") & Indice
             Ret = config.ReadSection(strCompanyCode, NumberOfSupports, Support, Value)
             ' A missing cancel section marks the cancel supports as needing to be updated.
-            If Not Ret And type = GDeclaration.SupportTypeEnum.Cancel Then
+            If Not Ret And type = GDeclaration.SupportTypeEnum.ECancelSupport Then
                 CancelSupportsNeedToBeUpdated = True
             End If
             If Ret Then
@@ -202,7 +202,7 @@ Public Class GDSupport
                     ' An entry whose printer or tray is unknown is skipped silently.
                     If localPrinter IsNot Nothing AndAlso nPrinterSource IsNot Nothing Then
                         newSupport = New GDSupport(strCompanyCode, strSupportCode, localPrinter, nPrinterSource)
-                        If type = GDeclaration.SupportTypeEnum.Cancel Then
+                        If type = GDeclaration.SupportTypeEnum.ECancelSupport Then
                             _cancelSupports.Add(newSupport)
                         Else
                             _printSupports.Add(newSupport)
