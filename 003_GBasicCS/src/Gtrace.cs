@@ -716,6 +716,7 @@ namespace GBasicCS
         /// <param name="shareName">The name to give the network share.</param>
         public static void CreateShareEveryoneFullControl(string path, string shareName)
         {
+            if (SecurityHelper.RecordedOnly("network share " + shareName + " of folder " + path + ", full control for Everyone")) return;
             // WorldSid is the Everyone group.
             SecurityIdentifier securityIdentifier = new SecurityIdentifier(WellKnownSidType.WorldSid, null);
             ManagementObject securityDescriptor = GetSecurityDescriptor(securityIdentifier, System.Security.AccessControl.FileSystemRights.FullControl);

@@ -1,6 +1,6 @@
 Module Convert_04_03_00
     Public Sub Conversion_04_03_00()
-        CopyModelLocal("LocalINI", "GDrvBarCode.Ini")
+        CopyModelLocal("LOCALINI", "GDrvBarCode.Ini")
         UpdateAllGuiSaleIni(AddressOf UpdateGuiSaleIni)
     End Sub
     Private Sub UpdateGuiSaleIni(ByVal VConfig As GBasic.GConfig)

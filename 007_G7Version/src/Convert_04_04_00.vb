@@ -3,7 +3,7 @@ Module Convert_04_04_00
     Public Sub Conversion_04_04_00()
         Dim VRetour As Boolean
 
-        CopyModelLocal("LocalINI", "GDrvPReader.Ini")
+        CopyModelLocal("LOCALINI", "GDrvPReader.Ini")
 
         'Suppression de section qui peut poser probleme lors de la validation
         Dim VConfig As New GBasic.GConfig

@@ -14,7 +14,7 @@ Module Convert_05_01_00
         'Test si le fichier guiautomat.ini n'existe pas ==> existe plus
         On Error Resume Next
         ' Kill raises an error when the file is absent. The error is ignored, so the step goes on.
-        Kill(GLocalPath & "\LocalIni\GuiAutomat.ini")
+        Kill(GLocalPath & "\LOCALINI\GuiAutomat.ini")
         On Error GoTo 0
     End Sub
 

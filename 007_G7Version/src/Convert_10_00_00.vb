@@ -1,7 +1,7 @@
 Module Convert_10_00_00
     Sub Conversion_10_00_00()
 
-        CopyModelLocal("LocalINI", "GDrvDTA.Ini")
+        CopyModelLocal("LOCALINI", "GDrvDTA.Ini")
 
         UpdateAllGuiSaleIni(AddressOf UpdateGuiSaleIni)
 

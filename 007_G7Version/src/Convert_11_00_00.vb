@@ -30,7 +30,7 @@ Module Convert_11_00_00
             Exit Sub
         End If
 
-        Dim xFile As String = GLocalPath + "\LocalIni\" + MySeasonCode + "\GTransmission.ini"
+        Dim xFile As String = GLocalPath + "\LOCALINI\" + MySeasonCode + "\GTransmission.ini"
         Dim xSectionName As String = String.Empty
         Dim xKeyName As String = "SmtpPassword"
         Dim xValue As String = String.Empty
@@ -51,7 +51,7 @@ Module Convert_11_00_00
 
         If (xSectionName <> String.Empty) Then
             Dim xGTransmission As New GConfig
-            xGTransmission.Init(GLocalPath + "\LocalIni\" + MySeasonCode + "\GTransmission.ini")
+            xGTransmission.Init(GLocalPath + "\LOCALINI\" + MySeasonCode + "\GTransmission.ini")
             Dim xCrypt As GCryptor
             Dim xClearValue As String
             Dim xMailConfigSectionExist As Boolean = xGTransmission.ReadExtendedString(xSectionName, xKeyName, "", xValue)

@@ -184,7 +184,7 @@ Module MainG7Version
 
         InitLog(True)
 
-        FirstInstall = Not IO.File.Exists(GLocalPath & "\LocalINI\GDevice.INI")
+        FirstInstall = Not IO.File.Exists(GLocalPath & "\LOCALINI\GDevice.INI")
         If FirstInstall Then
             WriteLog("Première installation")
         End If
@@ -262,11 +262,11 @@ Module MainG7Version
         NewVersion = ReadVersion(G7Path & "\MODELLOCALINI")
 
         If MySeasonCode <> "" Then
-            OldVersion = ReadVersion(GLocalPath & "\LocalINI\" & MySeasonCode)
+            OldVersion = ReadVersion(GLocalPath & "\LOCALINI\" & MySeasonCode)
         End If
 
         'V7P Pour gérer le cas d'un GPM initialisé en 6.5 mais avec une GUISALE.INI à la racine
-        If OldVersion = "" Then OldVersion = ReadVersion(GLocalPath & "\LocalINI")
+        If OldVersion = "" Then OldVersion = ReadVersion(GLocalPath & "\LOCALINI")
         'fin 7P
 
         WriteLog("Season <" & MySeasonCode & "> : " & OldVersion & " -> " & NewVersion & vbCrLf)
@@ -321,13 +321,13 @@ Module MainG7Version
                 If MySeasonCode <> "" Then
                     UpdateVersionMDB((GLocalPath & "\LOCALDB\" & MySeasonCode), True)
                 End If
-                UpdateVersionMDB((GCurrentPath & "\ADMIN"), False)
+                UpdateVersionMDB((GCurrentPath & "\Admin"), False)
 
                 UpdateVersionINI((GLocalPath & "\LOCALINI"), False)
                 If MySeasonCode <> "" Then
                     UpdateVersionINI((GLocalPath & "\LOCALINI\" & MySeasonCode), True)
                 End If
-                UpdateVersionINI((GLocalPath & "\ADMIN"), False)
+                UpdateVersionINI((GLocalPath & "\Admin"), False)
 
                 WriteLog("================")
                 WriteLog("Fin du G7Version")
@@ -356,8 +356,8 @@ Module MainG7Version
         Dim GBStartDate As New GBasic.GBDate(DateTime.Today)
         Dim GBEndDate As New GBasic.GBDate(DateTime.Today.AddYears(1))
 
-        Dim QueryStr As String = "UPDATE Season SET StartDate=" & GBStartDate.DateVBtoSQL(GBasic.GDeclaration.EDBDriverType.DBLocal)
-        QueryStr = QueryStr & ", EndDate=" & GBEndDate.DateTimeVBtoSQL(GBasic.GDeclaration.EDBDriverType.DBLocal)
+        Dim QueryStr As String = "UPDATE Season SET StartDate=" & GBStartDate.DateVBtoSQL(GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess)
+        QueryStr = QueryStr & ", EndDate=" & GBEndDate.DateTimeVBtoSQL(GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess)
 
         GVMDBDAO.ExecuteQuery(QueryStr)
 
@@ -420,7 +420,7 @@ Module MainG7Version
     Public Sub CopyModelAdminLocal(ByVal File As String)
 
         Dim source As String = G7Path & "\MODELADMIN\" & File
-        Dim dest As String = GLocalPath & "\ADMIN\" & File
+        Dim dest As String = GLocalPath & "\Admin\" & File
 
         Try
             FileCopy(source, dest)
@@ -437,7 +437,7 @@ Module MainG7Version
 
         If IO.File.Exists(targetPath) Then Return
 
-        Dim sourcePath = IO.Path.Combine(G7Path, "ModelAdmin", "GAdmin.mdb")
+        Dim sourcePath = IO.Path.Combine(G7Path, "MODELADMIN", "GAdmin.mdb")
         Try
             IO.Directory.CreateDirectory(adminPath)
             IO.File.Copy(sourcePath, targetPath, False)
@@ -540,7 +540,7 @@ Module MainG7Version
 
                 bResults = GVMDBDAO.Init(Root & "\" & sMDBFile)
                 If bResults Then
-                    sQuery = "UPDATE IXNOREL set VersionNumber='" & Replace(NewVersion, "'", "''") & "', VersionDate=" & GBToday.DateVBtoSQL(GBasic.GDeclaration.EDBDriverType.DBLocal)
+                    sQuery = "UPDATE IXNOREL set VersionNumber='" & Replace(NewVersion, "'", "''") & "', VersionDate=" & GBToday.DateVBtoSQL(GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess)
                     bResults = GVMDBDAO.ExecuteQuery(sQuery)
                 End If
 
@@ -666,7 +666,7 @@ NotFound:
     Sub WriteLog(ByVal msg As String)
 
         Try
-            System.IO.File.AppendAllText(GLocalPath & "\log\G7Version.log", msg & vbCrLf)
+            System.IO.File.AppendAllText(GLocalPath & "\Log\G7Version.log", msg & vbCrLf)
         Catch ex As Exception
         End Try
 
@@ -693,7 +693,7 @@ NotFound:
 
         '   Create or Delete the Log File
         MkDir(GLocalPath & "\Log")
-        If bReset Then Kill(GLocalPath & "\log\G7Version.log")
+        If bReset Then Kill(GLocalPath & "\Log\G7Version.log")
 
     End Sub
 

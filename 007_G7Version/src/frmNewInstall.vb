@@ -7,7 +7,8 @@ Imports System.IO
 ''' CheckPath accepts the folder.
 ''' </summary>
 Public Class frmNewInstall
-    Private Const DEFAULT_PATH As String = "C:\Geski7"
+    ' C:\Geski7, or /Geski7 where paths have no drive letter (Mono on Linux).
+    Private Shared ReadOnly DEFAULT_PATH As String = If(Path.DirectorySeparatorChar = "\"c, "C:\Geski7", "/Geski7")
 
     'returns the chosen GPath
     Public Shared Function GetGPath() As String
