@@ -395,7 +395,9 @@ Public Class GGBasic
 
     ''' <summary>The serial number followed by its Luhn (mod 10) check digit, after a "-" when WithSeparator.</summary>
     Public Shared Function FormatSerialNumberWithLuhnKey(ByVal SerialNumber As String, ByVal WithSeparator As Boolean) As String
-        Dim key As Integer = GBasicCS.Tool.LuhnCheck("", SerialNumber)
+        ' A full serial number "chip-serial" gets the key of its two parts, as GDevice gives it.
+        Dim parts As String() = SerialNumber.Split("-"c)
+        Dim key As Integer = If(parts.Length = 2, GBasicCS.Tool.LuhnCheck(parts(0), parts(1)), GBasicCS.Tool.LuhnCheck("", SerialNumber))
         Return SerialNumber & If(WithSeparator, "-", "") & key
     End Function
 #End Region

@@ -10,14 +10,14 @@ Public Class GGHandShake
         ' process.
         If InitOK Then Return True
 
-        With GB
+        With GBasicGBGlobal_definst.GB
             ' On the first call the result comes from GB.Init; InitOK is still set afterwards
             ' whatever that returned.
             Init = .Init()
         End With
 
         With New GConfig
-            Call .Init(IO.Path.Combine(GB.GLocalPath, "LocalIni\GHandshake.ini"))
+            Call .Init(IO.Path.Combine(GBasicGBGlobal_definst.GB.GLocalPath, "LocalIni\GHandshake.ini"))
 
             Call .ReadLong("Param", "SocketSendTimeOut", 2000, SocketSendTimeOut)
             Call .ReadLong("Param", "SocketReadTimeOut", 20000, SocketReadTimeOut)

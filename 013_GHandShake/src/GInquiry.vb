@@ -470,17 +470,20 @@ Public Class GInquiry
                 ' CInt throws on a non-numeric value instead of returning False.
                 OOption = CInt(XMLAttribute.Value)
             End If
+            ' Status is read back by its member name, as ConvertToXMLNode writes it.
+            XMLAttribute = XMLInquiry.GetAttribute(AttrNamePermissionStatus)
+            If Not XMLAttribute Is Nothing Then [Enum].TryParse(XMLAttribute.Value, mvarPermissionStatus)
         End If
 
         If success Then
-            XMLAttribute = XMLInquiry.GetChildFromName(AttrNameFrom)
+            XMLAttribute = XMLInquiry.GetAttribute(AttrNameFrom)
             If Not XMLAttribute Is Nothing Then
                 success = From.ConvertFromISO8601DateTime(XMLAttribute.Value)
             End If
         End If
 
         If success Then
-            XMLAttribute = XMLInquiry.GetChildFromName(AttrNameTo)
+            XMLAttribute = XMLInquiry.GetAttribute(AttrNameTo)
             If Not XMLAttribute Is Nothing Then
                 success = TTo.ConvertFromISO8601DateTime(XMLAttribute.Value)
             End If

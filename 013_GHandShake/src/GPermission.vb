@@ -181,7 +181,7 @@ Public Class GPermission
                 photo = System.IO.File.ReadAllBytes(filename)
                 Return AddTSPropertyPhoto(id, photo)
             Catch ex As Exception
-                GB.Error.InitWithString(ex.ToString, GBasic.GDeclaration.EErrorLevel.Error, Me.GetType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name, filename, "", 0, "")
+                GBasicGBGlobal_definst.GB.Error.InitWithString(ex.ToString, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name, filename, "", 0, "")
                 Return False
             End Try
         End Function

@@ -22,7 +22,7 @@ Public Class GPoints
 		mvarUsed = -1
 	End Sub
 	Sub New()
-
+		Class_Initialize_Renamed()
 	End Sub
 
 	Public Property Purchased() As Integer

@@ -236,7 +236,7 @@ Public Class GRequest
                ' GBError.
                response.Status = GResponseView.StatusEnum.ErrorsInResponse
                response.GBError = New GBasic.GError
-               response.GBError.InitWithString(err.Description, EErrorLevel.EErrUnexpectedError, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, response.StrResponse, , err.Number)
+               response.GBError.InitWithString(err.Description, EErrorLevel.Critical, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, response.StrResponse, , err.Number)
             End If
          End If
       End If
@@ -379,7 +379,7 @@ Public Class GRequest
       Try
          System.IO.File.WriteAllText(filename, xmlstr)
       Catch ex As Exception
-         GBasicGBGlobal_definst.GB.Error.InitWithString(ex.Message, EErrorLevel.EErrUnexpectedError, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, filename)
+         GBasicGBGlobal_definst.GB.Error.InitWithString(ex.Message, EErrorLevel.Critical, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, filename)
          Return False
       End Try
 

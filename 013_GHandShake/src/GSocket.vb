@@ -121,6 +121,11 @@ Public Class GSocket
                GBErr = TreatSocketError(ex, MethodInfo.GetCurrentMethod().Name, "Socket read error (header)")
                GoTo CLEANUP_AND_EXIT_FALSE
             End Try
+            ' A read of 0 bytes means the server closed the connection before the header was in.
+            If LocalRec = 0 Then
+               GBErr = TreatSocketError(Nothing, MethodInfo.GetCurrentMethod().Name, "Socket read error (connection closed)")
+               GoTo CLEANUP_AND_EXIT_FALSE
+            End If
             ' add the number of the read data to InitialRec
             InitialRec += LocalRec
 
@@ -167,6 +172,11 @@ Public Class GSocket
                GBErr = TreatSocketError(ex, MethodInfo.GetCurrentMethod().Name, "Socket read error (data)")
                GoTo CLEANUP_AND_EXIT_FALSE
             End Try
+            ' 0 bytes where some were asked for: the server closed the connection before the end.
+            If LocalRec = 0 AndAlso PartialRec < tAnswer.Length Then
+               GBErr = TreatSocketError(Nothing, MethodInfo.GetCurrentMethod().Name, "Socket read error (connection closed)")
+               GoTo CLEANUP_AND_EXIT_FALSE
+            End If
             ' add the number of the read data to PartialRec
             PartialRec += LocalRec
          End If
@@ -219,7 +229,7 @@ CLEANUP_AND_EXIT_FALSE:
 
       End If
       Dim GBErr As New GBasic.GError
-      GBErr.InitWithString(msg, EErrorLevel.EErrUnexpectedError, Me.GetType.Name, MethodName, info, strExcept, ErrNumber)
+      GBErr.InitWithString(msg, EErrorLevel.Critical, Me.GetType.Name, MethodName, info, strExcept, ErrNumber)
       Return GBErr
 
    End Function

@@ -95,4 +95,8 @@ Public Class GTime
         mvarUsed = -1
     End Sub
 
+    Public Sub New()
+        Class_Initialize_Renamed()
+    End Sub
+
 End Class
