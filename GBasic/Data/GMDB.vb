@@ -291,7 +291,7 @@ Public Class GMDB
     ''' </summary>
     Friend Shared Function OpenAccessFile(ByVal path As String, ByVal schemaName As String) As Mono.Data.Sqlite.SqliteConnection
         If String.IsNullOrEmpty(path) Then Throw New ArgumentException("No database file given")
-        path = ExistingPath(path)
+        path = GGBasic.LocalPath(path)
         Dim isNew As Boolean = Not IO.File.Exists(path)
         Dim schema As String = Nothing
         If isNew Then
@@ -424,40 +424,6 @@ Public Class GMDB
     End Sub
 
     ''' <summary>
-    ''' A Windows path as the code writes it (backslashes, any case) made into the path of the file
-    ''' here: SQLite opens files itself, without Mono's path mapping.
-    ''' </summary>
-    Friend Shared Function ExistingPath(ByVal path As String) As String
-        If IO.Path.DirectorySeparatorChar = "\"c Then Return path
-        path = path.Replace("\"c, "/"c)
-        If IO.File.Exists(path) Then Return path
-        Dim folder As String = IO.Path.GetDirectoryName(path)
-        If folder <> "" AndAlso Not IO.Directory.Exists(folder) Then
-            folder = ExistingFolder(folder)
-            path = IO.Path.Combine(folder, IO.Path.GetFileName(path))
-        End If
-        If folder <> "" AndAlso IO.Directory.Exists(folder) Then
-            For Each file As String In IO.Directory.GetFiles(folder)
-                If String.Equals(IO.Path.GetFileName(file), IO.Path.GetFileName(path), StringComparison.OrdinalIgnoreCase) Then Return file
-            Next
-        End If
-        Return path
-    End Function
-
-    Private Shared Function ExistingFolder(ByVal folder As String) As String
-        If IO.Directory.Exists(folder) Then Return folder
-        Dim parent As String = IO.Path.GetDirectoryName(folder)
-        If String.IsNullOrEmpty(parent) Then Return folder
-        parent = ExistingFolder(parent)
-        If IO.Directory.Exists(parent) Then
-            For Each candidate As String In IO.Directory.GetDirectories(parent)
-                If String.Equals(IO.Path.GetFileName(candidate), IO.Path.GetFileName(folder), StringComparison.OrdinalIgnoreCase) Then Return candidate
-            Next
-        End If
-        Return IO.Path.Combine(parent, IO.Path.GetFileName(folder))
-    End Function
-
-    ''' <summary>
     ''' The one place where the SQL of the code is adapted to the engines here, for what they
     ''' cannot parse, outside 'literals', "names" and [names]:
     ''' SELECT [DISTINCT] TOP n ... becomes SELECT [DISTINCT] ... LIMIT n at the end of that SELECT;
@@ -490,7 +456,7 @@ Public Class GMDB
             query = "CREATE TABLE " & table & " AS SELECT " & m.Groups("columns").Value & " " & m.Groups("rest").Value
         End If
         If file IsNot Nothing Then
-            file = ExistingPath(file.Replace("''", "'")).Replace("'", "''")
+            file = GGBasic.LocalPath(file.Replace("''", "'")).Replace("'", "''")
             Return "ATTACH DATABASE '" & file & "' AS jet; " & AdaptQuery(query, access) & "; DETACH DATABASE jet"
         End If
         Dim result As New Text.StringBuilder(query.Length + 16)
