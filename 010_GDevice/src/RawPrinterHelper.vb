@@ -48,8 +48,8 @@ Public Class RawPrinterHelper
         Return bSuccess
     End Function
 
-    ''' <summary>The string as single bytes (characters 0-255), as the printer commands are written.</summary>
+    ''' <summary>The string in the ANSI code page that built it with Chr(), as the printer commands are written.</summary>
     Public Shared Function SendStringToPrinter(ByVal szPrinterName As String, ByVal szString As String) As Boolean
-        Return SendBytesToPrinter(szPrinterName, Text.Encoding.GetEncoding("iso-8859-1").GetBytes(szString))
+        Return SendBytesToPrinter(szPrinterName, Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(szString))
     End Function
 End Class

@@ -185,9 +185,10 @@ namespace Torvozo.WebCam
                 // cannot end this wait before a new frame is copied.
                 m_PictureReady.Reset();
 
-                //create a new video buffer which can hold the bitmap areas needed
-                m_ipBuffer = Marshal.AllocCoTaskMem(Math.Abs(m_stride) * m_videoHeight);
-                // Buffer size example: |1920| × 480 = 921,600 bytes. The finally block frees it on
+                //create a new video buffer which can hold the bitmap areas needed, and one row
+                //more: libgdiplus reads past the end of a 24-bit frame that fills its buffer
+                m_ipBuffer = Marshal.AllocCoTaskMem(Math.Abs(m_stride) * (m_videoHeight + 1));
+                // Buffer size example: |1920| × 481 = 923,520 bytes. The finally block frees it on
                 // every path, including a timeout.
                 try
                 {

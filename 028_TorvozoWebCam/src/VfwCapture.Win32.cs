@@ -175,7 +175,8 @@ namespace Torvozo.WebCam
                 Receive(WM_CAP_GET_VIDEOFORMAT, ref format);
                 VIDEOHDR header = new VIDEOHDR();
                 header.dwBufferLength = header.dwBytesUsed = format.biSizeImage;
-                header.lpData = Marshal.AllocCoTaskMem(format.biSizeImage);
+                // One row more than the frame: libgdiplus reads past the end of a 24-bit frame that fills its buffer.
+                header.lpData = Marshal.AllocCoTaskMem(format.biSizeImage + format.biSizeImage / format.biHeight);
                 try
                 {
                     Marshal.Copy(new byte[format.biSizeImage], 0, header.lpData, format.biSizeImage);

@@ -27,7 +27,7 @@ Public Class DeviceFixture
             "[Company1]", "Company=SKI", "DAY=1,1", "SEASON=2,18", "LOST=9,1",
             "[CancelCompany1]", "Company=SKI", "DAY=2,18",
             "[ViewCompany1]", "Company=SKI", "DAY=1,18", "BAD=1,99",
-            "[CashDrawer]", "UseCashDrawer=1", "PrinterName=Drawer", "PulseLength=100"}))
+            "[CashDrawer]", "UseCashDrawer=1", "PrinterName=Drawer", "PulseLength=300"}))
         Assert.True(New GDevGlobal().GDev.Init(), GBasic.GBGlobal.GB.Error.ToString())
     End Sub
 
@@ -111,7 +111,7 @@ Public Class DeviceTests
         Assert.True(GCashDrawer.CashDrawer.OpenCashDrawer())
         Dim jobs() As String = Directory.GetFiles(Winspool.Spooler.PrinterFolder("Drawer"), "*.prn")
         Array.Sort(jobs)
-        ' ESC p, drawer 0, on-time 100 ms / 2 = 50, off-time 0.
-        Assert.Equal(New Byte() {&H1B, AscW("p"c), 0, 50, 0}, File.ReadAllBytes(jobs(jobs.Length - 1)))
+        ' ESC p, drawer 0, on-time 300 ms / 2 = 150 (a byte of 128-159 is the ANSI code page's), off-time 0.
+        Assert.Equal(New Byte() {&H1B, AscW("p"c), 0, 150, 0}, File.ReadAllBytes(jobs(jobs.Length - 1)))
     End Sub
 End Class

@@ -13,6 +13,7 @@ Public Class GLogFileTests
         log.Reset()
         log.Log("c")
         Assert.Equal({"c"}, File.ReadAllLines(Path.Combine(dir, "t.log")))
+        Directory.Delete(Path.GetDirectoryName(dir), True)
     End Sub
 
 End Class

@@ -6,14 +6,17 @@ Imports GUISetupWSDTA
 ''' Runs frmWelcome as the program does (Load, then the Deploy button) against its fixed root
 ''' /Ixnorel7, with the source folders laid beside GUISetupWSDTA.exe and the working folder as the
 ''' system folder (where the IIS manager is looked for and the IIS stand-in keeps its configuration).
+''' Each test removes the folders it made: /Ixnorel7, the desktop's Flexible folder, its working folder.
 ''' </summary>
 Public Class SetupTests
+    Implements IDisposable
 
     Private Const ServicePath = "/Ixnorel7/WebSite/com/torvozo/g7/dta/contractorService"
     Private ReadOnly exeDir As String = Path.GetDirectoryName(GetType(frmWelcome).Assembly.Location)
+    Private ReadOnly work As String = Path.Combine(Path.GetTempPath(), "GUISetupWSDTA.Tests")
+    Private ReadOnly made As String() = {"/Ixnorel7", Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "Flexible"), work}.Where(Function(d) Not Directory.Exists(d)).ToArray()
 
     Public Sub New()
-        Dim work = Path.Combine(Path.GetTempPath(), "GUISetupWSDTA.Tests")
         For Each d In {work, Path.Combine(exeDir, "Deploy"), Path.Combine(exeDir, "Bin"), ServicePath, "/Ixnorel7/Bin"}
             If Directory.Exists(d) Then Directory.Delete(d, True)
         Next
@@ -25,6 +28,13 @@ Public Class SetupTests
         Lay("Deploy/Bin/GWSDTA.dll", "svc")
         Lay("Bin/GBasic.dll", "lib")
         Lay("Ressources/version.txt", "9.2")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.CurrentDirectory = exeDir
+        For Each d In made
+            If Directory.Exists(d) Then Directory.Delete(d, True)
+        Next
     End Sub
 
     Private Sub Lay(ByVal name As String, ByVal content As String)

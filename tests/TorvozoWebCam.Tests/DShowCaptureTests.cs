@@ -25,7 +25,13 @@ namespace TorvozoWebCam.Tests
                 cam.FrameSize = new Size(320, 240);
                 cam.StartPreview();
                 using (Bitmap photo = cam.CaptureBitmap())
+                {
                     Assert.Equal(new Size(320, 240), photo.Size);
+                    // The stand-in's frame is blank: so is the photo, to its last row.
+                    for (int y = 0; y < 240; y++)
+                        for (int x = 0; x < 320; x++)
+                            Assert.Equal(Color.Black.ToArgb(), photo.GetPixel(x, y).ToArgb());
+                }
             }
         }
 
