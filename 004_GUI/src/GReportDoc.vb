@@ -121,7 +121,7 @@ Public Class GReportDoc
             gdsn = GBasic.GDsn.GetDSN(dsn)
             ' For a SQL Server DSN the database comes from the DSN definition. Otherwise the DSN
             ' name itself is used as the database.
-            If gdsn.Type = GBasic.GDeclaration.EDBDriverType.typeSqlServer Then
+            If gdsn.Type = GBasic.GDeclaration.EDBDriverType.EDBSQLServer Then
                 _Database = gdsn.SQLDatabase
             End If
 
@@ -529,7 +529,7 @@ Public Class GReportDoc
                     If DateTime.TryParse(datestring, cldate) Then
                         datestring = tmp.Substring(0, i)
                         datestring = datestring & _
-                        New GBasic.GBDate(cldate).DateTimeVBtoSQL(GBasic.GDeclaration.EDBDriverType.typeAccess)
+                        New GBasic.GBDate(cldate).DateTimeVBtoSQL(GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess)
                         datestring = datestring & tmp.Substring(tmp.IndexOf(Chr(125), i + 1) + 1)
                         tmp = datestring
                     End If
@@ -548,7 +548,7 @@ Public Class GReportDoc
                     If DateTime.TryParse(datestring, cldate) Then
                         datestring = tmp.Substring(0, i)
                         datestring = datestring & _
-                        New GBasic.GBDate(cldate).DateVBtoSQL(GBasic.GDeclaration.EDBDriverType.typeAccess)
+                        New GBasic.GBDate(cldate).DateVBtoSQL(GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess)
                         datestring = datestring & tmp.Substring(tmp.IndexOf(Chr(125), i + 1) + 1)
                         tmp = datestring
                     End If
