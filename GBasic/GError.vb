@@ -28,7 +28,7 @@ Public Class GError
     End Property
 
     ''' <summary>Sets an error whose text is message Number of Domain in MMessage.</summary>
-    Public Sub Init(ByVal MMessage As GMMessage, ByVal Domain As Integer, ByVal Number As Integer, ByVal Level As GDeclaration.EErrorLevel, ByVal ClassName As String, ByVal Method As String, Optional ByVal Info As String = "", Optional ByVal System As String = "", Optional ByVal ErrNumber As Integer = 0, Optional ByVal Source As String = "")
+    Public Sub Init(ByVal MMessage As GMMessage, ByVal Domain As Integer, ByVal Number As Integer, Optional ByVal Level As GDeclaration.EErrorLevel = GDeclaration.EErrorLevel.ELError, Optional ByVal ClassName As String = "", Optional ByVal Method As String = "", Optional ByVal Info As String = "", Optional ByVal System As String = "", Optional ByVal ErrNumber As Integer = 0, Optional ByVal Source As String = "")
         Dim text As String = If(MMessage Is Nothing, Domain & "." & Number, MMessage.FindMessage(Domain, Number))
         InitWithString(text, Level, ClassName, Method, Info, System, ErrNumber, Source)
         Me.Domain = Domain

@@ -152,19 +152,19 @@ Public Class GAdvert
         Dim result As Boolean
         result = True
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EError, "GTax", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTax", "Mandatory")
             'mandatory company code
             result = False
         End If
         ' And does not short-circuit, so the comparison still runs. Only the error report is
         ' skipped after an earlier failure.
         If result And mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EError, "GTax", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTax", "Mandatory")
             'mandatory code
             result = False
         End If
         If result And mvarLabel.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EError, "GTax", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GTax", "Mandatory")
             'mandatory label
             result = False
         End If

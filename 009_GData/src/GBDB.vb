@@ -151,22 +151,22 @@ Public Class GInfoListItem
         Mandatory = True
 
         If Me.CompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 44, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EError, "GInfoListItem", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 44, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GInfoListItem", "Mandatory")
             Mandatory = False
         End If
 
         If Mandatory And Me.InfoList_Code.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 44, Error_Renamed.EMandatoryInfoList, GBasic.GDeclaration.EErrorLevel.EError, "GInfoListItem", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 44, Error_Renamed.EMandatoryInfoList, GBasic.GDeclaration.EErrorLevel.ELError, "GInfoListItem", "Mandatory")
             Mandatory = False
         End If
 
         If Mandatory And Me.Code.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 44, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EError, "GInfoListItem", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 44, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GInfoListItem", "Mandatory")
             Mandatory = False
         End If
 
         If Mandatory And Me.Label.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 44, Error_Renamed.EMandatoryInfo, GBasic.GDeclaration.EErrorLevel.EError, "GInfoListItem", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 44, Error_Renamed.EMandatoryInfo, GBasic.GDeclaration.EErrorLevel.ELError, "GInfoListItem", "Mandatory")
             Mandatory = False
         End If
     End Function
@@ -555,7 +555,7 @@ Friend Class GMActionPad
         Try
             System.IO.File.WriteAllText(exportFilePath, actionPad.XMLDescriptionInternal)
         Catch GEx As System.Exception
-            GGlobal.GDI.Error.InitWithString(GEx.Message & vbCrLf & exportFilePath, GBasic.GDeclaration.EErrorLevel.EError, "GMActionPad", "ExportToXMLFile", actionPad.CompanyCode.Value & " " & actionPad.Code.Value)
+            GGlobal.GDI.Error.InitWithString(GEx.Message & vbCrLf & exportFilePath, GBasic.GDeclaration.EErrorLevel.ELError, "GMActionPad", "ExportToXMLFile", actionPad.CompanyCode.Value & " " & actionPad.Code.Value)
             Return False
         End Try
 
@@ -573,7 +573,7 @@ Friend Class GMActionPad
                 System.IO.File.SetAttributes(exportFilePath, System.IO.FileAttributes.Normal)
                 System.IO.File.Delete(exportFilePath)
             Catch GEx As System.Exception
-                GGlobal.GDI.Error.InitWithString(GEx.Message & vbCrLf & exportFilePath, GBasic.GDeclaration.EErrorLevel.EError, "GMActionPad", "DeleteXMLFile", actionPad.CompanyCode.Value & " " & actionPad.Code.Value)
+                GGlobal.GDI.Error.InitWithString(GEx.Message & vbCrLf & exportFilePath, GBasic.GDeclaration.EErrorLevel.ELError, "GMActionPad", "DeleteXMLFile", actionPad.CompanyCode.Value & " " & actionPad.Code.Value)
                 Return False
             End Try
         End If
@@ -596,7 +596,7 @@ Friend Class GMActionPad
         Try
             files = System.IO.Directory.GetFiles(folderPath, "*.xml")
         Catch ex As Exception
-            GGlobal.GDI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.EError, "GMActionPad", "ImportFromFolder", folderPath)
+            GGlobal.GDI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ELError, "GMActionPad", "ImportFromFolder", folderPath)
             Return False
         End Try
 

@@ -82,18 +82,18 @@ Public Class GBackground
         Dim StrResult As Boolean
         StrResult = True
         If CompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 22, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EError, "GBackground", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 22, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GBackground", "Mandatory")
             'mandatory company code
             StrResult = False
         End If
       
         If StrResult = True And Code.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 22, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EError, "GBackground", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 22, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GBackground", "Mandatory")
             'mandatory code
             StrResult = False
         End If
         If StrResult = True And Label.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 22, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EError, "GBackground", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 22, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GBackground", "Mandatory")
             'mandatory label
             StrResult = False
         End If

@@ -36,19 +36,19 @@ Public Class GBarCodeField
         Dim result As Boolean
         result = True
         If CompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 24, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EError, "GBarCodeField", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 24, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GBarCodeField", "Mandatory")
             'mandatory company code
             result = False
         End If
 
         If result = True And Label.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 24, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EError, "GBarCodeField", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 24, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GBarCodeField", "Mandatory")
             'mandatory label
             result = False
         End If
 
         If result = True And PrintingFormat_Code.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 24, Error_Renamed.EMandatoryPrintingFormat_Code, GBasic.GDeclaration.EErrorLevel.EError, "GBarCodeField", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 24, Error_Renamed.EMandatoryPrintingFormat_Code, GBasic.GDeclaration.EErrorLevel.ELError, "GBarCodeField", "Mandatory")
             'mandatory printing format code
             result = False
         End If

@@ -238,23 +238,23 @@ Public Class GCalendar
         Dim result As Boolean
         result = True
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 31, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EError, "GCalendar", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 31, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCalendar", "Mandatory")
             'mandatory company code
             result = False
         End If
         If result And mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 31, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EError, "GCalendar", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 31, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCalendar", "Mandatory")
             'mandatory code
             result = False
         End If
         If result And mvarLabel.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 31, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EError, "GCalendar", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 31, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GCalendar", "Mandatory")
             'mandatory label
             result = False
         End If
         ' ECATNone counts as no type, so a calendar cannot be saved without one.
         If result And mvarCType = GDeclaration.ECalendarType.ECATNone Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 31, Error_Renamed.EMandatoryType, GBasic.GDeclaration.EErrorLevel.EError, "GCalendar", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 31, Error_Renamed.EMandatoryType, GBasic.GDeclaration.EErrorLevel.ELError, "GCalendar", "Mandatory")
             'mandatory type
             result = False
         End If
@@ -274,7 +274,7 @@ Public Class GCalendar
         result = True
         If CopyCalendar.CType <> mvarCType Then
             ' Reported as plain text rather than a numbered error from group 31.
-            GGlobal.GDI.Error.InitWithString("Calendar types are different", GBasic.GDeclaration.EErrorLevel.EError, "GCalendar", "Mandatory")
+            GGlobal.GDI.Error.InitWithString("Calendar types are different", GBasic.GDeclaration.EErrorLevel.ELError, "GCalendar", "Mandatory")
             result = False
         End If
         ValidateCopyPeriods = result

@@ -69,19 +69,19 @@ Public Class GCashDeskModel
 			iReturn = True
 		Else
 			iReturn = False
-			GDI.Error.Init(MMessage, 30, 9, GBasic.GDeclaration.EErrorLevel.ECriticalError, "GCashDeskModel", "Validate", "", "", 0, "")
+			GDI.Error.Init(MMessage, 30, 9, GBasic.GDeclaration.EErrorLevel.Critical, "GCashDeskModel", "Validate", "", "", 0, "")
 		End If
 		
 		If mvarValid.Value = False Then
 			iReturn = False
-			GDI.Error.Init(MMessage, 30, 11, GBasic.GDeclaration.EErrorLevel.ECriticalError, "GCashDeskModel", "Validate", "", "", 0, "")
+			GDI.Error.Init(MMessage, 30, 11, GBasic.GDeclaration.EErrorLevel.Critical, "GCashDeskModel", "Validate", "", "", 0, "")
 		End If
 
 		If iReturn = True Then
 			If mvarCalendar_Code.Value <> "" Then
                 iReturn = MCashDesk.FindPeriodType(Me, DateValidate, iType)
                 If (iReturn = False) Then
-                    GDI.Error.Init(MMessage, 30, Error_Renamed.EValidateActivity, GBasic.GDeclaration.EErrorLevel.ECriticalError, "GCashDEskModel", "Validate", "", "", 0, "")
+                    GDI.Error.Init(MMessage, 30, Error_Renamed.EValidateActivity, GBasic.GDeclaration.EErrorLevel.Critical, "GCashDEskModel", "Validate", "", "", 0, "")
                 End If
             End If
         End If
@@ -402,17 +402,17 @@ Public Class GCashDeskModel
         iReturn = True
 
         If mvarCompanyCode.Value = "" Then
-            GDI.Error.Init(MMessage, 30, 0, GBasic.GDeclaration.EErrorLevel.ECriticalError, "GCashDeskModel", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, 30, 0, GBasic.GDeclaration.EErrorLevel.Critical, "GCashDeskModel", "Mandatory", "", "", 0, "")
             iReturn = False
         End If
 
         If iReturn And mvarCode.Value = "" Then
-            GDI.Error.Init(MMessage, 30, 1, GBasic.GDeclaration.EErrorLevel.ECriticalError, "GCashDeskModel", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, 30, 1, GBasic.GDeclaration.EErrorLevel.Critical, "GCashDeskModel", "Mandatory", "", "", 0, "")
             iReturn = False
         End If
 
         If iReturn And mvarLabel.Value = "" Then
-            GDI.Error.Init(MMessage, 30, 2, GBasic.GDeclaration.EErrorLevel.ECriticalError, "GCashDeskModel", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, 30, 2, GBasic.GDeclaration.EErrorLevel.Critical, "GCashDeskModel", "Mandatory", "", "", 0, "")
             iReturn = False
         End If
 
@@ -426,7 +426,7 @@ Public Class GCashDeskModel
 
         If mvarCalendar_CompanyCode.Value <> "" Then
             If mvarCompanyCode.Value <> mvarCalendar_CompanyCode.Value Then
-                GDI.Error.Init(MMessage, 30, Error_Renamed.EValidateCalendar, GBasic.GDeclaration.EErrorLevel.ECriticalError, "GCashDeskModel", "Mandatory", "", "", 0, "")
+                GDI.Error.Init(MMessage, 30, Error_Renamed.EValidateCalendar, GBasic.GDeclaration.EErrorLevel.Critical, "GCashDeskModel", "Mandatory", "", "", 0, "")
                 iReturn = False
             End If
         End If
@@ -443,7 +443,7 @@ Public Class GCashDeskModel
 
         If mvarAccount_CompanyCode.Value <> "" Then
             If mvarCompanyCode.Value <> mvarAccount_CompanyCode.Value Then
-                GDI.Error.Init(MMessage, 30, Error_Renamed.EValidateAccount, GBasic.GDeclaration.EErrorLevel.ECriticalError, "GCashDeskModel", "ValidateAccount", "", "", 0, "")
+                GDI.Error.Init(MMessage, 30, Error_Renamed.EValidateAccount, GBasic.GDeclaration.EErrorLevel.Critical, "GCashDeskModel", "ValidateAccount", "", "", 0, "")
                 iReturn = False
             End If
         End If
@@ -469,7 +469,7 @@ Public Class GCashDeskModel
         iReturn = MCashDesk.IsLinkCompany(Me, PriceGroup.CompanyCode, iLink)
 
         If (iReturn = True And iLink = False) Then
-            GDI.Error.Init(MMessage, 30, Error_Renamed.EIsLinkPriceGroupAutorisation, GBasic.GDeclaration.EErrorLevel.ECriticalError, "GCashDeskModel", "ValidateLinkPriceGroup", "", "", 0, "")
+            GDI.Error.Init(MMessage, 30, Error_Renamed.EIsLinkPriceGroupAutorisation, GBasic.GDeclaration.EErrorLevel.Critical, "GCashDeskModel", "ValidateLinkPriceGroup", "", "", 0, "")
             iReturn = False
         End If
 
@@ -486,7 +486,7 @@ Public Class GCashDeskModel
         iReturn = MCashDesk.IsLinkCompany(Me, ContractCustomer.CompanyCode, iLink)
 
         If iReturn = True And iLink = False Then
-            GDI.Error.Init(MMessage, 30, Error_Renamed.EIsLinkContractCustomerAutorisation, GBasic.GDeclaration.EErrorLevel.ECriticalError, "GCashDeskModel", "ValidateLinkContractCustomer", "", "", 0, "")
+            GDI.Error.Init(MMessage, 30, Error_Renamed.EIsLinkContractCustomerAutorisation, GBasic.GDeclaration.EErrorLevel.Critical, "GCashDeskModel", "ValidateLinkContractCustomer", "", "", 0, "")
             iReturn = False
         End If
 
@@ -503,7 +503,7 @@ Public Class GCashDeskModel
         iReturn = MCashDesk.IsLinkCompany(Me, Group.CompanyCode, iLink)
 
         If (iReturn = True And iLink = False) Then
-            GDI.Error.Init(MMessage, 30, Error_Renamed.EIsLinkGroupAutorisation, GBasic.GDeclaration.EErrorLevel.ECriticalError, "GCashDeskModel", "ValidateLinkPriceGroup", "", "", 0, "")
+            GDI.Error.Init(MMessage, 30, Error_Renamed.EIsLinkGroupAutorisation, GBasic.GDeclaration.EErrorLevel.Critical, "GCashDeskModel", "ValidateLinkPriceGroup", "", "", 0, "")
             iReturn = False
         End If
 

@@ -96,12 +96,12 @@ Imports GData.GGlobal
 		iReturn = True
 		
 		If mvarCode.Value = "" Then
-			GDI.Error.Init(MMessage, 62, Error_Renamed.EMandatoryCode, EErrorLevel.ECriticalError, "GCashDeskType", "Mandatory", "", "", 0, "")
+			GDI.Error.Init(MMessage, 62, Error_Renamed.EMandatoryCode, EErrorLevel.Critical, "GCashDeskType", "Mandatory", "", "", 0, "")
 			iReturn = False
 		End If
 		
 		If iReturn And mvarLabel.Value = "" Then
-			GDI.Error.Init(MMessage, 62, Error_Renamed.EMandatoryLabel, EErrorLevel.ECriticalError, "GCashDeskType", "Mandatory", "", "", 0, "")
+			GDI.Error.Init(MMessage, 62, Error_Renamed.EMandatoryLabel, EErrorLevel.Critical, "GCashDeskType", "Mandatory", "", "", 0, "")
 			iReturn = False
 		End If
 		
@@ -114,7 +114,7 @@ Imports GData.GGlobal
 		iReturn = True
 
 		If IsSystem.Value = True Then
-			GDI.Error.Init(MMessage, 62, Error_Renamed.ESystemType, EErrorLevel.ECriticalError, "GCashDeskType", "Mandatory", "", "", 0, "")
+			GDI.Error.Init(MMessage, 62, Error_Renamed.ESystemType, EErrorLevel.Critical, "GCashDeskType", "Mandatory", "", "", 0, "")
 			iReturn = False
 		End If
 		

@@ -386,7 +386,7 @@ Public Class GCashier
             loPeriodType = New GPeriodType
             ValidateActivity = GGlobal.MCashier.FindPeriodType(Me, ls_begin, loPeriodType)
             If Not ValidateActivity Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EValidateActivity, GBasic.GDeclaration.EErrorLevel.ERROR_MESSAGE, "GCashier", "ValidateActivity", "", "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EValidateActivity, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidateActivity", "", "", 0, "")
             End If
         End If
     End Function
@@ -414,14 +414,14 @@ Public Class GCashier
             ValidatePassword = True
         Else
             ValidatePassword = False
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EValidatePassword, GBasic.GDeclaration.EErrorLevel.ERROR_MESSAGE, "GCashier", "ValidatePassword", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EValidatePassword, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidatePassword", "", "", 0, "")
         End If
     End Function
 
     Public Function ValidateDate() As Boolean
         If Not mvarValid.Value Then
             ValidateDate = False
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EValidateFlag, GBasic.GDeclaration.EErrorLevel.ERROR_MESSAGE, "GCashier", "ValidateDate", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EValidateFlag, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidateDate", "", "", 0, "")
         Else
             ValidateDate = True
         End If
@@ -432,7 +432,7 @@ Public Class GCashier
             Allow = True
         ElseIf IsAdmin() Then
             Dim lo_company As GCompany
-            lo_company = DataProxy.GetCompany(CompanyCode)
+            lo_company = GDataProxy.GetCompany(CompanyCode)
             Allow = (lo_company Is Nothing) OrElse lo_company.Allow(ps_serviceCode)
         Else
             Allow = Profile.Allow(ps_serviceCode)
@@ -457,19 +457,19 @@ Public Class GCashier
         Dim lb_test As Boolean
         lb_test = True
         If mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ERROR_MESSAGE, "GCashier", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "Mandatory", "", "", 0, "")
             lb_test = False
         End If
         If lb_test And mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ERROR_MESSAGE, "GCashier", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "Mandatory", "", "", 0, "")
             lb_test = False
         End If
         If lb_test And mvarProfile_Code.Value = "" And mvarProfile_CompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EMandatoryProfile, GBasic.GDeclaration.EErrorLevel.ERROR_MESSAGE, "GCashier", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EMandatoryProfile, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "Mandatory", "", "", 0, "")
             lb_test = False
         End If
         If lb_test And mvarName.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EMandatoryName, GBasic.GDeclaration.EErrorLevel.ERROR_MESSAGE, "GCashier", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EMandatoryName, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "Mandatory", "", "", 0, "")
             lb_test = False
         End If
         Mandatory = lb_test
@@ -481,7 +481,7 @@ Public Class GCashier
         lb_test = True
         If mvarCalendar_CompanyCode.Value <> "" Then
             If mvarCompanyCode.Value <> mvarCalendar_CompanyCode.Value Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EValidateCalendar, GBasic.GDeclaration.EErrorLevel.ERROR_MESSAGE, "GCashier", "ValidateCalendar", "", "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EValidateCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidateCalendar", "", "", 0, "")
                 lb_test = False
             End If
         End If
@@ -494,7 +494,7 @@ Public Class GCashier
         lb_test = True
         If mvarProfile_CompanyCode.Value <> "" Then
             If mvarCompanyCode.Value <> mvarProfile_CompanyCode.Value Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EValidateProfile, GBasic.GDeclaration.EErrorLevel.ERROR_MESSAGE, "GCashier", "ValidateProfile", "", "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 28, Error_Renamed.EValidateProfile, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidateProfile", "", "", 0, "")
                 lb_test = False
             End If
         End If

@@ -839,7 +839,7 @@ Public Class GCompany
         Else
             Allow = False
             ' Records the error only when the service is absent from the collection.
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EAllow, GBasic.GDeclaration.EErrorLevel.EEMediumError, "GCompany", "Allow", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EAllow, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "Allow", "", "", 0, "")
         End If
     End Function
 
@@ -934,7 +934,7 @@ Public Class GCompany
         AddNewAccount = True
         ' The account must belong to this company. The error reports the account's company code.
         If Code.Value <> Account.CompanyCode.Value Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EAddNewAccount, GBasic.GDeclaration.EErrorLevel.EEMediumError, "GCompany", "AddNewAccount", Account.CompanyCode.Value, "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EAddNewAccount, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "AddNewAccount", Account.CompanyCode.Value, "", 0, "")
             AddNewAccount = False
         Else
             AddNewAccount = GGlobal.MCompany.AddNewAccount(Me, Account, GCommit)
@@ -945,7 +945,7 @@ Public Class GCompany
         DeleteAccount = True
         ' The account must belong to this company. The error reports the account's company code.
         If Code.Value <> Account.CompanyCode.Value Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EDeleteAccount, GBasic.GDeclaration.EErrorLevel.EEMediumError, "GCompany", "DeleteAccount", Account.CompanyCode.Value, "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EDeleteAccount, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "DeleteAccount", Account.CompanyCode.Value, "", 0, "")
             DeleteAccount = False
         Else
             DeleteAccount = GGlobal.MCompany.DeleteAccount(Me, Account, GCommit)
@@ -1039,7 +1039,7 @@ Public Class GCompany
     Private Function Mandatory() As Boolean
         Mandatory = True
         If mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EEMediumError, "GCompany", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "Mandatory", "", "", 0, "")
             Mandatory = False
         Else
             ' Rewrites Code in place to its integer form before any other check, so "007" is
@@ -1051,7 +1051,7 @@ Public Class GCompany
         ' Name is checked only after the code passed, so at most one error is recorded per call.
         If Mandatory Then
             If mvarName.Value = "" Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EMandatoryName, GBasic.GDeclaration.EErrorLevel.EEMediumError, "GCompany", "Mandatory", "", "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EMandatoryName, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "Mandatory", "", "", 0, "")
                 Mandatory = False
             End If
         End If
@@ -1068,7 +1068,7 @@ Public Class GCompany
         ' must belong to this company, so a company cannot point at another company's calendar.
         If mvarWeaCalendar_CompanyCode.Value <> "" Then
             If mvarCode.Value <> mvarWeaCalendar_CompanyCode.Value Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EValidateWeaCalendar, GBasic.GDeclaration.EErrorLevel.EEMediumError, "GCompany", "ValidateWeaCalendar", "", "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EValidateWeaCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidateWeaCalendar", "", "", 0, "")
                 ValidateWeaCalendar = False
             End If
         End If
@@ -1090,17 +1090,17 @@ Public Class GCompany
         ' FindPriceGroup returns False without an error raised here.
         If mvarPriceGroup_CompanyCode.Value <> "" Then
             If mvarCode.Value <> mvarPriceGroup_CompanyCode.Value Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EValidatePriceGroup, GBasic.GDeclaration.EErrorLevel.EEMediumError, "GCompany", "ValidatePriceGroup", "", "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EValidatePriceGroup, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidatePriceGroup", "", "", 0, "")
                 ValidatePriceGroup = False
             End If
             If ValidatePriceGroup Then
                 ValidatePriceGroup = GGlobal.GDI.FindPriceGroup(Me.Code, mvarPriceGroup_Code, lPriceGroup)
                 If ValidatePriceGroup Then
                     If lPriceGroup.PGType <> GDeclaration.EPriceGroupType.EPGDescribed Then
-                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EValidatePriceGroupDesc, GBasic.GDeclaration.EErrorLevel.EEMediumError, "GCompany", "ValidatePriceGroup", "", "", 0, "")
+                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EValidatePriceGroupDesc, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidatePriceGroup", "", "", 0, "")
                         ValidatePriceGroup = False
                     ElseIf lPriceGroup.Group_Code.Value <> "" Then
-                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EValidatePriceGroupgroup, GBasic.GDeclaration.EErrorLevel.EEMediumError, "GCompany", "ValidatePriceGroup", "", "", 0, "")
+                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EValidatePriceGroupgroup, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidatePriceGroup", "", "", 0, "")
                         ValidatePriceGroup = False
                     End If
                 End If
@@ -1113,7 +1113,7 @@ Public Class GCompany
         ' Same rule as the week calendar: empty passes, otherwise the owner must be this company.
         If mvarActCalendar_CompanyCode.Value <> "" Then
             If mvarCode.Value <> mvarActCalendar_CompanyCode.Value Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EValidateActCalendar, GBasic.GDeclaration.EErrorLevel.EEMediumError, "GCompany", "ValidateActCalendar", "", "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EValidateActCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidateActCalendar", "", "", 0, "")
                 ValidateActCalendar = False
             End If
         End If
@@ -1124,7 +1124,7 @@ Public Class GCompany
         ' Same rule as the week calendar: empty passes, otherwise the owner must be this company.
         If mvarDayCalendar_CompanyCode.Value <> "" Then
             If mvarCode.Value <> mvarDayCalendar_CompanyCode.Value Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EValidateDayCalendar, GBasic.GDeclaration.EErrorLevel.EEMediumError, "GCompany", "ValidateDayCalendar", "", "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EValidateDayCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidateDayCalendar", "", "", 0, "")
                 ValidateDayCalendar = False
             End If
         End If
@@ -1212,7 +1212,7 @@ Public Class GCompany
 
 
         ' Initialisation de profiles
-        GSafeGSGlobal.GSA.BeginTransaction()
+        GSafeGSGlobal_definst.GSA.BeginTransaction()
 
         lProfile.CompanyCode.Value = mvarCode.Value
         lProfile.Code.Value = "AA"
@@ -1317,7 +1317,7 @@ Public Class GCompany
                 lCashDesk.Code.Value = "00"
                 lCashDesk.CompanyCode.Value = mvarCode.Value
                 lCashDesk.Label.Value = "Central"
-                GGlobal.GB.LockKey(lCashDesk.lockKey)
+                GBasicGBGlobal_definst.GB.LockKey(lCashDesk.lockKey)
 
                 ' Without a dongle, a zero cash desk limit is raised to 1 before the central desk
                 ' is added. The result of this Update is not checked.
@@ -1331,7 +1331,7 @@ Public Class GCompany
             End If
         End If
 
-        GSafeGSGlobal.GSA.EndTransaction(Init)
+        GSafeGSGlobal_definst.GSA.EndTransaction(Init)
     End Function
 
     ''' <summary>
@@ -1659,13 +1659,13 @@ Public Class GCompany
         ' the custom order. All other presentations sort by their representation.
         If dataType = GDeclaration.EDataType.EDTPayment Then
             GGlobal.GDI.UpdatePaymentTypeSortOrder(_paymentTypesOrder, True)
-            lDataPresentation.SortOrder = GDeclaration.ESortOrder.ESOCustom
+            lDataPresentation.SortOrder = GBasic.GDeclaration.ESortOrder.ESOCustom
         Else
-            lDataPresentation.SortOrder = GDeclaration.ESortOrder.ESORepresentation
+            lDataPresentation.SortOrder = GBasic.GDeclaration.ESortOrder.ESORepresentation
         End If
 
         ' Unlike the other seed inserts, this one commits on its own.
-        Return lDataPresentation.AddNew(GCommit:=True)
+        Return lDataPresentation.AddNew(commit:=True)
     End Function
 
     Private Enum EPaymentTypeCode

@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 
 Partial Public Class GContract
     Inherits GAbstractGContract
-    Private Const MyDomain As GBasic.GDeclaration.EGDDomain = GBasic.GDeclaration.EGDDomain.EGDDGContract
+    Private Const MyDomain As GDeclaration.EGDDomain = GDeclaration.EGDDomain.EGDDGContract
 
 #Region "Other Contract Datas"
     Private mvarStatus As Byte 'status (0=validated,1=on approval, 2=on Modif, 3=on Memo, 4=rejected , 5 mis a jour)
@@ -135,15 +135,15 @@ Partial Public Class GContract
         Dim OK As Boolean
         OK = True
         If mvarCompanyCode.Value = "" Then
-            GData.GGlobal.GDI.Error.Init(GData.GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EELFatal, "GContract", "Mandatory")
+            GData.GGlobal.GDI.Error.Init(GData.GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.Critical, "GContract", "Mandatory")
             OK = False
         End If
         If mvarCode.Value = "" Then
-            GData.GGlobal.GDI.Error.Init(GData.GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EELFatal, "GContract", "Mandatory")
+            GData.GGlobal.GDI.Error.Init(GData.GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.Critical, "GContract", "Mandatory")
             OK = False
         End If
         If mvarLabel.Value = "" Then
-            GData.GGlobal.GDI.Error.Init(GData.GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EELFatal, "GContract", "Mandatory")
+            GData.GGlobal.GDI.Error.Init(GData.GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.Critical, "GContract", "Mandatory")
             OK = False
         End If
 

@@ -944,19 +944,19 @@ Imports GBasic
         valid = True
 
         If Me.mvarCompanyCode.Value = "" Then
-            GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGContractCustomer, Error_.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EErrorLevelError, "GContractCustomer", "Mandatory")
+            GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGContractCustomer, Error_.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GContractCustomer", "Mandatory")
             valid = False
         End If
 
         If Me.mvarCode.Value = "" Then
-            GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGContractCustomer, Error_.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EErrorLevelError, "GContractCustomer", "Mandatory")
+            GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGContractCustomer, Error_.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GContractCustomer", "Mandatory")
             valid = False
         End If
 
         ' And evaluates both sides, but the name check still depends on valid, which is False
         ' after any earlier failure.
         If valid And Me.mvarName.Value = "" Then
-            GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGContractCustomer, Error_.EMandatoryName, GBasic.GDeclaration.EErrorLevel.EErrorLevelError, "GContractCustomer", "Mandatory")
+            GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGContractCustomer, Error_.EMandatoryName, GBasic.GDeclaration.EErrorLevel.ELError, "GContractCustomer", "Mandatory")
             valid = False
         End If
 
@@ -1047,7 +1047,7 @@ Imports GBasic
             ' One error covers both a calendar that cannot be found and a date outside every
             ' period, so the message cannot say which of the two failed.
             If Not valid Then
-                GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGContractCustomer, Error_.EValidateSale, GBasic.GDeclaration.EErrorLevel.EErrorLevelError, "GContractCustomer", "ValidateSale")
+                GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGContractCustomer, Error_.EValidateSale, GBasic.GDeclaration.EErrorLevel.ELError, "GContractCustomer", "ValidateSale")
             End If
         End If
 

@@ -457,29 +457,29 @@ Public Class GCurrency
 		Status = True
 		If mvarCompanyCode.Value = "" Then 'Code Company = Mandatory
 			' A missing company code reports the same message as a missing code.
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EELError, "GCurrency", "Mandatory")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory")
 			Status = False
 		End If
 		' Each check runs only while all earlier ones passed, so at most one error is reported per
 		' call.
 		If Status And mvarCode.Value = "" Then  'Code = mandatory
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EELError, "GCurrency", "Mandatory")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory")
 			Status = False
 		End If
 		If Status And mvarCodeAlpha.Value = "" Then 'Code Alpha = mandatory
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCodeAlpha, GBasic.GDeclaration.EErrorLevel.EELError, "GCurrency", "Mandatory")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCodeAlpha, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory")
 			Status = False
 		End If
 		If Status And mvarLabel.Value = "" Then 'Label = mandatory
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EELError, "GCurrency", "Mandatory")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory")
 			Status = False
 		End If
 		If Status And mvarCFormat.Value = "" Then 'Cformat = mandatory
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryFormat, GBasic.GDeclaration.EErrorLevel.EELError, "GCurrency", "Mandatory")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryFormat, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory")
 			Status = False
 		End If
 		If Status And mvarCurrencyType = GDeclaration.ECurrencyType.ECTNone Then 'Currency Type = Mandatory
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCurrencyType, GBasic.GDeclaration.EErrorLevel.EELError, "GCurrency", "Mandatory")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCurrencyType, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory")
 			Status = False
 		End If
 		
@@ -493,7 +493,7 @@ Public Class GCurrency
 			' Only Code is compared. A currency found with the same Code is treated as this one,
 			' whatever its company code.
 			If Found And TCurrency.Code.Value <> mvarCode.Value Then 'Duplicata
-				GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCodeIso, GBasic.GDeclaration.EErrorLevel.EELError, Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name)
+				GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCodeIso, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name)
 				Status = False
 			End If
 		End If
@@ -522,11 +522,11 @@ Public Class GCurrency
 		' The main currency and the euro currency cannot be deleted. Both checks run even after
 		' the first one fails.
 		If GGlobal.GDI.MainCurrency.Code.Value = mvarCode.Value And GGlobal.GDI.MainCurrency.CompanyCode.Value = mvarCompanyCode.Value Then
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EValidateDelete, GBasic.GDeclaration.EErrorLevel.EELError, "GCurrency", "ValidateDelete")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EValidateDelete, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "ValidateDelete")
 			Status = False
 		End If
 		If GGlobal.GDI.EuroCurrency.Code.Value = mvarCode.Value And GGlobal.GDI.EuroCurrency.CompanyCode.Value = mvarCompanyCode.Value Then
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EValidateDelete, GBasic.GDeclaration.EErrorLevel.EELError, "GCurrency", "ValidateDelete")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EValidateDelete, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "ValidateDelete")
 			Status = False
 		End If
 		
@@ -555,7 +555,7 @@ Public Class GCurrency
 		' Equal values pass: the default precision of 0.01 against a business round of 1 is
 		' accepted.
 		If CurrencyPrecision.Value > BusinessRound.Value Then 'Numerator < Denominator
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EValidateBusinessRound, GBasic.GDeclaration.EErrorLevel.EELError, "GCurrency", "ValidateBusinessRound")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EValidateBusinessRound, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "ValidateBusinessRound")
 			Status = False
 		End If
 		

@@ -30,7 +30,7 @@ Public Class GCustomerType
         EMandatoryLabel
     End Enum
 
-    Private Const MyDomain As GBasic.GDeclaration.EGDDomain = GBasic.GDeclaration.EGDDomain.EGDDGCustomerType
+    Private Const MyDomain As GDeclaration.EGDDomain = GDeclaration.EGDDomain.EGDDGCustomerType
 
     '---Attribute Definitions
     Private mvarCompanyCode As GBasic.GBString
@@ -262,15 +262,15 @@ Public Class GCustomerType
 
         '---Check here for mandatory fields
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 19, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EELError, "GCustomerType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 19, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCustomerType", "Mandatory", "", "", 0, "")
             RCode = False
         End If
         If RCode And mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 19, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EELError, "GCustomerType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 19, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCustomerType", "Mandatory", "", "", 0, "")
             RCode = False
         End If
         If RCode And mvarLabel.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 19, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EELError, "GCustomerType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 19, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GCustomerType", "Mandatory", "", "", 0, "")
             RCode = False
         End If
         Mandatory = RCode

@@ -11,7 +11,7 @@
 ''' lDataPres.AddNew(False)
 ''' </example>
 Public Class GDataPresentation
-    Private Const MyDomain As GBasic.GDeclaration.EGDDomain = GBasic.GDeclaration.EGDDomain.EGDDGDataPresentation
+    Private Const MyDomain As GDeclaration.EGDDomain = GDeclaration.EGDDomain.EGDDGDataPresentation
     ''' <summary>
     ''' Created inline so that Validate can read CompanyCode.Value on a fresh instance without a
     ''' null reference.
@@ -19,7 +19,7 @@ Public Class GDataPresentation
     Private _companyCode As New GBasic.GBString
     Private _dataType As GDeclaration.EDataType
     Private _representation As GDeclaration.ERepresentation
-    Private _sortOrder As GDeclaration.ESortOrder
+    Private _sortOrder As GBasic.GDeclaration.ESortOrder
 
     ''' <summary>Required</summary>
     Public Property CompanyCode() As GBasic.GBString
@@ -53,11 +53,11 @@ Public Class GDataPresentation
         End Set
     End Property
 
-    Public Property SortOrder() As GDeclaration.ESortOrder
+    Public Property SortOrder() As GBasic.GDeclaration.ESortOrder
         Get
             Return _sortOrder
         End Get
-        Set(ByVal Value As GDeclaration.ESortOrder)
+        Set(ByVal Value As GBasic.GDeclaration.ESortOrder)
             _sortOrder = Value
         End Set
     End Property
@@ -125,12 +125,12 @@ Public Class GDataPresentation
         ' The company code and data type are passed as error context so the failing record can be
         ' identified.
         If String.IsNullOrEmpty(CompanyCode.Value) Then
-            GGLOBAL.GDI.Error.Init(GGlobal.MMessage, 77, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EELError, "GDataPresentation", "Validate", CompanyCode.Value & ", " & DataType.ToString, "", 0, "")
+            GGLOBAL.GDI.Error.Init(GGlobal.MMessage, 77, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GDataPresentation", "Validate", CompanyCode.Value & ", " & DataType.ToString, "", 0, "")
             Return False
         End If
 
         If String.IsNullOrEmpty(CStr(DataType)) Then
-            GGLOBAL.GDI.Error.Init(GGlobal.MMessage, 77, EError.EMandatoryDataType, GBasic.GDeclaration.EErrorLevel.EELError, "GDataPresentation", "Validate", CompanyCode.Value & ", " & DataType.ToString, "", 0, "")
+            GGLOBAL.GDI.Error.Init(GGlobal.MMessage, 77, EError.EMandatoryDataType, GBasic.GDeclaration.EErrorLevel.ELError, "GDataPresentation", "Validate", CompanyCode.Value & ", " & DataType.ToString, "", 0, "")
             Return False
         End If
         Validate = True
@@ -155,7 +155,7 @@ Public Class GDataPresentation
         If Not GGLOBAL.MDataPresentation.Find(New GBasic.GBString(companyCode), dataType, Me) Then
             ' A miss is recorded as an error at error level, not just returned as False. Callers
             ' probing for an optional setting will still leave an error behind.
-            GGLOBAL.GDI.Error.Init(GGlobal.MMessage, 77, EError.ENotFound, GBasic.GDeclaration.EErrorLevel.EELError, "GDataPresentation", "Find", companyCode & ", " & dataType.ToString, "", 0, "")
+            GGLOBAL.GDI.Error.Init(GGlobal.MMessage, 77, EError.ENotFound, GBasic.GDeclaration.EErrorLevel.ELError, "GDataPresentation", "Find", companyCode & ", " & dataType.ToString, "", 0, "")
             RCode = False
         End If
 

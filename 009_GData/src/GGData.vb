@@ -1324,7 +1324,7 @@ Public Class GGData
     ''' <summary>
     ''' Starts the data layer: GBasic, GSafe and GDevice, the message file, the database, the
     ''' default company, currencies, printer types and optional components. Each step runs only if
-    ''' all earlier ones succeeded. Once InitOK is set, later calls do nothing and return True.
+    ''' all earlier ones succeeded. InitOK is set when every step succeeded; later calls then do nothing and return True.
     ''' </summary>
     Public Function Init() As Boolean
         Dim result As GBString = New GBString
@@ -1493,7 +1493,7 @@ Public Class GGData
             If ok Then
                 InitGSharedPath()
             End If
-            InitOK = True
+            InitOK = ok
         End If
 
         Init = ok
@@ -2721,8 +2721,8 @@ Public Class GGData
                     sSQL = " SELECT ltrim(rtrim(Code)) AS CCode,Code+' '+Label AS CodeLabel"
                     sSQL = sSQL & " FROM PriceGroup "
                     sSQL &= " WHERE CompanyCode " & CompanyCode.VBtoSQLEgal
-                    sSQL &= " AND ( type= " & PriceGroup.EPriceGroupType.EPGTCompanyAndSupplier
-                    sSQL &= " OR type= " & PriceGroup.EPriceGroupType.EPGTSupplier
+                    sSQL &= " AND ( type= " & GDeclaration.EPriceGroupType.EPGTCompanyAndSupplier
+                    sSQL &= " OR type= " & GDeclaration.EPriceGroupType.EPGTSupplier
                     sSQL &= ") ORDER BY Code,Label "
                 ' Standard contract: the price groups linked to the contract in
                 ' ContractPriceGroup.
@@ -2787,8 +2787,8 @@ Public Class GGData
 
                     sSQL = " SELECT ltrim(rtrim(Code)) AS CCode,Code+' '+ Label AS CodeLabel"
                     sSQL = sSQL & " FROM PriceGroup"
-                    sSQL &= " WHERE  ( type= " & PriceGroup.EPriceGroupType.EPGTCompanyAndSupplier
-                    sSQL &= " OR type= " & PriceGroup.EPriceGroupType.EPGTSupplier
+                    sSQL &= " WHERE  ( type= " & GDeclaration.EPriceGroupType.EPGTCompanyAndSupplier
+                    sSQL &= " OR type= " & GDeclaration.EPriceGroupType.EPGTSupplier
                     sSQL = sSQL & ") " & cond
                     sSQL = sSQL & " ORDER BY Code,Label "
 

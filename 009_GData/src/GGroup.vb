@@ -323,22 +323,22 @@ Public Class GGroup
         Mandatory = True
 
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 36, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.EField, "GGroup", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 36, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.ELError, "GGroup", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         If Mandatory And mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 36, Error_Renamed.EMandatoryCode, EErrorLevel.EField, "GGroup", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 36, Error_Renamed.EMandatoryCode, EErrorLevel.ELError, "GGroup", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         If Mandatory And mvarLabel.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 36, Error_Renamed.EMandatoryLabel, EErrorLevel.EField, "GGroup", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 36, Error_Renamed.EMandatoryLabel, EErrorLevel.ELError, "GGroup", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         If Mandatory And mvarGroupType_Code.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 36, Error_Renamed.EMandatoryGroupTypeCode, EErrorLevel.EField, "GGroup", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 36, Error_Renamed.EMandatoryGroupTypeCode, EErrorLevel.ELError, "GGroup", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
@@ -361,7 +361,7 @@ Public Class GGroup
             If ValidateUpdate And GroupType.Exclusive.Value Then
                 ValidateUpdate = GGlobal.MTicketGroup.IsLinkTicketsOtherGroup(Me, Linked)
                 If ValidateUpdate And Not Linked Then
-                    GGlobal.GDI.Error.Init(GGlobal.MMessage, 36, Error_Renamed.ELinkTicketsExclusive, EErrorLevel.EField, "GGroup", "ValidateUpdate", "", "", 0, "")
+                    GGlobal.GDI.Error.Init(GGlobal.MMessage, 36, Error_Renamed.ELinkTicketsExclusive, EErrorLevel.ELError, "GGroup", "ValidateUpdate", "", "", 0, "")
                     ValidateUpdate = False
                 End If
             End If
@@ -395,7 +395,7 @@ Public Class GGroup
                 ValidateLinkTicket = GGlobal.MTicketGroup.IsLinkTicketOtherGroup(Me, Ticket, Linked)
                 If ValidateLinkTicket And Not Linked Then
                     GGlobal.GDI.Error.Init(GGlobal.MMessage, 36, _
-                        Error_Renamed.ELinkTicketAutorisation, EErrorLevel.EField, "GGroup", "ValidateLinkTicket", _
+                        Error_Renamed.ELinkTicketAutorisation, EErrorLevel.ELError, "GGroup", "ValidateLinkTicket", _
                         Ticket.CompanyCode.Value & " " & Ticket.Code.Value & " " & Trim(Str(Ticket.MinUnit)), "", 0, "")
                     ValidateLinkTicket = False
                 End If
@@ -420,7 +420,7 @@ Public Class GGroup
 
         If Model.CompanyCode.Value <> mvarCompanyCode.Value Then
             GGlobal.GDI.Error.Init(GGlobal.MMessage, 36, _
-                                   Error_Renamed.EValidateCopyLinksCompanyCode, EErrorLevel.EField, _
+                                   Error_Renamed.EValidateCopyLinksCompanyCode, EErrorLevel.ELError, _
                                    "GGroup", "ValidateCopyLinks", mvarCompanyCode.Value, "", 0, "")
             ValidateCopyLinks = False
         End If

@@ -106,12 +106,12 @@ Imports GBasic
         Mandatory = True
 
         If mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 37, Error_Renamed.EMandatoryCode, EErrorLevel.EField, "GGroupType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 37, Error_Renamed.EMandatoryCode, EErrorLevel.ELError, "GGroupType", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         If Mandatory And mvarLabel.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 37, Error_Renamed.EMandatoryLabel, EErrorLevel.EField, "GGroupType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 37, Error_Renamed.EMandatoryLabel, EErrorLevel.ELError, "GGroupType", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 

@@ -182,17 +182,17 @@ Public Class GInfoList
         Mandatory = True
 
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 39, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.EField, "GInfoList", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 39, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.ELError, "GInfoList", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         If Mandatory And mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 39, Error_Renamed.EMandatoryCode, EErrorLevel.EField, "GInfoList", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 39, Error_Renamed.EMandatoryCode, EErrorLevel.ELError, "GInfoList", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         If Mandatory And mvarLabel.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 39, Error_Renamed.EMandatoryInfo, EErrorLevel.EField, "GInfoList", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 39, Error_Renamed.EMandatoryInfo, EErrorLevel.ELError, "GInfoList", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
@@ -222,7 +222,7 @@ Public Class GInfoList
             End If
 
             If NumberRows > 0 Then
-                GGlobal.GDI.Error.InitWithString("Invalid InfoList type (" & mvarType & ")", EErrorLevel.EField, "GInfoList", "Mandatory", mvarCode.Value, "", 0, "")
+                GGlobal.GDI.Error.InitWithString("Invalid InfoList type (" & mvarType & ")", EErrorLevel.ELError, "GInfoList", "Mandatory", mvarCode.Value, "", 0, "")
                 Return False ' False = FAIL
             End If
         End If
@@ -244,7 +244,7 @@ Public Class GInfoList
         ValidateDelete = True
 
         If mvarType <> EInfoListType.EDefault Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 39, Error_Renamed.EValidateDelete, EErrorLevel.EField, "GInfoList", "ValidateDelete", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 39, Error_Renamed.EValidateDelete, EErrorLevel.ELError, "GInfoList", "ValidateDelete", "", "", 0, "")
             ValidateDelete = False
         End If
     End Function

@@ -1482,7 +1482,7 @@ Friend Class GMCashDesk
       Dim InternalRef As Double
       Dim MyReturnValue As Boolean
 
-      InternalRef = GB.InternalRef 'Auto-increment
+      InternalRef = GBasicGBGlobal_definst.GB.InternalRef 'Auto-increment
       MyReturnValue = True
 
       If GCommit = True Then
@@ -2148,9 +2148,9 @@ Friend Class GMCashDesk
                ' MaxUnit 3.
                For K = LTicket.MinUnit To Tickets.Item(C).MaxUnit
                   ' Str puts a leading space before positive numbers, hence the Trim. Code "AB"
-                  ' with K = 2 gives "AB2", which GB.Tabul shapes to 5, followed by the label
+                  ' with K = 2 gives "AB2", which GBasicGBGlobal_definst.GB.Tabul shapes to 5, followed by the label
                   ' shaped to 26.
-                  MyOther.Value = GB.Tabul(LTicket.Code.Value & Trim(Str(K)), 5) & GB.Tabul(LTicket.Label.Value, 26)
+                  MyOther.Value = GBasicGBGlobal_definst.GB.Tabul(LTicket.Code.Value & Trim(Str(K)), 5) & GBasicGBGlobal_definst.GB.Tabul(LTicket.Label.Value, 26)
                   If GCommit = True Then
                      MyReturnValue = MDB.BeginTransaction
                   End If

@@ -95,7 +95,7 @@ Friend Class GMCashier
 
         If MyBool Then
             If MyCount <> 1 Then
-                GDI.Error.Init(MMessage, 4, Error_Renamed.EFindCashier, GBasic.GDeclaration.EErrorLevel.EGDError, "GMCashier", "FindCashier", CompanyCode.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 4, Error_Renamed.EFindCashier, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashier", "FindCashier", CompanyCode.Value, "", 0, "")
                 MyBool = False
             Else
                 InitCashier(MyResult, Cashier)
@@ -334,7 +334,7 @@ Friend Class GMCashier
             If MyCount = 1 Then
                 MyCount = CInt(MyResult.rdoColumns("Nbr").Value)
                 If MyCount <> 0 Then
-                    GDI.Error.Init(MMessage, 4, Error_Renamed.EError_DeleteUsedProfile, GBasic.GDeclaration.EErrorLevel.EGDError, "GMCashier", "ValidateDeleteProfile", profile_CompanyCode.Value & " " & profile_Code.Value, "", 0, "")
+                    GDI.Error.Init(MMessage, 4, Error_Renamed.EError_DeleteUsedProfile, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashier", "ValidateDeleteProfile", profile_CompanyCode.Value & " " & profile_Code.Value, "", 0, "")
                     MyBool = False
                 End If
             End If

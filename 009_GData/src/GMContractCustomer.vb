@@ -123,7 +123,7 @@ Friend Class GMContractCustomer
 
             If NbRecord <> 1 Then
                 ' This is the same message whether no row or several rows matched.
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 2, 0, GBasic.GDeclaration.EErrorLevel.EELInformation, "GMContractCustomer", "FindContractCustomer", CompanyCode.Value & " " & Code.Value, "".ToString, 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 2, 0, GBasic.GDeclaration.EErrorLevel.EInfo, "GMContractCustomer", "FindContractCustomer", CompanyCode.Value & " " & Code.Value, "".ToString, 0, "")
                 NoError = False
             Else
                 InitContractCustomerFromResultSet(ResultSet, ContractCustomer)
@@ -928,7 +928,7 @@ Friend Class GMContractCustomer
 
             If NbRecord <> 1 Then
                 ' Message 1 of group 2 is reported when no contract or several contracts match.
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 2, 1, GBasic.GDeclaration.EErrorLevel.EELInformation, "GMContractCustomer", "FindContract", CompanyCode.Value & " " & Code.Value, "".ToString, 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 2, 1, GBasic.GDeclaration.EErrorLevel.EInfo, "GMContractCustomer", "FindContract", CompanyCode.Value & " " & Code.Value, "".ToString, 0, "")
                 NoError = False
             Else
                 ' A new instance replaces the caller's object, so the ByRef argument may be
@@ -987,7 +987,7 @@ Friend Class GMContractCustomer
             If NbRecord <> 1 Then
                 ' Any result other than exactly one contract, including several customers sharing
                 ' the code, fails.
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 2, 0, GBasic.GDeclaration.EErrorLevel.EELInformation, "GMContractCustomer", "FindContract", CompanyCode.Value & " " & CustomerCode.Value, "".ToString, 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 2, 0, GBasic.GDeclaration.EErrorLevel.EInfo, "GMContractCustomer", "FindContract", CompanyCode.Value & " " & CustomerCode.Value, "".ToString, 0, "")
                 NoError = False
             Else
                 Contract = New GContract
@@ -1564,7 +1564,7 @@ Friend Class GMContractCustomer
                 End If
                 ' The comparison follows the sort direction: "<" for ascending and ">" otherwise.
                 tempValue = comparisonFilterCode + _
-                    IIf(sortDirections(sortKey) = GBasic.GDeclaration.ESortDirection.EGDSDAscending, "<", ">") + _
+                    IIf(sortDirections(sortKey) = GBasic.GDeclaration.ESortDirection.Ascending, "<", ">") + _
                     IIf(useQueryString IsNot Nothing, useQueryString, Nothing)
 
                 ' Every key after the first is only compared when all earlier keys are equal to
@@ -1671,7 +1671,7 @@ Friend Class GMContractCustomer
 
                 ' The reverse clause flips every direction, so reading TOP n with it takes rows
                 ' from the end of the forward order.
-                If sortDirections(sortKey) = GBasic.GDeclaration.ESortDirection.EGDSDDescending Then
+                If sortDirections(sortKey) = GBasic.GDeclaration.ESortDirection.Descending Then
                     orderByClause.Append(" DESC")
                     reverseOrderByClause.Append(" ASC")
                 Else
@@ -1828,9 +1828,9 @@ Friend Class GMContractCustomer
         End If
         viewName = GetContractCustomersViewTableName(companyCode, cashDeskCode)
         'Drop the view if it exists
-        If GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.EDBDAccess Then
+        If GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
             GGlobal.MDB.ExecuteQuery("DROP TABLE " & viewName)
-        ElseIf GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.EDBDSQLServer Then
+        ElseIf GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.EDBSQLServer Then
             GGlobal.MDB.ExecuteQuery("DROP VIEW " & viewName)
         End If
         ' UNION also removes duplicate rows across the two halves.

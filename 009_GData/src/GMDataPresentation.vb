@@ -147,7 +147,7 @@ Public Class GMDataPresentation
             .CompanyCode.SQLToVB(result.rdoColumns("CompanyCode").Value)
             .DataType = CType((result.rdoColumns("DataType").Value), GDeclaration.EDataType)
             .Representation = CType((result.rdoColumns("Representation").Value), GDeclaration.ERepresentation)
-            .SortOrder = CType((result.rdoColumns("SortOrder").Value), GDeclaration.ESortOrder)
+            .SortOrder = CType((result.rdoColumns("SortOrder").Value), GBasic.GDeclaration.ESortOrder)
         End With
     End Sub
 

@@ -204,7 +204,7 @@ Friend Class GMMoreInfo
         If rc Then
             InitInfoListItem(FindResult, InfoListItem)
         Else
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 7, Error_Renamed.EFindFirstInfoListItem, GBasic.GDeclaration.EErrorLevel.EELError, "GMMoreInfo", "FindFirstInfoListItem", InfoList.CompanyCode.Value & " " & InfoList.Code.Value, "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 7, Error_Renamed.EFindFirstInfoListItem, GBasic.GDeclaration.EErrorLevel.ELError, "GMMoreInfo", "FindFirstInfoListItem", InfoList.CompanyCode.Value & " " & InfoList.Code.Value, "", 0, "")
         End If
         FindFirstInfoListItem = rc
     End Function
@@ -426,7 +426,7 @@ Friend Class GMMoreInfo
             ' Exactly one row is required. Zero rows and duplicate rows are both reported as
             ' EFindMoreInfo and return False.
             If NbItem <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 7, Error_Renamed.EFindMoreInfo, GBasic.GDeclaration.EErrorLevel.EELError, "GMMoreInfo", "FindMoreInfo", CompanyCode.Value & " " & Code.Value, "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 7, Error_Renamed.EFindMoreInfo, GBasic.GDeclaration.EErrorLevel.ELError, "GMMoreInfo", "FindMoreInfo", CompanyCode.Value & " " & Code.Value, "", 0, "")
                 rc = False
             Else
                 InitWithResult(RS, MoreInfo)
@@ -619,7 +619,7 @@ Friend Class GMMoreInfo
         If rc Then
             ' Zero or several matching lists both fail with EFindInfoList.
             If NbItem <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 7, Error_Renamed.EFindInfoList, GBasic.GDeclaration.EErrorLevel.EELError, "GMMoreInfo", "FindInfoList", CompanyCode.Value & Code.Value, "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 7, Error_Renamed.EFindInfoList, GBasic.GDeclaration.EErrorLevel.ELError, "GMMoreInfo", "FindInfoList", CompanyCode.Value & Code.Value, "", 0, "")
                 rc = False
             Else
                 InitInfoList(RS, InfoList)
@@ -715,7 +715,7 @@ Friend Class GMMoreInfo
         rc = True
         SQLQuery = "SELECT CompanyCode, Code, Type"
         SQLQuery = SQLQuery & " FROM InfoList"
-        SQLQuery = SQLQuery & " WHERE Type<>" & CStr(GDeclaration.EInfoListType.ENoSys)
+        SQLQuery = SQLQuery & " WHERE Type<>" & CStr(GDeclaration.EInfoListType.EDefault)
         rc = GGlobal.MDB.ExecuteQueryWithResultNoNbr(SQLQuery, RS)
         If rc Then
             Do While Not RS.EOF
@@ -835,7 +835,7 @@ Friend Class GMMoreInfo
         If rc Then
             ' Zero or several matching items both fail with EFindInfoListItem.
             If NbItem <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 7, Error_Renamed.EFindInfoListItem, GBasic.GDeclaration.EErrorLevel.EELError, "GMMoreInfo", "FindInfoListItem", CompanyCode.Value & InfoListCode.Value & Code.Value, "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 7, Error_Renamed.EFindInfoListItem, GBasic.GDeclaration.EErrorLevel.ELError, "GMMoreInfo", "FindInfoListItem", CompanyCode.Value & InfoListCode.Value & Code.Value, "", 0, "")
                 rc = False
             Else
                 InitInfoListItem(RS, InfoListItem)
@@ -947,7 +947,7 @@ Friend Class GMMoreInfo
             ' The full price group, ticket, usage and field key must match exactly one link row,
             ' otherwise EFindLinkMoreInfo is raised.
             If NbItems <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 7, Error_Renamed.EFindLinkMoreInfo, GBasic.GDeclaration.EErrorLevel.EELError, "GMMoreInfo", "FindTicketLinkMoreInfo", MoreInfoKey.CompanyCode & MoreInfoKey.Code, "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 7, Error_Renamed.EFindLinkMoreInfo, GBasic.GDeclaration.EErrorLevel.ELError, "GMMoreInfo", "FindTicketLinkMoreInfo", MoreInfoKey.CompanyCode & MoreInfoKey.Code, "", 0, "")
                 rc = False
             Else
                 InitTicketLinkMoreInfoWithResult(MoreInfo, Store, Obligatory, StartDate, EndDate, Use, Order, ApplyForAll, RS)
@@ -1036,7 +1036,7 @@ Friend Class GMMoreInfo
         If rc Then
             ' Zero or several matching payment links both fail with EFindLinkMoreInfo.
             If NbItems <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 7, Error_Renamed.EFindLinkMoreInfo, GBasic.GDeclaration.EErrorLevel.EELError, "GMMoreInfo", "FindPaymentLinkMoreInfo", MoreInfoCompanyCode.Value & MoreInfoCode.Value, "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 7, Error_Renamed.EFindLinkMoreInfo, GBasic.GDeclaration.EErrorLevel.ELError, "GMMoreInfo", "FindPaymentLinkMoreInfo", MoreInfoCompanyCode.Value & MoreInfoCode.Value, "", 0, "")
                 rc = False
             Else
                 InitPaymentLinkMoreInfoWithResult(RS, MoreInfo, Obligatory, MIOrder)

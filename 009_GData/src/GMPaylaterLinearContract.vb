@@ -196,7 +196,7 @@ Friend Class GMPaylaterLinearContract
 
         If Not result Then
             GDI.Error.Init(MMessage, 73, 0, _
-                           GBasic.GDeclaration.EErrorLevel.EInformation, _
+                           GBasic.GDeclaration.EErrorLevel.EInfo, _
                            "GMPaylaterNoLinearContract", "FindContract", _
                            CompanyCode.Value & " " & Code.Value, "", 0, "")
         End If

@@ -162,7 +162,7 @@ Friend Class GMPaylaterNoLinearContract
         InitWithResult(Result, Contract)
       End If
     Else
-      GDI.Error.Init(MMessage, 75, 0, GBasic.GDeclaration.EErrorLevel.EELError, "GMPaylaterNoLinearContract", "FindContract", CompanyCode.Value & " " & Code.Value, "", 0, "")
+      GDI.Error.Init(MMessage, 75, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GMPaylaterNoLinearContract", "FindContract", CompanyCode.Value & " " & Code.Value, "", 0, "")
     End If
 
     If Result IsNot Nothing Then Result.Close()

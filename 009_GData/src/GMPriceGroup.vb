@@ -2888,7 +2888,7 @@ Friend Class GMPriceGroup
                 If Not filterValue Is Nothing AndAlso filterValue.Length = 1 Then
                     filterValue = "'" & filterValue & "'"
                 End If
-                requestPart = CStr(suffix + IIf(sortDirections.Item(key) = GBasic.GDeclaration.ESortDirection.EAscending, "<", ">") + IIf(Not filterValue Is Nothing, filterValue, Nothing))
+                requestPart = CStr(suffix + IIf(sortDirections.Item(key) = GBasic.GDeclaration.ESortDirection.Ascending, "<", ">") + IIf(Not filterValue Is Nothing, filterValue, Nothing))
                 If orValue.Length > 0 Then
                     requestPart = " OR (" & innerSortCondition.ToString & requestPart & ")"
                 End If
@@ -2971,7 +2971,7 @@ Friend Class GMPriceGroup
             If reverseOrderByClause.Length > 0 Then reverseOrderByClause.Append(", ")
             orderByClause.Append(tableName & "." & QuoteIdentifier(key))
             reverseOrderByClause.Append(tableName & "." & QuoteIdentifier(key))
-            If sortDirections.Item(key) = GBasic.GDeclaration.ESortDirection.EDescending Then
+            If sortDirections.Item(key) = GBasic.GDeclaration.ESortDirection.Descending Then
                 orderByClause.Append(" DESC")
                 reverseOrderByClause.Append(" ASC")
             Else
@@ -3041,11 +3041,11 @@ Friend Class GMPriceGroup
         Dim tableName As String = GetPriceGroupsViewTableName(companyCode, cashDeskCode)
 
         'Delete Reader Table (Or View)
-        If GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.EAccessDatabase Then
+        If GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
             ' The drop result is ignored so that the first call, when no view exists yet, still
             ' goes on to create it. On Access the object is dropped as a table.
             GGlobal.MDB.ExecuteQuery("DROP TABLE " & tableName)
-        ElseIf GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.ESQLServerDatabase Then
+        ElseIf GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.EDBSQLServer Then
             GGlobal.MDB.ExecuteQuery("DROP VIEW " & tableName)
         End If
 

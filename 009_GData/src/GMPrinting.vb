@@ -70,7 +70,7 @@ Friend Class GMPrinting
             ' Success requires exactly one row. Zero or several rows log EFindBackground and
             ' return False, leaving Background unchanged.
             If NbrOfRows <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindBackground, EErrorLevel.ERROR, "GMPrinting", "FindBackground", CompanyCode.Value & " " & PrinterType_Code & " " & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindBackground, GBasic.GDeclaration.EErrorLevel.ELError, "GMPrinting", "FindBackground", CompanyCode.Value & " " & PrinterType_Code & " " & Code.Value)
                 MyFindBackground = False
             Else
 
@@ -107,7 +107,7 @@ Friend Class GMPrinting
             ' Exactly one row is required here too. Otherwise the error is logged and
             ' PictureLoaded is left unchanged.
             If NbrOfRows <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindPictureLoaded, EErrorLevel.ERROR, "GMPrinting", "FindBackground", CompanyCode.Value & " " & PrinterType_Code & " " & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindPictureLoaded, GBasic.GDeclaration.EErrorLevel.ELError, "GMPrinting", "FindBackground", CompanyCode.Value & " " & PrinterType_Code & " " & Code.Value)
                 MyFindPictureLoaded = False
             Else
                 InitPictureLoaded(result, PictureLoaded)
@@ -147,7 +147,7 @@ Friend Class GMPrinting
             ' Exactly one row is required. Otherwise EFindPrinterType is logged and PrinterType is
             ' left unchanged.
             If NbrOfRows <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindPrinterType, EErrorLevel.ERROR, "GMPrinting", "FindPrinterType", Code)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindPrinterType, GBasic.GDeclaration.EErrorLevel.ELError, "GMPrinting", "FindPrinterType", Code)
                 MyFindPrinterType = False
             Else
                 InitPrinterType(result, PrinterType)
@@ -189,7 +189,7 @@ Friend Class GMPrinting
             ' Exactly one row is required. Otherwise EFindPrintingFormat is logged and
             ' PrintingFormat is left unchanged.
             If NbrOfRows <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindPrintingFormat, EErrorLevel.ERROR, "GMPrinting", "FindPrintingFormat", CompanyCode.Value & " " & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindPrintingFormat, GBasic.GDeclaration.EErrorLevel.ELError, "GMPrinting", "FindPrintingFormat", CompanyCode.Value & " " & Code.Value)
                 MyFindPrintingFormat = False
             Else
                 InitPrintingFormat(result, PrintingFormat)
@@ -350,7 +350,7 @@ Friend Class GMPrinting
                 result.MoveNext()
             Loop
         Else
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindPrintingFormat, EErrorLevel.ERROR, "GMprinting", "FindPrintingFormatForOPOS", Ticket.CompanyCode.Value & " " & Ticket.Code.Value)
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindPrintingFormat, GBasic.GDeclaration.EErrorLevel.ELError, "GMprinting", "FindPrintingFormatForOPOS", Ticket.CompanyCode.Value & " " & Ticket.Code.Value)
         End If
         If result IsNot Nothing Then result.Close()
         GetAllPrintingFormatForOpos = BResult
@@ -385,7 +385,7 @@ Friend Class GMPrinting
             ' Exactly one row is required. Otherwise EFindSupport is logged and Support is left
             ' unchanged.
             If NbrOfRows <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindSupport, EErrorLevel.ERROR, "GMPrinting", "FindSupport", CompanyCode.Value & " " & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindSupport, GBasic.GDeclaration.EErrorLevel.ELError, "GMPrinting", "FindSupport", CompanyCode.Value & " " & Code.Value)
                 MyResult = False
             Else
                 InitSupport(result, Support)
@@ -2638,7 +2638,7 @@ Friend Class GMPrinting
             ' Exactly one row is required. Otherwise the error is logged and Advert is left
             ' unchanged.
             If NbrOfRows <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, Error_Renamed.EFindAdvert, EErrorLevel.ERROR, "GMTicket", "FindAdvert", CompanyCode.Value & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, Error_Renamed.EFindAdvert, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicket", "FindAdvert", CompanyCode.Value & Code.Value)
                 MyResult = False
             Else
                 InitAdvert(Result, Advert)
@@ -2723,7 +2723,7 @@ Friend Class GMPrinting
             ' branch logs EfindAdvertMessage. Two periods with the same StartDate give two rows
             ' and fail the same way. In both cases Message is left as the caller passed it.
             If NbrOfRows <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EfindAdvertMessage, EErrorLevel.ERROR, "GMTicket", "FindAdvertMessage", CompanyCode.Value & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EfindAdvertMessage, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicket", "FindAdvertMessage", CompanyCode.Value & Code.Value)
                 MyResult = False
             Else
                 Message.SQLToVB(Result.rdoColumns("Message").value)
@@ -2942,7 +2942,7 @@ Friend Class GMPrinting
             ' Exactly one row is required. Otherwise EFindPaper is logged and Paper is left
             ' unchanged.
             If NbrOfRows <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindPaper, EErrorLevel.ERROR, "GMPrinting", "FindPaper", CompanyCode.Value & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindPaper, GBasic.GDeclaration.EErrorLevel.ELError, "GMPrinting", "FindPaper", CompanyCode.Value & Code.Value)
                 MyResult = False
             Else
                 InitPaper(Result, Paper)
@@ -2985,7 +2985,7 @@ Friend Class GMPrinting
         ' Unlike the other FindFirst methods, an empty list here is also logged through
         ' GDI.Error.Init with EFindFirstPaper. The result set is then closed and cleared.
         If NbrOfRow = 0 Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindFirstPaper, EErrorLevel.ERROR, "GMPrinting", "FindFirstPaper", Company.Code.Value)
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, GMessageClassCode.EMCGData, Error_Renamed.EFindFirstPaper, GBasic.GDeclaration.EErrorLevel.ELError, "GMPrinting", "FindFirstPaper", Company.Code.Value)
             If Not Paper_Result Is Nothing Then
                 Paper_Result.Close()
                 Paper_Result = Nothing

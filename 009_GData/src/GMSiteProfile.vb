@@ -200,7 +200,7 @@ Friend Class GMSiteProfile
         siteProfile = Nothing
 
         If Result.EOF Then
-            GGlobal.GDI.Error.InitWithString("SiteProfile not found!", GBasic.GDeclaration.EErrorLevel.ERROR_LEVEL_WARNING, Me.GetType.ToString, System.Reflection.MethodBase.GetCurrentMethod.ToString, Code)
+            GGlobal.GDI.Error.InitWithString("SiteProfile not found!", GBasic.GDeclaration.EErrorLevel.EErrorWarning, Me.GetType.ToString, System.Reflection.MethodBase.GetCurrentMethod.ToString, Code)
             Return Nothing
         Else
             siteProfile = InitSiteProfile(Result)

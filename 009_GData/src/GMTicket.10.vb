@@ -158,9 +158,9 @@ Partial Class GMTicket
         ParamTicket.ReloadGroupTicket_CompanyCode.SQLToVB(MyResult.rdoColumns("ReloadGroupTicket_CompanyCode").Value)
         ParamTicket.ReloadGroupTicket_Code.SQLToVB(MyResult.rdoColumns("ReloadGroupTicket_Code").Value)
         ' PermissionType is the only directly assigned column with a NULL default. A NULL gives
-        ' ETicketPermissionType.None; any other value is converted late-bound, which Option Strict
+        ' ETicketPermissionType.ETPTNone; any other value is converted late-bound, which Option Strict
         ' Off allows.
-        ParamTicket.PermissionType = IIf(IsDBNull(MyResult.rdoColumns("PermissionType").Value) = True, GDeclaration.ETicketPermissionType.None, MyResult.rdoColumns("PermissionType").Value)
+        ParamTicket.PermissionType = IIf(IsDBNull(MyResult.rdoColumns("PermissionType").Value) = True, GDeclaration.ETicketPermissionType.ETPTNone, MyResult.rdoColumns("PermissionType").Value)
         ParamTicket.PermissionNumberOfUnits.SQLToVB(MyResult.rdoColumns("PermissionNumberOfUnits").Value)
 
         ParamTicket.DuplicatePrintingFormat_Code.SQLToVB(MyResult.rdoColumns("DuplicatePrintingFormat_Code").Value)

@@ -442,7 +442,7 @@ Partial Friend Class GMTicket
 
         If lResult Then
             If lRows <> 1 Then
-                GGlobal.GDI.Error.InitWithString("Validity not found", EErrorLevel.EElAlert, "GMTicket")
+                GGlobal.GDI.Error.InitWithString("Validity not found", EErrorLevel.Critical, "GMTicket")
                 lResult = False
             Else
                 ' InitWithResult writes into the members of Validity, so the caller must pass an

@@ -620,9 +620,9 @@ Partial Friend Class GMTicket
         tableName = Me.GetTicketsViewTableName(companyCode, cashDeskCode)
         ' The result of the drop is not checked, so a view that does not exist yet does not stop
         ' the creation below.
-        If GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.dbAccess Then
+        If GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
             GGlobal.MDB.ExecuteQuery("DROP TABLE " & tableName)
-        ElseIf GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.dbSQLServer Then
+        ElseIf GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.EDBSQLServer Then
             GGlobal.MDB.ExecuteQuery("DROP VIEW " & tableName)
         End If
         createString = New StringBuilder("CREATE VIEW " & tableName & " AS ")

@@ -140,7 +140,7 @@ Partial Friend Class GMTicket
         If FindUnit Then
             ' Zero rows and several rows are both failures, and Unit is then left as passed in.
             If GBModule1NumRows <> 1 Then
-                GDI.Error.Init(MMessage, 5, 2, GBasic.GDeclaration.EErrorLevel.EModerate, "GMTicket", "FindUnit", CompanyCode.Value & Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 5, 2, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicket", "FindUnit", CompanyCode.Value & Code.Value, "", 0, "")
                 FindUnit = False
             Else
                 InitUnitFromResultSet(UnitResult, Unit)

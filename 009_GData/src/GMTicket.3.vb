@@ -205,7 +205,7 @@ TheEnd:
 
                 If GReturn Then
                     If GNbLink > 0 Then
-                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 16, GBasic.GDeclaration.EErrorLevel.EErrorLevelInformation, "GMTicket", "DeleteTicket", "", "", 0, "")
+                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 16, GBasic.GDeclaration.EErrorLevel.EInfo, "GMTicket", "DeleteTicket", "", "", 0, "")
                         GReturn = False
                     End If
                 End If
@@ -250,7 +250,7 @@ TheEnd:
 
         ' A simple ticket can be the main ticket of price group links, and those links are always
         ' removed.
-        If Ticket.TType = GDeclaration.ETicketType.ETTSimpleTicket Then
+        If Ticket.TType = GBasic.GDeclaration.ETicketType.ETTSimpleTicket Then
             If GReturn Then
                 GSQLString = " DELETE FROM PriceGroupLinkTicket "
                 GSQLString = GSQLString & " WHERE MTicket_CompanyCode" & Ticket.CompanyCode.VBtoSQLEgal
@@ -316,7 +316,7 @@ TheEnd:
         End If
 
         ' For a package, the rows that make up the package are removed.
-        If Ticket.TType = GDeclaration.ETicketType.ETTPackage Then
+        If Ticket.TType = GBasic.GDeclaration.ETicketType.ETTPackage Then
             If GReturn Then
                 GSQLString = " DELETE FROM Package "
                 GSQLString = GSQLString & " WHERE CompanyCode" & Ticket.CompanyCode.VBtoSQLEgal

@@ -249,7 +249,7 @@ Partial Friend Class GMTicket
             If RecordAffected <> 1 Then
                 ' Info joins the key parts with no separators. For example, "C1", "ABC" and 1 give
                 ' "C1ABC 1".
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 3, GBasic.GDeclaration.EErrorLevel.ERRORLEVEL_ERROR, "GMTicket", "FindTicket", CompanyCode.Value & Code.Value & Str(MinUnit), "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 3, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicket", "FindTicket", CompanyCode.Value & Code.Value & Str(MinUnit), "", 0, "")
                 Result = False
             Else
                 'Initialisation de l'objet avec le result set
@@ -348,7 +348,7 @@ Partial Friend Class GMTicket
             ' lookup fails with message 5,3 rather than picking one. Ticket is only filled on
             ' success.
             If RecordAffected <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 3, GBasic.GDeclaration.EErrorLevel.ERRORLEVEL_ERROR, "GMTicket", "FindTicketWithOutKey", CompanyCode.Value & Code.Value & Str(Usage), "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 3, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicket", "FindTicketWithOutKey", CompanyCode.Value & Code.Value & Str(Usage), "", 0, "")
                 Result = False
             Else
                 'Initialisation de l'objet avec le result set
@@ -410,7 +410,7 @@ Partial Friend Class GMTicket
             If RecordAffected <> 1 Then
                 ' ToString("00") pads Usage to at least two digits: 5 gives "05", 12 gives "12". A
                 ' full value reads like "PT-CT-U-05".
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 3, GBasic.GDeclaration.EErrorLevel.ERRORLEVEL_ERROR, "GMTicket", "FindTicketWithOutKey", String.Format("{0}-{1}-{2}-{3}",
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 3, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicket", "FindTicketWithOutKey", String.Format("{0}-{1}-{2}-{3}",
                                                                                                                                                             ProductTypeKey.Code,
                                                                                                                                                             ConsumerTypeKey.Code,
                                                                                                                                                             UnitKey.Code,

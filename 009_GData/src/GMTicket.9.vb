@@ -261,7 +261,7 @@ Partial Friend Class GMTicket
             ' The error is logged under the method name FindPrintingFormat, because that is the
             ' public entry point. The info holds the printer type this attempt used, which may be
             ' 0 or -1.
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 5, GBasic.GDeclaration.EErrorLevel.Normal, "GMTicket", "FindPrintingFormat", Ticket.CompanyCode.Value & " " & Ticket.Code.Value & " " & CStr(PrinterTypeCode), "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 5, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicket", "FindPrintingFormat", Ticket.CompanyCode.Value & " " & Ticket.Code.Value & " " & CStr(PrinterTypeCode), "", 0, "")
         End If
 
         If Not Rs Is Nothing Then Rs.Close()
@@ -608,7 +608,7 @@ Partial Friend Class GMTicket
             If NbrOfRow <> 1 Then
                 ' The info is joined with no separators. Str adds a space only before the unit, so
                 ' company "A", group "B", ticket "C" and unit 2 give "ABC 2".
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 7, GBasic.GDeclaration.EErrorLevel.Normal, "GMParamTicket", "FindParamTicket", PGCompanyCode.Value & PriceGroupCode.Value & TicketCode.Value & Str(MinUnit), "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 7, GBasic.GDeclaration.EErrorLevel.ELError, "GMParamTicket", "FindParamTicket", PGCompanyCode.Value & PriceGroupCode.Value & TicketCode.Value & Str(MinUnit), "", 0, "")
                 ReturnValue = False
             Else
                 ' InitParamTicket reads the fields selected above, so a column added to

@@ -249,7 +249,7 @@ Partial Friend Class GMTicket
             ' level. In that case ProductType is left untouched.
             If NumRows <> 1 Then
                 GDI.Error.Init _
-                                               (MMessage, EMErrorMessage.EMErrorSearchField, 0, EErrorLevel.EErrorInformation, _
+                                               (MMessage, EMErrorMessage.EMErrorSearchField, 0, EErrorLevel.EInfo, _
                                                     "GMTicket", "FindProductType", CompanyCode.Value & " " & Code.Value, "", 0, "")
                 Flag = False
             Else
@@ -783,7 +783,7 @@ Partial Friend Class GMTicket
             ' untouched.
             If NumRows <> 1 Then
                 GDI.Error.Init _
-                                               (MMessage, EMErrorMessage.EMErrorSearchField, 1, EErrorLevel.EErrorInformation, _
+                                               (MMessage, EMErrorMessage.EMErrorSearchField, 1, EErrorLevel.EInfo, _
                                                     "GMTicket", "FindCustomerType", CompanyCode.Value & Code.Value, "", 0, "")
                 Flag = False
             Else

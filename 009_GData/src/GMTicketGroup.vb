@@ -608,7 +608,7 @@ Friend Class GMTicketGroup
         Ticket.Code.SQLToVB(ticketResult.rdoColumns("Code").Value)
         Ticket.MinUnit = CType(ticketResult.rdoColumns("MinUnit").Value, Int16)
         Ticket.MaxUnit = CType(ticketResult.rdoColumns("MaxUnit").Value, Int16)
-        Ticket.TType = CType(ticketResult.rdoColumns("Type").Value, GDeclaration.ETicketType)
+        Ticket.TType = CType(ticketResult.rdoColumns("Type").Value, GBasic.GDeclaration.ETicketType)
         Ticket.Label.SQLToVB(ticketResult.rdoColumns("Label").Value)
         Ticket.InsertDate.SQLToVB(ticketResult.rdoColumns("InsertDate").Value)
         Ticket.UpdateDate.SQLToVB(ticketResult.rdoColumns("UpdateDate").Value)

@@ -585,6 +585,15 @@ Partial Public Class GMoreInfo
         Return ULong.TryParse(stringValue, value)
     End Function
 
+    ''' <summary>
+    ''' The inverse of GetStringValue(Date, type): a date ("d") or a date and time ("G") of the
+    ''' current culture. Other types, or text that is no date, return False.
+    ''' </summary>
+    Public Shared Function GetValue(ByVal stringValue As String, ByVal type As EMoreInfoType, ByRef value As Date) As Boolean
+        If type <> EMoreInfoType.EMITDate AndAlso type <> EMoreInfoType.EMITDateTime Then Return False
+        Return Date.TryParse(stringValue, value)
+    End Function
+
     '----------------------------------------------------------------------------'
     ' Souce File: GMoreInfo
     ' Description: METHOD Sub AddNew
@@ -717,7 +726,7 @@ Partial Public Class GMoreInfo
 
             'This MoreInfo is defined as InfoSys and cannot be modified or deleted
 
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EValidateDelete, EErrorLevel.ErrInformation, "GMoreInfo", "ValidateDelete", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EValidateDelete, EErrorLevel.EInfo, "GMoreInfo", "ValidateDelete", "", "", 0, "")
 
             GResult = False
 
@@ -781,7 +790,7 @@ Partial Public Class GMoreInfo
 
 			'Company Code cannot be empty
 
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCompanyCode, EErrorLevel.ErrInformation, "GMoreInfo", "Mandatory", "", "", 0, "")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCompanyCode, EErrorLevel.EInfo, "GMoreInfo", "Mandatory", "", "", 0, "")
 
 			GResult = False
 
@@ -791,7 +800,7 @@ Partial Public Class GMoreInfo
 
 			'MoreInfo Code cannot be empty
 
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCode, EErrorLevel.ErrInformation, "GMoreInfo", "Mandatory", "", "", 0, "")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCode, EErrorLevel.EInfo, "GMoreInfo", "Mandatory", "", "", 0, "")
 
 			GResult = False
 
@@ -801,7 +810,7 @@ Partial Public Class GMoreInfo
 
 			'MoreInfo Label cannot be empty
 
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryLabel, EErrorLevel.ErrInformation, "GMoreInfo", "Mandatory", "", "", 0, "")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryLabel, EErrorLevel.EInfo, "GMoreInfo", "Mandatory", "", "", 0, "")
 
 			GResult = False
 
@@ -811,7 +820,7 @@ Partial Public Class GMoreInfo
 
             'MoreInfo Type cannot be empty
 
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryMoreInfoType, EErrorLevel.ErrInformation, "GMoreInfo", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryMoreInfoType, EErrorLevel.EInfo, "GMoreInfo", "Mandatory", "", "", 0, "")
 
             GResult = False
 
@@ -841,7 +850,7 @@ Partial Public Class GMoreInfo
             If GRecordAffected <> 0 Then
                 tmpCompanyCode.SQLToVB(r.rdoColumns("CompanyCode").Value)
                 tmpPrintingFormat_Code.SQLToVB(r.rdoColumns("PrintingFormat_Code").Value)
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EValidateVisible, EErrorLevel.ErrError, "GMoreInfo", "ValidateVisible", tmpCompanyCode.Value & " " & tmpPrintingFormat_Code.Value, "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EValidateVisible, EErrorLevel.ELError, "GMoreInfo", "ValidateVisible", tmpCompanyCode.Value & " " & tmpPrintingFormat_Code.Value, "", 0, "")
                 GResult = False
             Else
                 GResult = True

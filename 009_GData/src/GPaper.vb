@@ -200,17 +200,17 @@ Public Class GPaper
         ErrorFound = True
 
         If mvarCompanyCode.Value = "" Then
-            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, 45, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EErrorError, "GPaper", "Mandatory", "", "", 0, "")
+            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, 45, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPaper", "Mandatory", "", "", 0, "")
             ErrorFound = False
         End If
 
         If ErrorFound And mvarCode.Value = "" Then
-            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, 45, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EErrorError, "GPaper", "Mandatory", "", "", 0, "")
+            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, 45, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPaper", "Mandatory", "", "", 0, "")
             ErrorFound = False
         End If
 
         If ErrorFound And mvarLabel.Value = "" Then
-            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, 45, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EErrorError, "GPaper", "Mandatory", "", "", 0, "")
+            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, 45, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GPaper", "Mandatory", "", "", 0, "")
             ErrorFound = False
         End If
 

@@ -1003,25 +1003,25 @@ Public Class GParamTicket
         ' A Nothing Value also fails this test, because VB string equality treats Nothing as
         ' equal to "". A string of blanks is not equal to "" and passes.
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGParamTicket, Error_Renamed.EMandatoryCompanyCode, GDeclaration.EErrorLevel.EELInformation, "GTicket", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGParamTicket, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EInfo, "GTicket", "Mandatory")
             bRes = False
         End If
         ' The price group code and its company code must both be non-empty. Either one empty
         ' fails the check.
         If bRes And (mvarPriceGroup_Code.Value = "" Or mvarPriceGroup_CompanyCode.Value = "") Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGParamTicket, Error_Renamed.EMandatoryPriceGroupCode, GDeclaration.EErrorLevel.EELInformation, "GTicket", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGParamTicket, Error_Renamed.EMandatoryPriceGroupCode, GBasic.GDeclaration.EErrorLevel.EInfo, "GTicket", "Mandatory")
             bRes = False
         End If
         ' The constructor sets PriceMode to ETPMAutomaticPrice, so this fails only when a
         ' caller explicitly sets ETPMNone.
         If bRes And mvarPriceMode = GDeclaration.ETicketPriceMode.ETPMNone Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGParamTicket, Error_Renamed.EMandatoryPriceMode, GDeclaration.EErrorLevel.EELInformation, "GTicket", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGParamTicket, Error_Renamed.EMandatoryPriceMode, GBasic.GDeclaration.EErrorLevel.EInfo, "GTicket", "Mandatory")
             bRes = False
         End If
         ' Only the ticket code and its company code are required. Ticket_MinUnit is not
         ' checked, so its default of 0 passes.
         If bRes And (mvarTicket_Code.Value = "" Or mvarTicket_CompanyCode.Value = "") Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGParamTicket, Error_Renamed.EMandatoryTicketCode, GDeclaration.EErrorLevel.EELInformation, "GTicket", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGParamTicket, Error_Renamed.EMandatoryTicketCode, GBasic.GDeclaration.EErrorLevel.EInfo, "GTicket", "Mandatory")
             bRes = False
         End If
         Mandatory = bRes

@@ -151,15 +151,15 @@ Public Class GPaylaterLinearContract
 
         Valid = True
         If Valid AndAlso mvarCompanyCode.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPaylaterLinearContract", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.Critical, "GPaylaterLinearContract", "Mandatory", "", "", 0, "")
             Valid = False
         End If
         If Valid AndAlso mvarCode.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPaylaterLinearContract", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.Critical, "GPaylaterLinearContract", "Mandatory", "", "", 0, "")
             Valid = False
         End If
         If Valid AndAlso mvarLabel.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPaylaterLinearContract", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.Critical, "GPaylaterLinearContract", "Mandatory", "", "", 0, "")
             Valid = False
         End If
 
@@ -168,7 +168,7 @@ Public Class GPaylaterLinearContract
             ' Both parts of the ticket key are required. Ticket_MinUnit and the Max_ ticket fields
             ' are not checked.
             If mvarTicket_CompanyCode.Value = "" OrElse mvarTicket_Code.Value = "" Then
-                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPaylaterLinearContract", "Mandatory", "", "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.Critical, "GPaylaterLinearContract", "Mandatory", "", "", 0, "")
                 Valid = False
             End If
         End If

@@ -89,15 +89,15 @@ Public Class GPaylaterNoLinearContract
 
         Valid = True
         If Valid AndAlso mvarCompanyCode.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPaylaterNoLinearContract", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.Critical, "GPaylaterNoLinearContract", "Mandatory", "", "", 0, "")
             Valid = False
         End If
         If Valid AndAlso mvarCode.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPaylaterNoLinearContract", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.Critical, "GPaylaterNoLinearContract", "Mandatory", "", "", 0, "")
             Valid = False
         End If
         If Valid AndAlso mvarLabel.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPaylaterNoLinearContract", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.Critical, "GPaylaterNoLinearContract", "Mandatory", "", "", 0, "")
             Valid = False
         End If
         Mandatory = Valid

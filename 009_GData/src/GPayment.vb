@@ -269,22 +269,22 @@ Public Class GAccount
         ' skipped, so only the first missing field is reported.
         If mvarCompanyCode.Value = "" Then
             'Company mandatory
-            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EFatal, "GAccount", "Mandatory")
+            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.Critical, "GAccount", "Mandatory")
             VarMandatory = False
         End If
         If VarMandatory And mvarCode.Value = "" Then
             'Code mandatory
-            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EFatal, "GAccount", "Mandatory")
+            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.Critical, "GAccount", "Mandatory")
             VarMandatory = False
         End If
         If VarMandatory And mvarNum.Value = "" Then
             'Num mandatory
-            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryNum, GBasic.GDeclaration.EErrorLevel.EFatal, "GAccount", "Mandatory")
+            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryNum, GBasic.GDeclaration.EErrorLevel.Critical, "GAccount", "Mandatory")
             VarMandatory = False
         End If
         If VarMandatory And mvarLabel.Value = "" Then
             'Label mandatory
-            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EFatal, "GAccount", "Mandatory")
+            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.Critical, "GAccount", "Mandatory")
             VarMandatory = False
         End If
         Mandatory = VarMandatory
@@ -647,7 +647,7 @@ Public Class GActionPad
         result = GGlobal.MActionPad.Find(New GBasic.GBString(companyCode), New GBasic.GBString(code), Me)
         ' A failed lookup records ENotFound with the company code and code as detail.
         If Not result Then
-            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.ENotFound, GBasic.GDeclaration.EErrorLevel.EFatal, "GActionPad", "Find", companyCode & ", " & code)
+            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.ENotFound, GBasic.GDeclaration.EErrorLevel.Critical, "GActionPad", "Find", companyCode & ", " & code)
         End If
 
         Return result
@@ -674,24 +674,24 @@ Public Class GActionPad
         ' Checks run in the order CompanyCode, Code, Label, XML description and stop at the first
         ' failure. Each error carries the three key values as detail.
         If String.IsNullOrEmpty(CompanyCode.Value) Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EFatal, "GActionPad", "Validate", CompanyCode.Value & ", " & Code.Value & ", " & Label.Value)
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.Critical, "GActionPad", "Validate", CompanyCode.Value & ", " & Code.Value & ", " & Label.Value)
             Return False
         End If
 
         If String.IsNullOrEmpty(Code.Value) Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EFatal, "GActionPad", "Validate", CompanyCode.Value & ", " & Code.Value & ", " & Label.Value)
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.Critical, "GActionPad", "Validate", CompanyCode.Value & ", " & Code.Value & ", " & Label.Value)
             Return False
         End If
 
         If String.IsNullOrEmpty(Label.Value) Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EFatal, "GActionPad", "Validate", CompanyCode.Value & ", " & Code.Value & ", " & Label.Value)
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.Critical, "GActionPad", "Validate", CompanyCode.Value & ", " & Code.Value & ", " & Label.Value)
             Return False
         End If
 
         ' A null description gets past the trim above, because the exception is caught, and is
         ' reported here as missing.
         If String.IsNullOrEmpty(XMLDescription) Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryDescriptionXML, GBasic.GDeclaration.EErrorLevel.EFatal, "GActionPad", "Validate", CompanyCode.Value & ", " & Code.Value & ", " & Label.Value)
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryDescriptionXML, GBasic.GDeclaration.EErrorLevel.Critical, "GActionPad", "Validate", CompanyCode.Value & ", " & Code.Value & ", " & Label.Value)
             Return False
         End If
 

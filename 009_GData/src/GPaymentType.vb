@@ -262,15 +262,15 @@ Public Class GPaymentType
 
         Valid = True
         If mvarCompanyCode.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPaymentType", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.Critical, "GPaymentType", "Mandatory", "", "", 0, "")
             Valid = False
         End If
         If Valid And mvarCode.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPaymentType", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.Critical, "GPaymentType", "Mandatory", "", "", 0, "")
             Valid = False
         End If
         If Valid And mvarLabel.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPaymentType", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.Critical, "GPaymentType", "Mandatory", "", "", 0, "")
             Valid = False
         End If
         Mandatory = Valid
@@ -283,7 +283,7 @@ Public Class GPaymentType
         ' code and company match). Both code and company must match for either case to block the
         ' delete.
         If GGLobal.GDI.GDConfig.CashPayment_Code.Value = mvarCode.Value And GGLobal.GDI.GDConfig.CashPayment_CompanyCode.Value = mvarCompanyCode.Value Or GGLobal.GDI.GDConfig.TermPayment_Code.Value = mvarCode.Value And GGLobal.GDI.GDConfig.TermPayment_CompanyCode.Value = mvarCompanyCode.Value Then
-            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EValidateDelete, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPaymentType", "ValidateDelete", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EValidateDelete, GBasic.GDeclaration.EErrorLevel.Critical, "GPaymentType", "ValidateDelete", "", "", 0, "")
             Valid = False
         End If
         ValidateDelete = Valid
@@ -333,7 +333,7 @@ Public Class GPaymentType
             ' EValidateUniqueTape.
             Find = GGLobal.MPayment.FindPaymentTypeTape(mvarCompanyCode, mvarCode, mvarTape)
             If Find Then
-                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EValidateUniqueTape, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPaymentType", "ValidateDelete", mvarCode.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EValidateUniqueTape, GBasic.GDeclaration.EErrorLevel.Critical, "GPaymentType", "ValidateDelete", mvarCode.Value, "", 0, "")
                 Valid = False
             End If
         End If

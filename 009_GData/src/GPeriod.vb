@@ -149,24 +149,24 @@ Option Explicit On
 
         Valid = True
         If mvarCompanyCode.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPeriod", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.Critical, "GPeriod", "Mandatory", "", "", 0, "")
             Valid = False
         End If
         If Valid And mvarCalendar_Code.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCalendarCode, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPeriod", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCalendarCode, GBasic.GDeclaration.EErrorLevel.Critical, "GPeriod", "Mandatory", "", "", 0, "")
             Valid = False
         End If
         If Valid And mvarPeriodType_Code.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryPeriodTypeCode, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPeriod", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryPeriodTypeCode, GBasic.GDeclaration.EErrorLevel.Critical, "GPeriod", "Mandatory", "", "", 0, "")
             Valid = False
         End If
         ' Both dates default to Now, so these checks fail only if a caller has cleared a date.
         If Valid And mvarStartDate.DateTimeIsNull() Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryStartDate, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPeriod", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryStartDate, GBasic.GDeclaration.EErrorLevel.Critical, "GPeriod", "Mandatory", "", "", 0, "")
             Valid = False
         End If
         If Valid And mvarEndDate.DateTimeIsNull() Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryEndDate, GBasic.GDeclaration.EErrorLevel.EErrorSevere, "GPeriod", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryEndDate, GBasic.GDeclaration.EErrorLevel.Critical, "GPeriod", "Mandatory", "", "", 0, "")
             Valid = False
         End If
         Mandatory = Valid

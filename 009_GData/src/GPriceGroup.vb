@@ -399,34 +399,34 @@ Imports GSafe
     Private Function Mandatory() As Boolean
         Mandatory = True
         If mvarCompanyCode.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCompanyCode, EErrorLevel.EError, "GPriceGroup", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCompanyCode, EErrorLevel.ELError, "GPriceGroup", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
         If Mandatory And mvarCode.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCode, EErrorLevel.EError, "GPriceGroup", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCode, EErrorLevel.ELError, "GPriceGroup", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
         If Mandatory And mvarLabel.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryLabel, EErrorLevel.EError, "GPriceGroup", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryLabel, EErrorLevel.ELError, "GPriceGroup", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
         ' The reserved price group code may have no type. Every other code must have a type other
         ' than EPGTNone, which is the constructor default, so a new group fails here until PGType
         ' is set.
         If Mandatory And mvarCode.Value <> GDI.ReservedPriceGroup.Value And mvarPGType = GDeclaration.EPriceGroupType.EPGTNone Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryType, EErrorLevel.EError, "GPriceGroup", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryType, EErrorLevel.ELError, "GPriceGroup", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
         ' Calendar and base price group are required only for codes other than the reserved one.
         If mvarCode.Value <> GDI.ReservedPriceGroup.Value Then 'PH80031
             If Mandatory And mvarCode.Value <> GDI.ReservedPriceGroup.Value And (mvarCalendar_CompanyCode.Value = "" Or mvarCalendar_Code.Value = "") Then
-                GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCalendar, EErrorLevel.EError, "GPriceGroup", "Mandatory", "", "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCalendar, EErrorLevel.ELError, "GPriceGroup", "Mandatory", "", "", 0, "")
                 Mandatory = False
             End If
             ' Only a discount category needs a base price group, and both its company code and
             ' code must be filled.
             If Mandatory And mvarCode.Value <> GDI.ReservedPriceGroup.Value And mvarPGType = GDeclaration.EPriceGroupType.EPGDiscount And (mvarBPriceGroup_CompanyCode.Value = "" Or mvarBPriceGroup_Code.Value = "") Then
-                GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryBPriceGroup, EErrorLevel.EError, "GPriceGroup", "Mandatory", "", "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryBPriceGroup, EErrorLevel.ELError, "GPriceGroup", "Mandatory", "", "", 0, "")
                 Mandatory = False
             End If
         End If
@@ -439,7 +439,7 @@ Imports GSafe
         ValidateDelete = GDI.FindCompany(mvarCompanyCode, aCompanycode)
         ' Forbid removing the company's standard price group
         If ValidateDelete And aCompanycode.PriceGroup_Code.Value = mvarCode.Value Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EStandardPriceGroup, EErrorLevel.EError, "GPriceGroup", "ValidateDelete", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EStandardPriceGroup, EErrorLevel.ELError, "GPriceGroup", "ValidateDelete", "", "", 0, "")
             ValidateDelete = False
         End If
     End Function
@@ -454,11 +454,11 @@ Imports GSafe
         ValidateLinkPeriodType = True
         'If not discount category
         If mvarPGType <> GDeclaration.EPriceGroupType.EPGDiscount Then
-            GDI.Error.Init(MMessage, MyDomain, EError.ELinkPeriodTypeBadType, EErrorLevel.EError, "GPriceGroup", "ValidateLinkPeriodType", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.ELinkPeriodTypeBadType, EErrorLevel.ELError, "GPriceGroup", "ValidateLinkPeriodType", "", "", 0, "")
             ValidateLinkPeriodType = False
             ' If not relative to the same company
         ElseIf mvarCompanyCode.Value <> PeriodType.CompanyCode.Value Then
-            GDI.Error.Init(MMessage, MyDomain, EError.ELinkPeriodTypeBadCompany, EErrorLevel.EError, "GPriceGroup", "ValidateLinkPeriodType", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.ELinkPeriodTypeBadCompany, EErrorLevel.ELError, "GPriceGroup", "ValidateLinkPeriodType", "", "", 0, "")
             ValidateLinkPeriodType = False
             ' If not the same Calendar 
         Else
@@ -466,7 +466,7 @@ Imports GSafe
             ' not this group's, is compared with the period type's.
             ValidateLinkPeriodType = GDI.FindPriceGroup(mvarCompanyCode, mvarBPriceGroup_Code, BPriceGroup)
             If ValidateLinkPeriodType AndAlso BPriceGroup.Calendar_Code.Value <> PeriodType.Calendar_Code.Value Then
-                GDI.Error.Init(MMessage, MyDomain, EError.ELinkPeriodTypeBadCal, EErrorLevel.EError, "GPriceGroup", "ValidateLinkPeriodType", "", "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, EError.ELinkPeriodTypeBadCal, EErrorLevel.ELError, "GPriceGroup", "ValidateLinkPeriodType", "", "", 0, "")
                 ValidateLinkPeriodType = False
             End If
         End If
@@ -533,11 +533,11 @@ Imports GSafe
             ' this group's calendar code.
             If mvarCalendar_Code.Value <> CopyPriceGroup.Calendar_Code.Value Then
                 ' Test the same calendar
-                GDI.Error.Init(MMessage, MyDomain, EError.EValidateCopyPricesCalendar, EErrorLevel.EError, "GPriceGroup", "ValidateCopyPrices", mvarCalendar_Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, EError.EValidateCopyPricesCalendar, EErrorLevel.ELError, "GPriceGroup", "ValidateCopyPrices", mvarCalendar_Code.Value, "", 0, "")
                 ValidateCopyPrices = False
             End If
         Else
-            GDI.Error.Init(MMessage, MyDomain, EError.EValidateCopyPricesType, EErrorLevel.EError, "GPriceGroup", "ValidateCopyPrices", mvarCode.Value, "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EValidateCopyPricesType, EErrorLevel.ELError, "GPriceGroup", "ValidateCopyPrices", mvarCode.Value, "", 0, "")
             ValidateCopyPrices = False
         End If
     End Function

@@ -161,7 +161,7 @@ Public Class GPrintSupport
         Dim support As GSupport = GDataProxy.GetSupport(supportcc)
 
         If support Is Nothing Then
-            GGlobal.GDI.Error.InitWithString(BuildErrorMessageSupport(type), GBasic.GDeclaration.EErrorLevel.EElFatalError, "GPrintSupport", System.Reflection.MethodBase.GetCurrentMethod.Name, supportcc.ToString, "", 0, "")
+            GGlobal.GDI.Error.InitWithString(BuildErrorMessageSupport(type), GBasic.GDeclaration.EErrorLevel.Critical, "GPrintSupport", System.Reflection.MethodBase.GetCurrentMethod.Name, supportcc.ToString, "", 0, "")
             Return Nothing
         Else
             Return FindValidPrintSupport(support, type)
@@ -182,7 +182,7 @@ Public Class GPrintSupport
                 Return PrintSupport
             End If
         Next
-        GGlobal.GDI.Error.InitWithString(BuildErrorMessageSupport(type), GBasic.GDeclaration.EErrorLevel.EElFatalError, "GPrintSupport", System.Reflection.MethodBase.GetCurrentMethod.Name, support.Label.Value & " (" & support.Code.Value & ")", "", 0, "")
+        GGlobal.GDI.Error.InitWithString(BuildErrorMessageSupport(type), GBasic.GDeclaration.EErrorLevel.Critical, "GPrintSupport", System.Reflection.MethodBase.GetCurrentMethod.Name, support.Label.Value & " (" & support.Code.Value & ")", "", 0, "")
         Return Nothing
     End Function
 

@@ -204,7 +204,7 @@ Public Class GPrintingFormat
         Support_CompanyCode.Value = ""
         Support_Code.Value = ""
         ' OPOS
-        OPOSUsage = EOPOSUsage.ENone
+        OPOSUsage = EOPOSUsage.ENoUsage
     End Sub
 
     ''' <summary>

@@ -188,15 +188,15 @@ Public Class GProductType
         ok = True
 
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, CInt(MessageDomin.EMDGProductCategory), CInt(EError.EMandatoryCompanyCode), GBasic.GDeclaration.EErrorLevel.EElError, "GProductType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, CInt(MessageDomin.EMDGProductCategory), CInt(EError.EMandatoryCompanyCode), GBasic.GDeclaration.EErrorLevel.ELError, "GProductType", "Mandatory", "", "", 0, "")
             ok = False
         End If
         If ok And (mvarCode.Value = "") Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, CInt(MessageDomin.EMDGProductCategory), CInt(EError.EMandatoryCode), GBasic.GDeclaration.EErrorLevel.EElError, "GProductType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, CInt(MessageDomin.EMDGProductCategory), CInt(EError.EMandatoryCode), GBasic.GDeclaration.EErrorLevel.ELError, "GProductType", "Mandatory", "", "", 0, "")
             ok = False
         End If
         If ok And (mvarLabel.Value = "") Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, CInt(MessageDomin.EMDGProductCategory), CInt(EError.EMandatoryLabel), GBasic.GDeclaration.EErrorLevel.EElError, "GProductType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, CInt(MessageDomin.EMDGProductCategory), CInt(EError.EMandatoryLabel), GBasic.GDeclaration.EErrorLevel.ELError, "GProductType", "Mandatory", "", "", 0, "")
             ok = False
         End If
         Mandatory = ok

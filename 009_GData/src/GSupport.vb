@@ -101,19 +101,19 @@ Public Class GSupport
 
         If CompanyCode.Value = "" Then
             ' Le champ "Bureau" doit être renseigné.
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 26, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EERCritical, "GSupport", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 26, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.Critical, "GSupport", "Mandatory")
             GReturnValue = False
         End If
 
         If GReturnValue And Code.Value = "" Then
             'Champs obligatoire saisie
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 26, EError.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EERCritical, "GSupport", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 26, EError.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.Critical, "GSupport", "Mandatory")
             GReturnValue = False
         End If
 
         If GReturnValue And Label.Value = "" Then
             'Champs obligatoire saisie
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 26, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EERCritical, "GSupport", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 26, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.Critical, "GSupport", "Mandatory")
             GReturnValue = False
         End If
 

@@ -169,19 +169,19 @@ Imports System.Runtime.InteropServices
 
         If mvarCompanyCode.Value = "" Then
             ' Le champ "Bureau" doit être renseigné.
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EERCritical, "GTax", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.Critical, "GTax", "Mandatory")
             GReturnValue = False
         End If
 
         If GReturnValue And mvarCode.Value = "" Then
             'Champs obligatoire saisie
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, EError.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EERCritical, "GTax", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, EError.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.Critical, "GTax", "Mandatory")
             GReturnValue = False
         End If
 
         If GReturnValue And mvarLabel.Value = "" Then
             'Champs obligatoire saisie
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EERCritical, "GTax", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.Critical, "GTax", "Mandatory")
             GReturnValue = False
         End If
 

@@ -85,19 +85,19 @@ Partial Public Class GTextField
 
         If CompanyCode.Value = "" Then
             ' Le champ "Bureau" doit être renseigné.
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 23, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EERCritical, "GTextField", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 23, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.Critical, "GTextField", "Mandatory")
             GReturnValue = False
         End If
 
         If GReturnValue And Label.Value = "" Then
             'Champs obligatoire saisie
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 23, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EERCritical, "GTextField", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 23, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.Critical, "GTextField", "Mandatory")
             GReturnValue = False
         End If
 
         If GReturnValue And PrintingFormat_Code.Value = "" Then
             'Champ obligatoire saisie
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 23, EError.EMandatoryPrintingFormat_Code, GBasic.GDeclaration.EErrorLevel.EERCritical, "GTextField", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 23, EError.EMandatoryPrintingFormat_Code, GBasic.GDeclaration.EErrorLevel.Critical, "GTextField", "Mandatory")
             GReturnValue = False
         End If
 

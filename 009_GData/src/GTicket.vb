@@ -48,7 +48,7 @@ Option Explicit On
     ''' code, is the key used in every parameter lookup in this class.
     ''' </summary>
     Private mvarMaxUnit As Short		'local copy
-    Private mvarTType As GDeclaration.ETicketType		'local copy
+    Private mvarTType As GBasic.GDeclaration.ETicketType		'local copy
     Private mvarLabel As New GBasic.GBString		'local copy
     Private mvarValidityDateType As GDeclaration.EValidityDateMode	'local copy
     Private mvarDuration As New GBasic.GBDouble	'local copy
@@ -817,20 +817,20 @@ Option Explicit On
 
         ' All three package checks run, so several errors can be raised in one call. This ticket
         ' must be a package.
-        If mvarTType <> GDeclaration.ETicketType.ETTPackage Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateLinkPackage1, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "ValidateLinkPackage", mvarCompanyCode.Value & " " & mvarCode.Value & " " & Str(mvarMinUnit))
+        If mvarTType <> GBasic.GDeclaration.ETicketType.ETTPackage Then
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateLinkPackage1, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "ValidateLinkPackage", mvarCompanyCode.Value & " " & mvarCode.Value & " " & Str(mvarMinUnit))
             ResultOK = False
         End If
 
         ' Only simple tickets can be placed in a package.
-        If Ticket.TType <> GDeclaration.ETicketType.ETTSimpleTicket Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateLinkPackage2, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "ValidateLinkPackage", Ticket.CompanyCode.Value & " " & Ticket.Code.Value & " " & Str(Ticket.MinUnit))
+        If Ticket.TType <> GBasic.GDeclaration.ETicketType.ETTSimpleTicket Then
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateLinkPackage2, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "ValidateLinkPackage", Ticket.CompanyCode.Value & " " & Ticket.Code.Value & " " & Str(Ticket.MinUnit))
             ResultOK = False
         End If
 
         ' The package and the linked ticket must belong to the same company.
         If mvarCompanyCode.Value <> Ticket.CompanyCode.Value Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateLinkPackage3, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "ValidateLinkTicket", mvarCompanyCode.Value & " " & Ticket.CompanyCode.Value)
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateLinkPackage3, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "ValidateLinkTicket", mvarCompanyCode.Value & " " & Ticket.CompanyCode.Value)
             ResultOK = False
         End If
 
@@ -844,54 +844,54 @@ Option Explicit On
         ' Each check is skipped once ResultOK is False, so only the first missing field is
         ' reported.
         If ResultOK And mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "Mandatory")
             ResultOK = False
         End If
 
         If ResultOK And mvarLabel.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "Mandatory")
             ResultOK = False
         End If
 
-        If ResultOK And mvarTType = GDeclaration.ETicketType.ETTNone Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryType, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "Mandatory")
+        If ResultOK And mvarTType = GBasic.GDeclaration.ETicketType.ETTNone Then
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryType, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "Mandatory")
             ResultOK = False
         End If
 
         If ResultOK And mvarPriceMode = GDeclaration.ETicketPriceMode.ETPMNone Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryPriceMode, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryPriceMode, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "Mandatory")
             ResultOK = False
         End If
 
         If ResultOK And mvarProductType_Code.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryProductTypeCode, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryProductTypeCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "Mandatory")
             ResultOK = False
         End If
 
         ' A missing product type company code reports the same error number as a missing product
         ' type code. The customer type and unit checks pair their errors the same way.
         If ResultOK And mvarProductType_CompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryProductTypeCode, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryProductTypeCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "Mandatory")
             ResultOK = False
         End If
 
         If ResultOK And mvarCustomerType_Code.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryCustomerTypeCode, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryCustomerTypeCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "Mandatory")
             ResultOK = False
         End If
 
         If ResultOK And mvarCustomerType_CompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryCustomerTypeCode, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryCustomerTypeCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "Mandatory")
             ResultOK = False
         End If
 
         If ResultOK And mvarUnit_Code.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryUnitCode, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryUnitCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "Mandatory")
             ResultOK = False
         End If
 
         If ResultOK And mvarUnit_CompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryUnitCode, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EMandatoryUnitCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "Mandatory")
             ResultOK = False
         End If
 
@@ -906,7 +906,7 @@ Option Explicit On
         Count = 0
 
         ' Overlap is checked only for simple tickets. Packages and other types skip it.
-        If mvarTType = GDeclaration.ETicketType.ETTSimpleTicket Then
+        If mvarTType = GBasic.GDeclaration.ETicketType.ETTSimpleTicket Then
 
             'Check if a product overlap other product (count period overlap)
             ResultOK = GGlobal.MTicket.CountOverlapTicket(Me, Count)
@@ -914,7 +914,7 @@ Option Explicit On
             ' succeeded. If the count call fails and Count stays 0, False is returned without an
             ' error being raised here.
             If Count <> 0 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateOverlap, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "ValidateOverlap")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateOverlap, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "ValidateOverlap")
                 ResultOK = False
             End If
 
@@ -929,15 +929,15 @@ Option Explicit On
         ' Both unit checks always run. A package with MinUnit 3 and MaxUnit 2 raises both errors,
         ' and the message raised last is EValidateMinMaxUnitEq.
         If mvarMinUnit > mvarMaxUnit Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateMinMaxUnit, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "ValidateMinMaxUnit")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateMinMaxUnit, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "ValidateMinMaxUnit")
             ResultOK = False
         End If
         'if this a package type, no range duration is allowed
-        If mvarTType = GDeclaration.ETicketType.ETTPackage Then
+        If mvarTType = GBasic.GDeclaration.ETicketType.ETTPackage Then
             ' A package must cover exactly one unit, and that unit must be 1. A package with units
             ' 1..1 passes; one with 2..2 or 1..3 is rejected.
             If mvarMinUnit <> 1 Or mvarMinUnit <> mvarMaxUnit Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateMinMaxUnitEq, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "ValidateMinMaxUnit")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateMinMaxUnitEq, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "ValidateMinMaxUnit")
                 ResultOK = False
             End If
         End If
@@ -1088,11 +1088,11 @@ Option Explicit On
             mvarPrintable = Value
         End Set
     End Property
-    Public Property TType() As GDeclaration.ETicketType
+    Public Property TType() As GBasic.GDeclaration.ETicketType
         Get
             TType = mvarTType
         End Get
-        Set(ByVal Value As GDeclaration.ETicketType)
+        Set(ByVal Value As GBasic.GDeclaration.ETicketType)
             mvarTType = Value
         End Set
     End Property
@@ -1500,7 +1500,7 @@ Option Explicit On
                 ValidateSale = GGlobal.MTicket.FindPeriodType(Me, d, PeriodT)
                 If Not ValidateSale Then
                     'Error msg
-                    GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateSale, GBasic.GDeclaration.EErrorLevel.EError, "GTicket", "ValidateSale")
+                    GGlobal.GDI.Error.Init(GGlobal.MMessage, 21, EError.EValidateSale, GBasic.GDeclaration.EErrorLevel.ELError, "GTicket", "ValidateSale")
                 End If
             End If
         End If
@@ -1526,7 +1526,7 @@ Option Explicit On
         mvarCode.Value = ""
         mvarMinUnit = 1
         mvarMaxUnit = 1
-        mvarTType = GDeclaration.ETicketType.ETTNone
+        mvarTType = GBasic.GDeclaration.ETicketType.ETTNone
         mvarLabel.Value = ""
         mvarValidityDateType = GDeclaration.EValidityDateMode.EVDMUnit
         mvarDurationUnit = GDeclaration.ERefUnit.ERUNone

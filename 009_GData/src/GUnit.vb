@@ -216,7 +216,7 @@ Public Class GUnit
                 GGlobal.MMessage, _
                 20, _
                 EError.EMandatoryCompanyCode, _
-                Global.GBasic.GDeclaration.EErrorLevel.EELError, _
+                Global.GBasic.GDeclaration.EErrorLevel.ELError, _
                 "GUnit", _
                 "Mandatory")
             GResult = False
@@ -226,7 +226,7 @@ Public Class GUnit
                 GGlobal.MMessage, _
                 20, _
                 EError.EMandatoryCode, _
-                Global.GBasic.GDeclaration.EErrorLevel.EELError, _
+                Global.GBasic.GDeclaration.EErrorLevel.ELError, _
                 "GUnit", _
                 "Mandatory")
             GResult = False
@@ -236,7 +236,7 @@ Public Class GUnit
                 GGlobal.MMessage, _
                 20, _
                 EError.EMandatoryLabel, _
-                Global.GBasic.GDeclaration.EErrorLevel.EELError, _
+                Global.GBasic.GDeclaration.EErrorLevel.ELError, _
                 "GUnit", _
                 "Mandatory")
             GResult = False

@@ -394,7 +394,7 @@ Friend Class GServiceDef
         request = request + "VALUES (" + GBasic.GBString.VBtoSQL("CashDeskType")
         request = request + ", " + GBasic.GBString.VBtoSQL(profileCode)
         request = request + ", " + GBasic.GBString.VBtoSQL(Me.Code) + ")"
-        Return GSA.ExecuteQuery(request)
+        Return GSafeGSGlobal_definst.GSA.ExecuteQuery(request)
     End Function
 
 
@@ -435,7 +435,7 @@ Friend Class GServiceDef
         For Each service As GServiceDef In GetAllServices()
             Call allSrvMap.Add(service.Code, service)
         Next
-        With GSA
+        With GSafeGSGlobal_definst.GSA
             ' All cash desk type links are removed here and regenerated from CDTAuthorization in
             ' the loop further down, so links left from an older mask disappear. This must run
             ' before that loop, otherwise the rebuild would insert links that are still present.
@@ -451,7 +451,7 @@ Friend Class GServiceDef
             record = Nothing
             ' record starts as Nothing and is filled by the call. On a False result the method
             ' returns before reading it.
-            If GSA.ExecuteQueryWithResultNoNbr(request, record) = False Then Return False
+            If GSafeGSGlobal_definst.GSA.ExecuteQueryWithResultNoNbr(request, record) = False Then Return False
             While record.EOF = False
                 Dim SrvCode As String = GBString.ConvertFromSQL(record.rdoColumns("Service_Code").Value)
                 If allSrvMap.ContainsKey(SrvCode) = False Then
@@ -465,7 +465,7 @@ Friend Class GServiceDef
             ' record is closed before the same variable is passed to the next query.
             record.Close()
             request = ("SELECT Code FROM Service")
-            If GSA.ExecuteQueryWithResultNoNbr(request, record) = False Then Return False
+            If GSafeGSGlobal_definst.GSA.ExecuteQueryWithResultNoNbr(request, record) = False Then Return False
 
             ' Known codes are removed from the map as they are met. After this loop the map holds
             ' exactly the definitions that have no Service row.

@@ -33,7 +33,7 @@ Module MLocalizedLabel
             If i_Nbr <> 1 Then
                 GDI.Error.InitWithString( _
                     "LocalizedLabel not found", _
-                    GBasic.GDeclaration.EErrorLevel.EWarning, _
+                    GBasic.GDeclaration.EErrorLevel.EErrorWarning, _
                     "GMLocalizedLabel", _
                     "FindLocalizedLabel", _
                     CompanyCode.Value & "-" & Code.Value & "-" & CStr(Unit) & " [" & Str(Language) & "]", _

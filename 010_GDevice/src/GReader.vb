@@ -32,6 +32,20 @@ Public Class GReader
         Return Name
     End Function
 
+    ''' <summary>
+    ''' Whether the reader can read a card's permissions: it is the reader of a printer
+    ''' (Param "PRINTER,n") whose driver reads them (IPrinterReadPermission).
+    ''' </summary>
+    Public ReadOnly Property CanReadPermission() As Boolean
+        Get
+            Dim parts() As String = Param.Split(","c)
+            If parts.Length < 2 OrElse Not parts(0).Trim().Equals("PRINTER", StringComparison.OrdinalIgnoreCase) OrElse Not IsNumeric(parts(1)) Then Return False
+            Dim printer As GPrinter = GPrinter.GetPrinter(CInt(parts(1)))
+            Dim errorMsg As String = ""
+            Return printer IsNot Nothing AndAlso TypeOf printer.GetDriver(errorMsg) Is IPrinterReadPermission
+        End Get
+    End Property
+
     ''' <summary>Reads [Device] NumberOfReader and the [Reader&lt;n&gt;] sections.</summary>
     Friend Shared Sub LoadReaders(ByVal config As GBasic.GConfig)
         Dim readers As New List(Of GReader)

@@ -89,6 +89,76 @@ Public Class GMDB
         Return Fill(Query, Table, "ExecuteQueryWithResultNoNbr")
     End Function
 
+    ''' <summary>The rows as a reader (read once, then Close).</summary>
+    Public Function ExecuteQueryWithResultNoNbr(ByVal Query As String, ByRef Reader As IDataReader) As Boolean
+        Dim table As DataTable = Nothing
+        If Not Fill(Query, table, "ExecuteQueryWithResultNoNbr") Then Return False
+        Reader = table.CreateDataReader()
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Runs a statement whose values are parameters @p0, @p1... in the order given. A GBString,
+    ''' GBDate, GBBoolean, GBDouble or GBInteger gives its value (NULL where its VBtoSQL writes NULL).
+    ''' </summary>
+    Public Function ExecuteQueryWithParameters(ByVal Query As String, ByVal ParamArray Values() As Object) As Boolean
+        Try
+            Using command As Common.DbCommand = CreateCommand(Query, Values)
+                command.ExecuteNonQuery()
+            End Using
+            Return True
+        Catch ex As Exception
+            ReportFailure(ex, "ExecuteQueryWithParameters", Query)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>A query with parameters @p0, @p1... (see ExecuteQueryWithParameters); Count receives the number of rows.</summary>
+    Public Function ExecuteQueryWithParameters(ByVal Query As String, ByRef Result As GMDBResultSet, ByRef Count As Integer, ByVal ParamArray Values() As Object) As Boolean
+        Count = 0
+        Try
+            Dim table As New DataTable()
+            Using command As Common.DbCommand = CreateCommand(Query, Values)
+                FillTable(command, table)
+            End Using
+            Result = New GMDBResultSet(table)
+            Count = table.Rows.Count
+            Return True
+        Catch ex As Exception
+            ReportFailure(ex, "ExecuteQueryWithParameters", Query)
+            Return False
+        End Try
+    End Function
+
+    Private Function CreateCommand(ByVal query As String, ByVal values() As Object) As Common.DbCommand
+        Dim command As Common.DbCommand = CreateCommand(query)
+        For i As Integer = 0 To values.Length - 1
+            AddParameter(command, "@p" & i, ParameterValue(values(i)))
+        Next
+        Return command
+    End Function
+
+    ''' <summary>The value a parameter carries for a GB value object, stored as its literal would be.</summary>
+    Private Function ParameterValue(ByVal value As Object) As Object
+        If TypeOf value Is GBString Then
+            Dim text As String = DirectCast(value, GBString).Value
+            Return If(String.IsNullOrEmpty(text), Nothing, text)
+        ElseIf TypeOf value Is GBDate Then
+            Dim d As GBDate = DirectCast(value, GBDate)
+            If d.DateTimeIsNull() Then Return Nothing
+            value = d.Value
+        ElseIf TypeOf value Is GBBoolean Then
+            Return DirectCast(value, GBBoolean).Value
+        ElseIf TypeOf value Is GBDouble Then
+            Dim n As GBDouble = DirectCast(value, GBDouble)
+            Return If(n.DoubleIsNull(), Nothing, CObj(n.Value))
+        ElseIf TypeOf value Is GBInteger Then
+            Return DirectCast(value, GBInteger).Value
+        End If
+        If TypeOf value Is Date AndAlso Not _isSQLServer Then Return CDate(value).ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
+        Return value
+    End Function
+
     ''' <summary>
     ''' Transactions nest: only the outermost Begin/End pair reaches the database, and the work is
     ''' rolled back if any EndTransaction of the nest was given False.
@@ -236,9 +306,21 @@ Public Class GMDB
 
     Private Function CreateCommand(ByVal query As String) As Common.DbCommand
         Dim command As Common.DbCommand = Connection.CreateCommand()
-        command.CommandText = AdaptQuery(query, Not _isSQLServer)
+        command.CommandText = AdaptQuery(If(_isSQLServer, query, DropView(query)), Not _isSQLServer)
         command.Transaction = _transaction
         Return command
+    End Function
+
+    ''' <summary>Access drops a view with DROP TABLE; SQLite wants DROP VIEW for it.</summary>
+    Private Function DropView(ByVal query As String) As String
+        Dim m As Text.RegularExpressions.Match = DropTable.Match(query)
+        If Not m.Success Then Return query
+        Using command As Common.DbCommand = Connection.CreateCommand()
+            command.CommandText = "SELECT COUNT(*) FROM sqlite_master WHERE type = 'view' AND name = @name COLLATE NOCASE"
+            AddParameter(command, "@name", m.Groups("name").Value.Trim("["c, "]"c))
+            If CInt(command.ExecuteScalar()) > 0 Then Return "DROP VIEW " & m.Groups("name").Value
+        End Using
+        Return query
     End Function
 
     Private Function Fill(ByVal query As String, ByRef table As DataTable, ByVal method As String) As Boolean
@@ -427,13 +509,18 @@ Public Class GMDB
     ''' The one place where the SQL of the code is adapted to the engines here, for what they
     ''' cannot parse, outside 'literals', "names" and [names]:
     ''' SELECT [DISTINCT] TOP n ... becomes SELECT [DISTINCT] ... LIMIT n at the end of that SELECT;
-    ''' + beside a string literal (string concatenation) becomes ||;
+    ''' + or Jet's &amp; beside a string literal (string concatenation) becomes ||;
+    ''' on SQLite, the SELECTs of CREATE VIEW v AS (SELECT ...) [UNION (SELECT ...)] lose their
+    ''' parentheses, which SQLite cannot parse;
+    ''' on MariaDB (SQL Server), the column names Usage, RegExp and MaxValue, which it reserves, are bracketed;
     ''' SELECT ... INTO t FROM ... becomes CREATE TABLE t AS SELECT ... FROM ...; and, on SQLite
     ''' (Access), Jet's other Access file, t IN 'file', is attached for the statement, and
     ''' UPDATE t INNER JOIN j ON c SET t.a = j.a becomes UPDATE t SET a = j.a FROM j WHERE c.
     ''' </summary>
     Friend Shared Function AdaptQuery(ByVal query As String, ByVal access As Boolean) As String
         If query Is Nothing Then Return Nothing
+        Dim view As Text.RegularExpressions.Match = CreateViewInParentheses.Match(query)
+        If access AndAlso view.Success Then query = view.Groups("head").Value & UnwrapSelects(view.Groups("body").Value)
         Dim file As String = Nothing
         Dim m As Text.RegularExpressions.Match = UpdateJoin.Match(query)
         If access AndAlso m.Success Then
@@ -485,7 +572,7 @@ Public Class GMDB
                 depth -= 1
                 result.Append(c)
                 i += 1
-            ElseIf c = "+"c AndAlso (PreviousNonSpace(result) = "'"c OrElse NextNonSpace(query, i + 1) = "'"c) Then
+            ElseIf (c = "+"c OrElse c = "&"c) AndAlso (PreviousNonSpace(result) = "'"c OrElse NextNonSpace(query, i + 1) = "'"c) Then
                 result.Append("||")
                 i += 1
             ElseIf Char.IsLetter(c) OrElse c = "_"c Then
@@ -494,7 +581,7 @@ Public Class GMDB
                     i += 1
                 Loop
                 Dim word As String = query.Substring(start, i - start)
-                result.Append(word)
+                result.Append(If(Not access AndAlso ServerReservedWords.Contains(word), "[" & word & "]", word))
                 If word.Equals("SELECT", StringComparison.OrdinalIgnoreCase) Then
                     Dim top As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(query.Substring(i), "^(\s+(?:DISTINCT|ALL))?\s+TOP\s+(\d+)\b", Text.RegularExpressions.RegexOptions.IgnoreCase)
                     If top.Success Then
@@ -524,7 +611,35 @@ Public Class GMDB
 
     Private Shared ReadOnly SelectInto As New Text.RegularExpressions.Regex("^\s*SELECT\s+(?<columns>(?:(?!\bFROM\b).)+?)\s+INTO\s+(?<table>\[[^\]]+\]|\w+)(\s+IN\s+'(?<file>(?:[^']|'')*)')?\s+(?<rest>FROM\s.*)$", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline)
     Private Shared ReadOnly UpdateJoin As New Text.RegularExpressions.Regex("^\s*UPDATE\s+(?<table>\w+)\s+INNER\s+JOIN\s+(?<join>\w+)\s+ON\s+(?<on>.+?)\s*\bSET\s+(?<set>.+)$", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline)
+    Private Shared ReadOnly CreateViewInParentheses As New Text.RegularExpressions.Regex("^(?<head>\s*CREATE\s+VIEW\s+\S+\s+AS\s+)(?<body>\(.*)$", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline)
+    ''' <summary>Column names of the code that MariaDB reserves (SQL Server and Access do not): bracketed there.</summary>
+    Private Shared ReadOnly ServerReservedWords As New HashSet(Of String)({"Usage", "RegExp", "MaxValue"}, StringComparer.OrdinalIgnoreCase)
+    Private Shared ReadOnly DropTable As New Text.RegularExpressions.Regex("^\s*DROP\s+TABLE\s+(?<name>\[[^\]]+\]|\w+)\s*;?\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase)
     Private Shared ReadOnly FromOtherFile As New Text.RegularExpressions.Regex("\bFROM\s+(?<table>\[[^\]]+\]|\w+)\s+IN\s+'(?<file>(?:[^']|'')*)'", Text.RegularExpressions.RegexOptions.IgnoreCase)
+
+    ''' <summary>Body with the parentheses around each SELECT at its outer level left out.</summary>
+    Private Shared Function UnwrapSelects(ByVal body As String) As String
+        Dim result As New Text.StringBuilder(body)
+        Dim opened As New Stack(Of Integer)
+        Dim literal As Char = ControlChars.NullChar
+        For i As Integer = 0 To body.Length - 1
+            Dim c As Char = body(i)
+            If literal <> ControlChars.NullChar Then
+                If c = literal Then literal = ControlChars.NullChar
+            ElseIf c = "'"c OrElse c = """"c Then
+                literal = c
+            ElseIf c = "("c Then
+                opened.Push(i)
+            ElseIf c = ")"c AndAlso opened.Count > 0 Then
+                Dim start As Integer = opened.Pop()
+                If opened.Count = 0 AndAlso body.Substring(start + 1).TrimStart().StartsWith("SELECT", StringComparison.OrdinalIgnoreCase) Then
+                    result(start) = " "c
+                    result(i) = " "c
+                End If
+            End If
+        Next
+        Return result.ToString()
+    End Function
 
     Private Shared Function PreviousNonSpace(ByVal buffer As Text.StringBuilder) As Char
         For i As Integer = buffer.Length - 1 To 0 Step -1

@@ -63,6 +63,23 @@ Public Class DataTests
         End Using
     End Sub
 
+    <Theory, InlineData("Access"), InlineData("SQLServer")>
+    Public Sub PadViewIsRebuiltAndReadOnBothEngines(ByVal engine As String)
+        Using db As GBasic.GMDB = _f.Open(engine)
+            Assert.True(db.ExecuteQueryWithParameters("INSERT INTO [Order] ([Code], [Label]) VALUES (@p0, @p1)", New GBasic.GBString("A"), New GBasic.GBString("")))
+            Insert(db, "B")
+            Dim drop As String = If(engine = "Access", "DROP TABLE ", "DROP VIEW ")
+            For pass As Integer = 1 To 2
+                db.ExecuteQuery(drop & "OrderView")
+                Assert.True(db.ExecuteQuery("CREATE VIEW OrderView AS (SELECT '' & RTRIM([Code]) & '|x' AS Id FROM [Order] WHERE [Label] IS NULL AND [Code] = 'A') UNION (SELECT [Code] AS Id FROM [Order] WHERE [Code] = 'B')"), GBasic.GBGlobal.GB.Error.ToString())
+            Next
+            Dim rs As GBasic.GMDBResultSet = Nothing, count As Integer
+            Assert.True(db.ExecuteQueryWithParameters("SELECT TOP 1 Id FROM OrderView WHERE Id <> @p0 ORDER BY Id", rs, count, "B"))
+            Assert.Equal("A|x", rs.rdoColumns("Id").Value)
+            db.ExecuteQuery(drop & "OrderView")
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ResultSetCountsAndWalksToEOF()
         Using db As GBasic.GMDB = _f.Open("Access")
