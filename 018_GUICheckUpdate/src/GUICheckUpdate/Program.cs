@@ -56,11 +56,11 @@ namespace GUICheckUpdate
       try
       {
         HandleException.ActivateExceptionHandler();
-        Trace = new GTrace(TraceSourceEnum.GUICheckUpdate);
+        Trace = new GTrace(TraceSourceEnum.GuiCheckUpdate);
         BatchMode = args != null && args.Length > 0 && args[0].Equals("batch", StringComparison.OrdinalIgnoreCase);
 
         string appName = Process.GetCurrentProcess().ProcessName;
-        if (Process.GetProcessesByName(appName).Length > 1)
+        if (Process.GetProcessesByName(appName).Length + CountMonoInstances(appName + ".exe") > 1)
         {
           MessageBox.Show("The program <" + appName + "> is already running!");
           return;
@@ -86,6 +86,36 @@ namespace GUICheckUpdate
       }
     }
 
+    /// <summary>
+    /// The other copies under Mono: their processes bear the runtime's name (mono-sgen), so that
+    /// GetProcessesByName finds none of them; their command lines (/proc/id/cmdline) name the program.
+    /// </summary>
+    private static int CountMonoInstances(string exeName)
+    {
+      if (!Directory.Exists("/proc"))
+        return 0;
+      int count = 0;
+      foreach (Process p in Process.GetProcesses())
+      {
+        try
+        {
+          if (!p.ProcessName.StartsWith("mono", StringComparison.Ordinal))
+            continue;
+          foreach (string arg in File.ReadAllText("/proc/" + p.Id + "/cmdline").Split('\0'))
+          {
+            if (arg.Length > 0 && Path.GetFileName(arg).Equals(exeName, StringComparison.OrdinalIgnoreCase))
+            {
+              count++;
+              break;
+            }
+          }
+        }
+        catch (IOException) { }
+        catch (UnauthorizedAccessException) { }
+      }
+      return count;
+    }
+
     public static void FindUpdates()
     {
       if (!string.IsNullOrEmpty(CurrentVersion.ProductTag))
@@ -107,7 +137,7 @@ namespace GUICheckUpdate
       if (_initUIDone)
         return true;
 
-      GB = new GBasic.GBGlobal().GB;
+      GB = GBasic.GBGlobal.GB;
       string sErrorMessage = null;
       bool bInitGPL = true;
       if (GB.Init(ref bInitGPL, ref sErrorMessage, ref sErrorMessage))
@@ -203,7 +233,7 @@ namespace GUICheckUpdate
       oOUpdate.MsgUpdateDone = FindMsg(EMsg.MsgUpdateDone) + " " + LatestServicePack.Version.ToString();
       oOUpdate.MsgUpdating = FindMsg(EMsg.MsgUpdating);
       oOUpdate.MsgUpdateTitle = FindMsg(EMsg.MsgUpdateTitle);
-      oOUpdate.MsgClose = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.CloseButtonText);
+      oOUpdate.MsgClose = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDClose);
 
       if (KilledTSkPhoto)
       {

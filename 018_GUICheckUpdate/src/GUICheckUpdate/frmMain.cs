@@ -59,7 +59,7 @@ namespace GUICheckUpdate
             TopMost = Program.BatchMode;
             Icon = Program.GPL.GetApplicationIcon(ApplicationEnum.Update);
             Text = Program.GPL.GetApplicationName(ApplicationEnum.Update);
-            cmdQuit.Text = Program.GU.Translator.GetGlobalMessage(Program.NewServicePackAvailable ? GUI.GDeclaration.EGGUIDglobalMessages.Abort : GUI.GDeclaration.EGGUIDglobalMessages.Close);
+            cmdQuit.Text = Program.GU.Translator.GetGlobalMessage(Program.NewServicePackAvailable ? GUI.GDeclaration.EGGUIDglobalMessages.Abort : GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDClose);
             cmdUpdate.Text = FindMsg(EMsg.ProceeedToUpdate);
             lblCurrentVersion.Text = FindMsg(EMsg.CurrentVersion);
             lblLatestServicePack.Text = FindMsg(EMsg.LatestServicePack);
@@ -88,7 +88,9 @@ namespace GUICheckUpdate
 
         private void cmdDownloadUpdate_Click(object sender, EventArgs e)
         {
-            string baseUrl = "https://updateserver.example/pub/software/Flexible.Cash/V" + Program.CurrentVersion.ToStringWithoutServicePack() + "/Update";
+            // The update server's folder of releases: setting GUICHECKUPDATE_SERVER, by default the maker's server.
+            string server = Environment.GetEnvironmentVariable("GUICHECKUPDATE_SERVER");
+            string baseUrl = (string.IsNullOrEmpty(server) ? "https://updateserver.example/pub/software/Flexible.Cash" : server) + "/V" + Program.CurrentVersion.ToStringWithoutServicePack() + "/Update";
 
             Cursor = Cursors.WaitCursor;
 
