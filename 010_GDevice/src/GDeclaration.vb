@@ -66,6 +66,11 @@ Public Module GDeclaration
         EPFailure = 255
     End Enum
 
+    ''' <summary>A picture file format a printer takes (GGDevice.ConvertPicture).</summary>
+    Public Enum EPictureFormat
+        ePCX = 0
+    End Enum
+
     Public Enum EPictureType
         EPictureTypeBmpColor = 0
         EPictureTypeBmpNB = 1

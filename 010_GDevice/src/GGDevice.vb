@@ -200,6 +200,60 @@ Public Class GGDevice
         Return ""
     End Function
 
+#Region "Pictures"
+    ''' <summary>
+    ''' The picture file Source, scaled to Width x Height pixels (its own size when 0) and dithered
+    ''' to black and white, written to Destination in the printer's format: PCX, 1 bit a pixel, run
+    ''' length encoded, as the thermal ticket printers take it (014 GGIER512). False on failure.
+    ''' </summary>
+    Public Shared Function ConvertPicture(ByVal Source As String, ByVal Destination As String, ByVal Format As GDeclaration.EPictureFormat,
+                                          ByVal Width As Integer, ByVal Height As Integer) As Boolean
+        Try
+            Using picture As Drawing.Bitmap = GBasicCS.Tool.BitmapFromFile(Source)
+                If Width <= 0 Then Width = picture.Width
+                If Height <= 0 Then Height = picture.Height
+                Using scaled As New Drawing.Bitmap(picture, Width, Height)
+                    GBasicCS.BitmapDither.FloydSteinbergDither(scaled, 1)
+                    Dim bytesPerLine As Integer = ((Width + 15) \ 16) * 2
+                    Dim header(127) As Byte
+                    header(0) = &HA : header(1) = 5 : header(2) = 1 : header(3) = 1
+                    BitConverter.GetBytes(CUShort(Width - 1)).CopyTo(header, 8)
+                    BitConverter.GetBytes(CUShort(Height - 1)).CopyTo(header, 10)
+                    BitConverter.GetBytes(CUShort(200)).CopyTo(header, 12)
+                    BitConverter.GetBytes(CUShort(200)).CopyTo(header, 14)
+                    header(19) = 255 : header(20) = 255 : header(21) = 255 ' palette: 0 black, 1 white
+                    header(65) = 1
+                    BitConverter.GetBytes(CUShort(bytesPerLine)).CopyTo(header, 66)
+                    header(68) = 1
+                    Using output As New IO.FileStream(Destination, IO.FileMode.Create)
+                        output.Write(header, 0, header.Length)
+                        For y As Integer = 0 To Height - 1
+                            Dim line(bytesPerLine - 1) As Byte
+                            For x As Integer = 0 To Width - 1
+                                If scaled.GetPixel(x, y).R >= 128 Then line(x \ 8) = line(x \ 8) Or CByte(&H80 >> (x Mod 8))
+                            Next
+                            Dim i As Integer = 0
+                            Do While i < bytesPerLine
+                                Dim run As Integer = 1
+                                Do While i + run < bytesPerLine AndAlso run < 63 AndAlso line(i + run) = line(i)
+                                    run += 1
+                                Loop
+                                If run > 1 OrElse line(i) >= &HC0 Then output.WriteByte(CByte(&HC0 Or run))
+                                output.WriteByte(line(i))
+                                i += run
+                            Loop
+                        Next
+                    End Using
+                End Using
+            End Using
+            Return True
+        Catch ex As Exception
+            GBasic.GBGlobal.GB.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ELError, "GGDevice", "ConvertPicture", Source)
+            Return False
+        End Try
+    End Function
+#End Region
+
 #Region "Serial numbers"
     ''' <summary>
     ''' The full serial number of a card or ticket: chip id, serial number and the Luhn check digit

@@ -387,15 +387,15 @@ Public Class GGIER512
                 Select Case .FieldType
                     Case EFieldType.eString, EFieldType.eExpirationDate
                         [iF] = EditTextField(fi, strFi)
-                    Case EFieldType.eBackgroundPicture
+                    Case EFieldType.EFTPicture
                         [iF] = EditLoadedPictureField(fi, strFi)
-                    Case EFieldType.ePicture
+                    Case EFieldType.EFTPictureClient
                         [iF] = EditPictureField(fi, strFi)
                     Case EFieldType.eLogo
                         If .Info <> "" Then
                             [iF] = EditPictureField(fi, strFi)
                         End If
-                    Case EFieldType.eBarCode
+                    Case EFieldType.EFTBarCode
                         [iF] = EditBarCodeField(fi, strFi)
                     Case EFieldType.eCreationDate
                         .Info = VB6.Format(Now, fi.Info)
@@ -477,14 +477,15 @@ Public Class GGIER512
             End With
             [iF] = Request.FindNextField(fi)
         Loop
-        If Not EditAccessControlBarCode(Request) Then
+        If Not EditAccessControlBarCode(Request, st) Then
+            statusError = GDevice.GDeclaration.ERequestStatus.EprintingError
             EditFields = False
         Else
             EditFields = True
         End If
     End Function
 
-    Private Function EditAccessControlBarCode(ByVal request As GRequest) As Boolean
+    Private Function EditAccessControlBarCode(ByVal request As GRequest, ByRef st As String) As Boolean
         ' Without access control there is nothing to add, and the fields succeed. A creation error
         ' makes EditFields fail, which stops Edit for this request.
         If GSDControl.GAccessControl.CurrentAccessControl Is Nothing Then Return True
@@ -495,15 +496,18 @@ Public Class GGIER512
             Case GSDControl.CreateBarcodePermissionsStatusEnum.NoPermissions
                 Return True
         End Select
-        EditBarCodeField(barcodePermissionView.BarcodePrintData, "")
-        If Not String.IsNullOrEmpty(barcodePermissionView.HumanReadableInformation) Then
-            EditReadableBC(barcodePermissionView.HumanReadableInformation, barcodePermissionView.BarcodePrintData.XPos, barcodePermissionView.BarcodePrintData.YPos, barcodePermissionView.BarcodePrintData.WritingDirection)
+        Dim strBc As String = ""
+        EditBarCodeField(barcodePermissionView.BarcodePrintData, strBc)
+        st = st & strBc & vbCrLf
+        ' The readable text of the barcode is printed when [Param] TextForSDBarCodeControl says so.
+        If bTextForBarCodeControl AndAlso Not String.IsNullOrEmpty(barcodePermissionView.HumanReadableInformation) Then
+            st = st & EditReadableBC(barcodePermissionView.HumanReadableInformation, barcodePermissionView.BarcodePrintData.XPos, barcodePermissionView.BarcodePrintData.YPos, barcodePermissionView.BarcodePrintData.WritingDirection) & vbCrLf
         End If
         Return True
     End Function
 
 
-    Private Sub EditReadableBC(ByVal text As String, ByVal x As Integer, ByVal y As Integer, ByVal dir As Integer)
+    Private Function EditReadableBC(ByVal text As String, ByVal x As Integer, ByVal y As Integer, ByVal dir As Integer) As String
         Select Case dir
             ' The readable text is placed 3 units away from the barcode position, on the side that
             ' depends on direction.
@@ -524,8 +528,10 @@ Public Class GGIER512
         field.XDim = 2
         field.YDim = 2
         field.WritingDirection = dir
-        EditTextField(field, "")
-    End Sub
+        Dim returnstr As String = ""
+        EditTextField(field, returnstr)
+        Return returnstr
+    End Function
 
     Private Function EditLoadedPictureField(ByRef Field As GDevice.GRField, ByRef returnstr As String) As Boolean
         Dim xpos As Short
@@ -605,7 +611,7 @@ Public Class GGIER512
                     loadedHeight = bmp.Height
                 End Using
             Catch e As Exception
-                GBasicGBGlobal_definst.GB.Error.InitWithStringAndLog(GBasicCS.TraceLevel.Eerror, e.Message, "GGIER512", "LoadPictureField", Field.Info)
+                GBasicGBGlobal_definst.GB.Error.InitWithStringAndLog(GBasicCS.TraceLevel.Error, e.Message, "GGIER512", "LoadPictureField", Field.Info)
                 Return -1
             End Try
         End If
@@ -926,12 +932,12 @@ LErr:
         If Init Then
             Init = Config.ReadString("Database", "Message", "", dbMsgFile)
             If Not Init Then
-                GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.CannotFindValueInIniFile) & " " & "GIER512.ini", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name)
+                GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.EIMCannotInitFromIniFile) & " " & "GIER512.ini", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name)
             End If
             If Init Then
                 Init = MMessage.Init(GBasicGBGlobal_definst.GB.G7Path & "\" & dbMsgFile)
                 If Not Init Then
-                    GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.CannotLoadMessage) & " " & "GIER512", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name)
+                    GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.EIMessage) & " " & "GIER512", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name)
                 End If
             End If
         End If

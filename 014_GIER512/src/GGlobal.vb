@@ -2,12 +2,17 @@ Imports GBasic
 Imports GSDControl
 
 Module GGlobal
-	Public Declare Sub Sleep Lib "kernel32.dll" (ByVal dwMilliseconds As Integer)
+	''' <summary>kernel32's Sleep, by the managed call that does the same.</summary>
+	Public Sub Sleep(ByVal dwMilliseconds As Integer)
+		Threading.Thread.Sleep(dwMilliseconds)
+	End Sub
 	''' <summary>
-	''' Milliseconds since boot; as a signed Integer it turns negative after about 24.8 days of
-	''' uptime.
+	''' Milliseconds since boot (kernel32's GetTickCount, by Environment.TickCount); as a signed
+	''' Integer it turns negative after about 24.8 days of uptime.
 	''' </summary>
-	Public Declare Function GetTickCount Lib "kernel32.dll" () As Integer
+	Public Function GetTickCount() As Integer
+		Return Environment.TickCount
+	End Function
 
 	Public Config As New GBasic.GConfig
 
