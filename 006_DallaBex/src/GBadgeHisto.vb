@@ -254,7 +254,7 @@
             ' inside the caller's transaction, and the caller must end it.
             blnResult = GGlobal.GGCI.BeginTransaction()
         End If
-        If CardType = GData.GDeclaration.ECardType.EMilesCard Then
+        If CardType = GData.GDeclaration.ECardType.CT_MILE Then
             If blnResult Then
                 ' This is the same test that makes ValidateDelete refuse a miles card. Here it
                 ' widens the deletion instead of blocking it.
@@ -337,14 +337,14 @@
         blnResult = True
         ' Only miles cards are checked. A new object has CardType ENoCard and always passes this
         ' check.
-        If CardType = GData.GDeclaration.ECardType.EMilesCard Then
+        If CardType = GData.GDeclaration.ECardType.CT_MILE Then
             blnResult = Not GGlobal.MClient.UniqueMilesCardOwnerDefinesContractOnLinkedMilesCards(CompanyCode, Client_Code)
             'then - error CAN NOT DELETE A CARD WHICH A MILES CARD IS DEFINED
         End If
 
         If Not blnResult Then
             'Error:
-            GGlobal.GGCI.Error.Init(GGlobal.MMessage, 34, 0, GBasic.GDeclaration.EErrorLevel.EError, "GBadgeHisto", "ValidateDelete", "", "", 0, "")
+            GGlobal.GGCI.Error.Init(GGlobal.MMessage, 34, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GBadgeHisto", "ValidateDelete", "", "", 0, "")
         End If
 
         Return (blnResult)
@@ -378,7 +378,7 @@
         mvarMilesOwner_Code.Value = ""
         ' Enum fields are plain values and need no wrapper in New.
         mvarCardSystemCode = GGCardSystem.GDeclaration.ECardSystem.GCardSystemNoSpecifed
-        mvarCardType = GData.GDeclaration.ECardType.ENoCard
+        mvarCardType = GData.GDeclaration.ECardType.ECardNoType
         mvarContractCode.Value = ""
 
 

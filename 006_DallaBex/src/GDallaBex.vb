@@ -16,7 +16,7 @@ Public Class GDallaBex
         ERessourceName
     End Enum
     Public LocalDSN As String
-    Private Config As GConfig
+    Private Config As GBasic.GConfig
     Public MMessage As GMMessage
     Private _GClientPhotoPath As String
     Public MDataBaseName As String
@@ -656,7 +656,7 @@ Public Class GDallaBex
         ' Only this company's InfoList rows are cleared. Rows for lists configured under another
         ' company code are kept, and SearchItemList skips items already present. The result of
         ' this DELETE is not checked.
-        SQLStr = "DELETE FROM tmpInfoLabel WHERE InfoType=" & GDeclaration.EInfoLabelType.EILInfoList & " AND CompanyCode" & companyCode.VBtoSQLEgal
+        SQLStr = "DELETE FROM tmpInfoLabel WHERE InfoType=" & GDeclaration.EInfoLabelType.EILTList & " AND CompanyCode" & companyCode.VBtoSQLEgal
         ExecuteQuery(SQLStr)
 
         ' Each SearchItemList call overwrites Result, so the return value reflects only the last
@@ -776,7 +776,7 @@ Public Class GDallaBex
         System.GC.Collect()
         System.GC.WaitForPendingFinalizers()
 
-        SQLStr = "DELETE FROM tmpInfoLabel WHERE InfoType=" & GDeclaration.EInfoLabelType.EILCurrentCashDesk
+        SQLStr = "DELETE FROM tmpInfoLabel WHERE InfoType=" & GDeclaration.EInfoLabelType.EILTCashDeskModel
         ExecuteQuery(SQLStr)
 
         SQLStr = "SELECT CompanyCode,Code,Label"
@@ -791,7 +791,7 @@ Public Class GDallaBex
             CashDeskLabel.SQLToVB(RS.rdoColumns("Label"))
 
             SQLStr = "INSERT INTO tmpInfoLabel (InfoType,CompanyCode,InfoList_Code,Code,Label)"
-            SQLStr = SQLStr & " VALUES (" & GDeclaration.EInfoLabelType.EILCurrentCashDesk
+            SQLStr = SQLStr & " VALUES (" & GDeclaration.EInfoLabelType.EILTCashDeskModel
             SQLStr = SQLStr & "," & CompCode.VBtoSQL
             SQLStr = SQLStr & ",' '"
             SQLStr = SQLStr & "," & CashDeskCode.VBtoSQL
@@ -807,7 +807,7 @@ Public Class GDallaBex
         SQLStr = "SELECT * FROM tmpInfoLabel "
         SQLStr = SQLStr & " WHERE CompanyCode=' '"
         SQLStr = SQLStr & " AND Code='*'"
-        SQLStr = SQLStr & " AND InfoType=" & GDeclaration.EInfoLabelType.EILCurrentCashDesk
+        SQLStr = SQLStr & " AND InfoType=" & GDeclaration.EInfoLabelType.EILTCashDeskModel
         Result = ExecuteQueryWithResult(SQLStr, RS1, nbr)
         ' Adds the default cash-desk row (blank company, code '*', empty label) when the query
         ' does not return exactly one.
@@ -816,7 +816,7 @@ Public Class GDallaBex
             RS1.Close() : RS1 = Nothing
 
             SQLStr = "INSERT INTO tmpInfoLabel (InfoType,CompanyCode,InfoList_Code,Code,Label)"
-            SQLStr = SQLStr & " VALUES (" & GDeclaration.EInfoLabelType.EILCurrentCashDesk & ",' ',' ','*','')"
+            SQLStr = SQLStr & " VALUES (" & GDeclaration.EInfoLabelType.EILTCashDeskModel & ",' ',' ','*','')"
             Result = ExecuteQuery(SQLStr)
 
         End If
@@ -844,7 +844,7 @@ Public Class GDallaBex
         System.GC.Collect()
         System.GC.WaitForPendingFinalizers()
 
-        SQLStr = "DELETE FROM tmpInfoLabel WHERE InfoType=" & GDeclaration.EInfoLabelType.EILB2BCustomer
+        SQLStr = "DELETE FROM tmpInfoLabel WHERE InfoType=" & GDeclaration.EInfoLabelType.EILTB2BCustomer
         ExecuteQuery(SQLStr)
 
         SQLStr = "DELETE FROM tmpCodeLabel"
@@ -861,7 +861,7 @@ Public Class GDallaBex
             ContractCustomerCodeLabel.SQLToVB(RS.rdoColumns("Name"))
 
             SQLStr = "INSERT INTO tmpInfoLabel (InfoType,CompanyCode,InfoList_Code,Code,Label)"
-            SQLStr = SQLStr & " VALUES (" & GDeclaration.EInfoLabelType.EILB2BCustomer
+            SQLStr = SQLStr & " VALUES (" & GDeclaration.EInfoLabelType.EILTB2BCustomer
             SQLStr = SQLStr & "," & CompCode.VBtoSQL
             SQLStr = SQLStr & ",' '"
             SQLStr = SQLStr & "," & ContractCustomerCode.VBtoSQL
@@ -885,14 +885,14 @@ Public Class GDallaBex
         SQLStr = SQLStr & " WHERE CompanyCode=' '"
         ' The blank-customer default uses Code ' ', not '*' as the other lists do.
         SQLStr = SQLStr & " AND Code=' '"
-        SQLStr = SQLStr & " AND InfoType=" & GDeclaration.EInfoLabelType.EILB2BCustomer
+        SQLStr = SQLStr & " AND InfoType=" & GDeclaration.EInfoLabelType.EILTB2BCustomer
         Result = ExecuteQueryWithResult(SQLStr, RS1, nbr)
         If Result And Not nbr = 1 Then
 
             RS1.Close() : RS1 = Nothing
 
             SQLStr = "INSERT INTO tmpInfoLabel (InfoType,CompanyCode,InfoList_Code,Code,Label)"
-            SQLStr = SQLStr & " VALUES (" & GDeclaration.EInfoLabelType.EILB2BCustomer & ",' ',' ',' ','')"
+            SQLStr = SQLStr & " VALUES (" & GDeclaration.EInfoLabelType.EILTB2BCustomer & ",' ',' ',' ','')"
             Result = ExecuteQuery(SQLStr)
 
             ' tmpCodeLabel was emptied at the start. A source row with a blank company and code
@@ -1036,14 +1036,14 @@ Public Class GDallaBex
 			SQLStr = SQLStr & " WHERE CompanyCode" & CompCode.VBtoSQLEgal
 			SQLStr = SQLStr & " AND InfoList_Code" & InfoCode.VBtoSQLEgal
 			SQLStr = SQLStr & " AND Code" & ItemCode.VBtoSQLEgal
-			SQLStr = SQLStr & " AND InfoType=" & GDeclaration.EInfoLabelType.EILInfoList
+			SQLStr = SQLStr & " AND InfoType=" & GDeclaration.EInfoLabelType.EILTList
 			Result = ExecuteQueryWithResult(SQLStr, RS1, nbr)
 			' An item is inserted only when it is not already present, so calling this again for
 			' the same list adds no duplicates.
 			If Result And Not nbr = 1 Then
 
 				SQLStr = "INSERT INTO tmpInfoLabel (InfoType,CompanyCode,InfoList_Code,Code,Label)"
-				SQLStr = SQLStr & " VALUES (" & GDeclaration.EInfoLabelType.EILInfoList
+				SQLStr = SQLStr & " VALUES (" & GDeclaration.EInfoLabelType.EILTList
 				SQLStr = SQLStr & "," & CompCode.VBtoSQL
 				SQLStr = SQLStr & "," & InfoCode.VBtoSQL
 				SQLStr = SQLStr & "," & ItemCode.VBtoSQL
@@ -1062,7 +1062,7 @@ Public Class GDallaBex
 		SQLStr = SQLStr & " WHERE CompanyCode=' '"
 		SQLStr = SQLStr & " AND InfoList_Code" & Code.VBtoSQLEgal
 		SQLStr = SQLStr & " AND Code='*'"
-		SQLStr = SQLStr & " AND InfoType=" & GDeclaration.EInfoLabelType.EILInfoList
+		SQLStr = SQLStr & " AND InfoType=" & GDeclaration.EInfoLabelType.EILTList
 
 		Result = ExecuteQueryWithResult(SQLStr, RS1, nbr)
 		' Each list gets a default row with a blank company and code '*'. It is added when the
@@ -1072,7 +1072,7 @@ Public Class GDallaBex
 			RS1.Close() : RS1 = Nothing
 
 			SQLStr = "INSERT INTO tmpInfoLabel (InfoType,CompanyCode,InfoList_Code,Code,Label)"
-			SQLStr = SQLStr & " VALUES ( " & GDeclaration.EInfoLabelType.EILInfoList & ",' ',"
+			SQLStr = SQLStr & " VALUES ( " & GDeclaration.EInfoLabelType.EILTList & ",' ',"
 			SQLStr = SQLStr & Code.VBtoSQL & ",'*', '')"
 
 			Result = ExecuteQuery(SQLStr)
@@ -1264,7 +1264,7 @@ Public Class GDallaBex
             RS = Nothing
             Sql = "SELECT COUNT(*) AS NBR FROM tmpInfoLabel"
             Sql = Sql & " WHERE InfoList_Code" & Code.VBtoSQLEgal
-            Sql = Sql & " AND InfoType=" & GDeclaration.EInfoLabelType.EILInfoList
+            Sql = Sql & " AND InfoType=" & GDeclaration.EInfoLabelType.EILTList
             Result = ExecuteQueryWithResult(Sql, RS, nbr)
             If Result Then
                 If nbr > 0 Then
@@ -1445,7 +1445,7 @@ Public Class GDallaBex
         If Not UpgradeSupport.GDataGDGlobal_definst.GD.Init() Then Return False
         ' Read from LocalIni\DallaBex.ini under GLocalPath. The last-code properties also write to
         ' this file.
-        Config = New GConfig(UpgradeSupport.GBasicGBGlobal_definst.GB.ConcatDirectoryFile(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "LocalIni\DallaBex.ini"))
+        Config = New GBasic.GConfig(UpgradeSupport.GBasicGBGlobal_definst.GB.ConcatDirectoryFile(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "LocalIni\DallaBex.ini"))
 
         ' Defaults are DSN "DallaBex", local DSN "DallaBexLocal" and photos under
         ' GPath\Photo\Client.
@@ -1570,7 +1570,7 @@ Public Class GDallaBex
                 Result = Config.ReadString("Database", "Message", "", MDataBaseName, False)
                 ' The message database path from the ini is taken relative to G7Path.
                 MDataBaseName = UpgradeSupport.GBasicGBGlobal_definst.GB.ConcatDirectoryFile(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path, MDataBaseName)
-                If Not Result Then UpgradeSupport.GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMessageIni) & " " & "DallaBex.ini", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
+                If Not Result Then UpgradeSupport.GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMCannotInitFromIniFile) & " " & "DallaBex.ini", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
 
                 If Result Then
                     Result = MMessage.Init(MDataBaseName)
@@ -1583,7 +1583,7 @@ Public Class GDallaBex
             End If
 
             If Result Then
-                Result = MyDsn.Find(DSN, GBasic.GDeclaration.EDBDriverType.EDBAccess)
+                Result = MyDsn.Find(DSN, GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess)
                 If Not Result Then
                     ' A missing DSN is created as Access on GPath\DB\DallaBex.MDB.
                     MyDsn.InitAccess(DSN, UpgradeSupport.GBasicGBGlobal_definst.GB.ConcatDirectoryFile(UpgradeSupport.GBasicGBGlobal_definst.GB.GPath, "DB\DallaBex.MDB"))
@@ -1595,7 +1595,7 @@ Public Class GDallaBex
                     Result = ConnectDB()
                 End If
                 If Not Result Then
-                    If Not Result Then UpgradeSupport.GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMessageIni) & " " & "DallaBex", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
+                    If Not Result Then UpgradeSupport.GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMCannotInitFromIniFile) & " " & "DallaBex", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
                     ' A failed connection is reported but does not end Init. Result goes back to
                     ' True and the steps guarded by IsConnected below are skipped, so the
                     ' component starts without a server.
@@ -1608,6 +1608,8 @@ Public Class GDallaBex
                 Found = CConfig.Find()
                 ' Found is not checked. FindLastCode also sets CashDeskCode.
                 Result = FindLastCode()
+                ' Order and payment-order tables of an older database get their contract columns.
+                If Result Then Result = GGlobal.MOrder.IsDBUpToDate() AndAlso GGlobal.MPaymentOrder.IsDBUpToDate()
             End If
 
             If Result Then
@@ -1950,7 +1952,7 @@ Public Class GDallaBex
 		If CashDeskCode.Value <> "" Then
 			' Result here holds only the last ReadLong, so it alone decides this error and the
 			' return value. The error is raised only when a cash-desk code was found.
-			If Not Result Then GGlobal.GGCI.Error.Init(MMessage, 1, 0, GBasic.GDeclaration.EErrorLevel.EECritical, "GDallaBex", "FindLastCode", "", "", 0, "")
+			If Not Result Then GGlobal.GGCI.Error.Init(MMessage, 1, 0, GBasic.GDeclaration.EErrorLevel.Critical, "GDallaBex", "FindLastCode", "", "", 0, "")
 		End If
         If Not RS Is Nothing Then RS.Close()
 
@@ -1976,7 +1978,7 @@ Public Class GDallaBex
     Private Sub Class_Initialize_Renamed()
         ' Each new instance replaces the managers held in GGlobal, including GGlobal.MMessage,
         ' which this instance also keeps as MMessage.
-        Config = New GConfig
+        Config = New GBasic.GConfig
         GGlobal.MMessage = New GMMessage
         MMessage = GGlobal.MMessage
         GGlobal.MClient = New GMClient
@@ -2019,7 +2021,7 @@ Public Class GDallaBex
             End If
             ' Without a connection the Access driver type is reported, so SQL built before
             ' ConnectDB uses Access syntax.
-            Return GBasic.GDeclaration.EDBDriverType.EDBAccess
+            Return GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess
         End Get
     End Property
 

@@ -122,13 +122,13 @@ Public Class GMClient
             If NumberRows = 1 Then
                 InitWithResult(res, Client, GGCI.BaseType)
             Else
-                GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+                GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
                                 "GMClient", "FindClientFromRef", CompanyCode.Value & " " & Ref.Value)
 
                 ReturnValue = False
             End If
         Else
-            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindClientFromRef", CompanyCode.Value & " " & Ref.Value)
 
         End If
@@ -174,12 +174,12 @@ Public Class GMClient
             If NumberRows = 1 Then
                 InitWithResult(res, Client, MyMDB.BaseType)
             Else
-                GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+                GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
                                 "GMClient", "FindClient", CompanyCode.Value & " " & Code.Value)
                 ReturnValue = False
             End If
         Else
-            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindClient", CompanyCode.Value & " " & Code.Value)
         End If
 
@@ -252,7 +252,7 @@ Public Class GMClient
         End If
 
         If Not ReturnValue Then
-            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindFirstClient")
         End If
 
@@ -1378,7 +1378,7 @@ Public Class GMClient
 
         If rep Then
             If numberRows = 0 Then
-                GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+                GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
                                 "GMClient", "FindClient", CompanyCode.Value & " " & Name.Value)
                 rep = False
             Else
@@ -1392,7 +1392,7 @@ Public Class GMClient
                 stmt.Close()
             End If
         Else
-            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindClient", CompanyCode.Value & " " & Name.Value)
         End If
 
@@ -1437,7 +1437,7 @@ Public Class GMClient
                 res.Close()
             End If
         Else
-            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindAllClientPerModificationDate", _
                             CompanyCode & " " & lastModifDate.ToString)
             Return Nothing
@@ -1498,7 +1498,7 @@ Public Class GMClient
                 res.Close()
             End If
         Else
-            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindAllClientPerModificationDate", _
                             CompanyCode & " " & Name)
             Return Nothing
@@ -1804,7 +1804,7 @@ Public Class GMClient
 
         If rep Then
             If numberRows <> 1 Then
-                GGCI.Error.Init(MMessage, 0, 3, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+                GGCI.Error.Init(MMessage, 0, 3, GBasic.GDeclaration.EErrorLevel.ELError, _
                                 "GMClient", "FindLastBadgeHistoBlocked", CompanyCode.Value)
 
                 rep = False
@@ -1812,7 +1812,7 @@ Public Class GMClient
                 InitBadgeHisto(res, BadgeHisto)
             End If
         Else
-            GGCI.Error.Init(MMessage, 0, 3, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+            GGCI.Error.Init(MMessage, 0, 3, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindLastBadgeHistoBlocked", CompanyCode.Value)
         End If
 
@@ -1851,7 +1851,7 @@ Public Class GMClient
 
         If rep Then
             If numberRows <> 1 Then
-                GGCI.Error.Init(MMessage, 0, 1, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+                GGCI.Error.Init(MMessage, 0, 1, GBasic.GDeclaration.EErrorLevel.ELError, _
                                 "GMClient", "FindBadgeHisto", CompanyCode.Value & " " & InternalRef.Value)
 
                 rep = False
@@ -1859,7 +1859,7 @@ Public Class GMClient
                 InitBadgeHisto(res, BadgeHisto)
             End If
         Else
-            GGCI.Error.Init(MMessage, 0, 1, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+            GGCI.Error.Init(MMessage, 0, 1, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindBadgeHisto", CompanyCode.Value & " " & InternalRef.Value)
 
         End If
@@ -1902,13 +1902,13 @@ Public Class GMClient
         If FindFavouriteBadgeHisto Then
             If numberRows <> 1 And Not res Is Nothing Then
                 FindFavouriteBadgeHisto = False
-                GGCI.Error.Init(MMessage, 0, 14, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+                GGCI.Error.Init(MMessage, 0, 14, GBasic.GDeclaration.EErrorLevel.ELError, _
                                 "GMClient", "FindFavouriteBadgeHisto")
             Else
                 InitBadgeHisto(res, BadgeHisto)
             End If
         Else
-            GGCI.Error.Init(MMessage, 0, 14, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+            GGCI.Error.Init(MMessage, 0, 14, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindFavouriteBadgeHisto")
         End If
 
@@ -2050,7 +2050,7 @@ Public Class GMClient
         End If
 
         If Not ReturnValue Then
-            GGCI.Error.Init(MMessage, 0, 2, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+            GGCI.Error.Init(MMessage, 0, 2, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindFirstBadgeHisto")
         End If
 
@@ -2976,7 +2976,7 @@ notDefined:
                 Return False
             End If
         End If
-        Dim extendedLabelR As New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.B2BR).Code)
+        Dim extendedLabelR As New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysContractCustomerType).Code)
         Dim fromSQL As String = GetClientsViewTableName(companyCode)
         ' This column list must stay in line with the columns created in CreateClientsView.
         selectClause = New Text.StringBuilder("SELECT " & fromSQL & ".Id, " & fromSQL & ".Name,")
@@ -3105,7 +3105,7 @@ notDefined:
     ''' </summary>
     Private Function CreateClientsView(ByVal companyCode As GBasic.GBString, ByVal familyCodeAndCompany As GBasic.GCodeAndCompany, _
                                        isMilesAccountLimitation As Boolean) As Boolean
-        Dim extendedLabelR As New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.B2BR).Code)
+        Dim extendedLabelR As New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysContractCustomerType).Code)
         ' A family filter applies only when both the family code and its company are filled.
         Dim isNotFiltered As Boolean = True
         If Not familyCodeAndCompany Is Nothing _
@@ -3140,7 +3140,7 @@ notDefined:
         Dim company = GData.GDataProxy.GetCompany(UpgradeSupport.GDataGDGlobal_definst.GD.CompanyCode)
         ' For code C1 and label Shop, B2BOrderBy = Code gives "C1 Shop"; any other setting gives
         ' "Shop (C1)". Sorting on ContractCustomerLabel follows that form.
-        If Not company Is Nothing AndAlso company.B2BOrderBy = GData.GDeclaration.EOrderContractCustomer.Code Then
+        If Not company Is Nothing AndAlso company.B2BOrderBy = GData.GDeclaration.EOrderContractCustomer.EOCCCode Then
             selectClause.Append(", LTRIM(RTRIM(t3.Code)) + ' ' + LTRIM(RTRIM(t3.Label)) As ContractCustomerLabel")
         Else
             selectClause.Append(", LTRIM(RTRIM(t3.Label)) + ' (' + LTRIM(RTRIM(t3.Code)) + ')' As ContractCustomerLabel")
@@ -3269,9 +3269,9 @@ notDefined:
         ' The drop result is ignored, so creation still proceeds when no view exists yet. dbMSSQL7
         ' drops the view as a table, and driver types other than these two skip the drop.
         Dim viewName As String = GetClientsViewTableName(companyCode)
-        If GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.dbMSSQL7 Then
+        If GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
             GGCI.ExecuteQuery("DROP TABLE " & viewName)
-        ElseIf GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.dbMSSQL Then
+        ElseIf GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.EDBSQLServer Then
             GGCI.ExecuteQuery("DROP VIEW " & viewName)
         End If
         Dim stmSql As Text.StringBuilder = New Text.StringBuilder("CREATE VIEW " & viewName & " AS ")
@@ -3877,7 +3877,7 @@ notDefined:
 
         If Not ReturnValue Or NumberRows = 0 Then
             ReturnValue = False
-            GGCI.Error.Init(MMessage, 0, 15, GBasic.GDeclaration.EErrorLevel.ErrorError, _
+            GGCI.Error.Init(MMessage, 0, 15, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "GetAllLinkedMilesCards")
         End If
 

@@ -209,14 +209,14 @@ Imports GBasic.GDeclaration
             ' Exactly one row is required. Both no match and duplicate external references fail
             ' with message 23/0.
             If lNbr <> 1 Then
-                GGCI.Error.Init(MMessage, 23, 0, EErrorLevel.gbErrorError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value, "", 0, "")
+                GGCI.Error.Init(MMessage, 23, 0, EErrorLevel.ELError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value, "", 0, "")
                 FindFamilyFromRef = False
             Else
                 ' Unlike FindFamily, the Members and Clients collections are not loaded here.
                 InitFamilyWithResult(myResult, Family)
             End If
         Else
-            GGCI.Error.Init(MMessage, 23, 0, EErrorLevel.gbErrorError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, 23, 0, EErrorLevel.ELError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value, "", 0, "")
         End If
 
         'Close SQL result
@@ -294,7 +294,7 @@ Imports GBasic.GDeclaration
         'If one row
         If FindFamily Then
             If lNbr <> 1 Then
-                GGCI.Error.Init(MMessage, 23, 0, EErrorLevel.gbErrorError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value, "", 0, "")
+                GGCI.Error.Init(MMessage, 23, 0, EErrorLevel.ELError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value, "", 0, "")
                 FindFamily = False
             Else
                 InitFamilyWithResult(myResult, Family)
@@ -303,7 +303,7 @@ Imports GBasic.GDeclaration
                 FindFamily = initMemberAndClientCollection(Family)
             End If
         Else
-            GGCI.Error.Init(MMessage, 23, 0, EErrorLevel.gbErrorError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, 23, 0, EErrorLevel.ELError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value, "", 0, "")
         End If
 
         'Close SQL result
@@ -556,7 +556,7 @@ Imports GBasic.GDeclaration
             ' A member is identified by company, family and client, and exactly one row is
             ' required. Otherwise the call fails with message 23/1.
             If lNbr <> 1 Then
-                GGCI.Error.Init(MMessage, 23, 1, EErrorLevel.gbErrorError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value, "", 0, "")
+                GGCI.Error.Init(MMessage, 23, 1, EErrorLevel.ELError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value, "", 0, "")
                 FindMember = False
             Else
                 Member.CompanyCode.SQLToVB(myResult.rdoColumns("CompanyCode"))
@@ -566,7 +566,7 @@ Imports GBasic.GDeclaration
                 Member.FamilyLink_ListCode.SQLToVB(myResult.rdoColumns("FamilyLink_ListCode"))
             End If
         Else
-            GGCI.Error.Init(MMessage, 23, 1, EErrorLevel.gbErrorError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, 23, 1, EErrorLevel.ELError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value, "", 0, "")
         End If
 
         'Close SQL result
@@ -603,7 +603,7 @@ Imports GBasic.GDeclaration
         'Error if no member found 
         If FindFirstMember = False Then
             ' Failure, including an empty family, leaves message 23/3 in GGCI.Error.
-            GGCI.Error.Init(MMessage, 23, 3, EErrorLevel.gbErrorError, "GMMember", "FindFirstMember", "", "", 0, "")
+            GGCI.Error.Init(MMessage, 23, 3, EErrorLevel.ELError, "GMMember", "FindFirstMember", "", "", 0, "")
         End If
 
     End Function
@@ -671,7 +671,7 @@ Imports GBasic.GDeclaration
 
         'Error no recipient found
         If FindOneFamilyChef = False Then
-            GGCI.Error.Init(MMessage, 23, 4, EErrorLevel.gbErrorError, "GMFamily", "FindOneFamilyChef", Family_Code.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, 23, 4, EErrorLevel.ELError, "GMFamily", "FindOneFamilyChef", Family_Code.Value, "", 0, "")
         End If
 
     End Function
@@ -747,7 +747,7 @@ Imports GBasic.GDeclaration
 
         ' get client result
         If FindFamilyChef = False Or lNbr <> 1 Then
-            GGCI.Error.Init(MMessage, 23, 5, EErrorLevel.gbErrorError, "GMFamily", "FindFamilyChef", FamilyCode.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, 23, 5, EErrorLevel.ELError, "GMFamily", "FindFamilyChef", FamilyCode.Value, "", 0, "")
             FindFamilyChef = False
         Else
             InitMember(myResult, Member)
@@ -811,7 +811,7 @@ Imports GBasic.GDeclaration
             ' The client must be a member of exactly one family. Zero or several rows fail with
             ' 23/6.
             If lNbr <> 1 Then
-                GGCI.Error.Init(MMessage, 23, 6, EErrorLevel.gbErrorError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value, "", 0, "")
+                GGCI.Error.Init(MMessage, 23, 6, EErrorLevel.ELError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value, "", 0, "")
                 FindFamilyFromClient = False
             Else
                 Family_Code.SQLToVB(myResult.rdoColumns("Family_Code").Value)
@@ -819,7 +819,7 @@ Imports GBasic.GDeclaration
                 FindFamilyFromClient = FindFamily(CompanyCode, Family_Code, Family)
             End If
         Else
-            GGCI.Error.Init(MMessage, 23, 6, EErrorLevel.gbErrorError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, 23, 6, EErrorLevel.ELError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value, "", 0, "")
         End If
 
         'Close SQL result
@@ -1199,7 +1199,7 @@ Imports GBasic.GDeclaration
                 ' DESC, so earlier rows are greater.
                 Dim orCriterion As String = _
                 criterion + _
-                IIf(sortDirections(param) = ESortDirection.neg, _
+                IIf(sortDirections(param) = ESortDirection.Ascending, _
                 "<", ">") + _
                 s
                 If sqlOrCondition.Length > 0 Then
@@ -1302,7 +1302,7 @@ Imports GBasic.GDeclaration
             reverseOrderByClause.Append(tableName & "." & param & "")
             ' A pos direction sorts DESC and any other direction sorts ASC. GetObjectsPadPage uses
             ' ">" for pos and "<" otherwise to match this.
-            If sortDirections(param) = ESortDirection.pos Then
+            If sortDirections(param) = ESortDirection.Descending Then
                 orderByClause.Append(" DESC")
                 reverseOrderByClause.Append(" ASC")
             Else
@@ -1446,7 +1446,7 @@ Imports GBasic.GDeclaration
             sqlWhereClause.Append(" AND t.InfoList_Code" & _
             GGCI.CConfig.FamilyTypeList.VBtoSQLEgal)
             sqlWhereClause.Append(" AND t.InfoType=" & _
-            CInt(EInfoType.gbInfo) & ")")
+            CInt(EInfoType.INFOITEM) & ")")
         End If
         Dim sqlMembersWhereClause As New System.Text.StringBuilder( _
         sqlWhereClause.ToString)
@@ -1472,9 +1472,9 @@ Imports GBasic.GDeclaration
         Dim tableName As String = GetFamiliesViewTableName(companyCode)
         ' The previous object of this name is dropped first. The drop's result is not checked, so
         ' a missing view does not stop the CREATE.
-        If GGCI.BaseType = EDBDriverType.gbDBSqlServer Then
+        If GGCI.BaseType = EDBDriverType.EDDriverADOAccess Then
             GGCI.ExecuteQuery("DROP TABLE " & tableName)
-        ElseIf GGCI.BaseType = EDBDriverType.gbDBAccess Then
+        ElseIf GGCI.BaseType = EDBDriverType.EDBSQLServer Then
             GGCI.ExecuteQuery("DROP VIEW " & tableName)
         End If
         Dim request As New System.Text.StringBuilder("CREATE VIEW " & tableName & " AS ")

@@ -279,7 +279,7 @@ Option Explicit On
                     End If
 
 
-                    If Limit.queryConcerningTheDate() And Limit.CriteriaList.Item(Ind).LCType <> ELimitCriteriaType.ELCTNone Then
+                    If Limit.queryConcerningTheDate() And Limit.CriteriaList.Item(Ind).LCType <> ELimitCriteriaType.ELCTDate Then
                         'Create the query of the date with interval if the criteria concerns the date field
                         If Limit.CriteriaList.Item(Ind).Comparison = EComparison.ECDiff Then
                             CriteriaSt = CriteriaSt & Field & "<>" & DateV.DateVBtoSQL(BaseType) & " AND "

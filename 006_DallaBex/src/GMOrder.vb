@@ -1550,9 +1550,9 @@ Public Class GMOrder
         ' The drop result is ignored, so a view that does not exist yet does not stop its
         ' creation. Access uses DROP TABLE and the multi-user Access driver uses DROP VIEW; other
         ' drivers drop nothing here.
-        If GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.EDBDTAccess Then
+        If GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
             GGlobal.GGCI.ExecuteQuery("DROP TABLE " & viewTableName)
-        ElseIf GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.EDBDTMultiUserAccess Then
+        ElseIf GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.EDBSQLServer Then
             GGlobal.GGCI.ExecuteQuery("DROP VIEW " & viewTableName)
         End If
 
@@ -1755,7 +1755,7 @@ Public Class GMOrder
                 ' the object; descending order uses ">".
                 Dim subValueClause As String = _
                     valueField + _
-                    IIf(sortDirections.Item(sortedField) = GBasic.GDeclaration.ESortDirection.ESDAscend, "<", ">") + _
+                    IIf(sortDirections.Item(sortedField) = GBasic.GDeclaration.ESortDirection.Ascending, "<", ">") + _
                     IIf(stringValue IsNot Nothing, stringValue, valueDate)
 
                 If subWhereClause2.Length > 0 Then
@@ -1864,7 +1864,7 @@ Public Class GMOrder
 
             ' The reverse clause flips every direction, including the final key. Reading it with
             ' TOP takes rows from the end of the forward order.
-            If sortDirections.Item(sortedField) = GBasic.GDeclaration.ESortDirection.ESDDescend Then
+            If sortDirections.Item(sortedField) = GBasic.GDeclaration.ESortDirection.Descending Then
                 orderByClause.Append(" DESC")
                 reverseOrderByClause.Append(" ASC")
             Else

@@ -26,137 +26,137 @@ Imports GData
             ' In this table, entries with the same data type always get the same comparison flag:
             ' data type 0 and 6 get 3, data type 1 and 2 get 63, and data type 5 gets 2. Keep new
             ' entries consistent with this unless a criterion needs otherwise.
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 0, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 0, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 1, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 1, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 2, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 2, bIDataType, 3)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 3, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 3, bIDataType, 63)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 4, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 4, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 5, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 5, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 6, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 6, bIDataType, 3)
             bIDataType = 6
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 7, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 7, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 8, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 8, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 9, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 9, bIDataType, 3)
             bIDataType = 5
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 10, bIDataType, 2)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 10, bIDataType, 2)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 11, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 11, bIDataType, 63)
             bIDataType = 5
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 12, bIDataType, 2)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 12, bIDataType, 2)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 13, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 13, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 14, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 14, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 15, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 15, bIDataType, 3)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 16, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 16, bIDataType, 63)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 17, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 17, bIDataType, 63)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 18, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 18, bIDataType, 63)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 19, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 19, bIDataType, 63)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 20, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 20, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 21, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 21, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 22, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 22, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 23, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 23, bIDataType, 3)
             bIDataType = 1
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 24, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 24, bIDataType, 63)
             bIDataType = 1
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 25, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 25, bIDataType, 63)
             bIDataType = 1
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 26, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 26, bIDataType, 63)
             bIDataType = 1
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 27, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 27, bIDataType, 63)
             bIDataType = 5
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 28, bIDataType, 2)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 28, bIDataType, 2)
             bIDataType = 5
             ' Codes 61 and 62 are listed between 28 and 29. Insert order does not affect Find,
             ' which looks rows up by code.
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 61, bIDataType, 2)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 61, bIDataType, 2)
             bIDataType = 5
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 62, bIDataType, 2)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 62, bIDataType, 2)
             bIDataType = 5
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 29, bIDataType, 2)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 29, bIDataType, 2)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 58, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 58, bIDataType, 3)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 59, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 59, bIDataType, 63)
             bIDataType = 1
-            AddNewRefCriteria(ERefCriteriaType.rctCritListDetail, 60, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTClient, 60, bIDataType, 63)
 
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 30, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 30, bIDataType, 3)
             bIDataType = 5
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 31, bIDataType, 2)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 31, bIDataType, 2)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 32, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 32, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 33, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 33, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 34, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 34, bIDataType, 3)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 35, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 35, bIDataType, 63)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 36, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 36, bIDataType, 63)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 37, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 37, bIDataType, 63)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 38, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 38, bIDataType, 63)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 39, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 39, bIDataType, 3)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 40, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 40, bIDataType, 63)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 41, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 41, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 42, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 42, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 43, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 43, bIDataType, 3)
             bIDataType = 1
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 44, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 44, bIDataType, 63)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritReceipts, 63, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTOrder, 63, bIDataType, 63)
 
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritComps, 45, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTPaymentOrder, 45, bIDataType, 3)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritComps, 46, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTPaymentOrder, 46, bIDataType, 63)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritComps, 47, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTPaymentOrder, 47, bIDataType, 63)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritComps, 48, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTPaymentOrder, 48, bIDataType, 3)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritComps, 49, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTPaymentOrder, 49, bIDataType, 3)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritComps, 50, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTPaymentOrder, 50, bIDataType, 63)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritComps, 51, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTPaymentOrder, 51, bIDataType, 63)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritComps, 52, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTPaymentOrder, 52, bIDataType, 3)
             bIDataType = 2
-            AddNewRefCriteria(ERefCriteriaType.rctCritComps, 53, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTPaymentOrder, 53, bIDataType, 63)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritComps, 54, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTPaymentOrder, 54, bIDataType, 3)
             bIDataType = 1
-            AddNewRefCriteria(ERefCriteriaType.rctCritComps, 55, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTPaymentOrder, 55, bIDataType, 63)
             bIDataType = 0
-            AddNewRefCriteria(ERefCriteriaType.rctCritComps, 56, bIDataType, 3)
+            AddNewRefCriteria(ERefCriteriaType.ERCTPaymentOrder, 56, bIDataType, 3)
             bIDataType = 1
-            AddNewRefCriteria(ERefCriteriaType.rctCritComps, 57, bIDataType, 63)
+            AddNewRefCriteria(ERefCriteriaType.ERCTPaymentOrder, 57, bIDataType, 63)
         End If
 
     End Function

@@ -834,10 +834,10 @@
 
         FindAllMorenfoNumBadge = True
         ' Mid(info, instr(info, "_") + 1, len(info)) appliqué deux fois
-        NumBadge = GB.SQLConverter.GMid(GGlobal.GGCI.BaseType, _
-                                        GB.SQLConverter.GMid(GGlobal.GGCI.BaseType, "MI.Info", GB.SQLConverter.GInStr(GGlobal.GGCI.BaseType, "MI.Info", "_") & "+1", GB.SQLConverter.GLen(GGlobal.GGCI.BaseType, "MI.Info")), _
-                                        GB.SQLConverter.GInStr(GGlobal.GGCI.BaseType, GB.SQLConverter.GMid(GGlobal.GGCI.BaseType, "MI.Info", GB.SQLConverter.GInStr(GGlobal.GGCI.BaseType, "MI.Info", "_") & "+1", GB.SQLConverter.GLen(GGlobal.GGCI.BaseType, "MI.Info")), "_") & "+1", _
-                                        GB.SQLConverter.GLen(GGlobal.GGCI.BaseType, GB.SQLConverter.GMid(GGlobal.GGCI.BaseType, "MI.Info", GB.SQLConverter.GInStr(GGlobal.GGCI.BaseType, "MI.Info", "_") & "+1", GB.SQLConverter.GLen(GGlobal.GGCI.BaseType, "MI.Info"))))
+        NumBadge = GBasicGBGlobal_definst.GB.SQLConverter.GMid(GGlobal.GGCI.BaseType, _
+                                        GBasicGBGlobal_definst.GB.SQLConverter.GMid(GGlobal.GGCI.BaseType, "MI.Info", GBasicGBGlobal_definst.GB.SQLConverter.GInStr(GGlobal.GGCI.BaseType, "MI.Info", "_") & "+1", GBasicGBGlobal_definst.GB.SQLConverter.GLen(GGlobal.GGCI.BaseType, "MI.Info")), _
+                                        GBasicGBGlobal_definst.GB.SQLConverter.GInStr(GGlobal.GGCI.BaseType, GBasicGBGlobal_definst.GB.SQLConverter.GMid(GGlobal.GGCI.BaseType, "MI.Info", GBasicGBGlobal_definst.GB.SQLConverter.GInStr(GGlobal.GGCI.BaseType, "MI.Info", "_") & "+1", GBasicGBGlobal_definst.GB.SQLConverter.GLen(GGlobal.GGCI.BaseType, "MI.Info")), "_") & "+1", _
+                                        GBasicGBGlobal_definst.GB.SQLConverter.GLen(GGlobal.GGCI.BaseType, GBasicGBGlobal_definst.GB.SQLConverter.GMid(GGlobal.GGCI.BaseType, "MI.Info", GBasicGBGlobal_definst.GB.SQLConverter.GInStr(GGlobal.GGCI.BaseType, "MI.Info", "_") & "+1", GBasicGBGlobal_definst.GB.SQLConverter.GLen(GGlobal.GGCI.BaseType, "MI.Info"))))
         ' NumBadge holds an SQL expression, not a value. It is built through SQLConverter so the
         ' Mid, InStr and Len functions match the dialect of GGCI.BaseType. Each Mid keeps the text
         ' after the first underscore, so applying it twice keeps the text after the second

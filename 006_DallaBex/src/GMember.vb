@@ -194,7 +194,7 @@ Option Explicit On
             GGlobal.GGCI.Error.Init(GGlobal.MMessage, _
                                 24, _
                                 Error_Renamed.EMandatoryCompanyCode, _
-                                GBasic.GDeclaration.EErrorLevel.Fatal, _
+                                GBasic.GDeclaration.EErrorLevel.Critical, _
                                 "GMember", _
                                 "Mandatory", _
                                 "", _
@@ -211,7 +211,7 @@ Option Explicit On
             GGlobal.GGCI.Error.Init(GGlobal.MMessage, _
                                 24, _
                                 Error_Renamed.EMandatoryFamily_Code, _
-                                GBasic.GDeclaration.EErrorLevel.Fatal, _
+                                GBasic.GDeclaration.EErrorLevel.Critical, _
                                 "GMember", _
                                 "Mandatory", _
                                 "", _
@@ -228,7 +228,7 @@ Option Explicit On
             GGlobal.GGCI.Error.Init(GGlobal.MMessage, _
                                 24, _
                                 Error_Renamed.EMandatoryClient_Code, _
-                                GBasic.GDeclaration.EErrorLevel.Fatal, _
+                                GBasic.GDeclaration.EErrorLevel.Critical, _
                                 "GMember", _
                                 "Mandatory", _
                                 "", _

@@ -174,7 +174,7 @@ Public Class GMileHisto
     ''' default until the caller sets it.
     ''' </summary>
     Public Sub New()
-        mvarInternalRef = GBasic.GB.InternalRef
+        mvarInternalRef = GBasicGBGlobal_definst.GB.InternalRef
         mvarQuantity = 0
     End Sub
     ''' <summary>
@@ -193,7 +193,7 @@ Public Class GMileHisto
         ' Stamped when the entry is built, not when Add saves it, so a delay before saving is not
         ' reflected here.
         mvarInsertDate.Value = Now
-        mvarInternalRef = GBasic.GB.InternalRef
+        mvarInternalRef = GBasicGBGlobal_definst.GB.InternalRef
         mvarLabel.Value = SaleOpe.TicketLabel.Value
         ' The sale's own date, kept apart from InsertDate.
         mvarOperationDate.Value = SaleOpe.OperationDate.Value
@@ -213,7 +213,7 @@ Public Class GMileHisto
     Public Sub New(ByVal client As GClient, ByVal user As GData.GCashier, ByVal Label As String, ByVal Qty As Integer)
         mvarClientCode.Value = client.Code.Value
         mvarCompanyCode.Value = client.CompanyCode.Value
-        mvarInternalRef = GBasic.GB.InternalRef
+        mvarInternalRef = GBasicGBGlobal_definst.GB.InternalRef
         mvarUserCode.Value = user.Code.Value
         mvarUserCompanyCode.Value = user.CompanyCode.Value
         mvarLabel.Value = Label
@@ -235,7 +235,7 @@ Public Class GMileHisto
     End Function
     Public Function Add(ByVal gcommit As Boolean, ByVal MyMDB As GBasic.GMDB) As Boolean
         If String.IsNullOrEmpty(mvarInternalRef) Then
-            mvarInternalRef = GB.InternalRef
+            mvarInternalRef = GBasicGBGlobal_definst.GB.InternalRef
         End If
 
         ' The save result decides the return value. gcommit is passed on unchanged.

@@ -25,9 +25,9 @@ Friend Class DBInfo
             If Not dsn Is Nothing Then
 
                 Select Case dsn.Type
-                    Case GBasic.GDeclaration.EDBDriverType.DRIVERTYPE_ACCESS
+                    Case GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess
                         Db = dsn.AccessDBQ
-                    Case GBasic.GDeclaration.EDBDriverType.DRIVERTYPE_SQLSERVER
+                    Case GBasic.GDeclaration.EDBDriverType.EDBSQLServer
                         Select Case _id
                             ' For these two descriptors the database name comes from the
                             ' configurator rather than the DSN, shown as "server (name)".

@@ -388,6 +388,10 @@ Public Class GMDB
         End If
         Dim connection As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & path)
         connection.Open()
+        ' SQLite's automatic indexes ignore the RTRIM collation of a CHAR column (see RunScript) and lose rows in joins.
+        Using command As New Mono.Data.Sqlite.SqliteCommand("PRAGMA automatic_index = OFF", connection)
+            command.ExecuteNonQuery()
+        End Using
         If isNew Then
             Try
                 RunScript(connection, IO.File.ReadAllText(schema))
@@ -490,8 +494,13 @@ Public Class GMDB
         Return Nothing
     End Function
 
-    ''' <summary>Runs a schema script, one statement per ';', lines starting with -- left out.</summary>
+    ''' <summary>
+    ''' Runs a schema script, one statement per ';', lines starting with -- left out. On SQLite a
+    ''' CHAR(n) column gets the RTRIM collation, so that it compares without its trailing spaces as
+    ''' SQL Server and MariaDB compare a CHAR.
+    ''' </summary>
     Friend Shared Sub RunScript(ByVal connection As Common.DbConnection, ByVal script As String)
+        If TypeOf connection Is Mono.Data.Sqlite.SqliteConnection Then script = Text.RegularExpressions.Regex.Replace(script, "\bCHAR\(\d+\)", "$0 COLLATE RTRIM", Text.RegularExpressions.RegexOptions.IgnoreCase)
         Dim lines As New Text.StringBuilder
         For Each line As String In script.Split(ControlChars.Lf)
             If Not line.TrimStart().StartsWith("--") Then lines.AppendLine(line)
@@ -512,7 +521,9 @@ Public Class GMDB
     ''' + or Jet's &amp; beside a string literal (string concatenation) becomes ||;
     ''' on SQLite, the SELECTs of CREATE VIEW v AS (SELECT ...) [UNION (SELECT ...)] lose their
     ''' parentheses, which SQLite cannot parse;
-    ''' on MariaDB (SQL Server), the column names Usage, RegExp and MaxValue, which it reserves, are bracketed;
+    ''' on MariaDB (SQL Server), the column names Usage, RegExp and MaxValue, which it reserves, are bracketed,
+    ''' and the table name Limit on both engines;
+    ''' ALTER TABLE t ADD a ..., b ... becomes one ADD per column (one statement per column on SQLite);
     ''' SELECT ... INTO t FROM ... becomes CREATE TABLE t AS SELECT ... FROM ...; and, on SQLite
     ''' (Access), Jet's other Access file, t IN 'file', is attached for the statement, and
     ''' UPDATE t INNER JOIN j ON c SET t.a = j.a becomes UPDATE t SET a = j.a FROM j WHERE c.
@@ -521,6 +532,16 @@ Public Class GMDB
         If query Is Nothing Then Return Nothing
         Dim view As Text.RegularExpressions.Match = CreateViewInParentheses.Match(query)
         If access AndAlso view.Success Then query = view.Groups("head").Value & UnwrapSelects(view.Groups("body").Value)
+        Dim alter As Text.RegularExpressions.Match = AlterTableAdd.Match(query)
+        If alter.Success Then
+            Dim columns As List(Of String) = SplitTopLevel(alter.Groups("columns").Value)
+            If columns.Count > 1 Then
+                If access Then
+                    Return String.Join("; ", columns.Select(Function(column) AdaptQuery(alter.Groups("head").Value & column, access)))
+                End If
+                query = alter.Groups("head").Value & String.Join(", ADD ", columns)
+            End If
+        End If
         Dim file As String = Nothing
         Dim m As Text.RegularExpressions.Match = UpdateJoin.Match(query)
         If access AndAlso m.Success Then
@@ -581,7 +602,7 @@ Public Class GMDB
                     i += 1
                 Loop
                 Dim word As String = query.Substring(start, i - start)
-                result.Append(If(Not access AndAlso ServerReservedWords.Contains(word), "[" & word & "]", word))
+                result.Append(If((Not access AndAlso ServerReservedWords.Contains(word)) OrElse word.Equals("Limit", StringComparison.OrdinalIgnoreCase), "[" & word & "]", word))
                 If word.Equals("SELECT", StringComparison.OrdinalIgnoreCase) Then
                     Dim top As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(query.Substring(i), "^(\s+(?:DISTINCT|ALL))?\s+TOP\s+(\d+)\b", Text.RegularExpressions.RegexOptions.IgnoreCase)
                     If top.Success Then
@@ -614,13 +635,18 @@ Public Class GMDB
     Private Shared ReadOnly CreateViewInParentheses As New Text.RegularExpressions.Regex("^(?<head>\s*CREATE\s+VIEW\s+\S+\s+AS\s+)(?<body>\(.*)$", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline)
     ''' <summary>Column names of the code that MariaDB reserves (SQL Server and Access do not): bracketed there.</summary>
     Private Shared ReadOnly ServerReservedWords As New HashSet(Of String)({"Usage", "RegExp", "MaxValue"}, StringComparer.OrdinalIgnoreCase)
+    Private Shared ReadOnly AlterTableAdd As New Text.RegularExpressions.Regex("^(?<head>\s*ALTER\s+TABLE\s+(?:\[[^\]]+\]|\w+)\s+ADD\s+)(?!CONSTRAINT\b)(?<columns>.+?)\s*;?\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline)
     Private Shared ReadOnly DropTable As New Text.RegularExpressions.Regex("^\s*DROP\s+TABLE\s+(?<name>\[[^\]]+\]|\w+)\s*;?\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase)
     Private Shared ReadOnly FromOtherFile As New Text.RegularExpressions.Regex("\bFROM\s+(?<table>\[[^\]]+\]|\w+)\s+IN\s+'(?<file>(?:[^']|'')*)'", Text.RegularExpressions.RegexOptions.IgnoreCase)
 
-    ''' <summary>Body with the parentheses around each SELECT at its outer level left out.</summary>
+    ''' <summary>
+    ''' Body with the parentheses around each SELECT at its outer level left out, and around each
+    ''' group of them: ((SELECT a) UNION (SELECT b)) UNION (SELECT c) becomes SELECT a UNION SELECT b UNION SELECT c.
+    ''' </summary>
     Private Shared Function UnwrapSelects(ByVal body As String) As String
-        Dim result As New Text.StringBuilder(body)
-        Dim opened As New Stack(Of Integer)
+        Dim result As New Text.StringBuilder(body.Length)
+        Dim depth As Integer
+        Dim start As Integer
         Dim literal As Char = ControlChars.NullChar
         For i As Integer = 0 To body.Length - 1
             Dim c As Char = body(i)
@@ -629,16 +655,50 @@ Public Class GMDB
             ElseIf c = "'"c OrElse c = """"c Then
                 literal = c
             ElseIf c = "("c Then
-                opened.Push(i)
-            ElseIf c = ")"c AndAlso opened.Count > 0 Then
-                Dim start As Integer = opened.Pop()
-                If opened.Count = 0 AndAlso body.Substring(start + 1).TrimStart().StartsWith("SELECT", StringComparison.OrdinalIgnoreCase) Then
-                    result(start) = " "c
-                    result(i) = " "c
+                depth += 1
+                If depth = 1 Then start = i : Continue For
+            ElseIf c = ")"c AndAlso depth > 0 Then
+                depth -= 1
+                If depth = 0 Then
+                    Dim inner As String = body.Substring(start + 1, i - start - 1)
+                    If inner.TrimStart().StartsWith("(") Then
+                        result.Append(" " & UnwrapSelects(inner) & " ")
+                    ElseIf inner.TrimStart().StartsWith("SELECT", StringComparison.OrdinalIgnoreCase) Then
+                        result.Append(" " & inner & " ")
+                    Else
+                        result.Append("(" & inner & ")")
+                    End If
+                    Continue For
                 End If
             End If
+            If depth = 0 Then result.Append(c)
         Next
         Return result.ToString()
+    End Function
+
+    ''' <summary>The parts of a list separated by commas outside parentheses and literals.</summary>
+    Private Shared Function SplitTopLevel(ByVal list As String) As List(Of String)
+        Dim parts As New List(Of String)
+        Dim depth As Integer
+        Dim start As Integer
+        Dim literal As Char = ControlChars.NullChar
+        For i As Integer = 0 To list.Length - 1
+            Dim c As Char = list(i)
+            If literal <> ControlChars.NullChar Then
+                If c = literal Then literal = ControlChars.NullChar
+            ElseIf c = "'"c Then
+                literal = c
+            ElseIf c = "("c Then
+                depth += 1
+            ElseIf c = ")"c Then
+                depth -= 1
+            ElseIf c = ","c AndAlso depth = 0 Then
+                parts.Add(list.Substring(start, i - start).Trim())
+                start = i + 1
+            End If
+        Next
+        parts.Add(list.Substring(start).Trim())
+        Return parts
     End Function
 
     Private Shared Function PreviousNonSpace(ByVal buffer As Text.StringBuilder) As Char

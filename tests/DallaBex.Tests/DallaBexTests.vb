@@ -1,0 +1,280 @@
+Imports Microsoft.Win32
+Imports DallaBex
+Imports DallaBex.GDeclaration
+
+''' <summary>
+''' A workstation of its own (registry folders, GData.ini and DallaBex.ini as shipped, the model
+''' database) on which GGC.Init runs once, as the callers do; UseEngine points DallaBex's DSN at
+''' DallaBex.MDB (SQLite) or at the MariaDB database DallaBex.
+''' </summary>
+Public Class DallaBexFixture
+    Implements IDisposable
+
+    Private Const General As String = ".Default\Software\IXNOREL\GENERAL"
+    Public Const Dsn As String = "DallaBexTests"
+    Private ReadOnly _dsns() As String = {Dsn, Dsn & "Local", "GData", "GSafe", "GDevice", "GGQuery", "GDCBlock", "GDCRide", "GDCBedDay", "GDCReservation", "GDCComm"}
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "dallabextest" & Guid.NewGuid().ToString("N").Substring(0, 8))
+    Public ReadOnly GGC As GDallaBex = New GGCGlobal().GGC
+    Private ReadOnly _saved As New Dictionary(Of String, Object)
+    Private ReadOnly _savedDsns As New List(Of GDsn)
+
+    Public Sub New()
+        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
+            For Each name As String In {"G7Path", "GPath", "GLocalPath"}
+                _saved(name) = key.GetValue(name)
+                key.SetValue(name, Root)
+            Next
+        End Using
+        For Each name As String In _dsns
+            Dim saved As GDsn = GDsn.GetDSN(name)
+            If saved IsNot Nothing Then _savedDsns.Add(saved) : saved.Delete()
+        Next
+        Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
+        For Each folder As String In {"ini", "LocalIni", "ModelDB", Path.Combine("Model", "ActionPad")}
+            Directory.CreateDirectory(Path.Combine(Root, folder))
+        Next
+        File.Copy(Path.Combine(bin, "DB", "GData.ini"), Path.Combine(Root, "ini", "GData.ini"))
+        File.Copy(Path.Combine(bin, "ModelDB", "DallaBex.mdb"), Path.Combine(Root, "ModelDB", "DallaBex.mdb"))
+        Dim ini As New GBasic.GConfig(Path.Combine(Root, "LocalIni", "DallaBex.ini"))
+        File.Copy(Path.Combine(bin, "DallaBex.ini"), Path.Combine(Root, "LocalIni", "DallaBex.ini"))
+        ini.WriteString("Database", "DallaBex", Dsn)
+        ini.WriteString("LocalDatabase", "DallaBexLocal", Dsn & "Local")
+        Using server As MySqlConnector.MySqlConnection = OpenServer(), command As New MySqlConnector.MySqlCommand("DROP DATABASE IF EXISTS DallaBex", server)
+            command.ExecuteNonQuery()
+        End Using
+        GBGlobal.GB.SetNoMsgBoxForError()
+        ' Init on each engine, as a program that starts on it (Init seeds the list criteria).
+        Assert.True(GGC.Init(False, "DallaBex.Tests"), GBGlobal.GB.Error.ToString())
+        UseEngine(True)
+        GGC.FalseInitOK()
+        Assert.True(GGC.Init(False, "DallaBex.Tests"), GBGlobal.GB.Error.ToString())
+    End Sub
+
+    ''' <summary>DallaBex's DSN: the MariaDB database DallaBex (SQL Server DSN), or DallaBex.MDB (Access DSN).</summary>
+    Public Sub UseEngine(ByVal sqlServer As Boolean)
+        GGC.DisconnectDB()
+        If sqlServer Then
+            GDsn.MakeDsnSQLServer(Dsn, "(local)", "DallaBex").Save(False)
+        Else
+            GDsn.MakeDsnAccess(Dsn, Path.Combine(Root, "DB", "DallaBex.MDB")).Save(False)
+        End If
+        Assert.True(GGC.ConnectDB(), GBGlobal.GB.Error.ToString())
+    End Sub
+
+    ''' <summary>A customer of company 1 with a card, saved.</summary>
+    Public Function AddClient(ByVal code As String, ByVal name As String, Optional ByVal card As String = Nothing) As GClient
+        Dim client As New GClient
+        client.CompanyCode.Value = "1" : client.Code.Value = code : client.Name.Value = name
+        Assert.True(client.AddNew(True), GBGlobal.GB.Error.ToString())
+        If card IsNot Nothing Then AddCard(code, card)
+        Return client
+    End Function
+
+    Public Function AddCard(ByVal client As String, ByVal serial As String, Optional ByVal mainSerial As String = "") As GBadgeHisto
+        Dim badge As New GBadgeHisto
+        badge.CompanyCode.Value = "1" : badge.Client_Code.Value = client : badge.NumBadge.Value = serial : badge.Main_NumBadge.Value = mainSerial
+        badge.Valid.Value = True : badge.DeliveryDate.Value = Today
+        Assert.True(badge.AddNew(True), GBGlobal.GB.Error.ToString())
+        Return badge
+    End Function
+
+    Private Shared Function OpenServer() As MySqlConnector.MySqlConnection
+        Dim server() As String = If(Environment.GetEnvironmentVariable("GBASIC_SQLSERVER"), "127.0.0.1").Split(":"c)
+        Dim builder As New MySqlConnector.MySqlConnectionStringBuilder With {.Server = server(0), .UserID = If(Environment.GetEnvironmentVariable("GBASIC_SQLUSER"), "root"), .Password = If(Environment.GetEnvironmentVariable("GBASIC_SQLPASSWORD"), "")}
+        If server.Length > 1 Then builder.Port = CUInt(server(1))
+        Dim connection As New MySqlConnector.MySqlConnection(builder.ConnectionString)
+        connection.Open()
+        Return connection
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        GGC.DisconnectDB()
+        Call New GData.GDGlobal().GD.DisconnectDB()
+        For Each name As String In _dsns
+            GDsn.GetDSN(name)?.Delete()
+        Next
+        For Each saved As GDsn In _savedDsns
+            saved.Save(False)
+        Next
+        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
+            For Each name As String In _saved.Keys
+                If _saved(name) Is Nothing Then key.DeleteValue(name, False) Else key.SetValue(name, _saved(name))
+            Next
+        End Using
+        Try
+            Directory.Delete(Root, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+End Class
+
+Public Class DallaBexTests
+    Implements IClassFixture(Of DallaBexFixture)
+
+    Private ReadOnly _f As DallaBexFixture
+    Private ReadOnly _company As New GBString("1")
+
+    Public Sub New(ByVal fixture As DallaBexFixture)
+        _f = fixture
+        _f.UseEngine(False)
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub Customer_AddUpdateFindDelete_TakesItsCardsWithIt(ByVal sqlServer As Boolean)
+        _f.UseEngine(sqlServer)
+        Dim client As GClient = _f.AddClient("210000001", "Dupont", "2100")
+        client.SurName.Value = "Jeanne"
+        Assert.True(client.Update(True), GBGlobal.GB.Error.ToString())
+        Dim found As New GClient
+        Assert.True(_f.GGC.FindClient(_company, client.Code, found))
+        Assert.Equal("Dupont Jeanne", found.Name.Value & " " & found.SurName.Value)
+        Assert.True(found.Delete(True), GBGlobal.GB.Error.ToString())
+        Assert.False(_f.GGC.FindClient(_company, client.Code, New GClient))
+        Assert.False(_f.GGC.FindBadgeHistoFromSerialNumber(_company, New GBString("2100"), False, New GBadgeHisto))
+    End Sub
+
+    <Fact>
+    Public Sub Family_HeadAndMembers()
+        Dim head As GClient = _f.AddClient("230000001", "Roux")
+        Dim child As GClient = _f.AddClient("230000002", "Roux")
+        Dim family As New GFamily
+        family.CompanyCode.Value = "1" : family.Code.Value = "230000001" : family.Label.Value = "Roux"
+        Assert.True(family.AddNew(True), GBGlobal.GB.Error.ToString())
+        For Each client As GClient In {head, child}
+            Dim member As New GMember
+            member.CompanyCode.Value = "1" : member.Family_Code.Value = family.Code.Value : member.Client_Code.Value = client.Code.Value
+            member.FamilyChef.Value = client Is head
+            Assert.True(member.AddNew(True), GBGlobal.GB.Error.ToString())
+        Next
+        Dim chef As New GClient
+        Assert.True(_f.GGC.FindOneFamilyChef(_company, family.Code, chef))
+        Assert.Equal(head.Code.Value, chef.Code.Value)
+        Assert.False(_f.GGC.IsFamilyChef(_company, family.Code, child.Code))
+        Dim found As New GFamily
+        Assert.True(_f.GGC.FindFamilyFromClient(_company, child.Code, found))
+        Assert.Equal(family.Code.Value, found.Code.Value)
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub BlockedCard_IsNoLongerValid_AndACloneIsKnown(ByVal sqlServer As Boolean)
+        _f.UseEngine(sqlServer)
+        Dim client As GClient = _f.AddClient(If(sqlServer, "240000002", "240000001"), "Blanc", If(sqlServer, "2402", "2401"))
+        _f.AddCard(client.Code.Value, If(sqlServer, "2412", "2411"), If(sqlServer, "2402", "2401"))
+        Dim serial As New GBString(If(sqlServer, "2402", "2401"))
+        Assert.True(_f.GGC.BadgeBlocked(_company, serial, New GBDate(Today), New GBString("LOST"), New GBBoolean(True), True), GBGlobal.GB.Error.ToString())
+        Dim blocked As New GBadgeHisto
+        Assert.True(_f.GGC.FindLastBadgeHistoBlocked(_company, client.Code, blocked))
+        Assert.Equal("LOST", blocked.Cause_ListCode.Value)
+        Assert.False(_f.GGC.FindBadgeHistoFromSerialNumber(_company, serial, True, New GBadgeHisto))
+        Assert.True(_f.GGC.IsClone(_company, client.Code, serial))
+        Assert.False(_f.GGC.IsClone(_company, client.Code, New GBString("9999")))
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub Miles_AmountBeforeADate_LeavesOutLaterCredits(ByVal sqlServer As Boolean)
+        _f.UseEngine(sqlServer)
+        Dim client As GClient = _f.AddClient("250000001", "Petit")
+        Dim cashier As New GData.GCashier
+        cashier.CompanyCode.Value = "1" : cashier.Code.Value = "ANNA"
+        Dim old As New GMileHisto(client, cashier, "Old", 100)
+        old.InsertDate.Value = Today.AddDays(-10)
+        Assert.True(old.Add(True), GBGlobal.GB.Error.ToString())
+        Assert.True(New GMileHisto(client, cashier, "New", 40).Add(True), GBGlobal.GB.Error.ToString())
+        Assert.Equal(100, client.GetMilesAmountBeforeDate(New GBDate(Today.AddDays(-1))))
+        Assert.Equal(140, client.GetMilesAmount())
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub Totals_OfOrdersAndPayments_AndTheSaleBalance(ByVal sqlServer As Boolean)
+        _f.UseEngine(sqlServer)
+        Dim client As GClient = _f.AddClient("260000001", "Moreau")
+        Dim order As New GOrder
+        order.CompanyCode.Value = "1" : order.Code.Value = "260000001" : order.Client_Code.Value = client.Code.Value : order.OrderDate.Value = Today
+        Assert.True(order.AddNew(True), GBGlobal.GB.Error.ToString())
+        For Each line As Object() In {New Object() {45.0, 2}, New Object() {30.0, 40}}
+            Dim sale As New GSOOrder
+            sale.CompanyCode.Value = "1" : sale.InternalRef = GBGlobal.GB.InternalRef()
+            sale.OrderCompanyCode.Value = "1" : sale.Order_Code.Value = order.Code.Value
+            sale.ClientCompanyCode.Value = "1" : sale.Client_Code.Value = client.Code.Value
+            sale.Amount.Value = line(0) : sale.EndValidityDate.Value = Today.AddDays(line(1))
+            Assert.True(sale.AddNew(True), GBGlobal.GB.Error.ToString())
+        Next
+        Assert.True(order.CalculateTotalAmount(order.TotalAmount))
+        Assert.True(order.Update(True), GBGlobal.GB.Error.ToString())
+        Dim payment As New GPaymentOrder
+        payment.CompanyCode.Value = "1" : payment.Code.Value = "260000001" : payment.Client_Code.Value = client.Code.Value : payment.Amount.Value = 50
+        Assert.True(payment.AddNew(True), GBGlobal.GB.Error.ToString())
+        Dim orders As New GBDouble, payments As New GBDouble
+        Assert.True(_f.GGC.GetOrderTotal(client, False, orders) AndAlso _f.GGC.GetPaymentTotal(client, False, payments))
+        Assert.Equal("75 50", orders.Value & " " & payments.Value)
+        Assert.Equal(45.0, _f.GGC.CalculateSaleBalance(client, EOrderWorkTable.EOWTCurrent, New GBDate(Today.AddDays(7))).Value)
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub Limit_NameCriterion_BecomesTheWhereClause(ByVal sqlServer As Boolean)
+        _f.UseEngine(sqlServer)
+        _f.AddClient("270000001", "Marchand")
+        Dim limit As New GLimit
+        limit.CompanyCode.Value = "1" : limit.Code.Value = "L" & sqlServer.GetHashCode() : limit.Label.Value = "Names" : limit.CriteriaTypeCode = ERefCriteriaType.ERCTClient
+        Assert.True(limit.AddNew(True), GBGlobal.GB.Error.ToString())
+        Dim criterion As New GLimitCriteria
+        criterion.CompanyCode.Value = "1" : criterion.Limit_Code.Value = limit.Code.Value
+        criterion.Criteria = ERefCriteriaAdvanced.ERCAClientName : criterion.Comparison = EComparison.ECEgal : criterion.Val.Value = "MARCH*"
+        Assert.True(_f.GGC.AddNewLimitCriteria(criterion, True), GBGlobal.GB.Error.ToString())
+        Dim loaded As New GLimit
+        Assert.True(loaded.Find(_company, limit.Code, ERefCriteriaType.ERCTClient) AndAlso loaded.GetAllCriteria(), GBGlobal.GB.Error.ToString())
+        Dim where As String = loaded.MakeQueryLimit(ERefCriteriaAdvanced.ERCAClientName, "Client.Name")
+        Assert.Equal("AND (Client.Name LIKE 'MARCH%')", where.Trim())
+        Dim rs As GMDBResultSet = Nothing, count As Integer
+        Assert.True(_f.GGC.ExecuteQueryWithResult("SELECT Code FROM Client WHERE CompanyCode='1'" & where, rs, count))
+        Assert.Equal("270000001", rs.rdoColumns("Code").Value)
+    End Sub
+
+    <Fact>
+    Public Sub LastClientCode_OfACashDesk_IsTheNumberAfterItsPrefix()
+        _f.AddClient("280000045", "A") : _f.AddClient("280000007", "B") : _f.AddClient("290000099", "C")
+        Dim last As Integer
+        Assert.True(_f.GGC.FindLastClientCodeInDB(New GBString("28"), last))
+        Assert.Equal(45, last)
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub CommuteToLocal_ThenBack_KeepsACustomerCreatedOffline(ByVal sqlServer As Boolean)
+        _f.UseEngine(sqlServer)
+        Dim code As New GBString(If(sqlServer, "300000002", "300000001"))
+        Assert.True(_f.GGC.CommuteToLocal(_company, Nothing))
+        Assert.True(_f.GGC.IsLocalDB())
+        _f.AddClient(code.Value, "Offline")
+        Assert.True(_f.GGC.CommuteFromLocal(_company, Nothing), GBGlobal.GB.Error.ToString())
+        Assert.False(_f.GGC.IsLocalDB())
+        Dim found As New GClient
+        Assert.True(_f.GGC.FindClient(_company, code, found))
+        Assert.Equal("Offline", found.Name.Value)
+    End Sub
+
+    <Fact>
+    Public Sub ByQuery_StoresTheDeleteInsteadOfRunningIt()
+        Dim client As GClient = _f.AddClient("310000001", "Kept")
+        Assert.True(New GGQuery.GGQGlobal().GGQ.Init(), GBGlobal.GB.Error.ToString())
+        _f.GGC.ByQuery = True
+        Try
+            Assert.True(client.Delete(True), GBGlobal.GB.Error.ToString())
+        Finally
+            _f.GGC.ByQuery = False
+        End Try
+        Assert.True(_f.GGC.FindClient(_company, client.Code, New GClient))
+        Using store As New GMDB
+            Dim rs As GMDBResultSet = Nothing, count As Integer
+            Assert.True(store.Init("GGQuery") AndAlso store.ExecuteQueryWithResult("SELECT Query FROM Query WHERE DSN='" & DallaBexFixture.Dsn & "' AND Query LIKE 'DELETE FROM Client %'", rs, count))
+            Assert.Equal(1, count)
+            Assert.Contains("'310000001'", CStr(rs.rdoColumns("Query").Value))
+        End Using
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub DBInfo_Db_IsTheFileOrTheServerAndDatabase(ByVal sqlServer As Boolean)
+        _f.UseEngine(sqlServer)
+        Dim info As New GUIInfo.DBInfo(GData.GDeclaration.EDatabaseDescriptor.EDDDallaBex, _f.GGC)
+        Assert.Equal(If(sqlServer, "(local) (DallaBex)", Path.Combine(_f.Root, "DB", "DallaBex.MDB")), info.Db)
+    End Sub
+End Class
