@@ -26,7 +26,7 @@ namespace GDrvCoUnlimited
 		/// fields below expose members taken from those instances at that time.
 		/// </summary>
 		private static GBasic.GBGlobal _GBasic_inst = new GBasic.GBGlobal();
-		public static GBasic.GGBasic GB = _GBasic_inst.GB;
+		public static GBasic.GGBasic GB = GBasic.GBGlobal.GB;
 
 		private static GDevGlobal _GDevice_inst = new GDevGlobal();
 		public static GGDevice GDev = _GDevice_inst.GDev;
@@ -46,6 +46,6 @@ namespace GDrvCoUnlimited
 		/// Static fields initialize in textual order, so this trace object is created after the
 		/// fields above; the Trace methods rely on it being set before any caller runs.
 		/// </summary>
-		private static GTrace _trace = new GTrace(TraceSourceEnum.GDrvCoIrisUnlimited);
+		private static GTrace _trace = new GTrace(TraceSourceEnum.GDrvCoUnlimited);
 	}
 }

@@ -2,6 +2,7 @@ namespace GDrvCoUnlimited
 {
 	using GDevice;
 	using GBasic;
+	using GDeclaration = GDevice.GDeclaration;
 
 	/// <summary>
 	/// Summary description for GParam.
