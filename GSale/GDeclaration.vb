@@ -4,4 +4,10 @@ Public Module GDeclaration
     Public Enum EOperation
         EOPaiementClient
     End Enum
+
+    ''' <summary>Bits of a cash state's Status: its state is not known; it was transmitted to the master.</summary>
+    Public Enum EStatus
+        eStatusSCashStateUnknown = 1
+        eStatusSCashStateTransmit = 2
+    End Enum
 End Module

@@ -18,7 +18,7 @@ Module GGlobal
     Friend MyGSafe As New GSGlobal
     Friend MyGSDControl As New GSDGlobal
 
-    Public Config As GConfig
+    Public Config As GBasic.GConfig
     Public Log As GLogFile
     Public RLM As GGReaderLogManager
     Public MailTo As String = String.Empty
@@ -70,7 +70,7 @@ Public Class GGReaderLogManager
     Private validities As New Dictionary(Of Integer, String)
 
     Public Sub New()
-        GGlobal.Config = New GConfig
+        GGlobal.Config = New GBasic.GConfig
         GlobalError = New GError
     End Sub
 
@@ -108,11 +108,10 @@ Public Class GGReaderLogManager
             Else
                 EndDate = Today
             End If
-            ' Example: with Offset -1 and NumberOfDays 3, a run on the 10th gives the 6th 00:00:00
-            ' to the 9th 23:59:59, which is four calendar days. A value of 1 or less gives a
-            ' single day.
+            ' Example: with Offset -1 and NumberOfDays 3, a run on the 10th gives the 7th 00:00:00
+            ' to the 9th 23:59:59. A value of 1 or less gives a single day.
             If (numberOfDays > 1) Then
-                StartDate = EndDate.AddDays(numberOfDays * -1)
+                StartDate = EndDate.AddDays((numberOfDays - 1) * -1)
             Else
                 StartDate = EndDate
             End If
