@@ -121,7 +121,7 @@ Public Class frmCheckOrder
         'Chargement des commandes
         Do While Not rs.EOF
             OrderReference = New GBString
-            OrderReference.SQLToVB(rs.rdoColumns("ExternalRef"))
+            OrderReference.SQLToVB(rs.rdoColumns("ExternalRef").Value)
             res.Add(OrderReference.Value)
             rs.MoveNext()
         Loop
@@ -134,8 +134,8 @@ Public Class frmCheckOrder
         Dim result As Boolean
         Dim rs As GMDBResultSet = Nothing
         Dim request As String
-        Dim Order As GOrder
-        Dim Orders As List(Of GOrder)
+        Dim Order As GDta.GOrder
+        Dim Orders As List(Of GDta.GOrder)
         Dim CashDeskCode As String
         Dim CashDeskModelCode As String
         Dim UserCode As String
@@ -157,10 +157,11 @@ Public Class frmCheckOrder
         request += ")"
 
         result = GDta.GGDta.ExecuteQueryWithResultNoNbr(request, rs)
+        If Not result Then Return New List(Of String)
 
-        Orders = New List(Of GOrder)
+        Orders = New List(Of GDta.GOrder)
         Do While Not rs.EOF
-            Order = New GOrder
+            Order = New GDta.GOrder
             InitWithResult(rs, Order)
             Orders.Add(Order)
             rs.MoveNext()
@@ -232,7 +233,7 @@ Public Class frmCheckOrder
     ''' <summary>
     ''' Reads columns by name, so the query must return all of these columns, as SELECT * does.
     ''' </summary>
-    Private Sub InitWithResult(ByVal result As GMDBResultSet, ByRef Order As GOrder)
+    Private Sub InitWithResult(ByVal result As GMDBResultSet, ByRef Order As GDta.GOrder)
         With Order
             .Partner_CompanyCode.SQLToVB(result.rdoColumns("Partner_CompanyCode").Value)
             .Partner_Code.SQLToVB(result.rdoColumns("Partner_Code").Value)

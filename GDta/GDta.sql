@@ -1,0 +1,4 @@
+-- The DTA orders database: the orders that the DTA contractor service took from the web, with their partner (the seller's cash desk and user) and contract (its cash-desk model).
+CREATE TABLE [Order] (InternalRef DOUBLE, Partner_CompanyCode VARCHAR(255), Partner_Code VARCHAR(255), Contract_CompanyCode VARCHAR(255), Contract_Code VARCHAR(255), Contact_CompanyCode VARCHAR(255), Contact_ContactID VARCHAR(255), TicketSellerID VARCHAR(255), TicketSellerName VARCHAR(255), OrderDate DATETIME, AccountingDate DATETIME, InsertDate DATETIME, PaymentTransactionCode VARCHAR(255), VoucherNumber VARCHAR(255), OrderID VARCHAR(255), CanceledOrderId VARCHAR(255), ConfirmationNumber VARCHAR(255), DeliveryMode INTEGER NOT NULL DEFAULT 0);
+CREATE TABLE Partner (CompanyCode VARCHAR(255), Code VARCHAR(255), CashDeskCode VARCHAR(255), UserCode VARCHAR(255));
+CREATE TABLE Contract (CompanyCode VARCHAR(255), Code VARCHAR(255), CashDeskModelCode VARCHAR(255));

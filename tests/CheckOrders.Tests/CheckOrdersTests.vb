@@ -1,0 +1,129 @@
+Imports System.Reflection
+Imports Microsoft.Win32
+Imports CheckOrders
+Imports CheckOrdersExample
+
+''' <summary>
+''' The example's workstation (CheckOrdersWorkstation) in a folder of its own, with DSNs of its own
+''' (the shared registry's folders and DSNs put aside and restored), and one frmCheckOrder loaded as
+''' the program loads it (GBasic, DallaBex, GDta). UseEngine sets the data up again on SQLite or MariaDB.
+''' </summary>
+Public Class CheckOrdersFixture
+    Implements IDisposable
+
+    Private Const General As String = ".Default\Software\IXNOREL\GENERAL"
+    Public Const Dsn As String = "CheckOrdersTests"
+    Private ReadOnly _dsns() As String = {Dsn, Dsn & "Local", Dsn & "Dta", "GData", "GSafe", "GDevice", "GGQuery", "GDCBlock", "GDCRide", "GDCBedDay", "GDCReservation", "GDCComm"}
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "checkorderstest" & Guid.NewGuid().ToString("N").Substring(0, 8))
+    Public ReadOnly Form As frmCheckOrder
+    Private ReadOnly _saved As New Dictionary(Of String, Object)
+    Private ReadOnly _savedDsns As New List(Of GDsn)
+
+    Public Sub New()
+        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
+            For Each name As String In {"G7Path", "GPath", "GLocalPath"}
+                _saved(name) = key.GetValue(name)
+            Next
+        End Using
+        For Each name As String In _dsns
+            Dim saved As GDsn = GDsn.GetDSN(name)
+            If saved IsNot Nothing Then _savedDsns.Add(saved) : saved.Delete()
+        Next
+        GBGlobal.GB.SetNoMsgBoxForError()
+        CheckOrdersWorkstation.Setup(Root, False, Dsn, Dsn & "Dta")
+        Form = New frmCheckOrder
+        Invoke("frmCheckOrder_Load", Nothing, EventArgs.Empty)
+        Assert.Equal("", Form.Controls("txtResult").Text)
+    End Sub
+
+    Public Sub UseEngine(ByVal sqlServer As Boolean)
+        CheckOrdersWorkstation.Setup(Root, sqlServer, Dsn, Dsn & "Dta")
+        Assert.True(New DallaBex.GGCGlobal().GGC.ConnectDB() AndAlso GDta.GGDta.ConnectDB(), GBGlobal.GB.Error.ToString())
+    End Sub
+
+    ''' <summary>Runs a step of the form, as cmdBegin_Click runs it.</summary>
+    Public Function Invoke(ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return GetType(frmCheckOrder).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Form, args)
+    End Function
+
+    ''' <summary>The first column of a query's rows, sorted.</summary>
+    Public Function Rows(ByVal dsnName As String, ByVal query As String, ByVal ParamArray values() As Object) As String()
+        Dim rs As GMDBResultSet = Nothing
+        Dim result As New List(Of String)
+        Using db As New GMDB
+            Assert.True(db.Init(dsnName) AndAlso db.ExecuteQueryWithParameters(query, rs, 0, values), GBGlobal.GB.Error.ToString())
+        End Using
+        Do While Not rs.EOF
+            result.Add(GBString.ConvertFromSQL(rs.rdoColumns(0)))
+            rs.MoveNext()
+        Loop
+        result.Sort()
+        Return result.ToArray()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Form.Dispose()
+        Call New DallaBex.GGCGlobal().GGC.DisconnectDB()
+        Call New GData.GDGlobal().GD.DisconnectDB()
+        For Each name As String In _dsns
+            GDsn.GetDSN(name)?.Delete()
+        Next
+        For Each saved As GDsn In _savedDsns
+            saved.Save(False)
+        Next
+        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
+            For Each name As String In _saved.Keys
+                If _saved(name) Is Nothing Then key.DeleteValue(name, False) Else key.SetValue(name, _saved(name))
+            Next
+        End Using
+        Try
+            Directory.Delete(Root, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+End Class
+
+Public Class CheckOrdersTests
+    Implements IClassFixture(Of CheckOrdersFixture)
+
+    Private ReadOnly _f As CheckOrdersFixture
+    Private ReadOnly _all() As Object = {CheckOrdersWorkstation.Unpaid(0), CheckOrdersWorkstation.Unpaid(1), CheckOrdersWorkstation.Paid}
+
+    Public Sub New(ByVal fixture As CheckOrdersFixture)
+        _f = fixture
+    End Sub
+
+    <Fact>
+    Public Sub GetEmptyOrders_FindsTheOrdersWithoutSaleLine()
+        _f.UseEngine(False)
+        Dim found As List(Of String) = _f.Invoke("GetEmptyOrders")
+        found.Sort()
+        Assert.Equal(CheckOrdersWorkstation.Unpaid, found.ToArray())
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub RestoreOrders_DeletesOrdersAndPayments_ClearsTheirAccountingDate(ByVal sqlServer As Boolean)
+        _f.UseEngine(sqlServer)
+        _f.Invoke("RestoreOrders", New List(Of String)(CheckOrdersWorkstation.Unpaid))
+        Dim dsn As String = CheckOrdersFixture.Dsn
+        Assert.Equal({CheckOrdersWorkstation.Paid}, _f.Rows(dsn, "SELECT ExternalRef FROM CurrentOrder WHERE ExternalRef IN (@p0, @p1, @p2)", _all))
+        Assert.Equal({CheckOrdersWorkstation.Paid}, _f.Rows(dsn, "SELECT ExternalRef FROM EncashPaymentOrder WHERE ExternalRef IN (@p0, @p1, @p2)", _all))
+        Assert.Equal({CheckOrdersWorkstation.Paid}, _f.Rows(dsn & "Dta", "SELECT ConfirmationNumber FROM [Order] WHERE AccountingDate IS NOT NULL"))
+        Assert.Equal(CheckOrdersWorkstation.Unpaid, _f.Rows(dsn & "Dta", "SELECT ConfirmationNumber FROM [Order] WHERE AccountingDate IS NULL"))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteCash_RemovesTheNewPositionsOfTheOrdersCashDeskOnly()
+        _f.UseEngine(False)
+        Dim patterns As Object = _f.Invoke("getCashDeskCode", New List(Of String)(CheckOrdersWorkstation.Unpaid))
+        Dim existing As Object = _f.Invoke("getCashStates")
+        CheckOrdersWorkstation.NewRun(_f.Root)
+        _f.Invoke("deleteCash", existing, patterns)
+        Dim left As New List(Of String)
+        For Each file As String In Directory.GetFiles(CheckOrdersWorkstation.PositionFolder(_f.Root))
+            left.Add(Path.GetFileName(file))
+        Next
+        left.Sort()
+        Assert.Equal({CheckOrdersWorkstation.OtherDesk & "-1.pos", CheckOrdersWorkstation.OtherDesk & "-2.pos", CheckOrdersWorkstation.WebDesk & "-1.pos"}, left.ToArray())
+    End Sub
+End Class
