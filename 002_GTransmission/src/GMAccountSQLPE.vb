@@ -8,8 +8,8 @@ Imports GBasic
 Public Class GMAccountSQLPE
 	
 	''' <summary>
-	''' Returns EFRNoCashStatesValidated when no closing matches, EFRBasicError on any failed step
-	''' and EFROk otherwise. The transfer file is rebuilt from the model database on every call.
+	''' Returns eExceptionReturn when no closing of the company is left to send, EInternalError on any failed step
+	''' and eOK otherwise. The transfer file is rebuilt from the model database on every call.
 	''' </summary>
 	Public Function CreatePartialExportBase(ByRef p_companyCode As GBString, ByRef pd_startDate As GBDate, ByRef pd_endDate As GBDate) As GDeclaration.EFunctionReturn
 		Dim m_Request As String
@@ -49,13 +49,14 @@ Public Class GMAccountSQLPE
         m_Request = m_Request & " AND Status < " & CStr(GDeclaration.ECashStateState.ECSTS_CANCEL_MANUAL)
         m_Request = m_Request & ") OR (Status >= " & CStr(GDeclaration.ECashStateState.ECSTS_CLOSED)
         m_Request = m_Request & " AND Status < " & CStr(GDeclaration.ECashStateState.ECSTS_SIGNED) & "))"
+        m_Request = m_Request & " AND BAlreadySent = " & New GBasic.GBBoolean(False).VBtoSQL(GAccount.GAGlobal.GA.BaseType)
         m_Bool = GAccount.GAGlobal.GA.ExecuteQueryWithResult(m_Request, rs, m_Number)
 
         If Not (m_Bool) Then GoTo EH
         ' If nothing matches, the function returns before the temporary DSN is created, and the
         ' copied template is left as an empty file.
         If m_Number <= 0 Then
-            CreatePartialExportBase = GDeclaration.EFunctionReturn.EFRNoCashStatesValidated
+            CreatePartialExportBase = GDeclaration.EFunctionReturn.eExceptionReturn
             Exit Function
         End If
 
@@ -76,13 +77,14 @@ Public Class GMAccountSQLPE
 
         Dim rsCashState As GBasic.GMDBResultSet
         rsCashState = Nothing
-        ' The rows copied here are chosen by the SEND bit of Status over the date range, not by
-        ' the company and status-range filter used for the count above.
-        m_Request = "SELECT * FROM CashState WHERE AccountingDate >= " & pd_startDate.DateVBtoSQL(GAccount.GAGlobal.GA.BaseType)
+        ' The rows copied here are the company's closings of the date range not yet sent, chosen
+        ' by the SEND bit of Status rather than by the status range of the count above.
+        m_Request = "SELECT * FROM CashState WHERE CompanyCode" & p_companyCode.VBtoSQLEgal & " AND BAlreadySent = " & New GBasic.GBBoolean(False).VBtoSQL(GAccount.GAGlobal.GA.BaseType)
+        m_Request = m_Request & " AND AccountingDate >= " & pd_startDate.DateVBtoSQL(GAccount.GAGlobal.GA.BaseType)
         m_Request = m_Request & " AND AccountingDate <= " & pd_endDate.DateVBtoSQL(GAccount.GAGlobal.GA.BaseType)
         ' The ODBC path has no bitwise AND. Integer-dividing by SEND and testing for odd gives the
         ' same result as "Status AND SEND = SEND" whenever SEND is a single bit.
-        If GAccount.GAGlobal.GA.BaseType = GBasic.GDeclaration.EDBDriverType.ESDT_ODBC Then
+        If GAccount.GAGlobal.GA.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
             m_Request = m_Request & " AND (Status \ " & CStr(GDeclaration.ECashStateState.ECSTS_SEND) & ") mod 2 = 1"
         Else
             m_Request = m_Request & " AND Status & " & CStr(GDeclaration.ECashStateState.ECSTS_SEND) & "= " & CStr(GDeclaration.ECashStateState.ECSTS_SEND)
@@ -99,11 +101,12 @@ Public Class GMAccountSQLPE
         ' This subquery text is appended after "IN" by every child table below. It must select the
         ' same closings as the CashState query above, so the child rows belong to the exported
         ' parents. Its opening parenthesis is closed after the status test.
-        CashStateInternalRefs = "(SELECT InternalRef FROM CashState WHERE AccountingDate >= " & pd_startDate.DateVBtoSQL(GAccount.GAGlobal.GA.BaseType)
+        CashStateInternalRefs = "(SELECT InternalRef FROM CashState WHERE CompanyCode" & p_companyCode.VBtoSQLEgal & " AND BAlreadySent = " & New GBasic.GBBoolean(False).VBtoSQL(GAccount.GAGlobal.GA.BaseType)
+        CashStateInternalRefs = CashStateInternalRefs & " AND AccountingDate >= " & pd_startDate.DateVBtoSQL(GAccount.GAGlobal.GA.BaseType)
         CashStateInternalRefs = CashStateInternalRefs & " AND AccountingDate <= " & pd_endDate.DateVBtoSQL(GAccount.GAGlobal.GA.BaseType)
 
 
-        If GAccount.GAGlobal.GA.BaseType = GBasic.GDeclaration.EDBDriverType.ESDT_ODBC Then
+        If GAccount.GAGlobal.GA.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
             CashStateInternalRefs = CashStateInternalRefs & " AND (Status \ " & CStr(GDeclaration.ECashStateState.ECSTS_SEND) & ") mod 2 = 1"
         Else
             CashStateInternalRefs = CashStateInternalRefs & " AND Status & " & CStr(GDeclaration.ECashStateState.ECSTS_SEND) & "= " & CStr(GDeclaration.ECashStateState.ECSTS_SEND)
@@ -296,14 +299,14 @@ Public Class GMAccountSQLPE
         ' The MDB connection is released before its DSN is deleted.
         mdb.Dispose()
         Dsn.Delete()
-        CreatePartialExportBase = GDeclaration.EFunctionReturn.EFROk
+        CreatePartialExportBase = GDeclaration.EFunctionReturn.eOK
         Exit Function
 EH:
         ' mdb and Dsn are still Nothing when the failure happens before they are created, hence
         ' the checks.
         If Not (mdb Is Nothing) Then mdb.Dispose()
         If Not (Dsn Is Nothing) Then Dsn.Delete()
-        CreatePartialExportBase = GDeclaration.EFunctionReturn.EFRBasicError
+        CreatePartialExportBase = GDeclaration.EFunctionReturn.EInternalError
 
     End Function
 
@@ -346,7 +349,7 @@ EH:
             If p_partialTransDate.CompanyCode.Value = "" Then
 
                 p_partialTransDate.CompanyCode.Value = p_companyCode.Value
-                p_partialTransDate.TFunction = GDeclaration.ETypeOfTransmission.ETOTPartAccount
+                p_partialTransDate.TFunction = GDeclaration.ETypeOfTransmission.ETAccountingExport
                 p_partialTransDate.TransmissionDate.Value = pd_endDate.Value
                 m_bool = p_partialTransDate.AddNew(True)
             Else

@@ -526,7 +526,8 @@ Public Class GMDB
     ''' ALTER TABLE t ADD a ..., b ... becomes one ADD per column (one statement per column on SQLite);
     ''' SELECT ... INTO t FROM ... becomes CREATE TABLE t AS SELECT ... FROM ...; and, on SQLite
     ''' (Access), Jet's other Access file, t IN 'file', is attached for the statement, and
-    ''' UPDATE t INNER JOIN j ON c SET t.a = j.a becomes UPDATE t SET a = j.a FROM j WHERE c.
+    ''' UPDATE t INNER JOIN j ON c SET t.a = j.a becomes UPDATE t SET a = j.a FROM j WHERE c;
+    ''' on SQLite, Jet's integer division a \ b and a mod b become a / b and a % b.
     ''' </summary>
     Friend Shared Function AdaptQuery(ByVal query As String, ByVal access As Boolean) As String
         If query Is Nothing Then Return Nothing
@@ -596,12 +597,16 @@ Public Class GMDB
             ElseIf (c = "+"c OrElse c = "&"c) AndAlso (PreviousNonSpace(result) = "'"c OrElse NextNonSpace(query, i + 1) = "'"c) Then
                 result.Append("||")
                 i += 1
+            ElseIf access AndAlso c = "\"c Then
+                result.Append("/"c)
+                i += 1
             ElseIf Char.IsLetter(c) OrElse c = "_"c Then
                 Dim start As Integer = i
                 Do While i < query.Length AndAlso (Char.IsLetterOrDigit(query(i)) OrElse query(i) = "_"c)
                     i += 1
                 Loop
                 Dim word As String = query.Substring(start, i - start)
+                If access AndAlso word.Equals("mod", StringComparison.OrdinalIgnoreCase) Then word = "%"
                 result.Append(If((Not access AndAlso ServerReservedWords.Contains(word)) OrElse word.Equals("Limit", StringComparison.OrdinalIgnoreCase), "[" & word & "]", word))
                 If word.Equals("SELECT", StringComparison.OrdinalIgnoreCase) Then
                     Dim top As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(query.Substring(i), "^(\s+(?:DISTINCT|ALL))?\s+TOP\s+(\d+)\b", Text.RegularExpressions.RegexOptions.IgnoreCase)
