@@ -70,24 +70,109 @@ namespace GBasicCS
         #endregion
 
         #region Declaration of WIN32 functions
-        [DllImport("avicap32.dll")]
-        protected static extern Int32 capCreateCaptureWindowA([MarshalAs(System.Runtime.InteropServices.UnmanagedType.VBByRefStr)] ref String lpszWindowName, Int32 dwStyle, Int32 x, Int32 y, Int32 nWidth, Int32 nHeight, Int32 hWndParent, Int32 nID);
+        // Video for Windows (avicap32) and user32 on the capture window, mended at their declarations:
+        // there is no Video for Windows here, so they hand on to Torvozo.WebCam's VfwCapture over its
+        // stand-in driver (028_TorvozoWebCam/src/VfwCapture.Win32.cs). A capture window is a number
+        // standing for its parent control and, once connected, the VfwCapture previewing in it.
+        private class CaptureWindow
+        {
+            public Control Parent;
+            public Torvozo.WebCam.VfwCapture Capture;
+        }
+        private static readonly Dictionary<Int32, CaptureWindow> captureWindows = new Dictionary<Int32, CaptureWindow>();
+        private static Int32 lastCaptureWindow;
 
-        [DllImport("user32", EntryPoint = "SendMessageA")]
-        protected static extern Int32 SendMessage(Int32 hwnd, Int32 wMsg, Int32 wParam, [MarshalAs(UnmanagedType.AsAny)] object lParam);
+        private static Torvozo.WebCam.VfwDevice FindDriver(Int32 index)
+        {
+            return Array.Find(Torvozo.WebCam.VfwDevice.GetAllDevices(), device => device.Index == index);
+        }
 
-        [DllImport("user32")]
-        protected static extern Int32 SetWindowPos(Int32 hwnd, Int32 hWndInsertAfter, Int32 x, Int32 y, Int32 cx, Int32 cy, Int32 wFlags);
+        protected static Int32 capCreateCaptureWindowA(ref String lpszWindowName, Int32 dwStyle, Int32 x, Int32 y, Int32 nWidth, Int32 nHeight, Int32 hWndParent, Int32 nID)
+        {
+            Control parent = Control.FromHandle(new IntPtr(hWndParent));
+            if (parent == null) return 0;
+            captureWindows.Add(++lastCaptureWindow, new CaptureWindow { Parent = parent });
+            return lastCaptureWindow;
+        }
 
-        [DllImport("user32")]
-        protected static extern bool DestroyWindow(Int32 hwnd);
+        /// <summary>The capture messages that WebCamDevice sends; any other answers 0.</summary>
+        protected static Int32 SendMessage(Int32 hwnd, Int32 wMsg, Int32 wParam, object lParam)
+        {
+            CaptureWindow window;
+            if (!captureWindows.TryGetValue(hwnd, out window)) return 0;
+            if (wMsg == WM_CAP_DRIVER_CONNECT)
+            {
+                Torvozo.WebCam.VfwDevice driver = FindDriver(wParam);
+                if (driver == null || window.Capture != null) return 0;
+                window.Capture = new Torvozo.WebCam.VfwCapture(driver, window.Parent);
+                return 1;
+            }
+            if (window.Capture == null) return 0;
+            try
+            {
+                switch (wMsg)
+                {
+                    case WM_CAP_DRIVER_DISCONNECT:
+                        window.Capture.Dispose();
+                        window.Capture = null;
+                        break;
+                    case WM_CAP_SET_VIDEOFORMAT:
+                        BITMAPINFOHEADER format = ((BITMAPINFO)lParam).bmiHeader;
+                        window.Capture.FrameSize = new Size(format.biWidth, format.biHeight);
+                        break;
+                    case WM_CAP_SET_PREVIEW:
+                        if (wParam != 0) window.Capture.StartPreview();
+                        break;
+                    case WM_CAP_SET_SCALE:
+                    case WM_CAP_SET_PREVIEWRATE:
+                        break;
+                    case WM_CAP_EDIT_COPY:
+                        // Under the format name that CaptureBitmap asks for: Mono's clipboard gives back
+                        // no image put as Windows' Bitmap format.
+                        Clipboard.SetData(typeof(Bitmap).FullName, window.Capture.CaptureBitmap());
+                        break;
+                    case WM_CAP_DLG_VIDEOFORMAT:
+                        window.Capture.ShowDialogVideoFormat();
+                        break;
+                    case WM_CAP_DLG_VIDEOSOURCE:
+                        window.Capture.ShowDialogVideoSource();
+                        break;
+                    default:
+                        return 0;
+                }
+                return 1;
+            }
+            catch (Exception)
+            {
+                return 0;
+            }
+        }
 
-        [DllImport("avicap32.dll")]
-        protected static extern bool capGetDriverDescriptionA(Int16 wDriverIndex, 
-                                                            [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.VBByRefStr)] ref String lpszName, 
+        /// <summary>The capture window already has the size of its parent control.</summary>
+        protected static Int32 SetWindowPos(Int32 hwnd, Int32 hWndInsertAfter, Int32 x, Int32 y, Int32 cx, Int32 cy, Int32 wFlags)
+        {
+            return captureWindows.ContainsKey(hwnd) ? 1 : 0;
+        }
+
+        protected static bool DestroyWindow(Int32 hwnd)
+        {
+            CaptureWindow window;
+            if (!captureWindows.TryGetValue(hwnd, out window)) return false;
+            if (window.Capture != null) window.Capture.Dispose();
+            return captureWindows.Remove(hwnd);
+        }
+
+        protected static bool capGetDriverDescriptionA(Int16 wDriverIndex, 
+                                                            ref String lpszName, 
                                                             Int32 cbName, 
-                                                            [System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.VBByRefStr)] ref String lpszVer,
-                                                            Int32 cbVer);
+                                                            ref String lpszVer,
+                                                            Int32 cbVer)
+        {
+            Torvozo.WebCam.VfwDevice driver = FindDriver(wDriverIndex);
+            if (driver == null) return false;
+            lpszName = driver.Name;
+            return true;
+        }
         #endregion
 
         #region Constructor, Properties

@@ -154,14 +154,14 @@ Friend Class frmPhoto
 #Region ":: METHODS"
     Private Sub LoadMessage()
 
-        cmdOk.Text = MMessage.FindMessage(EMessageType.EMessageLabel, ELabel.EcmdOK)
-        cmdCancel.Text = MMessage.FindMessage(EMessageType.EMessageLabel, ELabel.EcmdCancel)
-        cmdCancelOperation.Text = MMessage.FindMessage(EMessageType.EMessageLabel, ELabel.EcmdCancelOperation)
-        fraEquipment.Text = MMessage.FindMessage(EMessageType.EMessageLabel, ELabel.EfraEquipment)
-        fraPicturePrint.Text = MMessage.FindMessage(EMessageType.EMessageLabel, ELabel.EfraPrint)
-        cmdCapture.Text = MMessage.FindMessage(EMessageType.EMessageLabel, ELabel.EcmdCapture)
-        lblControlPicture.Text = MMessage.FindMessage(EMessageType.EMessageLabel, ELabel.ElblControl)
-        cmdCancelAll.Text = MMessage.FindMessage(EMessageType.EMessageLabel, ELabel.EcmdCancelAll)
+        cmdOk.Text = MMessage.FindMessage(EGDDomain.EGDPfrmPhoto, ELabel.EcmdOK)
+        cmdCancel.Text = MMessage.FindMessage(EGDDomain.EGDPfrmPhoto, ELabel.EcmdCancel)
+        cmdCancelOperation.Text = MMessage.FindMessage(EGDDomain.EGDPfrmPhoto, ELabel.EcmdCancelOperation)
+        fraEquipment.Text = MMessage.FindMessage(EGDDomain.EGDPfrmPhoto, ELabel.EfraEquipment)
+        fraPicturePrint.Text = MMessage.FindMessage(EGDDomain.EGDPfrmPhoto, ELabel.EfraPrint)
+        cmdCapture.Text = MMessage.FindMessage(EGDDomain.EGDPfrmPhoto, ELabel.EcmdCapture)
+        lblControlPicture.Text = MMessage.FindMessage(EGDDomain.EGDPfrmPhoto, ELabel.ElblControl)
+        cmdCancelAll.Text = MMessage.FindMessage(EGDDomain.EGDPfrmPhoto, ELabel.EcmdCancelAll)
     End Sub
 
     Private Sub UpdateContext()

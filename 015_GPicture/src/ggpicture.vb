@@ -20,10 +20,10 @@ Dim Path As String = ""
         ' The Message key in the Database section names the message file, taken relative to
         ' G7Path.
         Init = (Config.ReadString("Database", "Message", "", Path, False))
-        If Not Init Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EInitFound) & " GPicture.ini", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
+        If Not Init Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMCannotInitFromIniFile) & " GPicture.ini", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
         If Init Then
             Init = MMessage.Init(GBasicGBGlobal_definst.GB.G7Path & "\" & Path)
-            If Not Init Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EInitFound) & " GPicture.mdb", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
+            If Not Init Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMCannotInitFromIniFile) & " GPicture.mdb", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
       
         End If
     End If

@@ -34,7 +34,7 @@ Public Class frmConfigCamera
             _webcamCapture.StartPreview()
             Return True
         Catch ex As Exception
-            GB.Error.InitWithStringAndLog(GBasicCS.TraceLevel.Err, ex.ToString, "VfwCapture", "StartPreview", _webcamDevice.Name, "")
+            GB.Error.InitWithStringAndLog(GBasicCS.TraceLevel.Error, ex.ToString, "VfwCapture", "StartPreview", _webcamDevice.Name, "")
             MsgBox(MMessage.FindMessage(MyDomain, ELabel.ErrCapConnect) & " " & _webcamDevice.Name)
             Return False
         End Try

@@ -139,11 +139,11 @@ Friend Class frmPhotoDevice
 
     Private Sub LoadMessage()
         Me.Text = GGlobal.MMessage.FindMessage(15, CInt(ELabel.ETitle))
-        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GOk)
+        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMOK)
         cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GCancel)
         chkCamera.Text = GGlobal.MMessage.FindMessage(15, CInt(ELabel.ELCamera))
         cmdConfig.Text = "Test"
-        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GHelp)
+        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDHelp)
     End Sub
 
     Private Sub frmPhotoDevice_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.Closing

@@ -185,9 +185,10 @@ namespace Torvozo.WebCam
                 // cannot end this wait before a new frame is copied.
                 m_PictureReady.Reset();
 
-                //create a new video buffer which can hold the bitmap areas needed, and one row
+                //create a new video buffer which can hold the bitmap areas needed, and one blank row
                 //more: libgdiplus reads past the end of a 24-bit frame that fills its buffer
                 m_ipBuffer = Marshal.AllocCoTaskMem(Math.Abs(m_stride) * (m_videoHeight + 1));
+                Marshal.Copy(new byte[Math.Abs(m_stride)], 0, IntPtr.Add(m_ipBuffer, Math.Abs(m_stride) * m_videoHeight), Math.Abs(m_stride));
                 // Buffer size example: |1920| × 481 = 923,520 bytes. The finally block frees it on
                 // every path, including a timeout.
                 try

@@ -175,11 +175,12 @@ namespace Torvozo.WebCam
                 Receive(WM_CAP_GET_VIDEOFORMAT, ref format);
                 VIDEOHDR header = new VIDEOHDR();
                 header.dwBufferLength = header.dwBytesUsed = format.biSizeImage;
-                // One row more than the frame: libgdiplus reads past the end of a 24-bit frame that fills its buffer.
-                header.lpData = Marshal.AllocCoTaskMem(format.biSizeImage + format.biSizeImage / format.biHeight);
+                // One blank row more than the frame: libgdiplus reads past the end of a 24-bit frame that fills its buffer.
+                int room = format.biSizeImage + format.biSizeImage / format.biHeight;
+                header.lpData = Marshal.AllocCoTaskMem(room);
                 try
                 {
-                    Marshal.Copy(new byte[format.biSizeImage], 0, header.lpData, format.biSizeImage);
+                    Marshal.Copy(new byte[room], 0, header.lpData, room);
                     if (FrameCallback != null) FrameCallback(Handle, ref header);
                 }
                 finally
