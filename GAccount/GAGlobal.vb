@@ -22,6 +22,54 @@ Public Class GGAccount
     Public Sub New()
         MyBase.New("GAccount")
     End Sub
+
+    ''' <summary>
+    ''' Loads closed shifts into accounting, each in one transaction: its CashState row, its sales
+    ''' (SaleOperation, with their more infos in SaleMoreInfo) and its payments (PaymentOperation).
+    ''' The counts receive the tickets and units (quantity times usage) sold, the transactions with
+    ''' an amount (invoiced positions) and the payments. AutomaticMoreInfoCancel is accepted as
+    ''' callers pass it (a shift of sales alone has no cancellation).
+    ''' </summary>
+    Public Function LoadSCashStates(ByVal CashStates As GSale.GCollectionGSCashState, ByVal AutomaticMoreInfoCancel As Boolean, ByRef CountTickets As Integer, ByRef CountUnits As Integer, ByRef CountFacts As Integer, ByRef CountPayments As Integer) As Boolean
+        CountTickets = 0 : CountUnits = 0 : CountFacts = 0 : CountPayments = 0
+        If MDB Is Nothing Then Return False
+        For Each cs As GSale.GSCashState In CashStates
+            Dim ops As GMDBResultSet = Nothing
+            Dim infos As GMDBResultSet = Nothing
+            Using shift As GMDB = GSale.GGSale.OpenCashState(cs.FileName)
+                If shift Is Nothing OrElse Not shift.ExecuteQueryWithResult("SELECT * FROM SOperation ORDER BY InternalRef", ops, 0) OrElse Not shift.ExecuteQueryWithResult("SELECT * FROM SOperationMoreInfo", infos, 0) Then Return False
+            End Using
+            Dim turnOver As Double = 0
+            Dim ok As Boolean = MDB.BeginTransaction()
+            Do While ok AndAlso Not ops.EOF
+                Dim c As Func(Of String, GMDBColumn) = AddressOf ops.rdoColumns
+                Dim amount As Double = If(IsDBNull(c("Amount").Value), 0, CDbl(c("Amount").Value))
+                Dim quantity As Integer = If(IsDBNull(c("Quantity").Value), 0, CInt(c("Quantity").Value))
+                Select Case CType(CInt(c("OperationType").Value), GSale.GDeclaration.EOperation)
+                    Case GSale.GDeclaration.EOperation.Sale
+                        ok = MDB.ExecuteQueryWithParameters("INSERT INTO SaleOperation (CashState_InternalRef, InternalRef, CompanyCode, ContractCustomerCode, TicketCode, Usage, PriceGroupCode, Voucher, StartValidityDate, Label, Quantity, Amount) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11)",
+                                                            cs.InternalRef, CStr(c("InternalRef").Value), c("CompanyCode").Value, c("ContractCustomerCode").Value, c("TicketCode").Value, c("Usage").Value, c("PriceGroupCode").Value, c("Voucher").Value, c("StartValidityDate").Value, c("Label").Value, quantity, amount)
+                        CountTickets += quantity
+                        CountUnits += quantity * If(IsDBNull(c("Usage").Value), 0, CInt(c("Usage").Value))
+                        turnOver += amount
+                    Case GSale.GDeclaration.EOperation.Payment
+                        ok = MDB.ExecuteQueryWithParameters("INSERT INTO PaymentOperation (CashState_InternalRef, InternalRef, PaymentTypeCode, Amount) VALUES (@p0, @p1, @p2, @p3)", cs.InternalRef, CStr(c("InternalRef").Value), c("PaymentTypeCode").Value, amount)
+                        CountPayments += 1
+                    Case GSale.GDeclaration.EOperation.Transaction
+                        If amount <> 0 Then CountFacts += 1
+                End Select
+                ops.MoveNext()
+            Loop
+            Do While ok AndAlso Not infos.EOF
+                ok = MDB.ExecuteQueryWithParameters("INSERT INTO SaleMoreInfo (SaleOperation_CashStateRef, SaleOperation_InternalRef, Code, Info) VALUES (@p0, @p1, @p2, @p3)", cs.InternalRef, CStr(infos.rdoColumns("SOperation_InternalRef").Value), infos.rdoColumns("MoreInfo_Code").Value, infos.rdoColumns("Value").Value)
+                infos.MoveNext()
+            Loop
+            If ok Then ok = MDB.ExecuteQueryWithParameters("INSERT INTO CashState (CompanyCode, InternalRef, UserCode, CashDeskCode, CashDeskModelCode, CreationDate, PositionNumber, AccountingDate, Status, TurnOver) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9)",
+                                                           cs.CompanyCode, cs.InternalRef, cs.UserCode, cs.CashDeskCode, cs.CashDeskModelCode, cs.CreationDate, cs.PositionNumber, cs.AccountingDate, cs.Status, turnOver)
+            If Not MDB.EndTransaction(ok) OrElse Not ok Then Return False
+        Next
+        Return True
+    End Function
 End Class
 
 ''' <summary>

@@ -10,8 +10,8 @@ CREATE TABLE RecycledKeycard (SCashState_InternalRef VARCHAR(30), SerialNumber V
 CREATE TABLE PaymentOperation (CashState_InternalRef VARCHAR(30), InternalRef VARCHAR(30), PaymentTypeCode VARCHAR(10), Amount FLOAT);
 CREATE TABLE PaymentMoreInfo (PaymentOperation_CashStateRef VARCHAR(30), PaymentOperation_InternalRef VARCHAR(30), Info VARCHAR(255));
 CREATE TABLE PaymentOperationInvoice (PaymentOperation_CashStateRef VARCHAR(30), PaymentOperation_InternalRef VARCHAR(30), Invoice_Code VARCHAR(20), Amount FLOAT);
-CREATE TABLE SaleOperation (CashState_InternalRef VARCHAR(30), InternalRef VARCHAR(30), TicketCode VARCHAR(10), Quantity INTEGER, Amount FLOAT);
-CREATE TABLE SaleMoreInfo (SaleOperation_CashStateRef VARCHAR(30), SaleOperation_InternalRef VARCHAR(30), Info VARCHAR(255));
+CREATE TABLE SaleOperation (CashState_InternalRef VARCHAR(30), InternalRef VARCHAR(30), TicketCode VARCHAR(10), Quantity INTEGER, Amount FLOAT, CompanyCode VARCHAR(10), ContractCustomerCode VARCHAR(20), Usage INTEGER, PriceGroupCode VARCHAR(20), Voucher VARCHAR(50), StartValidityDate DATETIME, Label VARCHAR(255));
+CREATE TABLE SaleMoreInfo (SaleOperation_CashStateRef VARCHAR(30), SaleOperation_InternalRef VARCHAR(30), Info VARCHAR(255), Code VARCHAR(20));
 CREATE TABLE SaleOperationInvoice (SaleOperation_CashStateRef VARCHAR(30), SaleOperation_InternalRef VARCHAR(30), Invoice_Code VARCHAR(20), Amount FLOAT);
 CREATE TABLE SaleOperationDiscountInvoice (SaleOperation_CashStateRef VARCHAR(30), SaleOperation_InternalRef VARCHAR(30), Invoice_Code VARCHAR(20), Amount FLOAT);
 CREATE TABLE OrderOperation (CashState_InternalRef VARCHAR(30), InternalRef VARCHAR(30), Order_Code VARCHAR(20), Amount FLOAT);

@@ -7,6 +7,6 @@ Public Class GGDCRide
     End Sub
 
     Public Overrides Function CreateContract() As GData.GAbstractGContract
-        Return New GDCBlock.GDCContract(Me)
+        Return New GContract(Me)
     End Function
 End Class

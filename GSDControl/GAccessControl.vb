@@ -186,11 +186,67 @@ Public Class GAccessControl
         If Control.MDB Is Nothing AndAlso Not Control.ConnectDB() Then Return result
         result.Value = Control.MDB.ExecuteQueryWithParameters("INSERT INTO ACSkiBlockKeycard (SDChid, SDSerialNumber, StartDate, EndDate, Reason) VALUES (@p0, @p1, @p2, @p3, @p4)",
             DataCarrier.ChipId, DataCarrier.SerialNumber, StartDate, EndDate, Reason)
-        Dim record As New GHandShake.GBlackListRecord With {.Action = GHandShake.GGlobal.EACHS2Action.EACHS2AInsert,
+        If Not SendBlocking(DataCarrier, GHandShake.GGlobal.EACHS2Action.EACHS2AInsert) Then result.Value = False
+        Return result
+    End Function
+
+    ''' <summary>Ends the blockings of the data carrier in the access control, and on the HS2 server when there is one; Value is False when either refused.</summary>
+    Public Function UnblockDataCarrier(ByVal CompanyCode As String, ByVal DataCarrier As DataCarrierIdView) As ValidationView
+        Dim result As New ValidationView
+        If Control.MDB Is Nothing AndAlso Not Control.ConnectDB() Then Return result
+        result.Value = Control.MDB.ExecuteQueryWithParameters("DELETE FROM ACSkiBlockKeycard WHERE SDChid = @p0 AND SDSerialNumber = @p1", DataCarrier.ChipId, DataCarrier.SerialNumber)
+        If Not SendBlocking(DataCarrier, GHandShake.GGlobal.EACHS2Action.EACHS2ADelete) Then result.Value = False
+        Return result
+    End Function
+
+    ''' <summary>Adds or deletes the data carrier's blocking on the HS2 server; True when there is none or it took it.</summary>
+    Private Function SendBlocking(ByVal DataCarrier As DataCarrierIdView, ByVal Action As GHandShake.GGlobal.EACHS2Action) As Boolean
+        Dim record As New GHandShake.GBlackListRecord With {.Action = Action,
             .BlockingType = GHandShake.GGlobal.EACHS2BlockingType.EACHS2BTDataCarrierBlocking, .BlockingReason = GHandShake.GGlobal.EACHS2BlockingReason.EACHS2BRTicketBlocked}
         record.SetCodingAndUTID(GHandShake.GGlobal.MakeCoding(CType(DataCarrier.ChipId, GDevice.GDeclaration.EChipType)), DataCarrier.UTID)
         Dim answer As GHandShake.GResponseView = New GSDGlobal().GGSDHS2.Send(Sub(r) r.AddBlacklistRecord(record))
-        If answer IsNot Nothing AndAlso answer.Status <> GHandShake.GResponseView.StatusEnum.Success Then result.Value = False
+        Return answer Is Nothing OrElse answer.Status = GHandShake.GResponseView.StatusEnum.Success
+    End Function
+
+    ''' <summary>The permission of that permission serial number (GGSDControl.MakePSNR), as GetKeycardPermissions reads it on its data carrier; Nothing when there is none.</summary>
+    Public Function GetPermission(ByVal CompanyCode As String, ByVal PermissionSerialNumber As String) As PermissionView
+        Dim rs As GMDBResultSet = Nothing
+        If Not Control.Query("SELECT SDChid, SDSerialNumber, PermissionId FROM ACSkiPermission", rs) Then Return Nothing
+        Dim carrier As DataCarrierIdView = Nothing
+        Do While carrier Is Nothing AndAlso Not rs.EOF
+            Dim card As New DataCarrierIdView(CInt(rs.rdoColumns("SDChid").Value), GBString.ConvertFromSQL(rs.rdoColumns("SDSerialNumber").Value))
+            If Control.MakePSNR(GBString.ConvertFromSQL(rs.rdoColumns("PermissionId").Value), card.ToString()) = PermissionSerialNumber Then carrier = card
+            rs.MoveNext()
+        Loop
+        rs.Close()
+        If carrier Is Nothing Then Return Nothing
+        Return GetKeycardPermissions(CompanyCode, carrier).Permissions.Find(Function(p) p.AccessControlPermId = PermissionSerialNumber)
+    End Function
+
+    ''' <summary>
+    ''' The rides to invoice of the permissions of Filters (their passages at the gates, table
+    ''' ACSkiRide) from StartDate to EndDate: each a GRideView of its permission on the day of the
+    ''' ride. AtFirstRide gives the day of the first ride of each permission, PerUsedDay each day it
+    ''' was used. CompanyCode is accepted as callers pass it (a permission id names its
+    ''' issuer). A query that fails ends the list (GB.Error tells why).
+    ''' </summary>
+    Public Function GetRideForInvoicing(ByVal CompanyCode As String, ByVal StartDate As Date, ByVal EndDate As Date, ByVal Mode As GICRide.IRide.RideForInvoicingModeEnum, ByVal Filters As GICRide.GCollectionGRideFilter) As GICRide.GCollectionGRideView
+        Dim result As New GICRide.GCollectionGRideView
+        For Each f As GICRide.GRideFilter In Filters
+            Dim rs As GMDBResultSet = Nothing
+            If Not Control.Query("SELECT RideDate FROM ACSkiRide WHERE PermissionId = @p0 AND RideDate >= @p1 AND RideDate <= @p2 ORDER BY RideDate", rs, f.PermissionId, StartDate, EndDate) Then Exit For
+            Dim lastDay As Date = Date.MinValue
+            Do While Not rs.EOF
+                Dim rideDate As Date = GBDate.ConvertDateFromSQL(rs.rdoColumns("RideDate").Value).Date
+                If rideDate <> lastDay Then
+                    result.Add(New GICRide.GRideView With {.CardSerialNumber = f.CardSerialNumber, .PermissionId = f.PermissionId, .TicketCode = f.TicketCode, .Usage = f.Usage,
+                               .PriceGroupCompanyCode = f.PriceGroupCompanyCode, .PriceGroupCode = f.PriceGroupCode, .Voucher = f.Voucher, .RideDate = rideDate})
+                    lastDay = rideDate
+                    If Mode = GICRide.IRide.RideForInvoicingModeEnum.AtFirstRide Then Exit Do
+                End If
+                rs.MoveNext()
+            Loop
+        Next
         Return result
     End Function
 

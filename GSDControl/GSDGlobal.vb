@@ -1,3 +1,6 @@
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("GACSki370")>
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("GACPermission")>
+
 ''' <summary>
 ''' The library's entry, as the parts create it (New GSDGlobal): GGSDC, GGSD370 and GGSDHS2 are
 ''' one instance each for the whole program.

@@ -65,7 +65,11 @@ Public Class PermissionView
     End Function
 
     Friend Shared Function FromRow(ByVal rs As GMDBResultSet, ByVal Carrier As DataCarrierIdView) As PermissionView
-        Dim view As New PermissionView
+        Dim customer As New GACSkiCustomerType
+        Dim validity As New GACSkiValidity
+        customer.Find(CInt(rs.rdoColumns("SDCustomerType").Value))
+        Dim known As Boolean = validity.Find(CInt(rs.rdoColumns("SDValidity").Value))
+        Dim view As PermissionView = NewView(CInt(rs.rdoColumns("SDCustomerType").Value), validity, Carrier)
         With view
             .Id = GBString.ConvertFromSQL(rs.rdoColumns("PermissionId").Value)
             .AccessControlPermId = New GSDGlobal().GGSDC.MakePSNR(.Id, Carrier.ToString())
@@ -83,10 +87,7 @@ Public Class PermissionView
             Dim domain As New GACSkiDomain
             If domain.FindByCompanyID(.IssuerControlId) Then .IssuerCompanyLabel = domain.SDLabel
 
-            Dim customer As New GACSkiCustomerType
-            Dim validity As New GACSkiValidity
-            customer.Find(CInt(rs.rdoColumns("SDCustomerType").Value))
-            If validity.Find(CInt(rs.rdoColumns("SDValidity").Value)) Then
+            If known Then
                 .Label = Trim(customer.SDLabel.Value & " " & validity.SDLabel.Value)
                 .DomainNumber = validity.SDDomainCode
                 view.mvarValidityLabel = validity.SDLabel.Value
@@ -98,5 +99,15 @@ Public Class PermissionView
             End If
         End With
         Return view
+    End Function
+
+    ''' <summary>
+    ''' A permission of its kind: the SD370 access control's classes (GACSki370.GPermissionSki370.Create,
+    ''' loaded by name from the program's folder, as GD.Init loads its components); a plain view without them.
+    ''' </summary>
+    Private Shared Function NewView(ByVal CustomerType As Integer, ByVal Validity As GACSkiValidity, ByVal Carrier As DataCarrierIdView) As PermissionView
+        Dim kind As Type = If(GAccessControl.CurrentAccessControlType = GAccessControl.AccessControlTypeEnum.IDENTNET370, Type.GetType("GACSki370.GPermissionSki370, GACSki370"), Nothing)
+        If kind Is Nothing Then Return New PermissionView
+        Return CType(kind.GetMethod("Create").Invoke(Nothing, New Object() {CustomerType, Validity, Carrier}), PermissionView)
     End Function
 End Class

@@ -16,3 +16,8 @@ CREATE TABLE ACSkiBlockKeycard (SDChid INTEGER, SDSerialNumber VARCHAR(40), Star
 CREATE TABLE SupportedChipType (CompanyCode VARCHAR(10), ChipType INTEGER);
 -- Produced web reservations (021: ktja, kcnr card serial, psnr permission serial, prdt production date).
 CREATE TABLE WDL (ktja INTEGER, kcnr BIGINT, psnr VARCHAR(40), prdt DATETIME);
+-- What a permission has left, by name (GACSki370): a section's passages (SECTION_CREDIT), a pool's days
+-- (MULTI_CREDIT), the days of a limited pass (TIME_CREDIT, HOUR_CREDIT, NO_CONS_TIME_CREDIT).
+CREATE TABLE ACSkiPermissionCounter (PermissionId VARCHAR(40), SDName VARCHAR(50), SDCounter INTEGER);
+-- The rides: each passage of a permission (on its data carrier) at a gate of the ski area.
+CREATE TABLE ACSkiRide (PermissionId VARCHAR(40), SDSerialNumber VARCHAR(40), RideDate DATETIME);

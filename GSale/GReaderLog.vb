@@ -18,6 +18,13 @@ Public Class GReaderLog
     Public StartValidityDate As New GBasic.GBDate
     Public EndValidityDate As New GBasic.GBDate
 
+    ''' <summary>Writes the read into the sales database; False when it can't (GB.Error tells why). GCommit is kept for the callers' form: each read is one statement.</summary>
+    Public Function AddNew(ByVal GCommit As Boolean) As Boolean
+        Dim rs As GBasic.GMDBResultSet = Nothing
+        Return New GSLGlobal().GSL.Query("INSERT INTO ReaderLog (CompanyCode, CashDeskCode, ReadDate, IssuerControlId, DomainNumber, CardNumber, PermissionSerialNumber, CustomerSDRef, ValiditySDRef, Depot, Reservation, StartValidityDate, EndValidityDate) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12)",
+            rs, CompanyCode, CashDeskCode, ReadDate, IssuerControlId, DomainNumber, CardNumber, PermissionSerialNumber, CustomerSDRef, ValiditySDRef, Depot, Reservation, StartValidityDate, EndValidityDate)
+    End Function
+
     ''' <summary>The reads from StartDate to EndDate (both included), in read order; Nothing when the query fails (GB.Error tells why).</summary>
     Public Shared Function GetReaderLogByDate(ByVal StartDate As Date, ByVal EndDate As Date) As List(Of GReaderLog)
         Dim rs As GBasic.GMDBResultSet = Nothing

@@ -59,7 +59,7 @@ Partial Public Class GGSale
     End Function
 
     ''' <summary>Opens the database of a cash state (through the DSN GSCashState pointed at it); Nothing when it fails.</summary>
-    Friend Shared Function OpenCashState(ByVal FileName As String) As GMDB
+    Public Shared Function OpenCashState(ByVal FileName As String) As GMDB
         If Not File.Exists(LocalPath(FileName)) OrElse Not GDsn.MakeDsnAccess(CashStateDSN, FileName).Save(False) Then Return Nothing
         Dim db As New GMDB
         If db.Init(CashStateDSN) Then Return db

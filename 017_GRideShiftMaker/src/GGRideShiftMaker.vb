@@ -83,7 +83,7 @@ Public Class GGRideShiftMaker
     Public EndDate As Date
 
     Public Sub New()
-        GGlobal.Config = New GConfig
+        GGlobal.Config = New GBasic.GConfig
         Me.GlobalError = New GError
 
     End Sub
@@ -501,7 +501,7 @@ Public Class GGRideShiftMaker
         Dim searchDate As GBDate
         Dim filters As GCollectionGRideFilter
 
-        filters = GGlobal.MyGICRide.InitializeFilters(ContractCustomer.CompanyCode, ContractCustomer.Code, contractFU)
+        filters = Me.GICRide.InitializeFilters(ContractCustomer.CompanyCode, ContractCustomer.Code, contractFU)
         GGlobal.Log.Log(Me.GetMessage(ELabel.ESalesForB2B) & " " & ContractCustomer.Code.Value & " : " & filters.Count, True, True)
         If filters.Count = 0 Then
             Return New GCollectionGRideView
@@ -776,7 +776,7 @@ Public Class GGRideShiftMaker
             sale.TaxRate.Value = taxRate.Value
 
             price = New GBDouble
-            res = pg.FindPriceWithDate(ticket, rideView.Usage, GGlobal.MyGData.GD.MainCurrency.Code, sale.StartValidityDate, price)
+            res = pg.FindPriceWithDate(ticket, rideView.Usage, GGlobal.MyGData.GD.MainCurrency.Code, sale.StartValidityDate, price, True)
             If Not res Then
                 GGlobal.Log.Log(Me.GetMessage(ELabel.ERRNoPrice) & ticket.Code.Value & ticket.MinUnit.ToString & " [" & pg.Code.Value & "]  [" & sale.StartValidityDate.DateFormatString & "]", True, True)
                 Return False
@@ -969,9 +969,9 @@ Public Class GGRideShiftMaker
         Dim first As Boolean
 
         If AllIsOk Then
-            adt = GData.GCashier.EMailAdvertType.OK
+            adt = GData.GCashier.EMailAdvertType.OKOnly
         Else
-            adt = GData.GCashier.EMailAdvertType.ERR
+            adt = GData.GCashier.EMailAdvertType.ErrorOnly
         End If
         cashiers = GGlobal.MyGData.GD.GetCashiersWithRideMailAlert(Me.Company.Code, adt)
 

@@ -16,7 +16,7 @@ Imports GUI
 
 Module GGlobal
 
-    Public Config As GConfig
+    Public Config As GBasic.GConfig
     Public Log As GLogFile
 
     Public RSM As GGRideShiftMaker
