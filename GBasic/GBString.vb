@@ -36,6 +36,11 @@ Public Class GBString
         Return "'" & Value.Replace("'", "''") & "'"
     End Function
 
+    ''' <summary>The value as text of a Crystal Reports formula string (GGBasic.VBtoCR).</summary>
+    Public Function VBtoCR() As String
+        Return GBGlobal.GB.VBtoCR(mvarValue)
+    End Function
+
     ''' <summary>The comparison to append after a column name: "='x'" or " IS NULL".</summary>
     Public Function VBtoSQLEgal() As String
         Return VBtoSQLEgal(mvarValue)

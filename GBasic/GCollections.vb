@@ -23,9 +23,9 @@ Public Class GGenericCollection(Of T)
         End If
         Dim position As Integer = mvarItems.Count
         If Before IsNot Nothing Then
-            position = IndexOf(Before)
+            position = ListPosition(Before)
         ElseIf After IsNot Nothing Then
-            position = IndexOf(After) + 1
+            position = ListPosition(After) + 1
         End If
         mvarItems.Insert(position, Item)
         mvarKeys.Insert(position, k)
@@ -40,7 +40,7 @@ Public Class GGenericCollection(Of T)
     ''' <summary>The item at a 1-based position (a number) or under a key (a string).</summary>
     Default Public ReadOnly Property Item(ByVal Index As Object) As T
         Get
-            Return mvarItems(IndexOf(Index))
+            Return mvarItems(ListPosition(Index))
         End Get
     End Property
 
@@ -56,14 +56,19 @@ Public Class GGenericCollection(Of T)
     End Function
 
     Public Sub Remove(ByVal Index As Object)
-        Dim i As Integer = IndexOf(Index)
+        Dim i As Integer = ListPosition(Index)
         If mvarKeys(i) IsNot Nothing Then mvarIndex.Remove(mvarKeys(i))
         mvarItems.RemoveAt(i)
         mvarKeys.RemoveAt(i)
     End Sub
 
+    ''' <summary>The 1-based number of Item, 0 when the collection doesn't hold it.</summary>
+    Public Function IndexOf(ByVal Item As T) As Integer
+        Return mvarItems.IndexOf(Item) + 1
+    End Function
+
     ''' <summary>0-based list position of a 1-based number or a key.</summary>
-    Private Function IndexOf(ByVal Index As Object) As Integer
+    Private Function ListPosition(ByVal Index As Object) As Integer
         If TypeOf Index Is String Then
             Dim k As String = CStr(Index)
             For i As Integer = 0 To mvarKeys.Count - 1

@@ -369,6 +369,13 @@ Public Class GGTransmission
         mvarLog.Init("GTransmission.log")
     End Sub
 
+    ''' <summary>The journal's full path (the program's journal window reads it).</summary>
+    Public ReadOnly Property LogFileName As String
+        Get
+            Return mvarLog.GetFilePath
+        End Get
+    End Property
+
     Public Sub LogMessage(ByVal Message As String, ByVal WithDate As Boolean, ByVal NewLine As Boolean)
         If mvarLogEnabled Then mvarLog.Log(Message, WithDate, NewLine)
     End Sub

@@ -116,6 +116,27 @@ Public Class GGUI
         _splash = Nothing
     End Sub
 
+    ''' <summary>Prints the text in the font, cut into pages, on the printer named (the default printer when Nothing).</summary>
+    Public Shared Sub PrintText(ByVal Text As String, ByVal Font As Font, ByVal PrinterName As String, ByVal Landscape As Boolean)
+        Dim lines() As String = Text.Replace(vbCrLf, vbLf).Split(CChar(vbLf))
+        Dim nextLine As Integer = 0
+        Using document As New Printing.PrintDocument
+            If Not String.IsNullOrEmpty(PrinterName) Then document.PrinterSettings.PrinterName = PrinterName
+            document.DefaultPageSettings.Landscape = Landscape
+            AddHandler document.PrintPage,
+                Sub(sender As Object, e As Printing.PrintPageEventArgs)
+                    Dim y As Single = e.MarginBounds.Top
+                    Do While nextLine < lines.Length AndAlso y + Font.GetHeight(e.Graphics) <= e.MarginBounds.Bottom
+                        e.Graphics.DrawString(lines(nextLine), Font, Brushes.Black, e.MarginBounds.Left, y)
+                        y += Font.GetHeight(e.Graphics)
+                        nextLine += 1
+                    Loop
+                    e.HasMorePages = nextLine < lines.Length
+                End Sub
+            document.Print()
+        End Using
+    End Sub
+
     Public Sub ShowAbout(ByVal Application As Object)
         MsgBox(ProgramName() & vbCrLf & System.Windows.Forms.Application.ProductVersion & vbCrLf & System.Windows.Forms.Application.CompanyName, MsgBoxStyle.Information, ProgramName())
     End Sub

@@ -57,6 +57,11 @@ Public Class GStatusBar
     Private Const StateDomain As Integer = 4
     Private ReadOnly _bar As StatusBar
 
+    ''' <summary>The states (message numbers of domain 4): 1 ready, as the callers' State(1, "").</summary>
+    Public Enum EState
+        EIReady = 1
+    End Enum
+
     Public Sub New(ByVal Bar As StatusBar)
         _bar = Bar
     End Sub

@@ -47,11 +47,11 @@ Friend Class FrmPartialDate
     Private Sub LoadMessage()
         With Me
             .Text = GGlobal.MMessage.FindMessage(27, ELabel.ELFrmPartialDate)
-            .CmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGU_Close)
-            .CmdSend.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGU_Send)
+            .CmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDClose)
+            .CmdSend.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDSend)
             .FrameDate.Text = GGlobal.MMessage.FindMessage(27, ELabel.ELFrameDate)
-            .LblStartDate.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGU_PeriodStartingDateText)
-            .LblEndDate.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGU_PeriodEndDateText)
+            .LblStartDate.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDStartDateLabel)
+            .LblEndDate.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDEndDateLabel)
         End With
     End Sub
 	
@@ -152,7 +152,7 @@ Friend Class FrmPartialDate
         'Open Access database
         Driver = 0
         Found = Dsn.Find("dallabex", Driver)
-        If Found And Driver = GBasic.GDeclaration.EDBDriverType.EDDriverDaoAccess Then
+        If Found And Driver = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
             ' From here CliPhotoPath holds the source database path; Datab opens the source, not
             ' the export file.
             CliPhotoPath = Dsn.AccessDBQ

@@ -78,7 +78,7 @@ Friend Class frmSendingDC
         GFiles.Add(GFile)
         '-> Cash desks
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-        Call GGlobal.GTrans.SendFilesToMultipleCD(ETypeTrans.ETransConfiguration, CashDeskSel, GFiles, True)
+        Call GGlobal.GTrans.SendFilesToMultipleCD(GDeclaration.ELabelModel.ELModelDeviceConfig, CashDeskSel, GFiles, True)
         Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub
 	
@@ -99,16 +99,16 @@ Friend Class frmSendingDC
         '========================
         Select Case TWType
             Case GDeclaration.ETypeWindow.ETWDisk
-                Me.Text = GGlobal.MMessage.FindMessage(ETypeMessage.EGSending, ELabel.ELTitleDisk)
+                Me.Text = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EGSending, ELabel.ELTitleDisk)
             Case GDeclaration.ETypeWindow.ETWNetwork
-                Me.Text = GGlobal.MMessage.FindMessage(ETypeMessage.EGSending, ELabel.ELTitleNetwork)
+                Me.Text = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EGSending, ELabel.ELTitleNetwork)
             Case GDeclaration.ETypeWindow.ETWModem
-                Me.Text = GGlobal.MMessage.FindMessage(ETypeMessage.EGSending, ELabel.ELTitleModem)
+                Me.Text = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EGSending, ELabel.ELTitleModem)
         End Select
-        cmdSending.Text = GGlobal.MMessage.FindMessage(ETypeMessage.EGSending, ELabel.ELSending)
-        cmdClose.Text = GGlobal.MMessage.FindMessage(ETypeMessage.EGSending, ELabel.ELClose)
-        cmdHelp.Text = GGlobal.MMessage.FindMessage(ETypeMessage.EGSending, ELabel.ELHelp)
-        lblDestination.Text = GGlobal.MMessage.FindMessage(ETypeMessage.EGSending, ELabel.ELDestination)
+        cmdSending.Text = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EGSending, ELabel.ELSending)
+        cmdClose.Text = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EGSending, ELabel.ELClose)
+        cmdHelp.Text = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EGSending, ELabel.ELHelp)
+        lblDestination.Text = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EGSending, ELabel.ELDestination)
     End Sub
 	
     Private Sub LoadList()

@@ -33,7 +33,7 @@ Public Class GBatchTrans
 			For	Each Line In Planning.PlanningLines
 				' Planned transfers always go over the network. They use the cash desks listed on
 				' the line and pass no cash states.
-				GGlobal.GTrans.DoTransmission(Line.strModel, Line.nDir, ETransMode.tmNetwork, Line.CashDesks, Nothing)
+				GGlobal.GTrans.DoTransmission(Line.strModel, Line.nDir, ETransMode.ETransModeNetwork, Line.CashDesks, Nothing)
 			Next Line
 		Else
 			GGlobal.UI.DisplayErrorAndLog()

@@ -61,6 +61,11 @@ Module GDeclaration
         ETWNetwork = 2
     End Enum
 
+    ''' <summary>The state that frmImport shows in the status bar while it unpacks (GUI.GStatusBar.State): 1, the ready state, as the other windows pass it.</summary>
+    Public Enum EGDDDFGD
+        EGD = 1
+    End Enum
+
 #Region "UI Data Domains"
 
     ''' <summary>

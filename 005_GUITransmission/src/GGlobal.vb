@@ -16,7 +16,7 @@ Partial Module GGlobal
     Public MRecvPI As New GMRecvPartInvoice
     Public UI As GGUITransmission
     Public MMessage As New GMMessage
-    Public Config As New GConfig
+    Public Config As New GBasic.GConfig
     Public CurRows As Collection
     Public MHelp As New GMHelp
 
@@ -220,17 +220,17 @@ Partial Module GGlobal
         strDir = UCase(ExtractKeyword(strParam))
         Select Case strDir
             Case "SEND"
-                BatchTransDir = GTransmission.GDeclaration.ETransDir.ETSend
+                BatchTransDir = GTransmission.GDeclaration.ETransDir.ETransDirSend
             Case "RECV"
-                BatchTransDir = GTransmission.GDeclaration.ETransDir.ETRecv
+                BatchTransDir = GTransmission.GDeclaration.ETransDir.ETransDirReception
             Case "VALID"
-                BatchTransDir = GTransmission.GDeclaration.ETransDir.ETValid
+                BatchTransDir = GTransmission.GDeclaration.ETransDir.ETDirValidate
             Case "CHECK"
                 ' CHECK is accepted only for model #GD. It fixes a network receive in check-only
                 ' mode and reads no further fields.
                 If BatchTransModel = "#GD" Then
-                    BatchTransDir = GTransmission.GDeclaration.ETransDir.ETRecv
-                    BatchTransMode = GTransmission.GDeclaration.ETransMode.tmNetwork
+                    BatchTransDir = GTransmission.GDeclaration.ETransDir.ETransDirReception
+                    BatchTransMode = GTransmission.GDeclaration.ETransMode.ETransModeNetwork
                     BatchCheckOnly = True
 
                     ProcessCommandLineAuto = True
@@ -246,11 +246,11 @@ Partial Module GGlobal
         strDir = UCase(ExtractKeyword(strParam))
         Select Case UCase(strDir)
             Case "DISK"
-                BatchTransMode = GTransmission.GDeclaration.ETransMode.tmDisk
+                BatchTransMode = GTransmission.GDeclaration.ETransMode.ETransModeDisk
             Case "NETWORK"
-                BatchTransMode = GTransmission.GDeclaration.ETransMode.tmNetwork
+                BatchTransMode = GTransmission.GDeclaration.ETransMode.ETransModeNetwork
             Case "LOCAL"
-                BatchTransMode = GTransmission.GDeclaration.ETransMode.tmLocal
+                BatchTransMode = GTransmission.GDeclaration.ETransMode.ETModeLocImport
             Case Else
                 Exit Function
         End Select

@@ -50,7 +50,7 @@ Friend Class GMRecvPartAccount
       Select Case GTransmissionGTGlobal_definst.GT.ImportBaseInAccounting(p_mode, _
                                     GGlobal.UI.Company.Code, _
                                     sFileName)
-        Case EFunctionReturn.ENoError
+        Case EFunctionReturn.eOK
           Exit Do
 
         Case EFunctionReturn.EBreak, EFunctionReturn.EInternalError

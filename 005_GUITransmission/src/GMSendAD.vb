@@ -47,34 +47,34 @@ Friend Class GMSendAD
         Dim mastercd As New GData.GCashDesk
         Dim destinationSites As New GTransmission.GTransmissionConfig
 
-        GGlobal.GTrans.SetCurrentTransmission("#CASH", GTransmission.GDeclaration.ETransDir.eTDOutput, nMode)
+        GGlobal.GTrans.SetCurrentTransmission("#CASH", GTransmission.GDeclaration.ETransDir.ETransDirSend, nMode)
 
         ' The master desk is looked up before the mode split, so batch mode also fails when no
         ' master desk is found.
         If Not (GGlobal.UI.CashDesk.FindMaster(mastercd,
-                                   GData.GDeclaration.ETransmissionDirection.eMDUser)) Then
+                                   GData.GDeclaration.ETransmissionDirection.ETDexport)) Then
             GoTo LabelError
         End If
 
         Select Case nMode
-            Case GTransmission.GDeclaration.ETransMode.eTMAll
+            Case GTransmission.GDeclaration.ETransMode.ETransModeNetwork
 
             If GTransmission.GTransmissionConfig.FindForDestination(GGlobal.UI.CashDesk, mastercd, destinationSites) Then
                 ' The modem link is opened only for this transmission kind, and it is closed again
                 ' after the session.
-                If destinationSites.Current = GTransmission.GDeclaration.ECurrentTransmission.eCurrentITCom Then
+                If destinationSites.Current = GTransmission.GDeclaration.ECurrentTransmission.CTModem Then
                     If Not GGlobal.GTrans.ConnectModem(mastercd.Code.Value, destinationSites) Then GoTo LabelError
                 End If
-                If Not GT.TransNet.SelectDestination(destinationSites,
+                If Not GTransmissionGTGlobal_definst.GT.TransNet.SelectDestination(destinationSites,
                                                      GGlobal.UI.CashDesk) Then GoTo LabelError
-                If Not GT.TransNet.TestSeason(False) Then GoTo LabelError
-                If Not GT.TransNet.TestPathNotEqualGPath Then GoTo LabelError
+                If Not GTransmissionGTGlobal_definst.GT.TransNet.TestSeason(False) Then GoTo LabelError
+                If Not GTransmissionGTGlobal_definst.GT.TransNet.TestPathNotEqualGPath Then GoTo LabelError
                 For Each CS In AllCashStates
                     If CS.Nick.Value Then
                         ' For this destination kind, every ticked statement is copied, including
                         ' ones already transmitted. Otherwise already transmitted ones go to CSTs2
                         ' and are only listed to the user.
-                        If destinationSites.Current = GTransmission.GDeclaration.ECurrentTransmission.eCurrentDomino Then
+                        If destinationSites.Current = GTransmission.GDeclaration.ECurrentTransmission.EMessageExchange Then
                             CSTs1.Add(CS, Nothing, Nothing, Nothing)
                         Else
                             If ((CS.Status And GSale.GDeclaration.EStatus.eStatusSCashStateTransmit)) = GSale.GDeclaration.EStatus.eStatusSCashStateTransmit Then
@@ -91,7 +91,7 @@ Friend Class GMSendAD
                     Exit Sub
                 End If
                 GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(6, 3) & "...")
-                If Not GT.CopyCashState(destinationSites, CSTs1, GGlobal.UI.CashDesk.Code, GGlobal.bBatchMode) Then
+                If Not GTransmissionGTGlobal_definst.GT.CopyCashState(destinationSites, CSTs1, GGlobal.UI.CashDesk.Code, GGlobal.bBatchMode) Then
                     GoTo LabelError
                 End If
                 GGlobal.GTrans.DisplayInStatusBar("")
@@ -108,15 +108,15 @@ Friend Class GMSendAD
 
                 End If
 
-                GT.TransNet.CloseSession()
-                If destinationSites.Current = GTransmission.GDeclaration.ECurrentTransmission.eCurrentITCom Then
+                GTransmissionGTGlobal_definst.GT.TransNet.CloseSession()
+                If destinationSites.Current = GTransmission.GDeclaration.ECurrentTransmission.CTModem Then
                     GGlobal.GTrans.DisconnectModem()
                 End If
             Else
                 GoTo LabelError
             End If
 
-            Case GTransmission.GDeclaration.ETransMode.eTMBatch
+            Case GTransmission.GDeclaration.ETransMode.ETransModeDisk
                 ' Removable disk mode ignores the transmit status and copies every ticked
                 ' statement. Nothing is passed as the destination.
                 For Each CS In AllCashStates
@@ -126,7 +126,7 @@ Friend Class GMSendAD
                     Exit Sub
                 End If
 
-                If Not GT.CopyCashState(Nothing, CSTs1, GGlobal.UI.CashDesk.Code, GGlobal.bBatchMode) Then
+                If Not GTransmissionGTGlobal_definst.GT.CopyCashState(Nothing, CSTs1, GGlobal.UI.CashDesk.Code, GGlobal.bBatchMode) Then
                     GoTo LabelError
                 End If
 
@@ -137,7 +137,7 @@ Friend Class GMSendAD
 ' This also runs when no session or modem was opened, for example when the master desk is not
 ' found.
 LabelError:
-        GT.TransNet.CloseSession()
+        GTransmissionGTGlobal_definst.GT.TransNet.CloseSession()
         GGlobal.GTrans.DisconnectModem()
         GGlobal.GTrans.DisplayInStatusBar("")
         GGlobal.GTrans.DisplayResultAndLog(False)
@@ -169,7 +169,7 @@ LabelError:
 		SCSs = New GSale.GCollectionGSCashState
 		Dates = New GBasic.GCollectionGBDate
 
-		oDirectory.Root = GB.GPath & "\DB\" & GGlobal.UI.Company.Code.Value
+		oDirectory.Root = GBasicGBGlobal_definst.GB.GPath & "\DB\" & GGlobal.UI.Company.Code.Value
 		result = oDirectory.FindFirstSubDirectory(SubDirectoryDate)
 		While result
 			LoadDates(SubDirectoryDate)
@@ -184,7 +184,7 @@ LabelError:
 			Date_Renamed = Dates.Item(i)
 			Dim CS As New GSale.GSCashState
 			Dim res As Boolean
-			res = GSL.FindFirstSCashStateWithDate(GGlobal.UI.Company.Code, _
+			res = GSaleGSLGlobal_definst.GSL.FindFirstSCashStateWithDate(GGlobal.UI.Company.Code, _
 				Date_Renamed, _
 				True, _
 				sSuccessor, _
@@ -219,14 +219,14 @@ LabelError:
                 ' in the collections.
                 CS = New GSale.GSCashState
 	
-				res = GSL.FindNextSCashStateWithDate(GGlobal.UI.Company.Code, _
+				res = GSaleGSLGlobal_definst.GSL.FindNextSCashStateWithDate(GGlobal.UI.Company.Code, _
 						Date_Renamed, _
 						True, _
 						sSuccessor, _
 						CS)
 			End While
 		Next 
-		GSL.DisconnectSCashState()
+		GSaleGSLGlobal_definst.GSL.DisconnectSCashState()
 	End Sub
 	
 	''' <summary>

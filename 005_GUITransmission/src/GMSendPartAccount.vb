@@ -18,7 +18,7 @@ Friend Class GMSendPartAccount
                                                             CInt(GMSendPartAccount.ELabel.EMSPAmsgCopying))
         GGlobal.GTrans.DisplayInStatusBar(s_msg & "...")
         Dim result As GTransmission.GDeclaration.EFunctionReturn
-        result = GT.CreateAccountingPEBase(GGlobal.UI.Company.Code,
+        result = GTransmissionGTGlobal_definst.GT.CreateAccountingPEBase(GGlobal.UI.Company.Code,
                                             pd_startDate,
                                             pd_endDate)
         ' An exception return from creation means nothing is sent. The user gets a warning that
@@ -50,7 +50,7 @@ Friend Class GMSendPartAccount
                 If b_proceed Then
                     ' Marking comes after sending, so the range is recorded only once the file has
                     ' left.
-                    b_proceed = GT.MarkAndSaveAccounting(GGlobal.UI.Company.Code,
+                    b_proceed = GTransmissionGTGlobal_definst.GT.MarkAndSaveAccounting(GGlobal.UI.Company.Code,
                                                          p_partialTransDate,
                                                          pd_startDate, pd_endDate)
                     If b_proceed = False Then
@@ -81,12 +81,12 @@ Friend Class GMSendPartAccount
 
 
 		Select Case p_mode
-            Case GTransmission.GDeclaration.ETransMode.eTMAll
+            Case GTransmission.GDeclaration.ETransMode.ETransModeNetwork
                 Dim b_success As Boolean
                 b_success = GGlobal.GTrans.SendPartialAccountOrInvoice(9,
                                                                     sFileName)
                 If Not b_success Then GoTo ErrorExit
-            Case GTransmission.GDeclaration.ETransMode.eTMBatch
+            Case GTransmission.GDeclaration.ETransMode.ETransModeDisk
                 Dim b_proceed As Boolean
                 ' If the user declines the drive choice, this returns False without an error
                 ' message.
@@ -94,7 +94,7 @@ Friend Class GMSendPartAccount
                 If Not b_proceed Then Return False
                 GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(34, _
                                                                                GMSendPartAccount.ELabel.EMSPAmsgCopy) & "...")
-                If Not (GT.BasicZipImportExport(GB.G7Path, GB.Drive & sFileName, True)) Then GoTo ErrorExit
+                If Not (GTransmissionGTGlobal_definst.GT.BasicZipImportExport(GBasicGBGlobal_definst.GB.G7Path, GBasicGBGlobal_definst.GB.Drive & sFileName, True)) Then GoTo ErrorExit
                 GGlobal.GTrans.DisplayInStatusBar("")
             Case Else
                 Return False

@@ -18,7 +18,7 @@ Friend Class GMSendPartInvoice
         GGlobal.GTrans.DisplayInStatusBar(s_msg & "...")
         Dim result As GTransmission.GDeclaration.EFunctionReturn
         ' The first attempt passes True. A retry that the user agreed to passes False.
-        result = GT.CreateInvoicingPEBase(GGlobal.UI.Company.Code,
+        result = GTransmissionGTGlobal_definst.GT.CreateInvoicingPEBase(GGlobal.UI.Company.Code,
                                           pd_startDate,
                                           pd_endDate, True)
 ' A retry jumps back here, so its result goes through the same checks. If invoices are missing
@@ -47,7 +47,7 @@ checkResult:
                     ' Both user_choice and MsgBoxResult.Yes are numeric, so they can be compared
                     ' directly.
                     If user_choice = MsgBoxResult.Yes Then
-                        result = GT.CreateInvoicingPEBase(GGlobal.UI.Company.Code,
+                        result = GTransmissionGTGlobal_definst.GT.CreateInvoicingPEBase(GGlobal.UI.Company.Code,
                                                           pd_startDate,
                                                           pd_endDate, False)
                         GoTo checkResult
@@ -86,7 +86,7 @@ KeepOn:
 
         ' Marking comes after sending, so the range is recorded only once the file has left.
         If b_proceed Then
-            b_proceed = GT.MarkAndSaveInvoicing(GGlobal.UI.Company.Code,
+            b_proceed = GTransmissionGTGlobal_definst.GT.MarkAndSaveInvoicing(GGlobal.UI.Company.Code,
                                                 p_partialTransDate,
                                                 pd_startDate, pd_endDate)
             ' A failed mark is reported even though the file was already sent.
@@ -119,13 +119,13 @@ ErrorExit:
                                 pd_endDate.DateFormatStringDB & ".zip"
 
         Select Case p_mode
-            Case GTransmission.GDeclaration.ETransMode.eTMAll
+            Case GTransmission.GDeclaration.ETransMode.ETransModeNetwork
                 Dim b_success As Boolean
                 b_success = GGlobal.GTrans.SendPartialAccountOrInvoice(10,
                                                                        sFileName)
                 If Not b_success Then GoTo ErrorExit
 
-            Case GTransmission.GDeclaration.ETransMode.eTMBatch
+            Case GTransmission.GDeclaration.ETransMode.ETransModeDisk
                 Dim b_proceed As Boolean
                 ' If the user declines the drive choice, this returns False without an error
                 ' message.
@@ -133,7 +133,7 @@ ErrorExit:
                 If Not b_proceed Then Return False
                 GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(33, _
                                                                                GMSendPartInvoice.ELabel.EMSPImsgCopy) & "...")
-                If Not (GT.BasicZipImportExport(GB.G7Path, GB.Drive & sFileName, True)) Then GoTo ErrorExit
+                If Not (GTransmissionGTGlobal_definst.GT.BasicZipImportExport(GBasicGBGlobal_definst.GB.G7Path, GBasicGBGlobal_definst.GB.Drive & sFileName, True)) Then GoTo ErrorExit
                 GGlobal.GTrans.DisplayInStatusBar("")
             Case Else
                 Return False

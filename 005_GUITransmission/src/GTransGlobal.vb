@@ -259,9 +259,9 @@ Friend Class GTransGlobal
         If strModel = "#CASH" Then
             ' Receiving "#CASH" does nothing here. Incoming cash-state files are handled in
             ' ReceiveAccountData.
-            If nDir = GTransmission.GDeclaration.ETransDir.ETDirReceive Then
+            If nDir = GTransmission.GDeclaration.ETransDir.ETransDirReception Then
                 Exit Sub
-            ElseIf (CashDesks Is Nothing OrElse CashDesks.Count = 0) Then
+            ElseIf (CashStates Is Nothing OrElse CashStates.Count = 0) Then
                 GGlobal.MSendAD.LoadCashState()
                 If GGlobal.MSendAD.SelectCashStates(True) <= 0 Then
                     ' Message 22/30 is ELNothingToSend.
@@ -276,10 +276,10 @@ Friend Class GTransGlobal
             Exit Sub
             'Special Transmission for partial accounts
         ElseIf strModel = "#COMP" Then
-            If nDir = GTransmission.GDeclaration.ETransDir.ETDirReceive Then
+            If nDir = GTransmission.GDeclaration.ETransDir.ETransDirReception Then
                 bOK = GGlobal.MRecvPA.ImportPartialAccount(nMode)
                 Exit Sub
-            ElseIf nDir = GTransmission.GDeclaration.ETransDir.ETDirSend Then
+            ElseIf nDir = GTransmission.GDeclaration.ETransDir.ETransDirSend Then
                 DatesPTD = New GTransmission.GPartialTransDate
                 ' The number passed here must be the same one passed to GetDatesFromPTD below, so
                 ' the dates belong to the same partial-transfer record.
@@ -292,10 +292,10 @@ Friend Class GTransGlobal
             End If
             'Special Transmission for partial invoices
         ElseIf strModel = "#FACT" Then
-            If nDir = GTransmission.GDeclaration.ETransDir.ETDirReceive Then
+            If nDir = GTransmission.GDeclaration.ETransDir.ETransDirReception Then
                 bOK = GGlobal.MRecvPI.ImportPartialInvoice(nMode)
                 Exit Sub
-            ElseIf nDir = GTransmission.GDeclaration.ETransDir.ETDirSend Then
+            ElseIf nDir = GTransmission.GDeclaration.ETransDir.ETransDirSend Then
                 DatesPTD = New GTransmission.GPartialTransDate
                 GTransmissionGTGlobal_definst.GT.FindPartialTransDate(UI.Company.Code, 5, DatesPTD)
                 BeginDate = New GBasic.GBDate
@@ -311,14 +311,14 @@ Friend Class GTransGlobal
             'There are only two directions : send and receive
         ElseIf nMode = GTransmission.GDeclaration.ETransMode.ETModeLocImport Then
             DoReceiveLocal()
-        ElseIf nMode = GTransmission.GDeclaration.ETransMode.ETModeDisk Then
-            If nDir = GTransmission.GDeclaration.ETransDir.ETDirReceive Then
+        ElseIf nMode = GTransmission.GDeclaration.ETransMode.ETransModeDisk Then
+            If nDir = GTransmission.GDeclaration.ETransDir.ETransDirReception Then
                 DoReceiveDisk()
             Else
                 DoSendDisk()
             End If
-        ElseIf nMode = GTransmission.GDeclaration.ETransMode.ETModeNetworkModem Then
-            If nDir = GTransmission.GDeclaration.ETransDir.ETDirReceive Then
+        ElseIf nMode = GTransmission.GDeclaration.ETransMode.ETransModeNetwork Then
+            If nDir = GTransmission.GDeclaration.ETransDir.ETransDirReception Then
                 Select Case CurrentModel.Direction
                     Case GTransmission.GTransmissionModel.ETransmissionDirection.ETSendReceiveMaster
                         ' In check-only batch runs the master is only queried, and nothing is
@@ -365,9 +365,9 @@ Friend Class GTransGlobal
         Dim LabelNum As ETransLabel
         ' A direction not listed leaves LabelNum at 0, which gives the ETLSending text.
         Select Case nCurrentDir
-            Case GTransmission.GDeclaration.ETransDir.ETDirReceive
+            Case GTransmission.GDeclaration.ETransDir.ETransDirReception
                 LabelNum = ETransLabel.ETLReceiving
-            Case GTransmission.GDeclaration.ETransDir.ETDirSend
+            Case GTransmission.GDeclaration.ETransDir.ETransDirSend
                 LabelNum = ETransLabel.ETLSending
             Case GTransmission.GDeclaration.ETransDir.ETDirValidate
                 LabelNum = ETransLabel.ETLValidating
@@ -378,9 +378,9 @@ Friend Class GTransGlobal
     Private Function GetLabelTransmissionOK() As String
         Dim LabelNum As ETransLabel
         Select Case nCurrentDir
-            Case GTransmission.GDeclaration.ETransDir.ETDirReceive
+            Case GTransmission.GDeclaration.ETransDir.ETransDirReception
                 LabelNum = ETransLabel.ELReceiveOK
-            Case GTransmission.GDeclaration.ETransDir.ETDirSend
+            Case GTransmission.GDeclaration.ETransDir.ETransDirSend
                 LabelNum = ETransLabel.ELSendOK
             Case GTransmission.GDeclaration.ETransDir.ETDirValidate
                 LabelNum = ETransLabel.ELValidateOK
@@ -391,9 +391,9 @@ Friend Class GTransGlobal
     Private Function GetLabelMode() As String
         Dim LabelNum As ETransLabel
         Select Case nCurrentMode
-            Case GTransmission.GDeclaration.ETransMode.ETModeDisk
+            Case GTransmission.GDeclaration.ETransMode.ETransModeDisk
                 LabelNum = ETransLabel.ETLModeDisk
-            Case GTransmission.GDeclaration.ETransMode.ETModeNetworkModem
+            Case GTransmission.GDeclaration.ETransMode.ETransModeNetwork
                 LabelNum = ETransLabel.ETLModeNetworkModem
             Case GTransmission.GDeclaration.ETransMode.ETModeLocImport
                 LabelNum = ETransLabel.ETLModeLocal
@@ -430,7 +430,7 @@ Friend Class GTransGlobal
                    GetLabelStatus(bOK) & vbCrLf & _
                    GTransmissionGTGlobal_definst.GT.Error.message.Message, _
                    vbCritical + vbSystemModal, _
-                   GGPLApplication_definst.GetApplicationTitle(GPLApplication.ApplicationEnum.AppTransmission))
+                   GGPLApplication_definst.GetApplicationTitle(GPLApplication.ApplicationEnum.ETransmission))
         ElseIf Not GGlobal.bBatchMode Then
             GUI.GErrorMessage.Display(GTransmissionGTGlobal_definst.GT.Error, True, "")
         End If
@@ -472,7 +472,8 @@ Friend Class GTransGlobal
 
         ' The desk lookup runs only in batch mode with an empty list. ETSendNetwork models go to
         ' every configured desk, and the others go to the GD desks.
-        If Not bBatchMode Or CashDesks.Count > 0 Then
+        If CashDesks Is Nothing Then CashDesks = New GBasic.GCollectionString
+        If Not bBatchMode OrElse CashDesks.Count > 0 Then
             GoTo search_config
         End If
         If CurrentModel.Direction = GTransmission.GTransmissionModel.ETransmissionDirection.ETSendNetwork Then
@@ -660,7 +661,7 @@ next_cd:
                                                    ByVal bTestSeason As Boolean) As Boolean
         Dim Conf As New GTransmission.GTransmissionConfig
         Dim CDM As New GData.GCashDesk
-        If Not UI.CashDesk.FindMaster(CDM, GData.GDeclaration.ETransmissionDirection.ETTransToMaster) Then GoTo err_nomaster
+        If Not UI.CashDesk.FindMaster(CDM, GData.GDeclaration.ETransmissionDirection.ETDexport) Then GoTo err_nomaster
         If Not GTransmission.GTransmissionConfig.FindForDestination(UI.CashDesk, CDM, Conf) Then GoTo err_connecting
         Call DisplayInStatusBar(FindMsg(ETransLabel.ELstbSending) & "...")
         If Conf.Current = GTransmission.GDeclaration.ECurrentTransmission.CTModem Then
@@ -691,7 +692,7 @@ err_connecting:
         Dim Conf As New GTransmission.GTransmissionConfig
         ShowMouseCursorWait()
         Call DisplayInStatusBar(FindMsg(ETransLabel.ELstbReceiving) & "...")
-        If Not UI.CashDesk.FindMaster(CDM, GData.GDeclaration.ETransmissionDirection.ETTransFromMaster) Then GoTo Err
+        If Not UI.CashDesk.FindMaster(CDM, GData.GDeclaration.ETransmissionDirection.ETDPlanning) Then GoTo Err
         If Not GTransmission.GTransmissionConfig.FindForDestination(UI.CashDesk, CDM, Conf) Then GoTo Err
         If Conf.Current = GTransmission.GDeclaration.ECurrentTransmission.CTNone Then
             ' Message 22/41 is ELNotAvailableForMail: a master is configured, but it has no
@@ -721,7 +722,7 @@ Err:
 
         ' This only asks the master what is waiting. Unlike the receive path, it neither connects
         ' a modem nor tests the season.
-        If Not UI.CashDesk.FindMaster(CDM, GData.GDeclaration.ETransmissionDirection.ETTransFromMaster) Then GoTo Err
+        If Not UI.CashDesk.FindMaster(CDM, GData.GDeclaration.ETransmissionDirection.ETDPlanning) Then GoTo Err
         If Not GTransmission.GTransmissionConfig.FindForDestination(UI.CashDesk, CDM, Conf) Then GoTo Err
 
         If Conf.Current = GTransmission.GDeclaration.ECurrentTransmission.CTNone Then
@@ -757,7 +758,7 @@ Err:
         Dim Conf As New GTransmission.GTransmissionConfig
 
 
-        If Not UI.CashDesk.FindMaster(CDM, GData.GDeclaration.ETransmissionDirection.ETTransToMaster) Then GoTo Err
+        If Not UI.CashDesk.FindMaster(CDM, GData.GDeclaration.ETransmissionDirection.ETDexport) Then GoTo Err
         If Not GTransmission.GTransmissionConfig.FindForDestination(UI.CashDesk, CDM, Conf) Then GoTo Err
 
         Call ShowMouseCursorWait()
@@ -1071,11 +1072,11 @@ Err:
         ElseIf strfileName.IndexOf("-CashState-", StringComparison.OrdinalIgnoreCase) > 0 Then
             ReceiveAccountData(fullfilename, False)
 
-        ElseIf SetCurrentTransmission(strfileName, GTransmission.GDeclaration.ETransDir.ETDirReceive, GTransmission.GDeclaration.ETransMode.ETModeLocImport) Then
+        ElseIf SetCurrentTransmission(strfileName, GTransmission.GDeclaration.ETransDir.ETransDirReception, GTransmission.GDeclaration.ETransMode.ETModeLocImport) Then
             'Check Local Import Allowed
             If CurrentModel.Direction = GTransmission.GTransmissionModel.ETransmissionDirection.ETSendReceiveMaster Then
                 Dim CD As New GData.GCashDesk
-                If Not UI.CashDesk.FindMaster(CD, GData.GDeclaration.ETransmissionDirection.ETTransFromMaster) Then
+                If Not UI.CashDesk.FindMaster(CD, GData.GDeclaration.ETransmissionDirection.ETDPlanning) Then
                     Dim strMsg As String
                     strMsg = FindMsg(GTransGlobal.ETransLabel.ETLReceiving) & " <" & CurrentModel.Label & "> " & FindMsg(ETransLabel.EImpossibleOnThisCashDesk)
                     MsgBox(strMsg, MsgBoxStyle.Exclamation)

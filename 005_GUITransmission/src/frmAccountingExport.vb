@@ -32,17 +32,17 @@ Friend Class frmAccountingExport
         Text = MMessage.FindMessage(29, 0)
 		' Any other mode keeps only the base title.
 		Select Case transmissionMode
-			Case GTransmission.GDeclaration.ETransMode.EExportAccountingFromLastSend
+			Case GTransmission.GDeclaration.ETransMode.ETransModeDisk
 				Text = Text & " " & MMessage.FindMessage(29, 1)
-			Case GTransmission.GDeclaration.ETransMode.EExportAccountingFromLastEndOfParking
+			Case GTransmission.GDeclaration.ETransMode.ETransModeNetwork
 				Text = Text & " " & MMessage.FindMessage(29, 2)
 		End Select
-        CmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMSGGCloseButton)
-        CmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMSGGHelpButton)
-		cmdSend.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMSGGSendButton)
+        CmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDClose)
+        CmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDHelp)
+		cmdSend.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDSend)
 		FrameDate.Text = MMessage.FindMessage(29, ELabel.EAELFrameDate)
-        lblStartDate.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMSGGBegining)
-        lblEndDate.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMSGGEnd)
+        lblStartDate.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDStartDateLabel)
+        lblEndDate.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDEndDateLabel)
 		MDIMainWindow.MyStatusBar.State(1, "")
 	End Sub
 	

@@ -100,22 +100,22 @@ Friend Class frmConfig
             Dim myValueItem As C1.Win.C1TrueDBGrid.ValueItem
 
             myValueItem = New C1.Win.C1TrueDBGrid.ValueItem
-            myValueItem.Value = ECurrent.NICC
+            myValueItem.Value = GTransmission.GDeclaration.ECurrentTransmission.CTNone
             myValueItem.DisplayValue = MMessage.FindMessage(3, 0)
             .Values.Add(myValueItem)
 
             myValueItem = New C1.Win.C1TrueDBGrid.ValueItem
-            myValueItem.Value = ECurrent.ATA
+            myValueItem.Value = GTransmission.GDeclaration.ECurrentTransmission.ENetworkPath
             myValueItem.DisplayValue = MMessage.FindMessage(3, 1)
             .Values.Add(myValueItem)
 
             myValueItem = New C1.Win.C1TrueDBGrid.ValueItem
-            myValueItem.Value = ECurrent.Kiosk
+            myValueItem.Value = GTransmission.GDeclaration.ECurrentTransmission.CTModem
             myValueItem.DisplayValue = MMessage.FindMessage(3, 2)
             .Values.Add(myValueItem)
 
             myValueItem = New C1.Win.C1TrueDBGrid.ValueItem
-            myValueItem.Value = ECurrent.SAIL
+            myValueItem.Value = GTransmission.GDeclaration.ECurrentTransmission.EMessageExchange
             myValueItem.DisplayValue = MMessage.FindMessage(3, 3)
             .Values.Add(myValueItem)
 
@@ -483,10 +483,10 @@ Friend Class frmConfig
         Modify = False
 
         ' If no master is found, the code stays unset and no row is coloured for that direction.
-        Visible = UI.CashDesk.FindMaster(CashDesk, GData.GDeclaration.ETransmissionDirection.eUpload)
+        Visible = UI.CashDesk.FindMaster(CashDesk, GData.GDeclaration.ETransmissionDirection.ETDexport)
         If Visible Then CodeMasterCashDeskAD = CashDesk.Code.Value
 
-        Visible = UI.CashDesk.FindMaster(CashDesk, GData.GDeclaration.ETransmissionDirection.eDownload)
+        Visible = UI.CashDesk.FindMaster(CashDesk, GData.GDeclaration.ETransmissionDirection.ETDPlanning)
         If Visible Then CodeMasterCashDeskGD = CashDesk.Code.Value
 
     End Sub
@@ -544,7 +544,7 @@ Friend Class frmConfig
             If Modify And Cal Then
 
                 Dim TypeMessageBox As GUI.GDeclaration.ETypeMessageBox
-                TypeMessageBox = GUI.GDeclaration.ETypeMessageBox.ETMExit
+                TypeMessageBox = GUI.GDeclaration.ETypeMessageBox.EConfirmationUndoChange
                 If GUI.GMessageBox.Display(TypeMessageBox) = MsgBoxResult.No Then
                     e.Cancel = True
                     Cal = False

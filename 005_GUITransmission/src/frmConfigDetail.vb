@@ -43,8 +43,8 @@ Friend Class frmConfigDetail
         fraCurrent.Text = GGlobal.MMessage.FindMessage(5, 11)
         cmdTestFtp.Text = GGlobal.MMessage.FindMessage(5, 15)
         fraLogin.Text = GGlobal.MMessage.FindMessage(5, 17)
-        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMsgOk)
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMsgCancel)
+        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMOK)
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GCancel)
     End Sub
 
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, _
@@ -70,7 +70,7 @@ Friend Class frmConfigDetail
             .NetworkPath.Value = txtNetworkPath.Text.Trim.TrimEnd("\"c)
             ' An empty path gives EUnknown whichever option is selected.
             If Trim(txtNetworkPath.Text) = "" Then
-                .Current = GTransmission.GDeclaration.ECurrentTransmission.EUnknown
+                .Current = GTransmission.GDeclaration.ECurrentTransmission.CTNone
             Else
                 If optMail.Checked Then
                     .Current = GTransmission.GDeclaration.ECurrentTransmission.EMessageExchange

@@ -81,8 +81,8 @@ Friend Class frmConnect
         MyForm.CenterScreen()
         mContinue = False
 
-        Me.Text = GGPLApplication_definst.GetApplicationTitle(ApplicationEnum.STransmission)
-        Me.Icon = GGPLApplication_definst.GetApplicationIcon(ApplicationEnum.STransmission)
+        Me.Text = GGPLApplication_definst.GetApplicationTitle(ApplicationEnum.ETransmission)
+        Me.Icon = GGPLApplication_definst.GetApplicationIcon(ApplicationEnum.ETransmission)
 
         Call LoadMessage()
         Call LoadCombo()

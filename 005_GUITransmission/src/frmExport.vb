@@ -47,7 +47,7 @@ Friend Class frmExport
     ''' </summary>
     Public TransmisionType As GDeclaration.ETypeWindow
 
-    Private ConfigExp As New GConfig
+    Private ConfigExp As New GBasic.GConfig
     Private Nbr As Short
     Private tableft() As String
     Private tabright() As String

@@ -28,22 +28,22 @@ Friend Class frmInvoicingExport
         Text = GGlobal.MMessage.FindMessage(31, ELabel.EIELblTitle)
         ' Any other mode keeps only the base title.
         Select Case transmissionMode
-            Case ETransMode.SEND
+            Case ETransMode.ETransModeDisk
                 Text = Text & " " & GGlobal.MMessage.FindMessage(29, 1)
-            Case ETransMode.RECEIVE
+            Case ETransMode.ETransModeNetwork
                 Text = Text & " " & GGlobal.MMessage.FindMessage(29, 2)
         End Select
 
-        CmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDCloseCommand)
-        CmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDHelpCommand)
-        CmdSend.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDSendCommand)
+        CmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDClose)
+        CmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDHelp)
+        CmdSend.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDSend)
 
         FrameDate.Text = GGlobal.MMessage.FindMessage(31, ELabel.EIELFrameDate)
 
         LblStartDate.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDStartDateLabel)
         LblEndDate.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDEndDateLabel)
 
-        GGlobal.MDIMainWindow.MyStatusBar.State(GStateBar.EState.EIReady, "") 'STA_READY
+        GGlobal.MDIMainWindow.MyStatusBar.State(GUI.GStatusBar.EState.EIReady, "") 'STA_READY
     End Sub
     Private Sub cmdClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdClose.Click
         Me.Close()
@@ -66,7 +66,7 @@ Friend Class frmInvoicingExport
         l_bSuccess = True
 
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-        GGlobal.MDIMainWindow.MyStatusBar.State(GStateBar.EState.EIReady, "") 'STA_READY
+        GGlobal.MDIMainWindow.MyStatusBar.State(GUI.GStatusBar.EState.EIReady, "") 'STA_READY
 
         ' CDate throws on text it cannot parse. This relies on CmdSend being enabled only after
         ' IsPeriodFieldValid accepts both fields.
@@ -96,7 +96,7 @@ Friend Class frmInvoicingExport
         Return
 
 ERROR_TRT:
-        GGlobal.MDIMainWindow.MyStatusBar.State(GStateBar.EState.EIReady, "") 'STA_READY
+        GGlobal.MDIMainWindow.MyStatusBar.State(GUI.GStatusBar.EState.EIReady, "") 'STA_READY
         If l_strExtractFileName <> "" Then
             On Error Resume Next
             Kill(l_strExtractFileName)
@@ -123,7 +123,7 @@ ERROR_TRT:
         UpdateContext()
     End Sub
     Private Sub frmInvoicingExport_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Closed
-        GGlobal.MDIMainWindow.MyStatusBar.State(GStateBar.EState.EIReady, "")
+        GGlobal.MDIMainWindow.MyStatusBar.State(GUI.GStatusBar.EState.EIReady, "")
     End Sub
     Private Sub UpdateContext()
         CmdSend.Enabled = GUIGUIGlobal_definst.GU.IsPeriodFieldValid(GMskStartDate.Text, GMskEndDate.Text, LblStartDate, LblEndDate)

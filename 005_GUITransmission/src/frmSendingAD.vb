@@ -88,16 +88,16 @@ Friend Class frmSendingAD
 
 
             'Recherche de la caisse maître
-            If GGlobal.UI.CashDesk.FindMaster(MasterCashDesk, GData.GDeclaration.ETransmissionDirection.DIRModem) Then
+            If GGlobal.UI.CashDesk.FindMaster(MasterCashDesk, GData.GDeclaration.ETransmissionDirection.ETDexport) Then
 
                 'Recherche de la config pour la caisse maître 
                 If GTransmissionConfig.FindForDestination(GGlobal.UI.CashDesk, MasterCashDesk, TC) Then
 
                     ' Other transmission modes leave the title unchanged.
                     Select Case TC.Current
-                        Case GTransmission.GDeclaration.ECurrentTransmission.CURTModemMaster, GTransmission.GDeclaration.ECurrentTransmission.CURCTransAndClearMaster
+                        Case GTransmission.GDeclaration.ECurrentTransmission.ENetworkPath, GTransmission.GDeclaration.ECurrentTransmission.EMessageExchange
                             Me.Text = Me.Text & " " & MasterCashDesk.Label.Value 
-                        Case GTransmission.GDeclaration.ECurrentTransmission.CURTransAndClearToMaster
+                        Case GTransmission.GDeclaration.ECurrentTransmission.CTModem
                             Me.Text = Me.Text & " " & GGlobal.MMessage.FindMessage(CType(CType(GUI.GDeclaration.ETYpeMessage.EMEmission, Integer), GUI.GDeclaration.ETYpeMessage), CType(CType(frmSendingAD.ELabel.ETitleModem, Integer), GUI.GDeclaration.EMEmission)) 
                     End Select
 
@@ -120,8 +120,8 @@ Friend Class frmSendingAD
         GGlobal.MSendAD.LoadCashState()
 
         'Chargement du calendrier
-        fpCalendar1.DateMax = GDataGDGlobal_definst.GD.GDConfig.EndDate.DateFormatStringRevDB()
-        fpCalendar1.DateMin = GDataGDGlobal_definst.GD.GDConfig.StartDate.DateFormatStringRevDB()
+        fpCalendar1.DateMax = GDataGDGlobal_definst.GD.GDConfig.EndDate.DateFormatStringDB()
+        fpCalendar1.DateMin = GDataGDGlobal_definst.GD.GDConfig.StartDate.DateFormatStringDB()
         fpCalendar1.DisplayFormat = FormatConstants.ShowDateFormat
         ' Element chooses which part of the calendar the following colour properties apply to, so
         ' each Element line must come before its colours.
@@ -245,7 +245,7 @@ Friend Class frmSendingAD
         Dim bAllowSendAgain As Boolean
 
         'Recherche si transmission sur disque ou si on accepte de retransmettre via le modem
-        bAllowSendAgain = bSendDisk OrElse (Not TC Is Nothing AndAlso TC.Current = GTransmission.GDeclaration.ECurrentTransmission.CURCTransAndClearMaster)
+        bAllowSendAgain = bSendDisk OrElse (Not TC Is Nothing AndAlso TC.Current = GTransmission.GDeclaration.ECurrentTransmission.EMessageExchange)
 
         ' ElementText here reads the cell area, which the Change and Load handlers fill with a
         ' copy of the selected day's text. A day shown as fully sent therefore opens no dialog,
@@ -477,12 +477,12 @@ ExitFailure:
         If Me.bSendDisk Then
             ' If no removable disk is chosen nothing is saved, but the form still closes.
             If GGlobal.GTrans.ShowAndSaveRemovableDiskDrive() Then
-                GGlobal.MSendAD.SendAD(GTransmission.GDeclaration.ETransMode.MODDisk)
+                GGlobal.MSendAD.SendAD(GTransmission.GDeclaration.ETransMode.ETransModeDisk)
             End If
         Else
             'si on transmet par modem
             'WS_CU067.15b transmission forcée par utilisateur
-            GGlobal.MSendAD.SendAD(GTransmission.GDeclaration.ETransMode.MODForce)
+            GGlobal.MSendAD.SendAD(GTransmission.GDeclaration.ETransMode.ETransModeNetwork)
 
         End If
         Me.Cursor = System.Windows.Forms.Cursors.Default

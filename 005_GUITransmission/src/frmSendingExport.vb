@@ -78,13 +78,13 @@ Friend Class frmSendingExport
         End If
 
         With FileExport
-            .RemotePathType = GTransmission.GDeclaration.EPathType.PTTWorkTrans
+            .RemotePathType = GTransmission.GDeclaration.EPathType.EPTWorkTrans
             .Filename = DestFile
             .LocalDir = DestDir
             .RemoteRelDir = "WorkTrans"
         End With
         FileList.Add(FileExport, Nothing, Nothing, Nothing)
-        GTrans.SendFilesToMultipleCD(GDeclaration.EModule.EMExport, oCashDesks, FileList, False)
+        GTrans.SendFilesToMultipleCD(GDeclaration.ELabelModel.ELModelPartGD, oCashDesks, FileList, False)
 
         ' A failure to delete the temporary archive is ignored so the list still refreshes.
         On Error Resume Next

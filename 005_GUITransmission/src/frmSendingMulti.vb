@@ -103,7 +103,7 @@ Friend Class frmSendingMulti
             Next i
         End If
 
-        frmPlanning.Init(TransmissionModel.Code, GTransmission.GDeclaration.ETransDir.ERECEIVE, ACashDesks)
+        frmPlanning.Init(TransmissionModel.Code, GTransmission.GDeclaration.ETransDir.ETransDirSend, ACashDesks)
 
 		
 	End Sub
@@ -127,7 +127,7 @@ Friend Class frmSendingMulti
             End If
         Next i
         ' The mode is always ETR_NETMODEM, whatever link-type filters are checked.
-        GGlobal.GTrans.DoTransmission(TransmissionModel.Code, GTransmission.GDeclaration.ETransDir.ETRANSMIT, GTransmission.GDeclaration.ETransMode.ETR_NETMODEM, UGroupOfCashDesk, Nothing)
+        GGlobal.GTrans.DoTransmission(TransmissionModel.Code, GTransmission.GDeclaration.ETransDir.ETransDirSend, GTransmission.GDeclaration.ETransMode.ETransModeNetwork, UGroupOfCashDesk, Nothing)
         ' Rebuilding the list drops the user's selection and selects only the first desk again.
         RefreshList()
         Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -145,7 +145,7 @@ Friend Class frmSendingMulti
 
         LoadMessage()
 
-        If TransmissionModel.Direction = GTransmission.GTransmissionModel.ETransmissionDirection.GetFromCashDesk Then
+        If TransmissionModel.Direction = GTransmission.GTransmissionModel.ETransmissionDirection.ETSendNetwork Then
             'Lecture de tous les codes caisses déclarés dans la table
             isOK = UpgradeSupport.GTransmissionGTGlobal_definst.GT.GetAllConfiguredCashDesks(GGlobal.UI.Company.Code, GGlobal.UI.CashDesk.Code, AllCashDesks)
         Else
@@ -194,7 +194,7 @@ Friend Class frmSendingMulti
             CashDesk = AllCashDesks.Item(i)
             ' Only desks whose method is modem, network or mail can appear. Any other method is
             ' never listed, and unchecking all three boxes empties the list.
-            If (CashDesk.TMethod = GTransmission.GDeclaration.ECurrentTransmission.ECT_MODEM And bShowModem) Or (CashDesk.TMethod = GTransmission.GDeclaration.ECurrentTransmission.ECT_NETWORK And bShowNetwork) Or (CashDesk.TMethod = GTransmission.GDeclaration.ECurrentTransmission.ECT_MAIL And bShowMail) Then
+            If (CashDesk.TMethod = GTransmission.GDeclaration.ECurrentTransmission.CTModem And bShowModem) Or (CashDesk.TMethod = GTransmission.GDeclaration.ECurrentTransmission.ENetworkPath And bShowNetwork) Or (CashDesk.TMethod = GTransmission.GDeclaration.ECurrentTransmission.EMessageExchange And bShowMail) Then
                 lstCashDesk.Items.Add(New VB6.ListBoxItem(CashDesk.CashDeskLabel.Value & "(" & CashDesk.CashDeskCode.Value & ")", i))
             End If
         Next i

@@ -227,15 +227,15 @@ Friend Class frmSendingSC
 	End Sub
 
     Private Sub LoadCashDesk()
-        Dim cashDesk As GCashDeskList
+        Dim cashDesk As GTransmission.GCashDeskList
         Dim Caisse As GBasic.GBString
-        Dim trc As New GTransmissionConfig
+        Dim trc As New GTransmission.GTransmissionConfig
         Dim s As String
         Dim i As Short
         Dim Exists As Boolean
         For i = 1 To CDLists.Count
             cashDesk = CDLists.Item(i)
-            Exists = GTransmissionConfig.FindByCashDeskCode(UI.Company.Code, CDLists.Item(i).CashDeskCode, trc)
+            Exists = GTransmission.GTransmissionConfig.FindByCashDeskCode(UI.Company.Code, CDLists.Item(i).CashDeskCode, trc)
             ' Only cash desks whose current transmission mode equals this window's type (network
             ' or modem) are listed. The others are skipped.
             If Exists And trc.Current = TWType Then

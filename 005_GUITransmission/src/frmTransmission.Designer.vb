@@ -96,7 +96,12 @@ Partial Class frmTransmission
         'mnuTransmission
         '
         Me.mnuTransmission.Index = 0
-        Me.mnuTransmission.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuTransmissionConfig, Me.mnuScrubCashDesk, Me.mnuSepartor1, Me.mnuTransmissionExit})
+        Me.mnuTransmission.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuTransmissionConfig, Me.mnuScrubCashDesk, _
+            New System.Windows.Forms.MenuItem("Export partiel données générales", New System.Windows.Forms.MenuItem() {New System.Windows.Forms.MenuItem("Disquette", AddressOf mnuSndPartGDDK_Click), New System.Windows.Forms.MenuItem("Réseau", AddressOf mnuSndPartGDNet_Click), New System.Windows.Forms.MenuItem("Modem", AddressOf mnuSndPartGDMod_Click)}), _
+            New System.Windows.Forms.MenuItem("Import partiel données générales", New System.Windows.Forms.MenuItem() {New System.Windows.Forms.MenuItem("Disquette", AddressOf mnuRcvPartGDDK_Click), New System.Windows.Forms.MenuItem("Local", AddressOf mnuRcvPartGDLoc_Click)}), _
+            New System.Windows.Forms.MenuItem("Export partiel clients", New System.Windows.Forms.MenuItem() {New System.Windows.Forms.MenuItem("Disquette", AddressOf mnuSndPartCustDK_Click), New System.Windows.Forms.MenuItem("Réseau", AddressOf mnuSndPartCustNet_Click), New System.Windows.Forms.MenuItem("Modem", AddressOf mnuSndPartCustMod_Click)}), _
+            New System.Windows.Forms.MenuItem("Import partiel clients", New System.Windows.Forms.MenuItem() {New System.Windows.Forms.MenuItem("Disquette", AddressOf mnuRcvPartCustDK_Click), New System.Windows.Forms.MenuItem("Local", AddressOf mnuRcvPartCustLoc_Click)}), _
+            Me.mnuSepartor1, Me.mnuTransmissionExit})
         Me.mnuTransmission.MergeType = System.Windows.Forms.MenuMerge.Remove
         Me.mnuTransmission.Text = "Transmission"
         '

@@ -109,30 +109,30 @@ Friend Class frmTransmission
         mnuSCToModem.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EModem)
         mnuDCToModem.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EModem)
 
-        mnuhelp.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuHelpSummary))
-        mnuLog.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuLog))
-        mnuTransmission.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuTransmission))
-        mnuTransmissionConfig.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuTransmissionConfig))
-        mnuScrubCashDesk.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuScrubCashDesk))
-        mnuTransmissionExit.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EWindowClose)
-        mnuSending.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuSending))
-        mnuSendingGeneralData.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuSendingGeneralData))
-        mnuSendingAccountData.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuSendingAccountData))
-        mnuSendingSaleConfig.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuSendingSaleConfig))
-        mnuSendingDeviceConfig.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuSendingDeviceConfig))
-        mnuReception.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuReception))
-        mnuReceptionGeneralData.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuReceptionGeneralData))
-        mnuReceptionAccountData.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuReceptionAccountData))
-        mnuReceptionSaleConfig.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuReceptionSaleConfig))
-        mnuReceptionDeviceConfig.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuReceptionDeviceConfig))
-        mnuAbout.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuAbout))
+        mnuhelp.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuHelpSummary))
+        mnuLog.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuLog))
+        mnuTransmission.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuTransmission))
+        mnuTransmissionConfig.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuTransmissionConfig))
+        mnuScrubCashDesk.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuScrubCashDesk))
+        mnuTransmissionExit.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDClose)
+        mnuSending.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuSending))
+        mnuSendingGeneralData.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuSendingGeneralData))
+        mnuSendingAccountData.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuSendingAccountData))
+        mnuSendingSaleConfig.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuSendingSaleConfig))
+        mnuSendingDeviceConfig.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuSendingDeviceConfig))
+        mnuReception.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuReception))
+        mnuReceptionGeneralData.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuReceptionGeneralData))
+        mnuReceptionAccountData.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuReceptionAccountData))
+        mnuReceptionSaleConfig.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuReceptionSaleConfig))
+        mnuReceptionDeviceConfig.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuReceptionDeviceConfig))
+        mnuAbout.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuAbout))
 
         mnuReceptionAccountDataDisk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ESeferentielDisk)
         mnuReceptionAccountDataLocal.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ESeferentielLocal)
         mnuGDToNetwork.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EWindowNetwork)
         mnuADToNetwork.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EWindowNetwork)
         mnuNetworkToGD.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EWindowNetwork)
-        mnuGDValidate.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuValidate))
+        mnuGDValidate.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuValidate))
         mnuSCToNetwork.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EWindowsDirectory)
         mnuDCToNetwork.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EWindowsDirectory)
 
@@ -142,34 +142,34 @@ Friend Class frmTransmission
         mnuDCToDisk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ESeferentielDisk)
         mnuDiskToGD.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ESeferentielDisk)
 
-        mnuRecvGDPln.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuPlanning))
-        mnuADPlanning.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuPlanning))
+        mnuRecvGDPln.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuPlanning))
+        mnuADPlanning.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuPlanning))
 
-        mnuPartialExport.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuExport))
-        mnuSendPartialAccount.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ESendPartialAccount))
-        mnuSendPartialInvoice.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ESendPartialInvoice))
+        mnuPartialExport.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuExport))
+        mnuSendPartialAccount.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESendPartialAccount))
+        mnuSendPartialInvoice.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESendPartialInvoice))
         mnuSndPartAccDK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ESeferentielDisk)
         mnuSndPartAccNet.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EWindowNetwork)
         mnuSndPartInvDK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ESeferentielDisk)
         mnuSndPartInvNet.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EWindowNetwork)
 
-        mnuPartialImport.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuImport))
+        mnuPartialImport.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuImport))
         ' The reception partial menus reuse the send labels ESendPartialAccount and
         ' ESendPartialInvoice.
-        mnuReceivePartialAccount.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ESendPartialAccount))
-        mnuReceivePartialInvoice.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ESendPartialInvoice))
+        mnuReceivePartialAccount.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESendPartialAccount))
+        mnuReceivePartialInvoice.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESendPartialInvoice))
 
         mnuRcvPartAccDK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ESeferentielDisk)
         mnuRcvPartAccLoc.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ESeferentielLocal)
         mnuRcvPartInvDK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ESeferentielDisk)
         mnuRcvPartInvLoc.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ESeferentielLocal)
 
-        mnuSndPartInvPlanning.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuPlanning))
-        mnuSndPartAccPlanning.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuPlanning))
-        mnuRcvPartAccPlanning.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuPlanning))
-        mnuRcvPartInvPlanning.Text = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuPlanning))
+        mnuSndPartInvPlanning.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuPlanning))
+        mnuSndPartAccPlanning.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuPlanning))
+        mnuRcvPartAccPlanning.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuPlanning))
+        mnuRcvPartInvPlanning.Text = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuPlanning))
 
-        ToolStripButtonConfig.ToolTipText = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ETTConfig))
+        ToolStripButtonConfig.ToolTipText = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ETTConfig))
     End Sub
 
     Public Sub mnuAbout_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuAbout.Click
@@ -275,7 +275,7 @@ Friend Class frmTransmission
 
             'decompress file
 
-            MyStatusBar.State(1, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EstbReceiving)) & "...")
+            MyStatusBar.State(1, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EstbReceiving)) & "...")
             ' Extracts into the folder where Impcli2 looks for cli.mdb. The unzip result is not
             ' checked, because Impcli2 tests for the file itself.
             b = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.Drive + "client.zip", GBasicGBGlobal_definst.GB.Temp + "\geski7\expcli", "*.*", True, szTemp, False)
@@ -283,12 +283,12 @@ Friend Class frmTransmission
 
             b = Impcli2()
             If b Then
-                MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EReceptionPartCustDK)), MsgBoxStyle.OkOnly, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ESCToDiskTitlePC)) & "...")
+                MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EReceptionPartCustDK)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESCToDiskTitlePC)) & "...")
             Else
                 Call GUI.GErrorMessage.Display(GTransmissionGTGlobal_definst.GT.Error, True, "")
             End If
         Else
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ECancel)), MsgBoxStyle.OkOnly, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ECancelTitle)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ECancel)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ECancelTitle)) & "...")
 
         End If
 
@@ -304,13 +304,13 @@ Friend Class frmTransmission
         ' Receive a part of customer from G7 folder to customer server
         '***************************************************************
 
-        MyStatusBar.State(1, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EstbReceiving)) & "...")
+        MyStatusBar.State(1, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EstbReceiving)) & "...")
         b = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.G7Path + "\worktrans\client.zip", GBasicGBGlobal_definst.GB.Temp, "*.*", True, szTemp, False)
         MyStatusBar.State(1, "")
 
         b = Impcli2()
         If b Then
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EReceptionPartCustDK)), MsgBoxStyle.OkOnly, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ESCToDiskTitlePC)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EReceptionPartCustDK)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESCToDiskTitlePC)) & "...")
         Else
             Call GUI.GErrorMessage.Display(GTransmissionGTGlobal_definst.GT.Error, True, "")
         End If
@@ -354,7 +354,7 @@ Friend Class frmTransmission
 
     Public Sub mnuGDValidate_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuGDValidate.Click
         ' The validate direction and the validate mode are always passed together.
-        GTrans.DoTransmission("#GD", GTransmission.GDeclaration.ETransDir.ETransDirValidate, GTransmission.GDeclaration.ETransMode.EtransModeValidate, Nothing, Nothing)
+        GTrans.DoTransmission("#GD", GTransmission.GDeclaration.ETransDir.ETDirValidate, GTransmission.GDeclaration.ETransMode.EtransModeValidate, Nothing, Nothing)
 
 
     End Sub
@@ -376,7 +376,7 @@ Friend Class frmTransmission
 
     Public Sub mnuLocalToGD_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuLocalToGD.Click
 
-        Call GTrans.DoTransmission("#GD", GTransmission.GDeclaration.ETransDir.ETransDirReception, GTransmission.GDeclaration.ETransMode.ETransModeGWLocalDir, Nothing, Nothing)
+        Call GTrans.DoTransmission("#GD", GTransmission.GDeclaration.ETransDir.ETransDirReception, GTransmission.GDeclaration.ETransMode.ETModeLocImport, Nothing, Nothing)
 
     End Sub
 
@@ -435,7 +435,7 @@ Friend Class frmTransmission
         bRet = GBasicGBGlobal_definst.GB.ZIPFiles(GBasicGBGlobal_definst.GB.GLocalPath, Collect, GBasicGBGlobal_definst.GB.Drive + "Device.zip", True, True, False, "", "", GBasic.GDeclaration.EZipFactor.EZFStore, False)
 
         If bRet Then
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EDCToDiskOk)), MsgBoxStyle.OkOnly, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ESendingDCToDiskTitle)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EDCToDiskOk)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESendingDCToDiskTitle)) & "...")
         End If
         Me.Cursor = Cursors.Default
 
@@ -461,7 +461,7 @@ Friend Class frmTransmission
             End With
             Me.Cursor = Cursors.Default
         Else
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EGDNoConfig)), MsgBoxStyle.Exclamation, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EGDTitleConfig)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EGDNoConfig)), MsgBoxStyle.Exclamation, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EGDTitleConfig)) & "...")
         End If
 
 
@@ -484,7 +484,7 @@ Friend Class frmTransmission
             End With
             Me.Cursor = Cursors.Default
         Else
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EGDNoConfig)), MsgBoxStyle.Exclamation, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EGDTitleConfig)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EGDNoConfig)), MsgBoxStyle.Exclamation, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EGDTitleConfig)) & "...")
         End If
 
 
@@ -587,7 +587,7 @@ Friend Class frmTransmission
         FSDrive.Value = GBasicGBGlobal_definst.GB.Drive
 
         If Not FSDrive.IsAccessible() Then
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ECancel)), MsgBoxStyle.OkOnly, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ECancelTitle)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ECancel)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ECancelTitle)) & "...")
             Exit Sub
         End If
 
@@ -597,7 +597,7 @@ Friend Class frmTransmission
         ' Nothing and an empty array both mean no cash state was found on the disk. The message
         ' names the current company, and nothing is received or deleted.
         If cashStateCodes Is Nothing OrElse cashStateCodes.Length = 0 Then
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ECSNotFound)) & " " & UI.Company.Code.Value, MsgBoxStyle.Exclamation, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ECancelTitle)))
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ECSNotFound)) & " " & UI.Company.Code.Value, MsgBoxStyle.Exclamation, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ECancelTitle)))
             Exit Sub
         End If
 
@@ -620,7 +620,7 @@ Friend Class frmTransmission
             ch = Dir()
         Loop
 
-        answer = CShort(MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EDiskEmpty)) & vbCrLf & szDirectory, MsgBoxStyle.YesNo, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EDiskEmptyTitle))))
+        answer = CShort(MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EDiskEmpty)) & vbCrLf & szDirectory, MsgBoxStyle.YesNo, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EDiskEmptyTitle))))
 
         ' On Yes, every listed file on the drive root is deleted, not only the files just
         ' received.
@@ -632,7 +632,7 @@ Friend Class frmTransmission
                 Kill(FSDrive.Value + ch)
                 ch = Dir()
             Loop
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EEndCleaning)), MsgBoxStyle.OkOnly, (MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EDiskEmptyTitle))))
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EEndCleaning)), MsgBoxStyle.OkOnly, (MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EDiskEmptyTitle))))
         End If
 
     End Sub
@@ -652,18 +652,18 @@ Friend Class frmTransmission
 
             'decompress file
 
-            MyStatusBar.State(1, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EstbReceiving)) & "...")
+            MyStatusBar.State(1, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EstbReceiving)) & "...")
             ' Extracts Device.zip from the drive root into GLocalPath.
             b = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.Drive + "Device.zip", GBasicGBGlobal_definst.GB.GLocalPath, "*.*", True, szTemp, False)
             MyStatusBar.State(1, "")
 
             If b Then
-                MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EReceptionToDCOk)), MsgBoxStyle.OkOnly, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EDCToDiskTitleDC)) & "...")
+                MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EReceptionToDCOk)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EDCToDiskTitleDC)) & "...")
             Else
                 Call GUI.GErrorMessage.Display(GTransmissionGTGlobal_definst.GT.Error, True, "")
             End If
         Else
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ECancel)), MsgBoxStyle.OkOnly, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ECancelTitle)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ECancel)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ECancelTitle)) & "...")
         End If
 
         Me.Cursor = Cursors.Default
@@ -685,19 +685,19 @@ Friend Class frmTransmission
 
             'decompress file
 
-            MyStatusBar.State(1, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EstbReceiving)) & "...")
+            MyStatusBar.State(1, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EstbReceiving)) & "...")
             ' Extracts Sale.zip from the drive root into GLocalPath.
             b = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.Drive + "Sale.zip", GBasicGBGlobal_definst.GB.GLocalPath, "*.*", True, szTemp, False)
             MyStatusBar.State(1, "")
 
             If b Then
-                MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EReceptionToSCOk)), MsgBoxStyle.OkOnly, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ESCToDiskTitleSC)) & "...")
+                MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EReceptionToSCOk)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESCToDiskTitleSC)) & "...")
             Else
                 Call GUI.GErrorMessage.Display(GTransmissionGTGlobal_definst.GT.Error, True, "")
             End If
 
         Else
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ECancel)), MsgBoxStyle.OkOnly, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ECancelTitle)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ECancel)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ECancelTitle)) & "...")
 
         End If
 
@@ -710,14 +710,14 @@ Friend Class frmTransmission
         Dim answer As MsgBoxResult
 
         ' Nothing is purged unless the user picks OK.
-        answer = MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ELConfirmScrubingCashDesk)), _
+        answer = MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ELConfirmScrubingCashDesk)), _
         MsgBoxStyle.Question Or MsgBoxStyle.OkCancel, _
         GGPLApplication_definst.GetApplicationTitle(GPLApplication.ApplicationEnum.ETransmission))
 
         If answer = MsgBoxResult.Ok Then
 
             Me.Cursor = Cursors.WaitCursor
-            MyStatusBar.State(1, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ELScrubingCashDesk)))
+            MyStatusBar.State(1, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ELScrubingCashDesk)))
 
             ' The cursor and status bar are restored before the result is shown, so an error box
             ' never appears under a wait cursor.
@@ -728,7 +728,7 @@ Friend Class frmTransmission
             If bRet = False Then
                 Call GUI.GErrorMessage.Display(GTransmissionGTGlobal_definst.GT.Error, True, "")
             Else
-                MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EScrubCashDeskOk)), MsgBoxStyle.OkCancel, GGPLApplication_definst.GetApplicationTitle(GPLApplication.ApplicationEnum.ETransmission))
+                MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EScrubCashDeskOk)), MsgBoxStyle.OkCancel, GGPLApplication_definst.GetApplicationTitle(GPLApplication.ApplicationEnum.ETransmission))
             End If
         End If
     End Sub
@@ -766,7 +766,7 @@ Friend Class frmTransmission
                 Call .ShowDialog()
             End With
         Else
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EGDNoConfig)), MsgBoxStyle.Exclamation, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EGDTitleConfig)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EGDNoConfig)), MsgBoxStyle.Exclamation, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EGDTitleConfig)) & "...")
         End If
         Me.Cursor = Cursors.Default
 
@@ -788,7 +788,7 @@ Friend Class frmTransmission
                 Call .ShowDialog()
             End With
         Else
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EGDNoConfig)), MsgBoxStyle.Exclamation, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EGDTitleConfig)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EGDNoConfig)), MsgBoxStyle.Exclamation, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EGDTitleConfig)) & "...")
         End If
         Me.Cursor = Cursors.Default
 
@@ -979,8 +979,8 @@ Friend Class frmTransmission
 
         ' Each flag is true when FindMaster succeeds for that direction, export for AllowMC and
         ' import for AllowCG.
-        AllowMC = UI.CashDesk.FindMaster(Cash, GData.GDeclaration.ETransmissionDirection.ETrDExport)
-        AllowCG = UI.CashDesk.FindMaster(Cash, GData.GDeclaration.ETransmissionDirection.ETrDImport)
+        AllowMC = UI.CashDesk.FindMaster(Cash, GData.GDeclaration.ETransmissionDirection.ETDexport)
+        AllowCG = UI.CashDesk.FindMaster(Cash, GData.GDeclaration.ETransmissionDirection.ETDPlanning)
 
         ' Emission des données Comptables    Si CDM et Si ST
         mnuSendingAccountData.Enabled = AllowMC And UI.Cashier.Allow("STSendAD")
@@ -1125,7 +1125,7 @@ Friend Class frmTransmission
 
         ' Reception depuis le Modele en Local
 
-        GTrans.DoTransmission(GetModelRecv(eventSender), GTransmission.GDeclaration.ETransDir.ETransDirReception, GTransmission.GDeclaration.ETransMode.ETransModeGWLocalDir, Nothing, Nothing)
+        GTrans.DoTransmission(GetModelRecv(eventSender), GTransmission.GDeclaration.ETransDir.ETransDirReception, GTransmission.GDeclaration.ETransMode.ETModeLocImport, Nothing, Nothing)
 
     End Sub
 
@@ -1168,7 +1168,7 @@ Friend Class frmTransmission
     Public Sub mnuSendVal_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 
 
-        GTrans.DoTransmission(GetModelSend(eventSender), GTransmission.GDeclaration.ETransDir.ETransDirValidate, GTransmission.GDeclaration.ETransMode.EtransModeValidate, Nothing, Nothing)
+        GTrans.DoTransmission(GetModelSend(eventSender), GTransmission.GDeclaration.ETransDir.ETDirValidate, GTransmission.GDeclaration.ETransMode.EtransModeValidate, Nothing, Nothing)
 
     End Sub
 
@@ -1230,8 +1230,8 @@ Friend Class frmTransmission
         LDSK = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ESeferentielDisk)
         LNET = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EWindowNetwork)
         LLOC = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ESeferentielLocal)
-        LPLN = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuPlanning))
-        LVAL = MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.EmnuValidate))
+        LPLN = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuPlanning))
+        LVAL = MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EmnuValidate))
 
         ' Créer les menus pour chaque modele
         For Each Model In GTrans.TransmissionModels
@@ -1268,19 +1268,19 @@ Friend Class frmTransmission
                 ' Calcul des autorisations d'utilisation du modele
                 Select Case Model.Direction
 
-                    Case GTransmission.GTransmissionModel.ETransmissionDirection.ETransDirReception
+                    Case GTransmission.GTransmissionModel.ETransmissionDirection.ETSendReceiveMaster
                         bRecv = bRecvGD
                         bSend = bSendGD
                         bRcvPln = Model.EnablePlanning
                         bSendPln = False
 
-                    Case GTransmission.GTransmissionModel.ETransmissionDirection.ETransDirSend
+                    Case GTransmission.GTransmissionModel.ETransmissionDirection.ETSendReceiveAD
                         bRecv = bRecvAD
                         bSend = bSendAD
                         bRcvPln = False
                         bSendPln = Model.EnablePlanning
 
-                    Case GTransmission.GTransmissionModel.ETransmissionDirection.ETransDirForPos
+                    Case GTransmission.GTransmissionModel.ETransmissionDirection.ETSendNetwork
                         bRecv = True
                         bSend = True
                         bRcvPln = False
@@ -1383,7 +1383,7 @@ Friend Class frmTransmission
         ' Controle de l'existance
 
         If Dir(Path, FileAttribute.Normal) = "" Then
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ERNoFile)), MsgBoxStyle.OkOnly, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ESCToDiskTitlePC)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ERNoFile)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESCToDiskTitlePC)) & "...")
             Exit Function
         End If
 
@@ -1396,7 +1396,7 @@ Friend Class frmTransmission
 
         If Not Ac Then
 
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ERInitBDD)), MsgBoxStyle.OkOnly, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ESCToDiskTitlePC)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ERInitBDD)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESCToDiskTitlePC)) & "...")
             Exit Function
 
         End If
@@ -1408,10 +1408,10 @@ Friend Class frmTransmission
         Ac = Dsn.Find("dallabex", Driver)
         ' The target must be registered under the dallabex DSN with the DAO driver. Any other
         ' driver is reported as a database init error.
-        If Ac And (Driver = GBasic.GDeclaration.EDBDriverType.EDDAO) Then
+        If Ac And (Driver = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess) Then
             a = Dsn.AccessDBQ
         Else
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ERInitBDD)), MsgBoxStyle.OkOnly, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ESCToDiskTitlePC)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ERInitBDD)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESCToDiskTitlePC)) & "...")
             Exit Function
         End If
 
@@ -1419,7 +1419,7 @@ Friend Class frmTransmission
         Ac = mdao.Init(a)
 
         If Not Ac Then
-            MsgBox(MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ERInitBDD)), MsgBoxStyle.OkOnly, MMessage.FindMessage(GDatas.EGroup.EGlobal, CInt(ELabel.ESCToDiskTitlePC)) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ERInitBDD)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESCToDiskTitlePC)) & "...")
             Exit Function
         End If
 
