@@ -19,12 +19,13 @@ Imports Torvozo.Internationalization
 
 Module GGlobal
 
-    <DllImport("user32", _
-               CharSet:=CharSet.Ansi, _
-               EntryPoint:="ShowCursor", _
-               SetLastError:=True, _
-               ExactSpelling:=True)> _
+    Private _cursorCount As Integer
+
+    ''' <summary>user32's ShowCursor, mended here with Windows Forms' cursor: the display counter after the call.</summary>
     Private Function ShowCursor(ByVal bShow As Integer) As Integer
+        If bShow <> 0 Then Cursor.Show() Else Cursor.Hide()
+        _cursorCount += If(bShow <> 0, 1, -1)
+        Return _cursorCount
     End Function
 
     Public _frmShow As frmShow
@@ -145,7 +146,7 @@ Module GGlobal
     Public InitGDtaAnd370Ok As Boolean
     Public SkipGDta As Boolean
 
-    Private Config As GConfig
+    Private Config As GBasic.GConfig
     Private _splashShown As Boolean
 
     Public ReadOnly Property AllConnected() As Boolean
@@ -211,7 +212,7 @@ Module GGlobal
 
             _splashShown = True
 
-            Config = New GConfig(GB.GPath & "\Ini\GUIKDReader.ini", NormalTrace:=True)
+            Config = New GBasic.GConfig(GB.GPath & "\Ini\GUIKDReader.ini", NormalTrace:=True)
 
             ' Read right after the first config load so that later init errors honour it.
             Config.ReadBoolean("Param", "ShowErrors", True, _ShowErrors)
@@ -238,7 +239,7 @@ Module GGlobal
             End If
 
             CashDesk = GCashDesk.GetCurrentCashDesk
-            Config = New GConfig(GB.GPath & "\Ini\GUIKDReader.ini", NormalTrace:=True)
+            Config = New GBasic.GConfig(GB.GPath & "\Ini\GUIKDReader.ini", NormalTrace:=True)
 
             Config.ReadBoolean("Param", "FullScreen", True, _FullScreen)
 
@@ -548,8 +549,8 @@ ExitProg:
 
         'Setup does not start service before GBS has been run once.
         'So if GDTA DSN not found, skip GDta
-        If dsn Is Nothing OrElse dsn.Type <> GBasic.GDeclaration.EDBDriverType.EDBDriverTypeMSSQLServer Then
-            WriteTrace(GBasicCS.TraceLevel.NormalTrace, "Skip Internet Sales Database (GDTA) init (DSN not found or not SQL Server)")
+        If dsn Is Nothing OrElse dsn.Type <> GBasic.GDeclaration.EDBDriverType.EDBSQLServer Then
+            WriteTrace(GBasicCS.TraceLevel.Info, "Skip Internet Sales Database (GDTA) init (DSN not found or not SQL Server)")
             SkipGDta = True
             Return False
         End If
@@ -795,7 +796,7 @@ ExitProg:
     End Sub
 
     Public Function GetLocLabel(ByVal ticket As GData.GTicket) As String
-        Dim label As GLabelView = GTicket.FindBestLabel(ticket, GData.GDeclaration.EListLanguage.EFrenchLanguage)
+        Dim label As GLabelView = GTicket.FindBestLabel(ticket, GData.GDeclaration.EListLanguage.fr)
 
         ' Each "|" in the label becomes a space so the label prints on one line.
         Return label.Label.Replace("|", " ")

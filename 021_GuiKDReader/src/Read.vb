@@ -238,7 +238,7 @@ Friend Class Read
         Dim rs As GMDBResultSet = Nothing
 
         If Not GGSD370.ExecuteQueryWithResultNoNbr(sQuery, rs) Then
-            WriteTrace(GBasicCS.TraceLevel.ERREUR, GB.Error.ToString())
+            WriteTrace(GBasicCS.TraceLevel.Error, GB.Error.ToString())
             ' A failed query counts as produced, so the reservation is not listed.
             Return True
         End If
@@ -266,7 +266,7 @@ Friend Class Read
         Dim rs As GMDBResultSet = Nothing
 
         If Not GGDta.ExecuteQueryWithResultNoNbr(sQuery, rs) Then
-            WriteTrace(GBasicCS.TraceLevel.ERREUR, GB.Error.ToString())
+            WriteTrace(GBasicCS.TraceLevel.Error, GB.Error.ToString())
             Return New Reservation(-1) {}
         End If
 
@@ -293,12 +293,12 @@ Friend Class Read
             Dim cSV As New GSDControl.GACSkiValidity
             If bHas370Properties Then
                 If Not cST.Find(resa.CustomerSDRef) Then
-                    WriteTrace(GBasicCS.TraceLevel.ERREUR, "GACSkiCustomerType not found. Id:{0} OrderItemID:{1} CustomerSDRef:{2} ", identification, resa.OrderItemID, resa.CustomerSDRef)
+                    WriteTrace(GBasicCS.TraceLevel.Error, "GACSkiCustomerType not found. Id:{0} OrderItemID:{1} CustomerSDRef:{2} ", identification, resa.OrderItemID, resa.CustomerSDRef)
                     rs.MoveNext()
                     Continue While
                 Else
                     If Not cSV.Find(resa.ValiditySDRef) Then
-                        WriteTrace(GBasicCS.TraceLevel.ERREUR, "GACSkiValidity not found. Id:{0} OrderItemID:{1} ValiditySDRef:{2} ", identification, resa.OrderItemID, resa.ValiditySDRef)
+                        WriteTrace(GBasicCS.TraceLevel.Error, "GACSkiValidity not found. Id:{0} OrderItemID:{1} ValiditySDRef:{2} ", identification, resa.OrderItemID, resa.ValiditySDRef)
                         rs.MoveNext()
                         Continue While
                     Else
@@ -311,7 +311,7 @@ Friend Class Read
             ' GTicketCodeUsage.
             Dim s() As String = resa.ProductId.Split("-"c)
             If s.Length <> 2 Then
-                WriteTrace(GBasicCS.TraceLevel.ERREUR, "Invalid ProductId in reservation.  Id:{0} OrderItemID:{1} ProductID:{2} ", identification, resa.OrderItemID, resa.ProductId)
+                WriteTrace(GBasicCS.TraceLevel.Error, "Invalid ProductId in reservation.  Id:{0} OrderItemID:{1} ProductID:{2} ", identification, resa.OrderItemID, resa.ProductId)
                 rs.MoveNext()
             Else
                 resa.TicketCodeUsage = New GTicketCodeUsage(s(0), s(1))
@@ -422,20 +422,20 @@ Friend Class Read
     Private Shared Function FindResaInDG(ByVal resa As Reservation, ByVal identification As String) As Boolean
         Dim t As GData.GTicket = GDataProxy.GetTicket(resa.TicketCodeUsage)
         If t Is Nothing Then
-            WriteTrace(GBasicCS.TraceLevel.ERREUR, "Invalid Product in reservation.  Id:{0} OrderItemID:{1} ProductID:{2} ", identification, resa.OrderItemID, resa.ProductId)
+            WriteTrace(GBasicCS.TraceLevel.Error, "Invalid Product in reservation.  Id:{0} OrderItemID:{1} ProductID:{2} ", identification, resa.OrderItemID, resa.ProductId)
             Return False
         End If
 
         Dim s() As String = resa.PriceCategoryID.Split("-"c)
         If s.Length <> 2 Then
-            WriteTrace(GBasicCS.TraceLevel.ERREUR, "Invalid PriceCategoryID in reservation.  Id:{0} OrderItemID:{1} PriceCategoryID:{2} ", identification, resa.OrderItemID, resa.PriceCategoryID)
+            WriteTrace(GBasicCS.TraceLevel.Error, "Invalid PriceCategoryID in reservation.  Id:{0} OrderItemID:{1} PriceCategoryID:{2} ", identification, resa.OrderItemID, resa.PriceCategoryID)
             Return False
         End If
 
         ' The two parts go to GCodeAndCompany in reverse order: "a-b" is passed as (b, a).
         Dim pg As GData.GPriceGroup = GDataProxy.GetPriceGroup(New GCodeAndCompany(s(1), s(0)))
         If pg Is Nothing Then
-            WriteTrace(GBasicCS.TraceLevel.ERREUR, "Invalid PriceGroup in reservation.  Id:{0} OrderItemID:{1} PriceCategoryID:{2} ", identification, resa.OrderItemID, resa.PriceCategoryID)
+            WriteTrace(GBasicCS.TraceLevel.Error, "Invalid PriceGroup in reservation.  Id:{0} OrderItemID:{1} PriceCategoryID:{2} ", identification, resa.OrderItemID, resa.PriceCategoryID)
             Return False
         End If
 
@@ -444,7 +444,7 @@ Friend Class Read
             If t.CalculateStopValidityDateInPG(pg, New GBasic.GBDate(resa.ValidityStartDate), resa.TicketCodeUsage.Usage, endDate) Then
                 resa.ValidityEndDate = endDate.Value
             Else
-                WriteTrace(GBasicCS.TraceLevel.ERREUR, "Error CalculateStopValidityDateInPG {0} {1} StartDate:{2} : {3}", pg.Code.Value, resa.TicketCodeUsage, resa.ValidityStartDate, GB.Error.ToString())
+                WriteTrace(GBasicCS.TraceLevel.Error, "Error CalculateStopValidityDateInPG {0} {1} StartDate:{2} : {3}", pg.Code.Value, resa.TicketCodeUsage, resa.ValidityStartDate, GB.Error.ToString())
                 ' If the stop date cannot be computed, the reservation ends on its start date.
                 resa.ValidityEndDate = resa.ValidityStartDate
             End If
@@ -470,7 +470,7 @@ Friend Class Read
         Dim rs As GMDBResultSet = Nothing
 
         If Not GDta.GGDta.ExecuteQueryWithResultNoNbr(sQuery, rs) Then
-            WriteTrace(GBasicCS.TraceLevel.ERREUR, GB.Error.ToString())
+            WriteTrace(GBasicCS.TraceLevel.Error, GB.Error.ToString())
             Return False
         End If
 

@@ -26,7 +26,7 @@ Public Class ReaderLogManager
         Try
             Directory.CreateDirectory(SaveFolder)
         Catch ex As Exception
-            GB.Error.InitWithStringAndLog(GBasicCS.TraceLevel.ERREUR, ex.Message, "ReaderLogManager", "Init", SaveFolder, "")
+            GB.Error.InitWithStringAndLog(GBasicCS.TraceLevel.Error, ex.Message, "ReaderLogManager", "Init", SaveFolder, "")
             Return False
         End Try
 
@@ -37,8 +37,8 @@ Public Class ReaderLogManager
         Try
             LoadPending()
         Catch ex As Exception
-            WriteTrace(GBasicCS.TraceLevel.ERREUR, "Error loading <{0}> : {1}", SaveFilename, ex)
-            GB.Error.InitWithStringAndLog(GBasicCS.TraceLevel.ERREUR, ex.Message, "ReaderLogManager", "Init", SaveFilename, "")
+            WriteTrace(GBasicCS.TraceLevel.Error, "Error loading <{0}> : {1}", SaveFilename, ex)
+            GB.Error.InitWithStringAndLog(GBasicCS.TraceLevel.Error, ex.Message, "ReaderLogManager", "Init", SaveFilename, "")
             Return False
         End Try
 
@@ -104,7 +104,7 @@ Public Class ReaderLogManager
                 AddPending(readerLog)
                 TraceGSaleConnectionStatus()
             Else
-                WriteTrace(GBasicCS.TraceLevel.ERREUR, "Cannot save reader log : " & GB.Error.ToString())
+                WriteTrace(GBasicCS.TraceLevel.Error, "Cannot save reader log : " & GB.Error.ToString())
             End If
         End If
     End Sub
@@ -131,7 +131,7 @@ Public Class ReaderLogManager
                     Exit For
                 End If
                 _pendingRecords.Remove(record)
-                WriteTrace(GBasicCS.TraceLevel.ERREUR, "Cannot save reader log : " & GB.Error.ToString())
+                WriteTrace(GBasicCS.TraceLevel.Error, "Cannot save reader log : " & GB.Error.ToString())
             End If
         Next
 

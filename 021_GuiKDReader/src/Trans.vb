@@ -87,11 +87,11 @@ Public Class Trans
     ''' </summary>
     Public Shared Sub ReceiveData()
         DisconnectDatabases()
-        GGlobal.WriteTrace(GBasicCS.TraceLevel.Debug, "ReceiveData: Start")
+        GGlobal.WriteTrace(GBasicCS.TraceLevel.Verbose, "ReceiveData: Start")
         Try
             Dim p As Process = Process.Start(Path.Combine(GBasic.GGBasic.GetExePath(), "GuiTransmission.exe"), "Auto:#GD,Recv,Local")
             p.WaitForExit(30000)
-            GGlobal.WriteTrace(GBasicCS.TraceLevel.Debug, "ReceiveData: Done")
+            GGlobal.WriteTrace(GBasicCS.TraceLevel.Verbose, "ReceiveData: Done")
         Catch ex As Exception
             GGlobal.WriteTrace(GBasicCS.TraceLevel.Error, "Error ReceiveData: " & ex.ToString)
         End Try

@@ -1,5 +1,6 @@
 Option Strict Off
 Option Explicit On
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("GuiKDReader.Tests")>
 
 
 ''' <summary>

@@ -173,7 +173,7 @@ Public Class frmShow
         _lastAllConnected = AllConnected
         readResult = ReadKC()
         If readResult = EReadKC.OK Then
-            WriteTrace(GBasicCS.TraceLevel.Exhaustive, "Keycard read OK : {0}", _currentKC.Descriptor.ToStringWithLuhnNumber)
+            WriteTrace(GBasicCS.TraceLevel.Verbose, "Keycard read OK : {0}", _currentKC.Descriptor.ToStringWithLuhnNumber)
 
             Me.BackgroundImage = _BackgroundPicture
             _dtLastKeycard = Date.Now
@@ -638,12 +638,12 @@ Public Class frmShow
         If _showState <> ShowState.Permission Then Exit Sub
         txt = _report.MakeReport(_currentKC, _permissions)
         If showInNotepad Then
-            ' Failures to write the temp file or start Notepad are swallowed, so the key press
-            ' then has no effect.
+            ' Failures to write the temp file or start the text editor (VISUAL where the machine
+            ' names one, else Notepad) are swallowed, so the key press then has no effect.
             Try
                 tmpfile = System.IO.Path.GetTempFileName
                 System.IO.File.WriteAllText(tmpfile, txt)
-                System.Diagnostics.Process.Start("Notepad", tmpfile)
+                System.Diagnostics.Process.Start(If(Environment.GetEnvironmentVariable("VISUAL"), "Notepad"), tmpfile)
             Catch ex As Exception
 
             End Try
@@ -651,4 +651,37 @@ Public Class frmShow
             PrintText(txt, _FontReport, Nothing, False)
         End If
     End Sub
+
+    ''' <summary>Shows the message in place of the welcome screen or the permissions until the state changes.</summary>
+    Private Sub DisplayMessage(ByVal msg As String)
+        _messageValue = msg
+        _showState = ShowState.Message
+    End Sub
+
+    ''' <summary>
+    ''' Places the welcome message, HMessage high, at a random height between the cash desk and the
+    ''' date lines, so that it moves with each new message.
+    ''' </summary>
+    Private Sub GenerateRectWelcome()
+        Dim top As Single = TransformY(YBCashDesk)
+        Dim height As Single = TransformY(HMessage)
+        Dim room As Single = Math.Max(TransformY(YDateTime) - height - top, 0)
+        RcWelcome = New RectangleF(0, top + CSng(_random.NextDouble() * room), Me.ClientSize.Width, height)
+    End Sub
+
+    ''' <summary>Cuts rc into count lines of equal height, from the top.</summary>
+    Private Function DivideRectHorizontally(ByVal rc As RectangleF, ByVal count As Integer) As RectangleF()
+        Dim rcs(count - 1) As RectangleF
+        For i As Integer = 0 To count - 1
+            rcs(i) = New RectangleF(rc.Left, rc.Top + i * rc.Height / count, rc.Width, rc.Height / count)
+        Next
+        Return rcs
+    End Function
+
+    ''' <summary>Cuts rc into two columns, the left one ratio of its width.</summary>
+    Private Function DivideRectVertically(ByVal rc As RectangleF, ByVal ratio As Single) As RectangleF()
+        Dim leftWidth As Single = rc.Width * ratio
+        Return {New RectangleF(rc.Left, rc.Top, leftWidth, rc.Height),
+                New RectangleF(rc.Left + leftWidth, rc.Top, rc.Width - leftWidth, rc.Height)}
+    End Function
 End Class

@@ -46,13 +46,12 @@ Public Class CheckOrdersWorkstation
 
         Dim refs() As String = {Unpaid(0), Unpaid(1), Paid}
         Using dallaBex As New GMDB, dta As New GMDB
-            Check(dallaBex.Init(dallaBexDsn) AndAlso dta.Init(dtaDsn))
+            Check(dallaBex.Init(dallaBexDsn) AndAlso dta.Init(dtaDsn) AndAlso dta.ExecuteQuery("DELETE FROM [Order]"))
             For i As Integer = 0 To refs.Length - 1
                 Dim code As String = "01000100" & i
                 Check(dallaBex.ExecuteQueryWithParameters("DELETE FROM SOCurrentOrder WHERE Order_Code = @p0", code) AndAlso
                       dallaBex.ExecuteQueryWithParameters("DELETE FROM CurrentOrder WHERE Code = @p0", code) AndAlso
-                      dallaBex.ExecuteQueryWithParameters("DELETE FROM EncashPaymentOrder WHERE ExternalRef = @p0", refs(i)) AndAlso
-                      dta.ExecuteQueryWithParameters("DELETE FROM [Order] WHERE ConfirmationNumber = @p0", refs(i)))
+                      dallaBex.ExecuteQueryWithParameters("DELETE FROM EncashPaymentOrder WHERE ExternalRef = @p0", refs(i)))
                 Check(dallaBex.ExecuteQueryWithParameters("INSERT INTO CurrentOrder (CompanyCode, Code, ExternalRef, OrderDate, TotalAmount) VALUES ('1', @p0, @p1, @p2, 45)", code, refs(i), Today) AndAlso
                       dallaBex.ExecuteQueryWithParameters("INSERT INTO EncashPaymentOrder (CompanyCode, Code, ExternalRef, Amount, PaymentDate) VALUES ('1', @p0, @p1, 45, @p2)", code, refs(i), Today) AndAlso
                       dta.ExecuteQueryWithParameters("INSERT INTO [Order] (InternalRef, Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, OrderDate, AccountingDate, InsertDate, ConfirmationNumber, DeliveryMode) VALUES (@p0, '1', 'WEBSHOP', '1', 'WEB', @p1, @p1, @p1, @p2, 0)", i + 1, Today, refs(i)))
