@@ -40,7 +40,7 @@ Friend Class WebServiceTraceExtension
     _registerWebServiceTraceExtension = True
 
     ' create a trace object for the web service trace extension
-    _trace = New GTrace(TraceSourceEnum.Trace_WebServices)
+    _trace = New GTrace(TraceSourceEnum.GWSDTA)
 
     ' if setting has already been made in config file, exit
     Settings = Web.Services.Configuration.WebServicesSection.Current
@@ -55,6 +55,8 @@ Friend Class WebServiceTraceExtension
     ' Runtime web services configuration is read-only, so this non-public flag is cleared to
     ' allow Add; this depends on the framework's internal field name.
     CollectionFieldInfo = Type.GetField("bReadOnly", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+    ' Mono's System.Configuration keeps the flag in ConfigurationElement, as readOnly.
+    If CollectionFieldInfo Is Nothing Then CollectionFieldInfo = GetType(ConfigurationElement).GetField("readOnly", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
     CollectionFieldInfo.SetValue(Settings.SoapExtensionTypes, False)
 
     ' add extension to collection
@@ -76,7 +78,7 @@ Friend Class WebServiceTraceExtension
     ' One shared trace object serves every call, so writes are serialized.
     SyncLock _trace
       Caption = String.Format("{0} - {1} - {2}", IIf(send, "Send", "Recv"), message.MethodInfo.Name, message.Url)
-      _trace.Print(GBasicCS.TraceLevel.Level_High, Caption & vbNewLine & RemovePassword(data))
+      _trace.Print(GBasicCS.TraceLevel.Error, Caption & vbNewLine & RemovePassword(data))
     End SyncLock
   End Sub
 

@@ -13,6 +13,7 @@ Namespace FENDEVOCommon
     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.torvozo.com/contractor/dtaservice/v9_1/sales")> _
     Public Enum PermissionStatusEnum
         Valid
+        Used
     End Enum
 
     <System.SerializableAttribute(), _

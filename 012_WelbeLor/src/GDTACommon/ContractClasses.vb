@@ -1,7 +1,8 @@
 ' The classes of the DTA contract (v9_1) that the contract classes use and that the repository
 ' lacks. No file reads or sets a member of theirs, and their members are not in the repository:
 ' each is written with its XML namespace and its place in the type tree (the XmlInclude list of
-' TimePeriod), and inherits what its base holds.
+' TimePeriod), and inherits what its base holds. Identification holds the member that the DTA
+' contractor service (025) reads.
 Namespace GDTACommon
 
 
@@ -75,6 +76,8 @@ Namespace GDTACommon
     <System.SerializableAttribute(), _
     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.torvozo.com/contractor/dtaservice/v9_1/common")> _
     Public Class Identification
+        ''' <summary>The data carrier as the suite writes it, "chip-serial" (e.g. 3-0012345678).</summary>
+        Public Property SerialNumber As String
     End Class
 
 End Namespace

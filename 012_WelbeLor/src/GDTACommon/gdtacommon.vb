@@ -275,6 +275,7 @@ Namespace GDTACommon
     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.torvozo.com/contractor/dtaservice/v9_1/contractorheader"), _
     System.Xml.Serialization.XmlRootAttribute([Namespace]:="http://www.torvozo.com/contractor/dtaservice/v9_1/contractorheader", IsNullable:=False)> _
     Public Class AuthenticationHeader
+        Inherits System.Web.Services.Protocols.SoapHeader
 
         Private contractorIdField As String
 

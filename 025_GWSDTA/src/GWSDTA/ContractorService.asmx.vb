@@ -4,7 +4,7 @@ Imports System.Web.Services.Protocols
 Imports System.Xml.Serialization
 
 Imports GDta
-Imports GWSDTACommon
+Imports WelbeLor.FENDEVOCommon
 Imports GWSDTAService
 
 Namespace GWSDTA
@@ -29,10 +29,10 @@ Namespace GWSDTA
         ''' body runs.
         ''' </summary>
         <SoapHeader("AuthenticationHeaderValue"), WebMethod(), SoapDocumentMethod("http://www.torvozo.com/contractor/dtaservice/v9/contractorservice/GetProductCatalog", RequestElementName:="GetProductCatalogRequest", RequestNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", ResponseNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
-        Public Overridable Function GetProductCatalog() As <XmlElement("Catalog")> GWSDTACommon.Catalog Implements GWSDTAService.IContractorService.GetProductCatalog
+        Public Overridable Function GetProductCatalog() As <XmlElement("Catalog")> GDTACommon.Catalog Implements GWSDTAService.IContractorService.GetProductCatalog
             ' Holds whatever the backend returned once the call succeeds; on failure the Return
             ' below is never reached.
-            Dim Catalog As GWSDTACommon.Catalog = Nothing
+            Dim Catalog As GDTACommon.Catalog = Nothing
 
             ' A new session for every request, so no session state carries over between calls.
             Dim Session As ISession = GGlobal.GetSession()
@@ -66,8 +66,8 @@ Namespace GWSDTA
         ''' backend only through the session opened with the header.
         ''' </summary>
         <SoapHeader("AuthenticationHeaderValue"), WebMethod(), SoapDocumentMethod("http://www.torvozo.com/contractor/dtaservice/v9/contractorservice/GetContractorData", RequestElementName:="GetContractorDataRequest", RequestNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", ResponseNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
-        Public Overridable Function GetContractorData() As <XmlElement("Contractor")> GWSDTACommon.Contractor Implements GWSDTAService.IContractorService.GetContractorData
-            Dim Contractor As GWSDTACommon.Contractor = Nothing
+        Public Overridable Function GetContractorData() As <XmlElement("Contractor")> FENDEVOCommon.Contractor Implements GWSDTAService.IContractorService.GetContractorData
+            Dim Contractor As FENDEVOCommon.Contractor = Nothing
 
             Dim Session As ISession = GGlobal.GetSession()
 
@@ -119,8 +119,8 @@ Namespace GWSDTA
         ''' differ only in the identifier type they accept.
         ''' </summary>
         <SoapHeader("AuthenticationHeaderValue"), WebMethod(), SoapDocumentMethod("http://www.torvozo.com/contractor/dtaservice/v9/contractorservice/CancelItems", RequestElementName:="CancelItemsRequest", RequestNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", ResponseNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
-        Public Overridable Function CancelItems(<XmlArrayItem(IsNullable:=False)> ByVal ItemIdentifiers() As GWSDTACommon.ItemIdentifier) As <XmlArray("CancelationErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> GWSDTACommon.CancelationError() Implements GWSDTAService.IContractorService.CancelItems
-            Dim CancelationErrors() As GWSDTACommon.CancelationError
+        Public Overridable Function CancelItems(<XmlArrayItem(IsNullable:=False)> ByVal ItemIdentifiers() As FENDEVOCommon.ItemIdentifier) As <XmlArray("CancelationErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> FENDEVOCommon.CancelationError() Implements GWSDTAService.IContractorService.CancelItems
+            Dim CancelationErrors() As FENDEVOCommon.CancelationError
 
             Dim Session As ISession = GGlobal.GetSession()
 
@@ -140,8 +140,8 @@ Namespace GWSDTA
         End Function
 
         <WebMethod(), SoapHeaderAttribute("AuthenticationHeaderValue"), SoapDocumentMethod("http://www.torvozo.com/contractor/dtaservice/v9/contractorservice/CancelTicketItems", RequestElementName:="CancelTicketItemsRequest", RequestNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", ResponseNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
-        Public Overridable Function CancelTicketItems(<XmlArrayItem(IsNullable:=False)> ByVal TicketItemIdentifiers() As GWSDTACommon.TicketItemIdentifier) As <XmlArray("CancelationErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> GWSDTACommon.CancelationError() Implements GWSDTAService.IContractorService.CancelTicketItems
-            Dim CancelationErrors() As GWSDTACommon.CancelationError
+        Public Overridable Function CancelTicketItems(<XmlArrayItem(IsNullable:=False)> ByVal TicketItemIdentifiers() As FENDEVOCommon.TicketItemIdentifier) As <XmlArray("CancelationErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> FENDEVOCommon.CancelationError() Implements GWSDTAService.IContractorService.CancelTicketItems
+            Dim CancelationErrors() As FENDEVOCommon.CancelationError
 
             Dim Session As ISession = GGlobal.GetSession()
 
@@ -165,8 +165,8 @@ Namespace GWSDTA
         ''' report through IdentificationErrorList.
         ''' </summary>
         <SoapHeader("AuthenticationHeaderValue"), WebMethod(), SoapDocumentMethod("http://www.torvozo.com/contractor/dtaservice/v9/contractorservice/BlockIdentifications", RequestElementName:="BlockIdentificationsRequest", RequestNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", ResponseNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
-        Public Overridable Function BlockIdentifications(<XmlArrayItem(IsNullable:=False)> ByVal BlockIdentificationCallItems() As BlockIdentificationCallItem) As <XmlArray("IdentificationErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> GWSDTACommon.IdentificationError() Implements GWSDTAService.IContractorService.BlockIdentifications
-            Dim IdentificationErrors() As GWSDTACommon.IdentificationError
+        Public Overridable Function BlockIdentifications(<XmlArrayItem(IsNullable:=False)> ByVal BlockIdentificationCallItems() As BlockIdentificationCallItem) As <XmlArray("IdentificationErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> FENDEVOCommon.IdentificationError() Implements GWSDTAService.IContractorService.BlockIdentifications
+            Dim IdentificationErrors() As FENDEVOCommon.IdentificationError
 
             Dim Session As ISession = GGlobal.GetSession()
 
@@ -186,8 +186,8 @@ Namespace GWSDTA
         End Function
 
         <SoapHeader("AuthenticationHeaderValue"), WebMethod(), SoapDocumentMethod("http://www.torvozo.com/contractor/dtaservice/v9/contractorservice/UnblockIdentifications", RequestElementName:="UnblockIdentificationsRequest", RequestNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", ResponseNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
-        Public Overridable Function UnblockIdentifications(<XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> ByVal Identifications() As GWSDTACommon.Identification) As <XmlArray("IdentificationErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> GWSDTACommon.IdentificationError() Implements GWSDTAService.IContractorService.UnblockIdentifications
-            Dim IdentificationErrors() As GWSDTACommon.IdentificationError
+        Public Overridable Function UnblockIdentifications(<XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> ByVal Identifications() As GDTACommon.Identification) As <XmlArray("IdentificationErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> FENDEVOCommon.IdentificationError() Implements GWSDTAService.IContractorService.UnblockIdentifications
+            Dim IdentificationErrors() As FENDEVOCommon.IdentificationError
 
             Dim Session As ISession = GGlobal.GetSession()
 
@@ -209,8 +209,8 @@ Namespace GWSDTA
         <SoapDocumentMethod("http://www.torvozo.com/contractor/dtaservice/v9/contractorservice/CheckOrderConsumptionStatus", RequestElementName:="CheckOrderConsumptionStatusRequest", RequestNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", ResponseNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
         <SoapHeader("AuthenticationHeaderValue")> _
         <WebMethod()> _
-        Public Overridable Function CheckOrderConsumptionStatus(<XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/sales", IsNullable:=False)> ByVal ConsumptionIdentifierList() As GWSDTACommon.ConsumptionIdentifier) As <XmlArray("ConsumptionList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/sales", IsNullable:=False)> GWSDTACommon.ConsumptionItem() Implements GWSDTAService.IContractorService.CheckOrderConsumptionStatus
-            Dim ConsumptionItems() As GWSDTACommon.ConsumptionItem
+        Public Overridable Function CheckOrderConsumptionStatus(<XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/sales", IsNullable:=False)> ByVal ConsumptionIdentifierList() As FENDEVOCommon.ConsumptionIdentifier) As <XmlArray("ConsumptionList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/sales", IsNullable:=False)> FENDEVOCommon.ConsumptionItem() Implements GWSDTAService.IContractorService.CheckOrderConsumptionStatus
+            Dim ConsumptionItems() As FENDEVOCommon.ConsumptionItem
 
             Dim Session As ISession = GGlobal.GetSession()
 
@@ -234,8 +234,8 @@ Namespace GWSDTA
         ''' contractor namespace.
         ''' </summary>
         <WebMethod(), SoapHeaderAttribute("AuthenticationHeaderValue"), SoapDocumentMethod("http://www.torvozo.com/contractor/dtaservice/v9/contractorservice/CheckOnlineStatus", RequestElementName:="CheckOnlineStatusRequest", RequestNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", ResponseNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
-        Public Overridable Function CheckOnlineStatus() As <XmlArray("SystemAvailabilities"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractor", IsNullable:=False)> GWSDTACommon.AccessLocationItem() Implements GWSDTAService.IContractorService.CheckOnlineStatus
-            Dim AccessLocationItems() As GWSDTACommon.AccessLocationItem
+        Public Overridable Function CheckOnlineStatus() As <XmlArray("SystemAvailabilities"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractor", IsNullable:=False)> FENDEVOCommon.AccessLocationItem() Implements GWSDTAService.IContractorService.CheckOnlineStatus
+            Dim AccessLocationItems() As FENDEVOCommon.AccessLocationItem
 
             Dim Session As ISession = GGlobal.GetSession()
 
@@ -255,8 +255,8 @@ Namespace GWSDTA
         End Function
 
         <SoapHeader("AuthenticationHeaderValue"), WebMethod(), SoapDocumentMethod("http://www.torvozo.com/contractor/dtaservice/v9/contractorservice/GetPermission", RequestElementName:="GetPermissionRequest", RequestNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", ResponseNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
-        Public Overridable Function GetPermission(ByVal PermissionSerialNumber As String) As <XmlElement("Permission")> GWSDTACommon.Permission Implements GWSDTAService.IContractorService.GetPermission
-            Dim Permission As GWSDTACommon.Permission
+        Public Overridable Function GetPermission(ByVal PermissionSerialNumber As String) As <XmlElement("Permission")> FENDEVOCommon.Permission Implements GWSDTAService.IContractorService.GetPermission
+            Dim Permission As FENDEVOCommon.Permission
             Dim Session As ISession = GGlobal.GetSession()
 
             Try
@@ -284,8 +284,8 @@ Namespace GWSDTA
         ''' StartDateSpecified is False, so the backend must test the flag before using the date.
         ''' </summary>
         <SoapHeader("AuthenticationHeaderValue"), WebMethod(), SoapDocumentMethod("http://www.torvozo.com/contractor/dtaservice/v9/contractorservice/GetPermissions", RequestElementName:="GetPermissionsRequest", RequestNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", ResponseNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
-        Public Overridable Function GetPermissions(ByVal Identification As GWSDTACommon.Identification, ByVal StartDate As Date, <XmlIgnore()> ByVal StartDateSpecified As Boolean, ByVal EndDate As Date, <XmlIgnore()> ByVal EndDateSpecified As Boolean, ByVal OnlyValidOnes As Boolean) As <XmlArray("Permissions"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/permission", IsNullable:=False)> GWSDTACommon.Permission() Implements GWSDTAService.IContractorService.GetPermissions
-            Dim Permissions() As GWSDTACommon.Permission
+        Public Overridable Function GetPermissions(ByVal Identification As GDTACommon.Identification, ByVal StartDate As Date, <XmlIgnore()> ByVal StartDateSpecified As Boolean, ByVal EndDate As Date, <XmlIgnore()> ByVal EndDateSpecified As Boolean, ByVal OnlyValidOnes As Boolean) As <XmlArray("Permissions"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/permission", IsNullable:=False)> FENDEVOCommon.Permission() Implements GWSDTAService.IContractorService.GetPermissions
+            Dim Permissions() As FENDEVOCommon.Permission
             Dim Session As ISession = GGlobal.GetSession()
 
             Try
@@ -304,8 +304,8 @@ Namespace GWSDTA
         End Function
 
         <SoapHeader("AuthenticationHeaderValue"), WebMethod(), SoapDocumentMethod("http://www.torvozo.com/contractor/dtaservice/v9/contractorservice/BlockPermissions", RequestElementName:="BlockPermissionsRequest", RequestNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", ResponseNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
-        Public Overridable Function BlockPermissions(<XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/permission", IsNullable:=False)> ByVal BlockPermissionCallItems() As BlockPermissionCallItem) As <XmlArray("PermissionErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> GWSDTACommon.PermissionError() Implements GWSDTAService.IContractorService.BlockPermissions
-            Dim PermissionErrors() As GWSDTACommon.PermissionError
+        Public Overridable Function BlockPermissions(<XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/permission", IsNullable:=False)> ByVal BlockPermissionCallItems() As BlockPermissionCallItem) As <XmlArray("PermissionErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> FENDEVOCommon.PermissionError() Implements GWSDTAService.IContractorService.BlockPermissions
+            Dim PermissionErrors() As FENDEVOCommon.PermissionError
             Dim Session As ISession = GGlobal.GetSession()
 
             Try
@@ -328,8 +328,8 @@ Namespace GWSDTA
         ''' namespace.
         ''' </summary>
         <SoapHeader("AuthenticationHeaderValue"), WebMethod(), SoapDocumentMethod("http://www.torvozo.com/contractor/dtaservice/v9/contractorservice/UnblockPermissions", RequestElementName:="UnblockPermissionsRequest", RequestNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", ResponseNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
-        Public Overridable Function UnblockPermissions(<XmlArrayItem(ElementName:="PermissionSerialNumber", Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/permission", IsNullable:=False)> ByVal PermissionSerialNumbers() As String) As <XmlArray("PermissionErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> GWSDTACommon.PermissionError() Implements GWSDTAService.IContractorService.UnblockPermissions
-            Dim PermissionErrors() As GWSDTACommon.PermissionError
+        Public Overridable Function UnblockPermissions(<XmlArrayItem(ElementName:="PermissionSerialNumber", Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/permission", IsNullable:=False)> ByVal PermissionSerialNumbers() As String) As <XmlArray("PermissionErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> FENDEVOCommon.PermissionError() Implements GWSDTAService.IContractorService.UnblockPermissions
+            Dim PermissionErrors() As FENDEVOCommon.PermissionError
             Dim Session As ISession = GGlobal.GetSession()
 
             Try
@@ -351,8 +351,8 @@ Namespace GWSDTA
         <SoapDocumentMethod("http://www.torvozo.com/contractor/dtaservice/v9/contractorservice/GetVersion", RequestElementName:="GetVersionRequest", RequestNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", ResponseNamespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractormessages", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
         <WebMethod()> _
         <SoapHeaderAttribute("AuthenticationHeaderValue")> _
-        Public Overridable Function GetVersion() As <XmlElement("Version")> GWSDTACommon.Version Implements GWSDTAService.IContractorService.GetVersion
-            Dim Version As GWSDTACommon.Version = Nothing
+        Public Overridable Function GetVersion() As <XmlElement("Version")> FENDEVOCommon.Version Implements GWSDTAService.IContractorService.GetVersion
+            Dim Version As FENDEVOCommon.Version = Nothing
 
             Dim Session As ISession = GGlobal.GetSession()
 
@@ -377,13 +377,13 @@ Namespace GWSDTA
         ''' The field starts as a new header object, so the getter never returns Nothing, even
         ''' before ASMX assigns a header.
         ''' </summary>
-        Private _AuthenticationHeaderValue As New GWSDTACommon.AuthenticationHeader
+        Private _AuthenticationHeaderValue As New GDTACommon.AuthenticationHeader
         <XmlElement(ElementName:="AuthenticationHeaderValue")> _
-        Public Property AuthenticationHeaderValue As GWSDTACommon.AuthenticationHeader
+        Public Property AuthenticationHeaderValue As GDTACommon.AuthenticationHeader
             Get
                 Return _AuthenticationHeaderValue
             End Get
-            Set(ByVal value As GWSDTACommon.AuthenticationHeader)
+            Set(ByVal value As GDTACommon.AuthenticationHeader)
                 ' Refusing Nothing keeps that guarantee for every later read.
                 If (value Is Nothing) Then
                     Throw New System.ArgumentNullException("AuthenticationHeaderValue")
