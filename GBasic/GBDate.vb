@@ -103,7 +103,7 @@ Public Class GBDate
     Public ReadOnly Property TimeFormatString() As String
         Get
             If mvarIsNull Then Return ""
-            Return mvarValue.ToString("HH:mm")
+            Return mvarValue.ToString("HH:mm:ss")
         End Get
     End Property
 

@@ -516,7 +516,7 @@ Public Class GGBasic
     ''' A path as the code writes it (backslashes, any case) as the path of the file here: on
     ''' Unix the separators become / and each existing folder or file is found whatever its case.
     ''' </summary>
-    Friend Shared Function LocalPath(ByVal WindowsPath As String) As String
+    Public Shared Function LocalPath(ByVal WindowsPath As String) As String
         If String.IsNullOrEmpty(WindowsPath) OrElse Path.DirectorySeparatorChar = "\"c Then Return WindowsPath
         Dim p As String = WindowsPath.Replace("\"c, "/"c)
         If File.Exists(p) OrElse IO.Directory.Exists(p) Then Return p

@@ -1,6 +1,8 @@
 Option Strict Off
 Option Explicit On
 
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("GUITransmission.Tests")>
+
 Partial Module GGlobal
     ''' <summary>
     ''' Batch mode (AUTO, BATCH, FILE) opens no login window: the company is COMPANY:code, else

@@ -519,8 +519,8 @@ Public Class GMDB
     ''' cannot parse, outside 'literals', "names" and [names]:
     ''' SELECT [DISTINCT] TOP n ... becomes SELECT [DISTINCT] ... LIMIT n at the end of that SELECT;
     ''' + or Jet's &amp; beside a string literal (string concatenation) becomes ||;
-    ''' on SQLite, the SELECTs of CREATE VIEW v AS (SELECT ...) [UNION (SELECT ...)] lose their
-    ''' parentheses, which SQLite cannot parse;
+    ''' on SQLite, the SELECTs of CREATE VIEW v AS (SELECT ...) [UNION (SELECT ...)], and of a query
+    ''' (SELECT ...) UNION (SELECT ...) [ORDER BY ...], lose their parentheses, which SQLite cannot parse;
     ''' on MariaDB (SQL Server), the column names Usage, RegExp and MaxValue, which it reserves, are bracketed,
     ''' and the table name Limit on both engines;
     ''' ALTER TABLE t ADD a ..., b ... becomes one ADD per column (one statement per column on SQLite);
@@ -533,6 +533,7 @@ Public Class GMDB
         If query Is Nothing Then Return Nothing
         Dim view As Text.RegularExpressions.Match = CreateViewInParentheses.Match(query)
         If access AndAlso view.Success Then query = view.Groups("head").Value & UnwrapSelects(view.Groups("body").Value)
+        If access AndAlso Not view.Success AndAlso query.TrimStart().StartsWith("(") Then query = UnwrapSelects(query)
         Dim alter As Text.RegularExpressions.Match = AlterTableAdd.Match(query)
         If alter.Success Then
             Dim columns As List(Of String) = SplitTopLevel(alter.Groups("columns").Value)

@@ -65,6 +65,17 @@ Module Program
             GTGlobal.GT.DisconnectDB()
         End If
         gd.DisconnectDB()
+        ' G7Path/ModelDB: the empty databases that RECOVER restores, made from their schemas. The sector
+        ' component (GDCSector) is not in the repository: its model is an empty database. The workstation
+        ' starts with each one it lacks, as installed.
+        For Each name As String In {"gdata", "gsafe", "gdcblock", "GDCBedDay", "GDCSector", "GDCComm"}
+            Dim model As String = Path.Combine(g7, "modeldb", name & ".mdb")
+            If name = "GDCSector" AndAlso Not File.Exists(model) Then File.WriteAllBytes(model, {})
+            Using dao As New GMDBDAO
+                If Not dao.Init(model) OrElse Not dao.ExecuteQuery("PRAGMA user_version = 1") Then Return Fail("model " & name)
+            End Using
+            If Not GBGlobal.GB.FileIsAccessible(Path.Combine(data, "DB", name & ".mdb")) Then File.Copy(model, Path.Combine(data, "DB", name & ".mdb"))
+        Next
         Console.WriteLine("Workstation " & site & ": GPath " & data & ", company 1 " & company.Name.Value & ", cashiers ANNA (right STransmission) and LEO (none), password snow")
         Return 0
     End Function

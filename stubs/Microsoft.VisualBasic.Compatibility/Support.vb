@@ -34,6 +34,8 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
             If Style Is Nothing OrElse Style = "" Then Return CStr(Expression)
             If TypeOf Expression Is Date Then Return CDate(Expression).ToString(DateStyle(Style), CultureInfo.CurrentCulture)
             If TypeOf Expression Is String AndAlso (Style.Contains("@") OrElse Style.Contains("&")) Then Return FormatString(CStr(Expression), Style)
+            ' As VB6's Format, a string that reads as a date (and not as a number) is formatted as that date.
+            If TypeOf Expression Is String AndAlso Not IsNumeric(Expression) AndAlso IsDate(Expression) Then Return CDate(Expression).ToString(DateStyle(Style), CultureInfo.CurrentCulture)
             Return Strings.Format(Expression, Style)
         End Function
 
