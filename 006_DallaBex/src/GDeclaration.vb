@@ -133,6 +133,9 @@ Public Module GDeclaration
         ERCACommercialMailingAutorized = ERCAEMilesAmount + 1
         ERCAThirdPartMailingAutorized = ERCACommercialMailingAutorized + 1
         ERCAOrderExpiry = ERCAThirdPartMailingAutorized + 1
+        'ORDER AMOUNT AND TYPE (024 frmLimit)
+        ERCAOrderAmount = ERCAOrderExpiry + 1
+        ERCAOrderType = ERCAOrderAmount + 1
     End Enum
 
     Public Enum ERefCriteriaType
@@ -163,6 +166,7 @@ Public Module GDeclaration
         EDTAmount = 4
         EDTBoolean = 5
         EDTKind = 6
+        EDTImageFile = 7
     End Enum
 
     Public Enum ELimitCriteriaType
@@ -173,6 +177,10 @@ Public Module GDeclaration
         ELCTMonthYear = 4
         ELCTDayMonth = 5
         ELCTDayYear = 6
+        'A list value: fixed, or a list value with another value (024 frmLimit)
+        ELCTFixedValue = 7
+        ELCTCriteriaValue = 8
+        ELCTValueCriteria = 9
     End Enum
 
     Public Enum EKindValue
@@ -213,12 +221,35 @@ Public Module GDeclaration
         ECMMilesDebit = ECallMode.ECMMilesCredit + 1
         ECMMilesReset = ECallMode.ECMMilesDebit + 1
         ECMMilesAccountOwnerSelection = ECallMode.ECMMilesReset + 1
+        'MODES OF 024'S LISTS AND SHEETS (024_SydeLor; names in NAMES.md)
+        ECMSelect = ECallMode.ECMMilesAccountOwnerSelection + 1
+        ECMCreation = ECallMode.ECMSelect + 1
+        ECMWithoutCriteria = ECallMode.ECMCreation + 1
+        ECMOnlyOnePayOrd = ECallMode.ECMWithoutCriteria + 1
+        ECMCancel = ECallMode.ECMOnlyOnePayOrd + 1
+        ECMDisplay = ECallMode.ECMCancel + 1
+        ECMModification = ECallMode.ECMDisplay + 1
+        ECMDuplication = ECallMode.ECMModification + 1
+        ECMProgram = ECallMode.ECMDuplication + 1
+        ECMBadge = ECallMode.ECMProgram + 1
+        ECMBadgeHisto = ECallMode.ECMBadge + 1
+        ECMNewCard = ECallMode.ECMBadgeHisto + 1
+        ECMPV = ECallMode.ECMNewCard + 1
+        ECMGiftCard = ECallMode.ECMPV + 1
+        ECMPartnerCard = ECallMode.ECMGiftCard + 1
+        ECMLastRefund = ECallMode.ECMPartnerCard + 1
+        ECMList = ECallMode.ECMLastRefund + 1
+        ECMReservation = ECallMode.ECMList + 1
+        ECMReportCreation = ECallMode.ECMReservation + 1
+        ECMOrderListModel = ECallMode.ECMReportCreation + 1
+        ECMNone = -1
 
     End Enum
 
     Public Enum EMileOperationType
         EMOTAuto = 1
         EMOTManual = 2
+        EMOTGift = 3
     End Enum
 
     Public Enum EIDClient
@@ -243,6 +274,8 @@ Public Module GDeclaration
         EPOWTCancel = 2
         EPOWTEncash = 4
         EPOWTArchive = 8
+        EPOWTTransferRefund = 16
+        EPOWTTransferTicket = 32
     End Enum
 
     Public Enum EInfoClient

@@ -31,6 +31,13 @@ Public Class GMileHisto
     Private mvarLabel As New GBasic.GBString
     Private mvarQuantity As Integer
     Private mvarInsertDate As New GBasic.GBDate
+    ''' <summary>
+    ''' The card's CUN, stock and contract of the operation, as the sheet's gift sets them; the
+    ''' MileHisto table keeps none of them.
+    ''' </summary>
+    Public Property Cun As New GBasic.GBString
+    Public Property StockCode As New GBasic.GBString
+    Public Property ContractCode As New GBasic.GBString
 
     Public Property CompanyCode() As GBasic.GBString
         Get

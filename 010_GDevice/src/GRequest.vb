@@ -32,6 +32,17 @@ Public Class GRequest
     Public RTicketsCodes As New GCollectionGRTicketCode
     Public RMoreInfos As New GBasic.GGenericCollection(Of GRMoreInfo)
 
+    ''' <summary>
+    ''' The customer the card is personalised for (the request's ClientCode), or Nothing when the
+    ''' request names none: the card read then belongs to whoever holds its serial number.
+    ''' </summary>
+    Public ReadOnly Property PersoClient As GRPersoClient
+        Get
+            If ClientCode.Value = "" Then Return Nothing
+            Return New GRPersoClient With {.ClientCode = ClientCode.Value}
+        End Get
+    End Property
+
     Private _nextField As Integer
     Private _nextBackground As Integer
 
@@ -295,4 +306,9 @@ Public Class GRequest
         Return table
     End Function
 #End Region
+End Class
+
+''' <summary>The customer a card request is personalised for.</summary>
+Public Class GRPersoClient
+    Public ClientCode As String
 End Class

@@ -119,6 +119,15 @@ Public Module GDeclaration
         EGWGCDLogin
     End Enum
 
+    ''' <summary>
+    ''' The report picked in a print list (GGUI.ShowPrintList answers the message's code): the list
+    ''' of what the screen selects, or the selected record alone.
+    ''' </summary>
+    Public Enum EReportType
+        LSTandFST = 1
+        FST = 2
+    End Enum
+
     Public Enum EWorkTable
         EWTOrder
         EWTPayment

@@ -23,10 +23,15 @@ Module GGlobal
 
     Public nbTotalClient As Integer
 
-    Public WindowMode As GDeclaration.ECallMode
-    Public OldWindowMode As GDeclaration.ECallMode
+    Public WindowMode As DallaBex.GDeclaration.ECallMode
+    Public OldWindowMode As DallaBex.GDeclaration.ECallMode
 
-    Public CriteriaType As GDeclaration.ERefCriteriaType
+    Public CriteriaType As DallaBex.GDeclaration.ERefCriteriaType
+
+    ''' <summary>Message tables of the print lists: the client list's is its print domain.</summary>
+    Public Enum ETableCode
+        GTableLists = GDeclaration.ESydeLorDomain.EGWGCDPrintClientList
+    End Enum
 
     'definition of colors
     Public Const BluePastel As Integer = &HF1CB58
@@ -76,7 +81,7 @@ Module GGlobal
     Public Function GetLocalDBTitle() As String
         ' Needs MMessage assigned first. The leading space lets the result be appended straight to
         ' a caption.
-        Return " [" & GGlobal.MMessage.FindMessage(EMessageType.MSG_TITLE, 26) & "]"
+        Return " [" & GGlobal.MMessage.FindMessage(ESydeLorDomain.EGWGCDfrmCommuteDB, 26) & "]"
     End Function
 
 End Module

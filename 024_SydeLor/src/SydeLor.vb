@@ -97,7 +97,7 @@ Public Class GSydeLor
                 MDataBaseName = GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.G7Path, MDataBaseName)
 
                 If Not Init Then
-                    Call GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(clinit_SydeLor) & " SydeLor.ini", Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, "")
+                    Call GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.EIMCannotInitFromIniFile) & " SydeLor.ini", Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, "")
                 End If
 
 
@@ -105,7 +105,7 @@ Public Class GSydeLor
 
                     Init = MMessage.Init(MDataBaseName)
                     If Not Init Then
-                        Call GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(clinit_MESSAGE) & " SydeLor", Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, "")
+                        Call GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.EIMessage) & " SydeLor", Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, "")
                     End If
                 End If
 
@@ -190,14 +190,14 @@ Public Class GSydeLor
         MDataBaseName = GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.G7Path, MDataBaseName)
 
         If Not bInit Then
-            Call GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(clinit_SydeLor) & " SydeLor.ini", Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, "")
+            Call GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.EIMCannotInitFromIniFile) & " SydeLor.ini", Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, "")
         End If
 
 
         If bInit Then
             bInit = MMessage.Init(MDataBaseName)
             If Not bInit Then
-                Call GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(clinit_MESSAGE) & " SydeLor", Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, "")
+                Call GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.EIMessage) & " SydeLor", Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, "")
             End If
         End If
         InitMMessage = bInit
@@ -337,7 +337,7 @@ Public Class GSydeLor
         DallaBexGGCGlobal_definst.GGC.AllowDelete = AUD
         DallaBexGGCGlobal_definst.GGC.AllowClone = AUC
 
-        WindowMode = DallaBex.GDeclaration.ECallMode.EOpenClient
+        WindowMode = DallaBex.GDeclaration.ECallMode.ECMClient
 
         Dim newFrm As New mdiClient
         newFrm.CliCode.Value = ClientCode.Value
@@ -566,13 +566,13 @@ Public Class GSydeLor
         Call MMessage.GetList(2, MCOrderS)
 
         Select Case InternalStatus
-            Case DallaBex.GDeclaration.EOrderWorkTable.EOWTOPEN
+            Case DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent
                 OrderStatusLabel = MCOrderS(1).Message
-            Case DallaBex.GDeclaration.EOrderWorkTable.EOWTCONFIRMED
+            Case DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit
                 OrderStatusLabel = MCOrderS(2).Message
-            Case DallaBex.GDeclaration.EOrderWorkTable.EOWTDELIVERED
+            Case DallaBex.GDeclaration.EOrderWorkTable.EOWTArchive
                 OrderStatusLabel = MCOrderS(3).Message
-            Case DallaBex.GDeclaration.EOrderWorkTable.EOWTCANCELED
+            Case DallaBex.GDeclaration.EOrderWorkTable.EOWTCancel
                 OrderStatusLabel = MCOrderS(4).Message
             Case Else
                 OrderStatusLabel = String.Empty
@@ -586,13 +586,13 @@ Public Class GSydeLor
         Call MMessage.GetList(7, MCPayS)
 
         Select Case InternalStatus
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.ECWTOPEN
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent
                 PayStatusLabel = MCPayS(1).Message
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.ECWTCONFIRMED
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash
                 PayStatusLabel = MCPayS(2).Message
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.ECWTDELIVERED
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTArchive
                 PayStatusLabel = MCPayS(3).Message
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.ECWTCANCELED
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCancel
                 PayStatusLabel = MCPayS(4).Message
             Case Else
                 PayStatusLabel = String.Empty

@@ -113,8 +113,8 @@ Friend Class frmBadgeUpdate
         cmdUpdateCard.Text = GGlobal.MMessage.FindMessage(26, ELabel.EcmdUpdatecard)
 
 
-        cmdOK.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMOK)
-        cmdCancel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMCancel)
+        cmdOK.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMOK)
+        cmdCancel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GCancel)
 
         cmdUpdateCard.Visible = Not bCreate
 
@@ -500,7 +500,7 @@ Friend Class frmBadgeUpdate
             Else
                 ' A new owner client can be created only in selection mode and while no linked
                 ' card exists.
-                cmdClient.Visible = (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.EModeSelection AndAlso Not Me.clientHasLinkMileCard)
+                cmdClient.Visible = (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSelect AndAlso Not Me.clientHasLinkMileCard)
 
                 Dim contractOwnerClient As DallaBex.GClient = New DallaBex.GClient
 
@@ -782,7 +782,7 @@ Friend Class frmBadgeUpdate
         Dim old_Mode As DallaBex.GDeclaration.ECallMode = GGlobal.WindowMode
 
         Dim lastClientCode As String = Nothing
-        GGlobal.GWGCI.ShowClient(AddressOf GGlobal.GWGCI.FuncDisplayStatus, GGC.CompanyCode, GGC.AllowUpd, GGC.AllowUpdLoyalty, GGC.AllowBlock, GGC.AllowDelete, GGC.AllowClone, GGC.AllowCreate, New GBasic.GBString, DallaBex.GDeclaration.ECallMode.EModeCreation, Nothing, "", True, 0, lastClientCode)
+        GGlobal.GWGCI.ShowClient(GGlobal.GWGCI.FuncDisplayStatus, GGC.CompanyCode, GGC.AllowUpd, GGC.AllowUpdLoyalty, GGC.AllowBlock, GGC.AllowDelete, GGC.AllowClone, GGC.AllowCreate, New GBasic.GBString, DallaBex.GDeclaration.ECallMode.ECMCreation, Nothing, "", True, 0, lastClientCode)
         GGlobal.WindowMode = old_Mode
 
         GGC.Client = New DallaBex.GClient()

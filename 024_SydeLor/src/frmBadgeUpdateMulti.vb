@@ -78,8 +78,8 @@ Friend Class frmBadgeUpdateMulti
 		Me.lblQuantity.Text = GGlobal.MMessage.FindMessage(33, ELabel.ElblQuantity) & " :"
 		
 		' Affichage des messages standard
-		Me.cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGOK)
-		Me.cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGCancel)
+		Me.cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMOK)
+		Me.cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GCancel)
 		
 	End Sub
 	
@@ -191,7 +191,7 @@ Friend Class frmBadgeUpdateMulti
 		If cboCardSystem.SelectedIndex >= 0 Then
 			CSCode = VB6.GetItemData(Me.cboCardSystem, Me.cboCardSystem.SelectedIndex)
 			If UpgradeSupport.GGCardSystemGCSGlobal_definst.GGCS.GetCardSystemComponent(CSCode, CSComponent) Then
-				Call CSComponent.WriteClientId.Value
+				Dim writeClientId As Boolean = CSComponent.WriteClientId.Value
 			End If
 			' Only ECSIntegraTM makes the end date mandatory in the checks below.
 			FormatEndDate_Renamed = (CSCode = GGCardSystem.GDeclaration.ECardSystem.ECSIntegraTM)
@@ -279,7 +279,7 @@ Friend Class frmBadgeUpdateMulti
 		
 		' Exclusion du système de carte par défaut
 		If UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CConfig.CardSystemCode.Value = NoExclude Then
-			ExcludedCardSystemCode = GGCardSystem.GDeclaration.ECardSystem.ECSUnknown
+			ExcludedCardSystemCode = GGCardSystem.GDeclaration.ECardSystem.GCardSystemNoSpecifed
 		Else
 			ExcludedCardSystemCode = CShort(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CConfig.CardSystemCode.Value)
 		End If

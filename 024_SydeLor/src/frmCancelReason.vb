@@ -85,7 +85,7 @@ Friend Class frmCancelReason
         sqlQuery = sqlQuery & " FROM tmpInfoLabel"
         sqlQuery = sqlQuery & " WHERE CompanyCode" & DallaBexGGCGlobal_definst.GGC.CompanyCode.VBtoSQLEgal
         sqlQuery = sqlQuery & " AND InfoList_Code" & DallaBexGGCGlobal_definst.GGC.CConfig.OrderCancelReasonList.VBtoSQLEgal
-        sqlQuery = sqlQuery & " AND InfoType=" & GListType.TOrderDetailCancelReasonList
+        sqlQuery = sqlQuery & " AND InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList
         ' UNION removes duplicates, so the blank row appears once however many rows tmpInfoLabel
         ' has, and not at all if the table is empty.
         sqlQuery = sqlQuery & " UNION SELECT ' ' as LCode, '' as LLabel"

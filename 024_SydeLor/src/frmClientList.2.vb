@@ -80,7 +80,7 @@ Partial Friend Class frmClientList
         End If
 		
 		' This runs last, so follow-up mode has the final say over the button states set above.
-		If WindowMode = ECallMode.frmClientListForMilesFollowUp Then
+		If WindowMode = ECallMode.ECMFollowup Then
 			EnabledButton((False))
 		End If
 		
@@ -217,7 +217,7 @@ Partial Friend Class frmClientList
 
         DisplayClients()
 		
-        If WindowMode = ECallMode.frmClientListForMilesFollowUp Then
+        If WindowMode = ECallMode.ECMFollowup Then
             AllEnabledButton()
         End If
 
@@ -237,25 +237,25 @@ Partial Friend Class frmClientList
 
         Select Case WindowMode
 
-            Case ECallMode.frmCreateMailingTag
+            Case ECallMode.ECMMailing
                 MailingTagAction()
-            Case ECallMode.frmArchiveOrder
+            Case ECallMode.ECMOrderArchive
                 ArchiveOrderAction()
-            Case ECallMode.frmClientListForMilesFollowUp
+            Case ECallMode.ECMFollowup
                 FollowupAction()
-            Case ECallMode.frmClientListForMilesManualAddCredit
+            Case ECallMode.ECMMilesCredit
                 ManualAddMiles(True)
-            Case ECallMode.frmClientListForMilesManualAddDebit
+            Case ECallMode.ECMMilesDebit
                 ManualAddMiles(False)
-            Case ECallMode.frmMilesManualResetList
+            Case ECallMode.ECMMilesReset
                 ManualResetMiles()
-            Case ECallMode.frmClientListForMiles
+            Case ECallMode.ECMMilesAccountOwnerSelection
                 ' This mode uses the current row, not the multi-selection.
                 _selectedMilesAccountOwnerCode = Me.TL.Columns.Item(0).Text
                 Me.Close()
-            Case ECallMode.frmClientList
+            Case ECallMode.ECMSearch
 
-            Case ECallMode.None
+            Case ECallMode.ECMNone
 
         End Select
 
@@ -435,7 +435,7 @@ Partial Friend Class frmClientList
 
                                 milesHisto.Label.Value = .ManualMilesReason
 
-                                milesHisto.OperationType = DallaBex.GDeclaration.EMileOperationType.ManualCorrectionMiles
+                                milesHisto.OperationType = DallaBex.GDeclaration.EMileOperationType.EMOTManual
 
                                 If isCredit Then
                                     milesHisto.Quantity = .ManualMilesValue
@@ -544,11 +544,11 @@ Partial Friend Class frmClientList
         orderMode.Value = GOrderModeEnum.Badge
         Dim generic As New GBBoolean
         generic.Value = False
-        If GWGCardSystemGWGCSGlobal_definst.GWGCS.ChooseCardSystem(Nothing, orderMode, generic, myCardSystem, GGCardSystem.GDeclaration.ECardSystem.None) Then
+        If GWGCardSystemGWGCSGlobal_definst.GWGCS.ChooseCardSystem(Nothing, orderMode, generic, myCardSystem, GGCardSystem.GDeclaration.ECardSystem.GCardSystemNoSpecifed) Then
             If myCardSystem.Code = GGCardSystem.GDeclaration.ECardSystem.China Then
                 'Just call the printing code
                 Dim supportPrinter As GData.GPrintSupport = Nothing
-                Dim supports As GData.GPrintSupport() = GData.GPrintSupport.GetSupports()
+                Dim supports As GData.GPrintSupport() = GData.GPrintSupport.GetSupports(GDevice.GDeclaration.SupportTypeEnum.EPrintSupport)
                 For Each supportprint As GPrintSupport In supports
                     If supportprint.PrinterSource.Value = GDevice.GDeclaration.EPaperSource.ePrintedCardProductionList Then
                         supportPrinter = supportprint
@@ -590,7 +590,7 @@ Partial Friend Class frmClientList
                 ' blocks until the printer answers. A badge counts as read only when a non-empty
                 ' serial number comes back. On failure, the pending request is removed.
                 If gReturn AndAlso myCardSystem.NeedsGTSKPrinting() Then
-                    If WindowMode <> ECallMode.frmArchiveOrder Then
+                    If WindowMode <> ECallMode.ECMOrderArchive Then
                         GDevice.GTskPrinting.StartTskPrinting()
                     End If
 
@@ -634,9 +634,9 @@ Partial Friend Class frmClientList
                 Select Case WindowMode
                     ' In shop and archive-order modes the badge is only looked up and nothing
                     ' opens.
-                    Case ECallMode.frmShop, ECallMode.frmArchiveOrder
+                    Case ECallMode.ECMSale, ECallMode.ECMOrderArchive
                         ' do Nothing
-                    Case ECallMode.frmFollowUp
+                    Case ECallMode.ECMFollowup
                         ' Follow-up mode hands the customer back through GGC.Client, using the
                         ' connection's company code, and closes the list.
                         DallaBexGGCGlobal_definst.GGC.Client = New GClient()
@@ -702,7 +702,7 @@ ExitCmdOpenBadgeClick:
         ' as it was.
         frmLimitList.CodeSelected = myCode
         frmLimitList.GSelect = True
-        GWGCI.ShowLimitList(DallaBexGGCGlobal_definst.GGC.CompanyCode, DallaBexGGCGlobal_definst.GGC.AllowUpd, DallaBex.GDeclaration.ERefCriteriaType.CRITERION_CLIENT)
+        GWGCI.ShowLimitList(DallaBexGGCGlobal_definst.GGC.CompanyCode, DallaBexGGCGlobal_definst.GGC.AllowUpd, DallaBex.GDeclaration.ERefCriteriaType.ERCTClient)
         ' The selector list is reloaded before the code is set, so a limit created in the list
         ' dialog can be chosen.
         loadGSelLimit()
@@ -731,7 +731,7 @@ ExitCmdOpenBadgeClick:
 
             ' The lookup uses the client criterion type, the same type used to list limits.
             myLimit.Code.Value = Me.GSelLimit.Code
-            gReturn = myLimit.Find(DallaBexGGCGlobal_definst.GGC.CompanyCode, myLimit.Code, DallaBex.GDeclaration.ERefCriteriaType.CRITERION_CLIENT)
+            gReturn = myLimit.Find(DallaBexGGCGlobal_definst.GGC.CompanyCode, myLimit.Code, DallaBex.GDeclaration.ERefCriteriaType.ERCTClient)
 
             If gReturn Then
                 GWGCI.ShowLimit(myLimit)

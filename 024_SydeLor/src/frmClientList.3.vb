@@ -52,7 +52,7 @@ Partial Friend Class frmClientList
 		myCliCode.Value = TL.Columns(0).Text
 		
 		Select Case GGlobal.WindowMode
-			Case DallaBex.GDeclaration.ECallMode.CallModeMain, DallaBex.GDeclaration.ECallMode.CallModeFromChoiceList, DallaBex.GDeclaration.ECallMode.CallModeFromCardSheet
+			Case DallaBex.GDeclaration.ECallMode.ECMSearch, DallaBex.GDeclaration.ECallMode.ECMList, DallaBex.GDeclaration.ECallMode.ECMClient
 				myClientFicheF = New mdiClient
                 myClientFicheF.CliCode.Value = myCliCode.Value
 				myClientFicheF.Create = False
@@ -63,12 +63,12 @@ Partial Friend Class frmClientList
             End If
         ' For a new card only the company and client codes are set on a fresh GGC.Client, and the
         ' caller reads it once this window closes.
-        Case DallaBex.GDeclaration.ECallMode.CallModeNewCard
+        Case DallaBex.GDeclaration.ECallMode.ECMNewCard
             DallaBexGGCGlobal_definst.GGC.Client = New DallaBex.GClient()
             DallaBexGGCGlobal_definst.GGC.Client.CompanyCode.Value = DallaBexGGCGlobal_definst.GGC.CompanyCode.Value
             DallaBexGGCGlobal_definst.GGC.Client.Code.Value = myCliCode.Value
             Me.Close()
-        Case DallaBex.GDeclaration.ECallMode.CallModeClient
+        Case DallaBex.GDeclaration.ECallMode.ECMSale
             DallaBexGGCGlobal_definst.GGC.Client = New DallaBex.GClient
 
             ' The window stays open when the client is not found.

@@ -181,7 +181,7 @@ Partial Friend Class frmClientList
                 sSql = sSql & " WHERE CompanyCode" & GGC.CConfig.ILNationality_CompanyCode.VBtoSQLEgal
                 sSql = sSql & " AND Infolist_Code" & GGC.CConfig.InfoListNationality.VBtoSQLEgal
                 sSql = sSql & " AND Code" & myCClient.Nationality_ListCode.VBtoSQLEgal
-                sSql = sSql & " AND InfoType=" & GDataCG.EInfoListTypeCG.ECCThirdParty
+                sSql = sSql & " AND InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList
 
                 GGC.ExecuteQueryWithResultNoNbr(sSql, rdoTmp)
 
@@ -263,7 +263,7 @@ Partial Friend Class frmClientList
 
                 ' The client type list code comes from the system info list for ECCClientType, not
                 ' from the configuration.
-                sSql = sSql & " AND InfoList_Code" & New GBasic.GBString(GD.GetSystemInfoList(GDataCG.EInfoListTypeCG.ECCClientType).Code).VBtoSQLEgal
+                sSql = sSql & " AND InfoList_Code" & New GBasic.GBString(GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysClientType).Code).VBtoSQLEgal
 
                 sSql = sSql & " AND Code" & myCClient.ClientType.VBtoSQLEgal
 

@@ -27,7 +27,7 @@ Partial Friend Class frmClientList
 
         ' Access gets DROP TABLE and other drivers get DROP VIEW. The old CClient must be dropped
         ' before CREATE VIEW can reuse the name.
-        If UpgradeSupport.DallaBexGGCGlobal_definst.GGC.BaseType = GBasic.GDeclaration.EDBDriverType.ACCESS Then
+        If UpgradeSupport.DallaBexGGCGlobal_definst.GGC.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
             Request = "DROP TABLE CClient"
         Else
             Request = "DROP VIEW CClient"
@@ -37,7 +37,7 @@ Partial Friend Class frmClientList
 
         Request = "CREATE VIEW CClient AS (" + req + ")"
         'Jet syntax
-        If UpgradeSupport.DallaBexGGCGlobal_definst.GGC.BaseType = GBasic.GDeclaration.EDBDriverType.ACCESS Then
+        If UpgradeSupport.DallaBexGGCGlobal_definst.GGC.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
             Dim UpperRequest As String = Request.ToUpper
             ' Jet uses * rather than % as its LIKE wildcard. Every percent sign in the whole
             ' statement is replaced, not only those inside LIKE patterns. A test of > 0 suffices
@@ -72,7 +72,7 @@ Partial Friend Class frmClientList
             UpdateContext()
 
             'StatusBar
-            If GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByCom Then
+            If GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSelect Then
                 ' ByCom callers start in the code field; other modes put focus on Open.
                 GMaskCode.Focus()
             Else
@@ -113,14 +113,14 @@ Partial Friend Class frmClientList
 
         ItemCountry = UpgradeSupport.DallaBexGGCGlobal_definst.GGC.InfoListItemIsEmpty(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CConfig.InfoListCountry)
 
-        If (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByProgram) Then
+        If (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMProgram) Then
             GMaskName.Text = DefaultValue
         End If
 
         ' Pour pouvoir créer un client
-        If (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByBadge) Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByPV) _
-        Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByGiftCard) Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByPartnerCard) Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByMilesCredit) _
-        Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByMilesDebit) Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByLastRefund) Then
+        If (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMBadge) Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMPV) _
+        Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMGiftCard) Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMPartnerCard) Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMMilesCredit) _
+        Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMMilesDebit) Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMLastRefund) Then
             ' In these selection modes the open, badge, new, delete and print buttons are hidden,
             ' and the single action button replaces them.
             cmdOpen.Visible = False
@@ -186,7 +186,7 @@ Partial Friend Class frmClientList
         Valeur.DisplayValue = ""
         SV.Values.Add(Valeur)
 
-        For Each Item As GBasic.GItem In GData.GInfoList.MakeSystemItemList(mCompany, GData.GDeclaration.EInfoListType.TCustomerType)
+        For Each Item As GBasic.GItem In GData.GInfoList.MakeSystemItemList(mCompany, GData.GDeclaration.EInfoListType.ESysClientType)
             Valeur = New C1.Win.C1TrueDBGrid.ValueItem
             ' Match values are trimmed codes, so only cell values equal to the trimmed code are
             ' translated.
@@ -290,12 +290,12 @@ L0:
 
         ' Modes outside these two branches leave Open's text unchanged; Load hides that button in
         ' the single-action modes.
-        If (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByCall) _
-            Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByModifClient) _
-            Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByMenu) _
-            Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByProgram) Then
+        If (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale) _
+            Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMModification) _
+            Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSearch) _
+            Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMProgram) Then
             cmdOpen.Text = GGlobal.MMessage.FindMessage(19, 14)
-        ElseIf (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByCom) Then
+        ElseIf (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSelect) Then
             cmdOpen.Text = GGlobal.MMessage.FindMessage(19, 28) 'SelectCaption
         End If
 
@@ -306,10 +306,10 @@ L0:
         cmdClean.Text = GGlobal.MMessage.FindMessage(19, 24)
 
 
-        If (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByCall) _
-            Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByModifClient) _
-            Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByMenu) _
-            Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByProgram) Then
+        If (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale) _
+            Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMModification) _
+            Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSearch) _
+            Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMProgram) Then
             cmdOpenBadge.Text = GGlobal.MMessage.FindMessage(19, 25)
         Else
             cmdOpenBadge.Text = GGlobal.MMessage.FindMessage(19, 29) 'SelectBadgeCaption
@@ -317,32 +317,32 @@ L0:
 
 
         ' Pour pouvoir couper le client
-        If GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByBadge Then
+        If GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMBadge Then
             cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 38) 'cutCaption
             ' Simple lets several rows be picked. GiftCard and LastRefund use None below, which
             ' limits them to one row.
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.Simple
-        ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByPV Then
+        ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMPV Then
             'Gestion Pts Vol sans TP
             cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 45) 'SelectCaption
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.Simple
-        ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByGiftCard Then
+        ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMGiftCard Then
             'Gestion Pts Vol sans TP
             cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 46) 'SelectCaption
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.None
-        ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByPartnerCard Then
+        ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMPartnerCard Then
             'Gestion Pts Vol sans TP
             cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 47) 'SelectCaption
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.Simple
 
             ' Ajout Gestion des Miles pour carte Partenaire
-        ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByMilesCredit Then
+        ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMMilesCredit Then
             cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 51)      'Met à jour les miles
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.Simple
-        ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByMilesDebit Then
+        ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMMilesDebit Then
             cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 55)      'Met à jour les miles
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.Simple
-        ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByLastRefund Then
+        ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMLastRefund Then
             cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 28) 'SelectCaption
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.None
         End If
@@ -483,9 +483,9 @@ L0:
         If TL.VisibleRows > 0 Then
             Select Case GGlobal.WindowMode
 
-                Case DallaBex.GDeclaration.ECallMode.ByCall, _
-                     DallaBex.GDeclaration.ECallMode.ByProgram, _
-                     DallaBex.GDeclaration.ECallMode.ByModifClient
+                Case DallaBex.GDeclaration.ECallMode.ECMSale, _
+                     DallaBex.GDeclaration.ECallMode.ECMProgram, _
+                     DallaBex.GDeclaration.ECallMode.ECMModification
 
                     ' Column 0 is bound to CCode in InitList, so its text is the client code.
                     LocCClientCode.Value = TL.Columns(0).Text
@@ -495,19 +495,19 @@ L0:
                     UpgradeSupport.DallaBexGGCGlobal_definst.GGC.FindClient(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CompanyCode, LocCClientCode, UpgradeSupport.DallaBexGGCGlobal_definst.GGC.Client)
                     ' The family is looked up only in ByCall mode and only when none is held yet;
                     ' an existing family is kept.
-                    If UpgradeSupport.DallaBexGGCGlobal_definst.GGC.Family Is Nothing And GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ByCall Then
+                    If UpgradeSupport.DallaBexGGCGlobal_definst.GGC.Family Is Nothing And GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale Then
                         UpgradeSupport.DallaBexGGCGlobal_definst.GGC.Family = New DallaBex.GFamily
                         UpgradeSupport.DallaBexGGCGlobal_definst.GGC.FindFamilyFromClient(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CompanyCode, LocCClientCode, UpgradeSupport.DallaBexGGCGlobal_definst.GGC.Family)
                     End If
                     Me.Close()
 
-                Case DallaBex.GDeclaration.ECallMode.ByMenu
+                Case DallaBex.GDeclaration.ECallMode.ECMSearch
 
                     ' ByMenu reuses the Open button's handler rather than loading the client here.
                     cmdOpen_Click(cmdOpen, New System.EventArgs())
 
-                Case DallaBex.GDeclaration.ECallMode.ByCom, _
-                     DallaBex.GDeclaration.ECallMode.ByGiftCard
+                Case DallaBex.GDeclaration.ECallMode.ECMSelect, _
+                     DallaBex.GDeclaration.ECallMode.ECMGiftCard
 
                     ' These modes only close; no client is loaded here.
                     Me.Close()
@@ -561,7 +561,7 @@ L0:
             strSQL = strSQL & " WHERE CompanyCode" & UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CompanyCode.VBtoSQLEgal
             strSQL = strSQL & " ORDER BY"
             ' The company's B2BOrderBy setting chooses sorting by code or by name.
-            If cc.B2BOrderBy = GData.GDeclaration.EOrderContractCustomer.OCC_code Then
+            If cc.B2BOrderBy = GData.GDeclaration.EOrderContractCustomer.EOCCCode Then
                 strSQL = strSQL & " Code"
             Else
                 strSQL = strSQL & " Name"
@@ -575,7 +575,7 @@ L0:
             strSQL = strSQL & " WHERE CashDeskModel_CompanyCode" & UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CompanyCode.VBtoSQLEgal
             strSQL = strSQL & " AND CashDeskModel_Code" & UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CDMCode.VBtoSQLEgal
             strSQL = strSQL & " ORDER BY"
-            If cc.B2BOrderBy = GData.GDeclaration.EOrderContractCustomer.OCC_code Then
+            If cc.B2BOrderBy = GData.GDeclaration.EOrderContractCustomer.EOCCCode Then
                 strSQL = strSQL & " ContractCustomer_Code"
             Else
                 strSQL = strSQL & " ContractCustomer_Name"
@@ -593,7 +593,7 @@ L0:
         strSQL = strSQL & " FROM InfoListItem "
         strSQL = strSQL & " WHERE (CompanyCode" & UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CompanyCode.VBtoSQLEgal
         strSQL = strSQL & " OR CompanyCode = ' ' )"
-        strSQL = strSQL & " AND InfoList_Code" & New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.TCustomerType).Code).VBtoSQLEgal
+        strSQL = strSQL & " AND InfoList_Code" & New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysClientType).Code).VBtoSQLEgal
         strSQL = strSQL & " ORDER BY Code,Label"
 
         GComboCType.DSN = UpgradeSupport.GDataGDGlobal_definst.GD.DSN

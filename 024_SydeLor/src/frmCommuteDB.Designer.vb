@@ -81,7 +81,8 @@ Partial Class frmCommuteDB
         '
         'ImageList1
         '
-        Me.ImageList1.ImageStream = CType(resources.GetObject("ImageList1.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        ' Placeholder: the list's images are not in the repository (its resx is missing); 2 blank images stand in.
+        Me.ImageList1.Images.AddRange(System.Linq.Enumerable.Repeat(Of System.Drawing.Image)(New System.Drawing.Bitmap(16, 16), 2).ToArray())
         Me.ImageList1.TransparentColor = System.Drawing.Color.Transparent
         Me.ImageList1.Images.SetKeyName(0, "")
         Me.ImageList1.Images.SetKeyName(1, "")

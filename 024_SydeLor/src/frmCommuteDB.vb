@@ -66,7 +66,7 @@ Friend Class frmCommuteDB
 
     Private Sub LoadMessage()
         Me.Text = GetMessage(EfrmCommuteDB.ETitle)
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGmcCancel)
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GCancel)
         cmdOK.Text = GetMessage(CType(IIf(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.IsLocalDB(), EfrmCommuteDB.EcmdOKLocal, EfrmCommuteDB.EcmdOKNormal), EfrmCommuteDB))
         lblComment.Text = GetMessage(CType(IIf(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.IsLocalDB(), EfrmCommuteDB.ECommentLocal, EfrmCommuteDB.ECommentNormal), EfrmCommuteDB))
     End Sub

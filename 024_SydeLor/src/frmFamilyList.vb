@@ -194,11 +194,11 @@ Friend Class frmFamilyList
 				Req = Req & " WHERE ((I1.CompanyCode" & GGC.CConfig.FamilyType_CompanyCode.VBtoSQLEgal
 				Req = Req & " AND F.FamilyType_ListCode=I1.Code"
 				Req = Req & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal
-				Req = Req & " AND I1.InfoType=" & GChoice.EEntryType.EEementaryTypeList & ")"
+				Req = Req & " AND I1.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & ")"
 				Req = Req & " OR (RTRIM(I1.CompanyCode)=''"
 				Req = Req & " AND F.FamilyType_ListCode=I1.Code"
 				Req = Req & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal
-				Req = Req & " AND I1.InfoType=" & GChoice.EEntryType.EEementaryTypeList & "))"
+				Req = Req & " AND I1.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & "))"
 				Req = Req & WhereClause
 				Req = Req & SelectCriteria & ")"
 				Req = Req & " UNION "
@@ -210,11 +210,11 @@ Friend Class frmFamilyList
 				Req = Req & " WHERE (I1.CompanyCode" & GGC.CConfig.FamilyType_CompanyCode.VBtoSQLEgal
 				Req = Req & " AND F.FamilyType_ListCode=I1.Code"
 				Req = Req & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal & ")"
-				Req = Req & " AND I1.InfoType=" & GChoice.EEntryType.EEementaryTypeList
+				Req = Req & " AND I1.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList
 				Req = Req & " OR (RTRIM(I1.CompanyCode)=''"
 				Req = Req & " AND F.FamilyType_ListCode=I1.Code"
 				Req = Req & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal
-				Req = Req & " AND I1.InfoType=" & GChoice.EEntryType.EEementaryTypeList & "))"
+				Req = Req & " AND I1.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & "))"
 				Req = Req & WhereClause
 				Req = Req & SelectCriteria & ")"
 				
@@ -229,11 +229,11 @@ Friend Class frmFamilyList
 					Req = Req & " WHERE ((I2.CompanyCode" & GGC.CConfig.FamilyLink_CompanyCode.VBtoSQLEgal
 					Req = Req & " AND M.FamilyLink_ListCode=I2.Code"
 					Req = Req & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal
-					Req = Req & " AND I2.InfoType=" & GChoice.EEntryType.EEementaryTypeList & ")"
+					Req = Req & " AND I2.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & ")"
 					Req = Req & " OR (RTRIM(I2.CompanyCode)=''"
 					Req = Req & " AND M.FamilyLink_ListCode=I2.Code"
 					Req = Req & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal
-					Req = Req & " AND I2.InfoType=" & GChoice.EEntryType.EEementaryTypeList & "))"
+					Req = Req & " AND I2.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & "))"
 					Req = Req & WhereClause
 					Req = Req & SelectCriteria & ")"
 					Req = Req & " UNION "
@@ -246,11 +246,11 @@ Friend Class frmFamilyList
 					Req = Req & " WHERE (I2.CompanyCode" & GGC.CConfig.FamilyLink_CompanyCode.VBtoSQLEgal
 					Req = Req & " AND M.FamilyLink_ListCode=I2.Code"
 					Req = Req & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal
-					Req = Req & " AND I2.InfoType=" & GChoice.EEntryType.EEementaryTypeList & ")"
+					Req = Req & " AND I2.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & ")"
 					Req = Req & " OR (RTRIM(I2.CompanyCode)=''"
 					Req = Req & " AND M.FamilyLink_ListCode=I2.Code"
 					Req = Req & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal
-					Req = Req & " AND I2.InfoType=" & GChoice.EEntryType.EEementaryTypeList & "))"
+					Req = Req & " AND I2.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & "))"
 					Req = Req & WhereClause
 					Req = Req & SelectCriteria & ")"
 					
@@ -404,31 +404,31 @@ Friend Class frmFamilyList
 			
 			Case CFCODE, CFTYPE, CMLINK
 				ORDERBYClaus = ORDERBYClaus & " F.Code"
-				RColFamily = GDeclaration.EReportColFamily.ERFLCode
+				RColFamily = DallaBex.GDeclaration.EReportColFamily.ERCFFCode
 				
 			Case CFREF
 				ORDERBYClaus = ORDERBYClaus & " F.FExternalRef"
-				RColFamily = GDeclaration.EReportColFamily.ERFLFExtRef
+				RColFamily = DallaBex.GDeclaration.EReportColFamily.ERCFFRef
 				
 			Case CFLABEL
 				ORDERBYClaus = ORDERBYClaus & " F.Label"
-				RColFamily = GDeclaration.EReportColFamily.ERFLLabel
+				RColFamily = DallaBex.GDeclaration.EReportColFamily.ERCFFLabel
 				
 			Case CCCode
 				ORDERBYClaus = ORDERBYClaus & " C.Code"
-				RColFamily = GDeclaration.EReportColFamily.ERFLCCode
+				RColFamily = DallaBex.GDeclaration.EReportColFamily.ERCFCCode
 				
 			Case CCREF
 				ORDERBYClaus = ORDERBYClaus & " C.CExternalRef"
-				RColFamily = GDeclaration.EReportColFamily.ERFLCExtRef
+				RColFamily = DallaBex.GDeclaration.EReportColFamily.ERCFCRef
 				
 			Case CCNAME
 				ORDERBYClaus = ORDERBYClaus & " C.Name"
-				RColFamily = GDeclaration.EReportColFamily.ERFLName
+				RColFamily = DallaBex.GDeclaration.EReportColFamily.ERCFCName
 				
 			Case Else
 				ORDERBYClaus = ORDERBYClaus & " F.Code,F.Label"
-				RColFamily = GDeclaration.EReportColFamily.ERFLNothing
+				RColFamily = DallaBex.GDeclaration.EReportColFamily.ERCFOther
 				
 		End Select
 		
@@ -441,24 +441,24 @@ Friend Class frmFamilyList
 	
 	Private Function UnionAll() As String
 		
-		UnionAll = "(SELECT LTRIM(RTRIM(F.Code)) AS FCode,LTRIM(RTRIM(F.FExternalRef)) AS FRef," & "LTRIM(RTRIM(F.Label))AS Label,I1.Label AS FamilyType," & "LTRIM(RTRIM(C.Code)) AS CCode,LTRIM(RTRIM(C.CExternalRef)) AS CRef," & NameAndSurname & ",I2.Label AS FamilyLink" & " FROM Family AS F,Member AS M,Client AS C,tmpInfoLabel AS I1, tmpInfoLabel AS I2" & " WHERE ((I1.CompanyCode" & GGC.CConfig.FamilyType_CompanyCode.VBtoSQLEgal & " AND F.FamilyType_ListCode=I1.Code" & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal & " AND I1.InfoType=" & GChoice.EEntryType.EEementaryTypeList & ")" & " OR (RTRIM(I1.CompanyCode)=''" & " AND F.FamilyType_ListCode=I1.Code" & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal & " AND I1.InfoType=" & GChoice.EEntryType.EEementaryTypeList & "))" & " AND ((I2.CompanyCode" & GGC.CConfig.FamilyLink_CompanyCode.VBtoSQLEgal & " AND M.FamilyLink_ListCode=I2.Code" & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal & " AND I2.InfoType=" & GChoice.EEntryType.EEementaryTypeList & ")" & " OR (RTRIM(I2.CompanyCode)=''" & " AND M.FamilyLink_ListCode=I2.Code" & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal & " AND I2.InfoType=" & GChoice.EEntryType.EEementaryTypeList & "))" & WhereClause & SelectCriteria & ")"
+		UnionAll = "(SELECT LTRIM(RTRIM(F.Code)) AS FCode,LTRIM(RTRIM(F.FExternalRef)) AS FRef," & "LTRIM(RTRIM(F.Label))AS Label,I1.Label AS FamilyType," & "LTRIM(RTRIM(C.Code)) AS CCode,LTRIM(RTRIM(C.CExternalRef)) AS CRef," & NameAndSurname & ",I2.Label AS FamilyLink" & " FROM Family AS F,Member AS M,Client AS C,tmpInfoLabel AS I1, tmpInfoLabel AS I2" & " WHERE ((I1.CompanyCode" & GGC.CConfig.FamilyType_CompanyCode.VBtoSQLEgal & " AND F.FamilyType_ListCode=I1.Code" & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal & " AND I1.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & ")" & " OR (RTRIM(I1.CompanyCode)=''" & " AND F.FamilyType_ListCode=I1.Code" & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal & " AND I1.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & "))" & " AND ((I2.CompanyCode" & GGC.CConfig.FamilyLink_CompanyCode.VBtoSQLEgal & " AND M.FamilyLink_ListCode=I2.Code" & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal & " AND I2.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & ")" & " OR (RTRIM(I2.CompanyCode)=''" & " AND M.FamilyLink_ListCode=I2.Code" & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal & " AND I2.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & "))" & WhereClause & SelectCriteria & ")"
 	End Function
 	
 	
 	Private Function UnionFamilyType() As String
 		
-		UnionFamilyType = "(SELECT LTRIM(RTRIM(F.Code)) AS FCode,LTRIM(RTRIM(F.FExternalRef)) AS FRef," & "LTRIM(RTRIM(F.Label))AS Label,I1.Label AS FamilyType," & "LTRIM(RTRIM(C.Code)) AS CCode,LTRIM(RTRIM(C.CExternalRef)) AS CRef," & NameAndSurname & ", NULL" & " FROM Family AS F,Member AS M,Client AS C,tmpInfoLabel AS I1" & " WHERE ((I1.CompanyCode" & GGC.CConfig.FamilyType_CompanyCode.VBtoSQLEgal & " AND F.FamilyType_ListCode=I1.Code" & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal & " AND I1.InfoType=" & GChoice.EEntryType.EEementaryTypeList & ")" & " OR (RTRIM(I1.CompanyCode)=''" & " AND F.FamilyType_ListCode=I1.Code" & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal & " AND I1.InfoType=" & GChoice.EEntryType.EEementaryTypeList & "))" & " AND NOT EXISTS (SELECT I2.Label FROM tmpInfoLabel AS I2" & " WHERE (I2.CompanyCode" & GGC.CConfig.FamilyLink_CompanyCode.VBtoSQLEgal & " AND M.FamilyLink_ListCode=I2.Code" & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal & " AND I2.InfoType=" & GChoice.EEntryType.EEementaryTypeList & ")" & " OR (RTRIM(I2.CompanyCode)=''" & " AND M.FamilyLink_ListCode=I2.Code" & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal & " AND I2.InfoType=" & GChoice.EEntryType.EEementaryTypeList & "))" & WhereClause & SelectCriteria & ")"
+		UnionFamilyType = "(SELECT LTRIM(RTRIM(F.Code)) AS FCode,LTRIM(RTRIM(F.FExternalRef)) AS FRef," & "LTRIM(RTRIM(F.Label))AS Label,I1.Label AS FamilyType," & "LTRIM(RTRIM(C.Code)) AS CCode,LTRIM(RTRIM(C.CExternalRef)) AS CRef," & NameAndSurname & ", NULL" & " FROM Family AS F,Member AS M,Client AS C,tmpInfoLabel AS I1" & " WHERE ((I1.CompanyCode" & GGC.CConfig.FamilyType_CompanyCode.VBtoSQLEgal & " AND F.FamilyType_ListCode=I1.Code" & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal & " AND I1.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & ")" & " OR (RTRIM(I1.CompanyCode)=''" & " AND F.FamilyType_ListCode=I1.Code" & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal & " AND I1.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & "))" & " AND NOT EXISTS (SELECT I2.Label FROM tmpInfoLabel AS I2" & " WHERE (I2.CompanyCode" & GGC.CConfig.FamilyLink_CompanyCode.VBtoSQLEgal & " AND M.FamilyLink_ListCode=I2.Code" & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal & " AND I2.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & ")" & " OR (RTRIM(I2.CompanyCode)=''" & " AND M.FamilyLink_ListCode=I2.Code" & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal & " AND I2.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & "))" & WhereClause & SelectCriteria & ")"
 	End Function
 	
 	
 	Private Function UnionFamilyLink() As String
 		
-		UnionFamilyLink = "(SELECT LTRIM(RTRIM(F.Code)) AS FCode,LTRIM(RTRIM(F.FExternalRef)) AS FRef," & "LTRIM(RTRIM(F.Label))AS Label,NULL," & "LTRIM(RTRIM(C.Code)) AS CCode,LTRIM(RTRIM(C.CExternalRef)) AS CRef," & NameAndSurname & ",I2.Label AS FamilyLink" & " FROM Family AS F,Member AS M,Client AS C,tmpInfoLabel AS I2" & " WHERE ((I2.CompanyCode" & GGC.CConfig.FamilyLink_CompanyCode.VBtoSQLEgal & " AND M.FamilyLink_ListCode=I2.Code" & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal & " AND I2.InfoType=" & GChoice.EEntryType.EEementaryTypeList & ")" & " OR (RTRIM(I2.CompanyCode)=''" & " AND M.FamilyLink_ListCode=I2.Code" & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal & " AND I2.InfoType=" & GChoice.EEntryType.EEementaryTypeList & "))" & " AND NOT EXISTS (SELECT I1.Label FROM tmpInfoLabel AS I1" & " WHERE (I1.CompanyCode" & GGC.CConfig.FamilyType_CompanyCode.VBtoSQLEgal & " AND F.FamilyType_ListCode=I1.Code" & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal & " AND I1.InfoType=" & GChoice.EEntryType.EEementaryTypeList & ")" & " OR (RTRIM(I1.CompanyCode)=''" & " AND F.FamilyType_ListCode=I1.Code" & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal & " AND I1.InfoType=" & GChoice.EEntryType.EEementaryTypeList & "))" & WhereClause & SelectCriteria & ")"
+		UnionFamilyLink = "(SELECT LTRIM(RTRIM(F.Code)) AS FCode,LTRIM(RTRIM(F.FExternalRef)) AS FRef," & "LTRIM(RTRIM(F.Label))AS Label,NULL," & "LTRIM(RTRIM(C.Code)) AS CCode,LTRIM(RTRIM(C.CExternalRef)) AS CRef," & NameAndSurname & ",I2.Label AS FamilyLink" & " FROM Family AS F,Member AS M,Client AS C,tmpInfoLabel AS I2" & " WHERE ((I2.CompanyCode" & GGC.CConfig.FamilyLink_CompanyCode.VBtoSQLEgal & " AND M.FamilyLink_ListCode=I2.Code" & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal & " AND I2.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & ")" & " OR (RTRIM(I2.CompanyCode)=''" & " AND M.FamilyLink_ListCode=I2.Code" & " AND I2.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal & " AND I2.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & "))" & " AND NOT EXISTS (SELECT I1.Label FROM tmpInfoLabel AS I1" & " WHERE (I1.CompanyCode" & GGC.CConfig.FamilyType_CompanyCode.VBtoSQLEgal & " AND F.FamilyType_ListCode=I1.Code" & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal & " AND I1.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & ")" & " OR (RTRIM(I1.CompanyCode)=''" & " AND F.FamilyType_ListCode=I1.Code" & " AND I1.InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal & " AND I1.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & "))" & WhereClause & SelectCriteria & ")"
 	End Function
 	
 	
 	Private Function NameAndSurname() As String
-		If GGC.BaseType = GBasic.GDeclaration.EDBDriverType.EDTSQLServer6 Then
+		If GGC.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
 			NameAndSurname = "LTrim(RTrim(C.Name))+' '+IIf(Not IsNull(C.Surname),LTrim(RTrim(C.Surname)),' ') AS Name"
 		Else
 			NameAndSurname = "Name = CASE WHEN C.Surname IS NULL THEN LTRIM(RTRIM(C.Name)) ELSE LTRIM(RTRIM(C.Name))+' '+LTRIM(RTRIM(C.Surname)) END"
@@ -498,7 +498,7 @@ Friend Class frmFamilyList
 		Req = Req & " FROM tmpInfoLabel"
 		Req = Req & " WHERE CompanyCode" & GGC.CConfig.FamilyType_CompanyCode.VBtoSQLEgal
 		Req = Req & " AND InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal
-		Req = Req & " AND InfoType=" & GChoice.EEntryType.EEementaryTypeList
+		Req = Req & " AND InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList
 		
 		Req = Req & " UNION SELECT '' AS LCode, '' AS LLabel"
 		Req = Req & " FROM tmpInfoLabel"
@@ -522,13 +522,13 @@ Friend Class frmFamilyList
         Dim CouldCreate As Boolean
 
 
-        cmdDelete.Enabled = ((TL.VisibleRows > 0) And GGlobal.GWGCI.AllowUpd) And (GGlobal.GWGCI.SCashier.Allow("SCRMFMUpdate") Or (GGlobal.WindowMode = GDeclaration.ECallMode.ENormal And GGC.AllowUpd))
+        cmdDelete.Enabled = ((TL.VisibleRows > 0) And GGlobal.GWGCI.AllowUpd) And (GGlobal.GWGCI.SCashier.Allow("SCRMFMUpdate") Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale And GGC.AllowUpd))
 
 		cmdPrint.Enabled = TL.VisibleRows > 0
 
         cmdOpen.Enabled = (((TL.VisibleRows > 0) And (((MyList.SelBookmarks.Count < 2))) And GGlobal.GWGCI.AllowUpd))
 
-        CouldCreate = GGlobal.GWGCI.AllowUpd And (GGlobal.GWGCI.SCashier.Allow("SCRMFMUpdate") Or (GGlobal.WindowMode = GDeclaration.ECallMode.ENormal And GGC.AllowCreate))
+        CouldCreate = GGlobal.GWGCI.AllowUpd And (GGlobal.GWGCI.SCashier.Allow("SCRMFMUpdate") Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale And GGC.AllowCreate))
 
         cmdNew.Enabled = CouldCreate
 
@@ -653,7 +653,7 @@ ErrLabel:
 			If CDelete Then
 				
 				
-				If GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ENormal Then
+				If GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale Then
 					
 					If MsgBox(DelMess, MsgBoxStyle.DefaultButton2 + MsgBoxStyle.Question + MsgBoxStyle.YesNo, DelTitle) = MsgBoxResult.Yes Then
 						
@@ -801,7 +801,7 @@ ErrLabel:
         MdiForm.Dispose()
         MdiForm = Nothing
 
-        If (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ENormal) And (Not GGC.Family Is Nothing) Then
+        If (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale) And (Not GGC.Family Is Nothing) Then
             Me.Close()
             Exit Sub
         End If
@@ -831,7 +831,7 @@ ErrLabel:
             MdiForm.Dispose()
             MdiForm = Nothing
 
-            If (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ENormal) And (Not GGC.Family Is Nothing) Then
+            If (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale) And (Not GGC.Family Is Nothing) Then
 
                 Me.Close()
 
@@ -864,11 +864,11 @@ ErrLabel:
 		
 		Select Case R
 			
-			Case GChoice.EReportParam.EReportList 'List
+			Case GDeclaration.EReportType.LSTandFST 'List
 				
 				conv = GGlobal.GWGCI.Config.ReadString("FamilyList", "ReportList", "", RepName, False)
 				
-			Case GChoice.EReportParam.EReport 'RecordSelected
+			Case GDeclaration.EReportType.FST 'RecordSelected
 				
 				conv = GGlobal.GWGCI.Config.ReadString("FamilyList", "Report", "", RepName, False)
 				
@@ -923,7 +923,7 @@ ErrLabel:
 		
 		Select Case Report
 			
-			Case GChoice.EReportParam.EReportList
+			Case GDeclaration.EReportType.LSTandFST
 				
 				CR1.WindowTitle = GGlobal.MMessage.FindMessage(28, 0)
 				CR1.ReportTitle = CR1.WindowTitle
@@ -956,7 +956,7 @@ ErrLabel:
 				CR1.Connect = "DSN=" & GGC.DSN & ";UID=" & UpgradeSupport.GBasicGBGlobal_definst.GB.UserName & ";PWD=" & UpgradeSupport.GBasicGBGlobal_definst.GB.Password & ";"
 				
 				
-			Case GChoice.EReportParam.EReport  ' Imprime la fiche famille 'RecordSelected
+			Case GDeclaration.EReportType.FST  ' Imprime la fiche famille 'RecordSelected
 				
 				
 				GGC.FindFamily(GGC.CompanyCode, CKey, F)
@@ -1003,7 +1003,7 @@ ErrLabel:
 		
 		Dim rq As String
 		
-		If GGC.BaseType = GBasic.GDeclaration.EDBDriverType.EDTSQLServer6 Then
+		If GGC.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
 			rq = "DROP TABLE " & "FFamily"
 		Else
 			rq = "DROP VIEW " & "FFamily"
@@ -1012,7 +1012,7 @@ ErrLabel:
 		GGC.ExecuteQuery(rq)
 		
 		rq = "CREATE VIEW " & "FFamily" & " AS (" & req & ")"
-		If GGC.BaseType = GBasic.GDeclaration.EDBDriverType.EDTSQLServer6 Then
+		If GGC.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
 			Dim sLike As String = rq.ToUpper
 			If (sLike.IndexOf(" LIKE(") > 0) Or (sLike.IndexOf(" LIKE ") > 0) Then
 				rq = rq.Replace("%", "*")

@@ -62,11 +62,11 @@ Friend Class frmLimit
     Private Sub LoadMessage()
         Dim S As String = ""
         Select Case GGlobal.CriteriaType
-            Case DallaBex.GDeclaration.ERefCriteriaType.reftypCriteria
+            Case DallaBex.GDeclaration.ERefCriteriaType.ERCTClient
                 S = GGlobal.MMessage.FindMessage(35, EfrmExport.ETitleClient)
-            Case DallaBex.GDeclaration.ERefCriteriaType.reftypOrder
+            Case DallaBex.GDeclaration.ERefCriteriaType.ERCTOrder
                 S = GGlobal.MMessage.FindMessage(35, EfrmExport.ETitleOrder)
-            Case DallaBex.GDeclaration.ERefCriteriaType.reftypPaymentOrder
+            Case DallaBex.GDeclaration.ERefCriteriaType.ERCTPaymentOrder
                 S = GGlobal.MMessage.FindMessage(35, EfrmExport.ETitlePaymentOrder)
         End Select
         ' The title ends with the code, or with the "new" text while the code is still empty.
@@ -108,7 +108,7 @@ Friend Class frmLimit
         ' Asks only when something changed and updates are allowed; answering No keeps the form
         ' open. cmdOK clears Modify first, so a successful save closes without asking.
         If Modify And AllowUpd Then
-            l = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.eErrMsg, GGlobal.MMessage.FindMessage(npt.npSTDMessage, 3))
+            l = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.eErrMsg, GGlobal.MMessage.FindMessage(ESydeLorDomain.EGWGCDfrmLimit, 3))
             If l = MsgBoxResult.No Then
                 e.Cancel = True
             End If
@@ -163,18 +163,18 @@ L0:
 
         ' The new criteria starts with a default criterion that depends on the limit type.
         Select Case Limit.CriteriaTypeCode
-            Case DallaBex.GDeclaration.ERefCriteriaType.reftypCriteria
-                Criteria.Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.rcUser
+            Case DallaBex.GDeclaration.ERefCriteriaType.ERCTClient
+                Criteria.Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAClientCode
                 Criteria.RefCriteria = New DallaBex.GRefCriteria()
-                Criteria.RefCriteria.Find(DallaBex.GDeclaration.ERefCriteriaAdvanced.rcUser)
-            Case DallaBex.GDeclaration.ERefCriteriaType.reftypOrder
-                Criteria.Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.roAmount
+                Criteria.RefCriteria.Find(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAClientCode)
+            Case DallaBex.GDeclaration.ERefCriteriaType.ERCTOrder
+                Criteria.Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderAmount
                 Criteria.RefCriteria = New DallaBex.GRefCriteria()
-                Criteria.RefCriteria.Find(DallaBex.GDeclaration.ERefCriteriaAdvanced.roAmount)
-            Case DallaBex.GDeclaration.ERefCriteriaType.reftypPaymentOrder
-                Criteria.Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.rpoPOCriterion
+                Criteria.RefCriteria.Find(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderAmount)
+            Case DallaBex.GDeclaration.ERefCriteriaType.ERCTPaymentOrder
+                Criteria.Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderCode
                 Criteria.RefCriteria = New DallaBex.GRefCriteria()
-                Criteria.RefCriteria.Find(DallaBex.GDeclaration.ERefCriteriaAdvanced.rpoPOCriterion)
+                Criteria.RefCriteria.Find(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderCode)
         End Select
         GGlobal.GWGCI.ShowLimitCriteria(Criteria)
         ' The criteria is kept only if the dialog left a company code on it.
@@ -218,17 +218,17 @@ L0:
                 Limit.CompanyCode.Value = DallaBexGGCGlobal_definst.GGC.CompanyCode.Value
                 Limit.Code.Value = mskCode.Text
                 Limit.CriteriaTypeCode = GGlobal.CriteriaType
-                R = Limit.AddNew()
+                R = Limit.AddNew(False)
             Else
                 ' Modification
-                R = Limit.Update()
+                R = Limit.Update(False)
             End If
         End If
         ' Criteria are not updated one by one: all existing ones are deleted and the current list
         ' is inserted again, in the same transaction.
         If R Then
             ' Suppression de toutes les Limites fils
-            R = DallaBexGGCGlobal_definst.GGC.DeleteAllCriteriaFromLimit(Limit)
+            R = DallaBexGGCGlobal_definst.GGC.DeleteAllCriteriaFromLimit(Limit, False)
         End If
 
         If R Then
@@ -237,7 +237,7 @@ L0:
                 ' On creation the code only comes from mskCode just above, so each criteria gets
                 ' it here before insertion.
                 Limit.CriteriaList(l).Limit_Code.Value = Limit.Code.Value
-                R = DallaBexGGCGlobal_definst.GGC.AddNewLimitCriteria(Limit.CriteriaList(l))
+                R = DallaBexGGCGlobal_definst.GGC.AddNewLimitCriteria(Limit.CriteriaList(l), False)
                 If Not R Then Exit For
             Next
         End If
@@ -352,30 +352,30 @@ L0:
         ' below.
         DallaBexGGCGlobal_definst.GGC.separeVal(Limit.CriteriaList(i + 1).Val.Value, Tmp1, Tmp2)
         Select Case Limit.CriteriaList(i + 1).RefCriteria.DataType
-            Case DallaBex.GDeclaration.EDataType.GTP_COMBO
+            Case DallaBex.GDeclaration.EDataType.EDTKind
                 Select Case Limit.CriteriaList(i + 1).LCType
-                    Case DallaBex.GDeclaration.ELimitCriteriaType.ltFixedValue
+                    Case DallaBex.GDeclaration.ELimitCriteriaType.ELCTFixedValue
                         S = GGlobal.MMessage.FindMessage(39, CInt(Limit.CriteriaList(i + 1).Val.Value))
-                    Case DallaBex.GDeclaration.ELimitCriteriaType.ltCriteriaValue
+                    Case DallaBex.GDeclaration.ELimitCriteriaType.ELCTCriteriaValue
                         ' The side that is a list value is shown as its text from group 39, the
                         ' other side as stored.
                         S = GGlobal.MMessage.FindMessage(39, CShort(Tmp1)) & "," & Tmp2
-                    Case DallaBex.GDeclaration.ELimitCriteriaType.ltValueCriteria
+                    Case DallaBex.GDeclaration.ELimitCriteriaType.ELCTValueCriteria
                         S = Tmp1 & "," & GGlobal.MMessage.FindMessage(39, CShort(Tmp2))
                     Case Else
                         S = Limit.CriteriaList(i + 1).Val.Value
                 End Select
-            Case DallaBex.GDeclaration.EDataType.GTP_DATE
+            Case DallaBex.GDeclaration.EDataType.EDTDate
                 S = DallaBexGGCGlobal_definst.GGC.MMessage.FindMessage(30, CInt(Limit.CriteriaList(i + 1).Val.Value))
             Case Else
                 ' Traitement specifique
                 Select Case (Limit.CriteriaList(i + 1).Criteria)
-                    Case DallaBex.GDeclaration.ERefCriteriaAdvanced.roType
+                    Case DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderType
                         S = GDataGDGlobal_definst.GD.MMessage.FindMessage(65, CInt(Limit.CriteriaList(i + 1).Val.Value))
                     Case Else
                         ' Only for rpoAmount1, the LCType text from group 66 is appended to the
                         ' value.
-                        S = Limit.CriteriaList(i + 1).Val.Value & IIf((Limit.CriteriaList(i + 1).Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.rpoAmount1), " ," & GDataGDGlobal_definst.GD.MMessage.FindMessage(66, CInt(Limit.CriteriaList(i + 1).LCType)), "")
+                        S = Limit.CriteriaList(i + 1).Val.Value & IIf((Limit.CriteriaList(i + 1).Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderAmount), " ," & GDataGDGlobal_definst.GD.MMessage.FindMessage(66, CInt(Limit.CriteriaList(i + 1).LCType)), "")
                 End Select
         End Select
         XTab.Value(i, CVAL) = S

@@ -57,12 +57,12 @@ Friend Class frmLimitCriteria
 
         txtVal.Text = ""
         Select Case Me.LimitCriteria.RefCriteria.DataType
-            Case DallaBex.GDeclaration.EDataType.eCurrency
+            Case DallaBex.GDeclaration.EDataType.EDTAmount
                 GNumVal.ViewFormat = GDataGDGlobal_definst.GD.MainCurrency.CFormat.Value
                 GNumVal.Text = "0"
-            Case DallaBex.GDeclaration.EDataType.eNumeric
+            Case DallaBex.GDeclaration.EDataType.EDTNum
                 GNumVal.ViewFormat = ""
-            Case DallaBex.GDeclaration.EDataType.eDate
+            Case DallaBex.GDeclaration.EDataType.EDTDate
                 UpdateFormatDate()
         End Select
 
@@ -127,10 +127,10 @@ Friend Class frmLimitCriteria
 		CanOk = True
 		
 		' Image file and signature values can only be set through cmdSelect.
-		txtVal.ReadOnly = LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.eImageFile Or LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.eSignature
+		txtVal.ReadOnly = LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.EDTImageFile Or LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.EDTSign
 		txtVal.Visible = updatetxtVal()
-		GNumVal.Visible = (LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.eCurrency)
-        GEFormatDate.Visible = LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.eDate
+		GNumVal.Visible = (LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.EDTAmount)
+        GEFormatDate.Visible = LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.EDTDate
 		With GMaskVal
 			If .Visible Then
 				CanOk = CanOk And GUIGUIGlobal_definst.GU.IsDateFieldValid(.Text)
@@ -156,8 +156,8 @@ Friend Class frmLimitCriteria
 		End With
 		
 		' Shown only for a full-date entry, and never for eexpirydate.
-		cmdCalendar.Visible = LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.eDate And LimitCriteria.RefCriteria.Code <> DallaBex.GDeclaration.ERefCriteriaAdvanced.eexpirydate And GMaskVal.Visible
-		cmdSelect.Visible = LimitCriteria.RefCriteria.DataType <> DallaBex.GDeclaration.EDataType.eCurrency And LimitCriteria.RefCriteria.DataType <> DallaBex.GDeclaration.EDataType.eDate
+		cmdCalendar.Visible = LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.EDTDate And LimitCriteria.RefCriteria.Code <> DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAEndValidityCard And GMaskVal.Visible
+		cmdSelect.Visible = LimitCriteria.RefCriteria.DataType <> DallaBex.GDeclaration.EDataType.EDTAmount And LimitCriteria.RefCriteria.DataType <> DallaBex.GDeclaration.EDataType.EDTDate
 		
 		' OK needs all three: a non-empty value, every visible date field valid, and at least one
 		' change. The mask checks only test visible fields, so UpdateFormatDate must run before
@@ -191,7 +191,7 @@ Friend Class frmLimitCriteria
 
         LocCanOk = True
 
-        If LimitCriteria.RefCriteria.Code = DallaBex.GDeclaration.ERefCriteriaAdvanced.eoriginalcountry Then
+        If LimitCriteria.RefCriteria.Code = DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCACountry Then
 
             ' For eoriginalcountry, txtVal shrinks to one line starting at 289 (112 + 177), to the
             ' right of GEComboRef.
@@ -201,7 +201,7 @@ Friend Class frmLimitCriteria
             GEComboRef.Visible = True
 
         Else
-            If LimitCriteria.RefCriteria.DataType <> DallaBex.GDeclaration.EDataType.eCurrency And LimitCriteria.RefCriteria.DataType <> DallaBex.GDeclaration.EDataType.eDate Then
+            If LimitCriteria.RefCriteria.DataType <> DallaBex.GDeclaration.EDataType.EDTAmount And LimitCriteria.RefCriteria.DataType <> DallaBex.GDeclaration.EDataType.EDTDate Then
                 txtVal.Height = 85
                 txtVal.Left = 112
                 txtVal.Width = 377
@@ -228,13 +228,13 @@ Friend Class frmLimitCriteria
 
         LimitCriteria.Val.Value = GetVal()
 
-        If LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.eDate Then
+        If LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.EDTDate Then
             ' LCType holds the date format for date criteria and the GEComboRef code for
             ' eoriginalcountry. Otherwise it is left as it was. CShort throws when BoundText is
             ' not a number.
             LimitCriteria.LCType = CShort(GEFormatDate.BoundText)
         Else
-            If LimitCriteria.Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.eoriginalcountry Then
+            If LimitCriteria.Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCACountry Then
                 LimitCriteria.LCType = CShort(GEComboRef.BoundText)
             End If
         End If
@@ -248,7 +248,7 @@ Friend Class frmLimitCriteria
 
 
         Select Case LimitCriteria.RefCriteria.DataType
-            Case DallaBex.GDeclaration.EDataType.eDate
+            Case DallaBex.GDeclaration.EDataType.EDTDate
 
                 ' This switches on BoundVal, not on GEFormatDate directly. BoundVal is set only by
                 ' GEFormatDate_Change and at load from LCType. Two-part formats are joined with a
@@ -271,7 +271,7 @@ Friend Class frmLimitCriteria
                     Case Else
                         RepVal = String.Empty
                 End Select
-            Case DallaBex.GDeclaration.EDataType.eCurrency
+            Case DallaBex.GDeclaration.EDataType.EDTAmount
                 RepVal = GNumVal.Text
             Case Else
                 RepVal = txtVal.Text
@@ -290,7 +290,7 @@ Friend Class frmLimitCriteria
         sep2 = ""
 
         Select Case LimitCriteria.RefCriteria.DataType
-            Case DallaBex.GDeclaration.EDataType.eDate
+            Case DallaBex.GDeclaration.EDataType.EDTDate
                 If BoundVal = "0" Then GMaskVal.Text = value
                 If BoundVal = "1" Then GMaskYear.Text = value
                 If BoundVal = "2" Then GMaskMonth.Text = value
@@ -303,7 +303,7 @@ Friend Class frmLimitCriteria
                 If BoundVal = "4" Then GMaskMonth.Text = sep1 : GMaskYear.Text = sep2
                 If BoundVal = "5" Then GMaskDay.Text = sep1 : GMaskMonth.Text = sep2
                 If BoundVal = "6" Then GMaskDay.Text = sep1 : GMaskYear.Text = sep2
-            Case DallaBex.GDeclaration.EDataType.eCurrency
+            Case DallaBex.GDeclaration.EDataType.EDTAmount
                 GNumVal.Text = value
             Case Else
                 txtVal.Text = value
@@ -366,10 +366,10 @@ Friend Class frmLimitCriteria
 
         SetVal(LimitCriteria.Val.Value)
 
-        If LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.eDate Then
+        If LimitCriteria.RefCriteria.DataType = DallaBex.GDeclaration.EDataType.EDTDate Then
             GEFormatDate.BoundText = CStr(LimitCriteria.LCType)
         Else
-            If LimitCriteria.Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.eoriginalcountry Then
+            If LimitCriteria.Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCACountry Then
                 GEComboRef.BoundText = CStr(LimitCriteria.LCType)
             End If
         End If
@@ -392,7 +392,7 @@ Friend Class frmLimitCriteria
         Dim Find As Boolean
         Dim LocMessage As New GBasic.GMessage
         Dim LocRefCriteria As New DallaBex.GRefCriteria
-        Find = DallaBexGGCGlobal_definst.GGC.MMessage.FindFirstMessage(EMessageType.RefCriteriaAdvanced, LocMessage)
+        Find = DallaBexGGCGlobal_definst.GGC.MMessage.FindFirstMessage(DallaBex.GDeclaration.EGGCDomain.EGGCGRefCriteriaAdvanced, LocMessage)
         While Find
 
             Find = LocRefCriteria.Find(CType(LocMessage.Code, DallaBex.GDeclaration.ERefCriteriaAdvanced))
@@ -419,7 +419,7 @@ Friend Class frmLimitCriteria
         CodeList = ""
         GEComparison.EmptyAllowed = False
 
-        Find = DallaBexGGCGlobal_definst.GGC.MMessage.FindFirstMessage(EMessageType.CardComparison, LocMessage)
+        Find = DallaBexGGCGlobal_definst.GGC.MMessage.FindFirstMessage(DallaBex.GDeclaration.EGGCDomain.EGGCGComparison, LocMessage)
 
         While Find
 
@@ -437,7 +437,7 @@ Friend Class frmLimitCriteria
         GEComparison.CodeLimit = "Code IN (" & CodeList & ")"
         GEComparison.DatabaseName = DallaBexGGCGlobal_definst.GGC.MMessage.Source
         GEComparison.Language = GBasicGBGlobal_definst.GB.Language
-        GEComparison.Domain = EMessageType.CardComparison
+        GEComparison.Domain = DallaBex.GDeclaration.EGGCDomain.EGGCGComparison
 
     End Sub
 
@@ -445,13 +445,13 @@ Friend Class frmLimitCriteria
         GEFormatDate.EmptyAllowed = False
         GEFormatDate.DatabaseName = GGlobal.MMessage.Source
         GEFormatDate.Language = GBasicGBGlobal_definst.GB.Language
-        GEFormatDate.Domain = EMessageType.SimpleDateFormat
+        GEFormatDate.Domain = ESydeLorDomain.EGWGCDFormatDate
     End Sub
 
     Private Sub loadGEComboRef()
         GEComboRef.Language = GBasicGBGlobal_definst.GB.Language
         GEComboRef.DatabaseName = GDataGDGlobal_definst.GD.MMessage.Source
-        GEComboRef.Domain = GDataConstGDLanguage.EMessageType.RefCriteria
+        GEComboRef.Domain = DallaBex.GDeclaration.EGGCDomain.EGGCGRefCriteriaAdvanced
     End Sub
 
     ''' <summary>

@@ -36,20 +36,20 @@ Friend Class frmLimitList
 	
 	Private Sub LoadMessage()
 		Select Case CriteriaType
-			Case ERefCriteriaType.FareClass
-				Me.Text = GGlobal.MMessage.FindMessage(EMsgFile.ArticleDesc, 0)
-			Case ERefCriteriaType.ArticleFamily
-				Me.Text = GGlobal.MMessage.FindMessage(EMsgFile.ArticleDesc, 8)
-			Case ERefCriteriaType.Filiere
-				Me.Text = GGlobal.MMessage.FindMessage(EMsgFile.ArticleDesc, 9)
+			Case DallaBex.GDeclaration.ERefCriteriaType.ERCTClient
+				Me.Text = GGlobal.MMessage.FindMessage(ESydeLorDomain.EGWGCDfrmLimitList, 0)
+			Case DallaBex.GDeclaration.ERefCriteriaType.ERCTOrder
+				Me.Text = GGlobal.MMessage.FindMessage(ESydeLorDomain.EGWGCDfrmLimitList, 8)
+			Case DallaBex.GDeclaration.ERefCriteriaType.ERCTPaymentOrder
+				Me.Text = GGlobal.MMessage.FindMessage(ESydeLorDomain.EGWGCDfrmLimitList, 9)
 		End Select
-		cmdOpen.Text = GGlobal.MMessage.FindMessage(EMsgFile.ArticleDesc, CInt(IIf(GSelect, EfrmBatchList.EcmdSelect, EfrmBatchList.EcmdOpen)))
-		cmdNew.Text = GGlobal.MMessage.FindMessage(EMsgFile.ArticleDesc, EfrmBatchList.EcmdNew)
-		cmdDelete.Text = GGlobal.MMessage.FindMessage(EMsgFile.ArticleDesc, EfrmBatchList.EcmdDelete)
-		cmdClose.Text = GGlobal.MMessage.FindMessage(EMsgFile.ArticleDesc, EfrmBatchList.EcmdClose)
+		cmdOpen.Text = GGlobal.MMessage.FindMessage(ESydeLorDomain.EGWGCDfrmLimitList, CInt(IIf(GSelect, EfrmBatchList.EcmdSelect, EfrmBatchList.EcmdOpen)))
+		cmdNew.Text = GGlobal.MMessage.FindMessage(ESydeLorDomain.EGWGCDfrmLimitList, EfrmBatchList.EcmdNew)
+		cmdDelete.Text = GGlobal.MMessage.FindMessage(ESydeLorDomain.EGWGCDfrmLimitList, EfrmBatchList.EcmdDelete)
+		cmdClose.Text = GGlobal.MMessage.FindMessage(ESydeLorDomain.EGWGCDfrmLimitList, EfrmBatchList.EcmdClose)
 		
-		TDBGrid1.Columns(CCODE).Caption = GGlobal.MMessage.FindMessage(EMsgFile.ArticleDesc, EfrmBatchList.ECCode)
-		TDBGrid1.Columns(CLABEL).Caption = GGlobal.MMessage.FindMessage(EMsgFile.ArticleDesc, EfrmBatchList.ECLabel)
+		TDBGrid1.Columns(CCODE).Caption = GGlobal.MMessage.FindMessage(ESydeLorDomain.EGWGCDfrmLimitList, EfrmBatchList.ECCode)
+		TDBGrid1.Columns(CLABEL).Caption = GGlobal.MMessage.FindMessage(ESydeLorDomain.EGWGCDfrmLimitList, EfrmBatchList.ECLabel)
 	End Sub
 	
 	Private Sub cmdClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClose.Click
@@ -65,7 +65,7 @@ Friend Class frmLimitList
 		Dim I As Integer
 		
 		Ok = True
-		If GMessageBox.Display(ETypeMessageBox.ConfirmDelete) = MsgBoxResult.Yes Then
+		If GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ConfirmDelete) = MsgBoxResult.Yes Then
 			Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 			
             ' Rows are deleted one by one, and the loop stops at the first failed find or delete.
@@ -74,7 +74,7 @@ Friend Class frmLimitList
                 ' Referencing an Array element with the For ... Each
                 LimitCode.Value = TL.Columns(0).CellText(I)
                 Ok = myLimit.Find(GGC.CompanyCode, LimitCode, CriteriaType)
-                If Ok Then Ok = myLimit.Delete()
+                If Ok Then Ok = myLimit.Delete(True)
                 If Not Ok Then Exit For
             Next 
 			If Not Ok Then GErrorMessage.Display(GD.Error, True)

@@ -54,8 +54,8 @@ Friend Class frmManualMiles
         End If
         lblReason.Text = GGlobal.MMessage.FindMessage(15, CInt(ELabel.ElblReason))
         lblValue.Text = GGlobal.MMessage.FindMessage(15, CInt(ELabel.ElblMilesQuantity))
-        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.EGGUIDglobalMessages_cmdOK)
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.EGGUIDglobalMessages_cmdCancel)
+        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMOK)
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GCancel)
     End Sub
     Private Sub UpdateContext()
         Dim enableOK As Boolean = True

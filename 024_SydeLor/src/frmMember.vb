@@ -62,7 +62,7 @@ Friend Class frmMember
 		cQuery = cQuery & " FROM tmpInfoLabel"
 		cQuery = cQuery & " WHERE CompanyCode" & DallaBexGGCGlobal_definst.GGC.CompanyCode.VBtoSQLEgal
 		cQuery = cQuery & " AND InfoList_Code" & DallaBexGGCGlobal_definst.GGC.CConfig.FamilyLinkList.VBtoSQLEgal
-		cQuery = cQuery & " AND InfoType=" & GGlobal.EInfoType.EFamilyInfo
+		cQuery = cQuery & " AND InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList
 		' The extra row with code ' ' and an empty label gives a blank choice for "no link".
 		cQuery = cQuery & " UNION SELECT ' ' AS LCode, '' AS LLabel"
 		cQuery = cQuery & " FROM tmpInfoLabel"
@@ -103,7 +103,7 @@ Friend Class frmMember
 			WCreate = DallaBexGGCGlobal_definst.GGC.AllowCreate
 		End If
 
-        GGlobal.GWGCI.ShowClient(AddressOf GGlobal.GWGCI.FuncDisplayStatus, DallaBexGGCGlobal_definst.GGC.CompanyCode, GGlobal.GWGCI.AllowUpd, DallaBexGGCGlobal_definst.GGC.AllowUpdLoyalty, DallaBexGGCGlobal_definst.GGC.AllowBlock, DallaBexGGCGlobal_definst.GGC.AllowDelete, DallaBexGGCGlobal_definst.GGC.AllowClone, WCreate, SearchCode, DallaBex.GDeclaration.ECallMode.CCLientWithFamily, Nothing, FamilyLabel, True, 0, Nothing)
+        GGlobal.GWGCI.ShowClient(GGlobal.GWGCI.FuncDisplayStatus, DallaBexGGCGlobal_definst.GGC.CompanyCode, GGlobal.GWGCI.AllowUpd, DallaBexGGCGlobal_definst.GGC.AllowUpdLoyalty, DallaBexGGCGlobal_definst.GGC.AllowBlock, DallaBexGGCGlobal_definst.GGC.AllowDelete, DallaBexGGCGlobal_definst.GGC.AllowClone, WCreate, SearchCode, DallaBex.GDeclaration.ECallMode.ECMFamily, Nothing, FamilyLabel, True, 0, Nothing)
 		
 		If Not DallaBexGGCGlobal_definst.GGC.Client Is Nothing Then
 			' A picked client is accepted only when no family is found for it. Otherwise the
@@ -256,7 +256,7 @@ Friend Class frmMember
         ' Answering No also resets Cal, so a later close that does not come through Cancel is not
         ' asked again.
         If Modify And Cal And Not Create Then
-            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EAlertConfirmQuitCancel) = MsgBoxResult.No Then
+            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EConfirmationUndoChange) = MsgBoxResult.No Then
                 e.Cancel = True
                 Cal = False
             End If

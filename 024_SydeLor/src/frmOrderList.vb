@@ -401,7 +401,7 @@ Friend Class frmOrderList
     If GSelLimit.Code <> "" Then
       myLimit.Code.Value = GSelLimit.Code
       ' An unknown code makes Find return False, which puts the query back on the criteria fields.
-      Me.AdvancedCriteria = myLimit.Find(GGC.CompanyCode, myLimit.Code, DallaBex.GDeclaration.ERefCriteriaType.ECTListLimitation)
+      Me.AdvancedCriteria = myLimit.Find(GGC.CompanyCode, myLimit.Code, DallaBex.GDeclaration.ERefCriteriaType.ERCTOrder)
     End If
 
     mySQL = GGC.MakeQueryUnicode(MakeReq(Status))
@@ -444,7 +444,7 @@ Friend Class frmOrderList
       frmClientList.bShowClientListWithCode = True
     End If
 
-    GWGCI.ShowClient(AddressOf GWGCI.FuncDisplayStatus, GGC.CompanyCode, GGC.AllowUpd, GGC.AllowUpdLoyalty, GGC.AllowBlock, GGC.AllowDelete, GGC.AllowClone, GGC.AllowCreate, myPrint, DallaBex.GDeclaration.ECallMode.EWGCReportCreation, Nothing, Name, True, 0, Nothing)
+    GWGCI.ShowClient(GWGCI.FuncDisplayStatus, GGC.CompanyCode, GGC.AllowUpd, GGC.AllowUpdLoyalty, GGC.AllowBlock, GGC.AllowDelete, GGC.AllowClone, GGC.AllowCreate, myPrint, DallaBex.GDeclaration.ECallMode.ECMReportCreation, Nothing, Name, True, 0, Nothing)
     ' If no client was picked, nothing is printed and no message is shown.
     If Not (GGC.Client Is Nothing) Then
       'Get first report for amount
@@ -471,12 +471,12 @@ Friend Class frmOrderList
     myResult = True
     Dim ActionCancel As Boolean = False
     Select Case OrderTable
-      Case DallaBex.GDeclaration.EOrderWorkTable.EOWEditionTable
+      Case DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit
         Me.Cursor = Cursors.WaitCursor
         myResult = Me.UpdateCancelReason(ActionCancel)
         Me.Cursor = Cursors.Default
 
-      Case DallaBex.GDeclaration.EOrderWorkTable.EOWCurrentTable, DallaBex.GDeclaration.EOrderWorkTable.EOWCancelTable, DallaBex.GDeclaration.EOrderWorkTable.EOWArchiveTable 'Order deletion
+      Case DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent, DallaBex.GDeclaration.EOrderWorkTable.EOWTCancel, DallaBex.GDeclaration.EOrderWorkTable.EOWTArchive 'Order deletion
         'Selected rows
         myBookmarks = MyList.SelBookmarks
         'Ask for the deletion confirmation
@@ -510,7 +510,7 @@ Friend Class frmOrderList
         'and risk management mode is on, so the close button should be clicked automatically
         'this comes in the case when pending functionality is on and a cashier try to cancel an 
         'order which has been saved the last one (register records)
-        If OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWEditionTable And GGC.CancelOrderList.Count > 0 Then
+        If OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit And GGC.CancelOrderList.Count > 0 Then
           Me.Close()
           Exit Sub
         End If
@@ -542,7 +542,7 @@ Friend Class frmOrderList
 
     mResult = True
     Canceled = False
-    If (Me.OrderTable <> DallaBex.GDeclaration.EOrderWorkTable.EOWEditionTable) Then
+    If (Me.OrderTable <> DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit) Then
       mResult = GGC.BeginTransaction
     End If
 
@@ -568,8 +568,8 @@ Friend Class frmOrderList
           myOrder.CancelReason_ListCode.Value = mReason
           ' Current orders are moved to the cancel table. For other tables the order is only
           ' recorded in GGC.CancelOrderList, and only when it has sale orders.
-          If Me.OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWCurrentTable Then 'Use to update the current WT
-            mResult = myOrder.Transfer(DallaBex.GDeclaration.EOrderWorkTable.EOWCancelTable, False)
+          If Me.OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent Then 'Use to update the current WT
+            mResult = myOrder.Transfer(DallaBex.GDeclaration.EOrderWorkTable.EOWTCancel, False)
           Else
             'check if the orders to cancel contains SO in cancelled state
             'in this case it will is set in caches array of Cancelled Order
@@ -583,7 +583,7 @@ Friend Class frmOrderList
       Next
     End If
 
-    If Me.OrderTable <> DallaBex.GDeclaration.EOrderWorkTable.EOWEditionTable Then
+    If Me.OrderTable <> DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit Then
       ' Commits only if every step succeeded; a cancelled reason dialog rolls back even when
       ' nothing failed.
       mResult = GGC.EndTransaction(mResult And Not myReasonAnnul)
@@ -613,10 +613,10 @@ Friend Class frmOrderList
       myResult = myOrder.Find(OrderTable, GGC.CompanyCode, myBInfo)
       If (myResult) Then
         Select Case OrderTable
-          Case DallaBex.GDeclaration.EOrderWorkTable.EOWCurrentTable
+          Case DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent
             'Edit a current order
             GGC.EditSOOrderList.AddRange(myOrder.GetSOOrders())
-          Case DallaBex.GDeclaration.EOrderWorkTable.EOWEditionTable
+          Case DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit
             'Re-edition of an order
             myResult = myOrder.PrepareOrderForReedition(True)
             If myResult Then
@@ -641,8 +641,8 @@ Friend Class frmOrderList
     Else
       ' VB And binds tighter than Or, so this reads (current table with an empty EditSOOrderList)
       ' Or (edition table with an empty ReEditSOOrderList).
-      If GGC.EditSOOrderList.Count = 0 And OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWCurrentTable Or _
-        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWEditionTable And GGC.ReEditSOOrderList.Count = 0 Then
+      If GGC.EditSOOrderList.Count = 0 And OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent Or _
+        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit And GGC.ReEditSOOrderList.Count = 0 Then
         MsgBox(MMessage.FindMessage(0, ELabel.EEditOrderListIsEmpty), MsgBoxStyle.Information, MMessage.FindMessage(0, ELabel.EEditionTitle))
 
       Else
@@ -688,7 +688,7 @@ Friend Class frmOrderList
 
     myPrint = New GBasic.GBString
     myPrint.Value = ""
-    GWGCI.ShowClient(AddressOf GWGCI.FuncDisplayStatus, GGC.CompanyCode, GGC.AllowUpd, GGC.AllowUpdLoyalty, GGC.AllowBlock, GGC.AllowDelete, GGC.AllowClone, GGC.AllowCreate, myPrint, GGlobal.WindowMode, Nothing, "", True, 0, Nothing)
+    GWGCI.ShowClient(GWGCI.FuncDisplayStatus, GGC.CompanyCode, GGC.AllowUpd, GGC.AllowUpdLoyalty, GGC.AllowBlock, GGC.AllowDelete, GGC.AllowClone, GGC.AllowCreate, myPrint, GGlobal.WindowMode, Nothing, "", True, 0, Nothing)
     Me.Cursor = Cursors.Default
 
     ' The order window opens only once a client is set. It can ask for this list to close through
@@ -751,7 +751,7 @@ Friend Class frmOrderList
     CName = ""
     ' The current mode is saved so cmdClose_Click can restore it.
     OldWindowMode = WindowMode
-    WindowMode = DallaBex.GDeclaration.ECallMode.EWGCPayment
+    WindowMode = DallaBex.GDeclaration.ECallMode.ECMPaymentOrder
 
     On Error GoTo ErrorHandler
 
@@ -791,17 +791,17 @@ ErrorHandler:
       myOrderCode = Nothing
     End If
 
-    MMessage.GetList(DallaBex.GDeclaration.EMTypeListTicketClient.EReportKind, myMsgList)
+    MMessage.GetList(GDeclaration.ESydeLorDomain.EGWGCDprintOrderList, myMsgList)
     GU.ShowPrintList(myMsgList, myPrint, myTypeList, True, "")
     Me.Cursor = Cursors.WaitCursor
     'Print orders
     myResult = GRC.Init()
 
     Select Case myTypeList
-      Case CType(DallaBex.GDeclaration.EReportKind.EReportByList, String)
+      Case CType(GDeclaration.EReportType.LSTandFST, String)
         'List of everything selected
         myResult = myReport.Make(MakeReqForReport(OrderTable), GGC.InfoListItemIsEmpty(GGC.CConfig.OrderStatusList))
-      Case CType(DallaBex.GDeclaration.EReportKind.EReportOrderDetail, String)
+      Case CType(GDeclaration.EReportType.FST, String)
         'Detail of one selected
         myResult = myReport.MakeDetail(GGC.GetOrderTableName(OrderTable), myOrderCode)
       ' Any other value of myTypeList, including the empty string it starts with, prints nothing.
@@ -1017,7 +1017,7 @@ ErrorHandler:
     MyList.List = Me.TDBGrid1
     TL = MyList.List
     MyList.MultipleSelect = True
-    MyList.Req = GGC.MakeQueryUnicode(MakeReq(DallaBex.GDeclaration.EOrderWorkTable.EOWCurrentTable))
+    MyList.Req = GGC.MakeQueryUnicode(MakeReq(DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent))
     MyList.FontSize = 8
     MyList.Init(GGC.DSN, 10, 0.2)
 
@@ -1202,7 +1202,7 @@ Turn:
 
     Select Case OrderTable
       ' Each button also needs the cashier right named by its string.
-      Case (DallaBex.GDeclaration.EOrderWorkTable.EOWCurrentTable) 'List of Current Orders & Edition
+      Case (DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent) 'List of Current Orders & Edition
         Me.cmdEdit.Enabled = Me.PrintEnabled And (WindowMode = 0) And (TL.VisibleRows > 0) And GWGCI.AllowUpd And GWGCI.SCashier.Allow("SCRMOMEditTicket")
         Me.cmdDelete.Enabled = (TL.VisibleRows > 0) And GWGCI.AllowUpd And GWGCI.SCashier.Allow("SCRMOMDeleteOrder")
         Me.cmdNew.Enabled = (GWGCI.AllowUpd) And GWGCI.SCashier.Allow("SCRMOMCreateUpdateTicket")
@@ -1210,20 +1210,20 @@ Turn:
         Me.cmdDelete.Text = MMessage.FindMessage(0, ELabel.EcmdDelete)
       ' On the edition table Delete becomes Cancel, and Edit (re-edition) needs a single selected
       ' row.
-      Case DallaBex.GDeclaration.EOrderWorkTable.EOWEditionTable
+      Case DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit
         Me.cmdEdit.Enabled = Me.PrintEnabled And (WindowMode = 0) And (TL.VisibleRows > 0) And (MyList.SelBookmarks.Count < 2) And GWGCI.AllowUpd And GWGCI.SCashier.Allow("SCRMOMEditTicket")
         Me.cmdDelete.Enabled = (WindowMode = 0) And (TL.VisibleRows > 0) And GWGCI.AllowUpd And GWGCI.SCashier.Allow("SCRMOMDeleteOrder")
         Me.cmdNew.Enabled = False
         Me.cmdPayment.Enabled = (GWGCI.AllowUpd) And GWGCI.SCashier.Allow("SCRMOMCreateUpdatePayment")
         Me.cmdDelete.Text = MMessage.FindMessage(0, ELabel.EcmdCancel)
-      Case DallaBex.GDeclaration.EOrderWorkTable.EOWCancelTable 'List of Cancelled Orders
+      Case DallaBex.GDeclaration.EOrderWorkTable.EOWTCancel 'List of Cancelled Orders
         Me.cmdEdit.Enabled = False
         Me.cmdDelete.Enabled = (TL.VisibleRows > 0) And GWGCI.AllowUpd And GWGCI.SCashier.Allow("SCRMOMDeleteOrder")
         Me.cmdNew.Enabled = False
         Me.cmdPayment.Enabled = False
         Me.cmdDelete.Text = MMessage.FindMessage(0, ELabel.EcmdDelete)
 
-      Case DallaBex.GDeclaration.EOrderWorkTable.EOWArchiveTable 'List of Archived Orders
+      Case DallaBex.GDeclaration.EOrderWorkTable.EOWTArchive 'List of Archived Orders
         Me.cmdEdit.Enabled = False
         Me.cmdDelete.Enabled = (TL.VisibleRows > 0) And GWGCI.AllowUpd And GWGCI.SCashier.Allow("SCRMOMDeleteOrder")
         Me.cmdNew.Enabled = False
@@ -1262,12 +1262,12 @@ Turn:
   Private Sub criteriaLoadCombo()
     Dim mySQL As String
 
-    Me.GEcboOrderCrit.Language = GBasic.GB.Language
+    Me.GEcboOrderCrit.Language = GBasicGBGlobal_definst.GB.Language
     Me.GEcboOrderCrit.DatabaseName = GWGCI.MDataBaseName
     Me.GEcboOrderCrit.Domain = CType(GBasic.GDeclaration.EComboDomain.EDMEgal, String)
     Me.GEcboOrderCrit.BoundText = CType(GBasic.GDeclaration.ECriteriaType.ETEmpty, String)
 
-    Me.GEcboBeforeCrit.Language = GBasic.GB.Language
+    Me.GEcboBeforeCrit.Language = GBasicGBGlobal_definst.GB.Language
     Me.GEcboBeforeCrit.DatabaseName = GWGCI.MDataBaseName
     Me.GEcboBeforeCrit.Domain = CType(GBasic.GDeclaration.EComboDomain.EDMEgal, String)
     Me.GEcboBeforeCrit.BoundText = CType(GBasic.GDeclaration.ECriteriaType.ETEmpty, String)
@@ -1299,7 +1299,7 @@ Turn:
     Me.GcboSaleCDM.ListField = "LLabel"
 
     'Sendto Home
-    Me.GEcboSendToHome.Language = GBasic.GB.Language
+    Me.GEcboSendToHome.Language = GBasicGBGlobal_definst.GB.Language
     Me.GEcboSendToHome.DatabaseName = GWGCI.MDataBaseName
     Me.GEcboSendToHome.Domain = CType(GBasic.GDeclaration.EComboDomain.EDMInfoDeviceModel, String)
     Me.GEcboSendToHome.BoundText = ""
@@ -1324,7 +1324,7 @@ Turn:
     frmLimitList.CodeSelected = myCode
     frmLimitList.GSelect = True
     ' The limit list writes the chosen code into myCode through CodeSelected.
-    GWGCI.ShowLimitList(GGC.CompanyCode, GWGCI.AllowUpd, DallaBex.GDeclaration.ERefCriteriaType.ECTListLimitation)
+    GWGCI.ShowLimitList(GGC.CompanyCode, GWGCI.AllowUpd, DallaBex.GDeclaration.ERefCriteriaType.ERCTOrder)
     Call loadGSelLimit()
 
     'To avoid the last but one row in the limit list
@@ -1354,7 +1354,7 @@ Turn:
     If GSelLimit.Code <> "" Then
       Me.Cursor = Cursors.WaitCursor
       myLimit.Code.Value = GSelLimit.Code
-      bFound = myLimit.Find(GGC.CompanyCode, myLimit.Code, DallaBex.GDeclaration.ERefCriteriaType.ECTListLimitation)
+      bFound = myLimit.Find(GGC.CompanyCode, myLimit.Code, DallaBex.GDeclaration.ERefCriteriaType.ERCTOrder)
       If bFound Then
         GWGCI.ShowLimit(myLimit)
       End If
@@ -1454,7 +1454,7 @@ Turn:
     'Return the GetList base one ORDER
     If ((cmdOpen.Enabled = True) And (TL.VisibleRows > 0)) Then
       Select Case WindowMode
-        Case DallaBex.GDeclaration.ECallMode.EWGCOrderListModel
+        Case DallaBex.GDeclaration.ECallMode.ECMOrderListModel
           'Return to GetList
           cmdOpen_Click(cmdOpen, New System.EventArgs())
           Exit Sub
@@ -1620,7 +1620,7 @@ Turn:
       End If
 
       myTmp.Value = myTmp.TranslateLikeCriteria(False)
-      myCls = myCls & " AND " & GBasic.GB.CreateSQLLimitation(True, "O.Code", myTmp.Value, False)
+      myCls = myCls & " AND " & GBasicGBGlobal_definst.GB.CreateSQLLimitation(True, "O.Code", myTmp.Value, False)
     End If
 
     'Status list
@@ -1628,7 +1628,7 @@ Turn:
       EmptyCriteria = False
       myTmp.Value = GcboStatus.Text
       myTmp.Value = myTmp.TranslateLikeCriteria(False)
-      myCls = myCls & " AND " & GBasic.GB.CreateSQLLimitation(True, "O.Status_ListCode", myTmp.Value, False)
+      myCls = myCls & " AND " & GBasicGBGlobal_definst.GB.CreateSQLLimitation(True, "O.Status_ListCode", myTmp.Value, False)
     End If
 
     'Sale cash desk model ref
@@ -1636,7 +1636,7 @@ Turn:
       EmptyCriteria = False
       myTmp.Value = GcboSaleCDM.Text
       myTmp.Value = myTmp.TranslateLikeCriteria(False)
-      myCls = myCls & " AND " & GBasic.GB.CreateSQLLimitation(True, "O.SaleCashDeskModel", myTmp.Value, False)
+      myCls = myCls & " AND " & GBasicGBGlobal_definst.GB.CreateSQLLimitation(True, "O.SaleCashDeskModel", myTmp.Value, False)
     End If
 
     'Send directly to home ?
@@ -1653,7 +1653,7 @@ Turn:
       EmptyCriteria = False
       myTmp.Value = mskClientCode.Text
       myTmp.Value = myTmp.TranslateLikeCriteria(False)
-      myCls = myCls & " AND " & GBasic.GB.CreateSQLLimitation(True, "C.Code", myTmp.Value, False)
+      myCls = myCls & " AND " & GBasicGBGlobal_definst.GB.CreateSQLLimitation(True, "C.Code", myTmp.Value, False)
     End If
 
     'Client name
@@ -1661,7 +1661,7 @@ Turn:
       EmptyCriteria = False
       myTmp.Value = mskClientName.Text
       myTmp.Value = myTmp.TranslateLikeCriteria(False)
-      myCls = myCls & " AND " & GBasic.GB.CreateSQLLimitation(True, "C.Name", myTmp.Value, False)
+      myCls = myCls & " AND " & GBasicGBGlobal_definst.GB.CreateSQLLimitation(True, "C.Name", myTmp.Value, False)
     End If
 
     'Returned the selected criteria
@@ -1681,23 +1681,23 @@ Turn:
     myLimit.GetAllCriteria()   'THERE WAS PROBLEM OTHER WISE WITH GET METHOD
 
     'AND   O                       
-    mySQL = myLimit.MakeQueryLimit(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClAOrder, "O.Code")
-    mySQL = mySQL & myLimit.MakeQueryLimitBoolean(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClASendToHome, "O.SendToHome")
-    mySQL = mySQL & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClAOrderSource, "O.OrderSource_ListCode", True)
-    mySQL = mySQL & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClAOrd_Status, "O.Status_ListCode", True)
-    mySQL = mySQL & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClASaleCDM, "O.SaleCashDeskModel", False)
-    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClAExpectedSaleDateO, "O.ExpectedSaleDate", GGC.BaseType)
-    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClAInsertDate, "O.InsertDate", GGC.BaseType)
-    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClAOrderDate, "O.OrderDate", GGC.BaseType)
-    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClAEditionDate, "O.EditionDate", GGC.BaseType)
-    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClAExpectedSaleDateO, "O.ExpectedSaleDate", GGC.BaseType)
-    mySQL = mySQL & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClACancelReason, "O.CancelReason_ListCode", True)
-    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClACancelDate, "O.CancelDate", GGC.BaseType)
-    mySQL = mySQL & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClAExternalRef, "O.ExternalRef", False)
-    mySQL = mySQL & myLimit.MakeQueryLimit(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClAClientCode, "O.Client_Code") 'Client   
-    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClAExpiryDate, "O.ExpiryDate", GGC.BaseType)
+    mySQL = myLimit.MakeQueryLimit(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderCode, "O.Code")
+    mySQL = mySQL & myLimit.MakeQueryLimitBoolean(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCASendToHome, "O.SendToHome")
+    mySQL = mySQL & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderSource, "O.OrderSource_ListCode", True)
+    mySQL = mySQL & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderStatus, "O.Status_ListCode", True)
+    mySQL = mySQL & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCASaleCDM, "O.SaleCashDeskModel", False)
+    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAExpectedSale, "O.ExpectedSaleDate", GGC.BaseType)
+    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderRecord, "O.InsertDate", GGC.BaseType)
+    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderDate, "O.OrderDate", GGC.BaseType)
+    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderEdition, "O.EditionDate", GGC.BaseType)
+    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAExpectedSale, "O.ExpectedSaleDate", GGC.BaseType)
+    mySQL = mySQL & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderCancelReason, "O.CancelReason_ListCode", True)
+    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderCancel, "O.CancelDate", GGC.BaseType)
+    mySQL = mySQL & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderExternalRef, "O.ExternalRef", False)
+    mySQL = mySQL & myLimit.MakeQueryLimit(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderClientCode, "O.Client_Code") 'Client   
+    mySQL = mySQL & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderExpiry, "O.ExpiryDate", GGC.BaseType)
     mySQL = mySQL & myLimit.MakeQueryTicketLimit("SO") 'Product code
-    mySQL = mySQL & myLimit.MakeQueryLimitSum(DallaBex.GDeclaration.ERefCriteriaAdvanced.EClAProductCodeOnOrder, SO.GetTableName(OrderTable), "SO.Order_Code", False)
+    mySQL = mySQL & myLimit.MakeQueryLimitSum(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCASummonOrders, SO.GetTableName(OrderTable), "SO.Order_Code", False)
 
     SelectAdvancedCriteria = mySQL
   End Function
@@ -1728,10 +1728,10 @@ Turn:
     optOrder.Font = (IIf(optOrder.Checked = True, _boldFont, _regularFont))
 
 
-    optArchive.ForeColor = (IIf(OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWArchiveTable, ColorOrder, Color.Black))
-    optCancel.ForeColor = (IIf(OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWCancelTable, ColorOrder, Color.Black))
-    optEdit.ForeColor = (IIf(OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWEditionTable, ColorOrder, Color.Black))
-    optCurrent.ForeColor = (IIf(OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWCurrentTable, ColorOrder, Color.Black))
+    optArchive.ForeColor = (IIf(OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTArchive, ColorOrder, Color.Black))
+    optCancel.ForeColor = (IIf(OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTCancel, ColorOrder, Color.Black))
+    optEdit.ForeColor = (IIf(OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit, ColorOrder, Color.Black))
+    optCurrent.ForeColor = (IIf(OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent, ColorOrder, Color.Black))
 
     optArchive.Font = (IIf(optArchive.Checked = True, _boldFont, _regularFont))
     optCancel.Font = (IIf(optCancel.Checked = True, _boldFont, _regularFont))
@@ -1778,43 +1778,43 @@ Turn:
       If optCurrent.Checked Then
         Me.Text = MMessage.FindMessage(0, ELabel.ECurrentQuoteTitle)
         TableMessage = MMessage.FindMessage(0, ELabel.ECurrentQuoteMess)
-        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWCurrentTable
+        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent
       End If
       If optEdit.Checked Then
         Me.Text = MMessage.FindMessage(0, ELabel.EEditQuoteTitle)
         TableMessage = MMessage.FindMessage(0, ELabel.EEditQuoteMess)
-        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWEditionTable
+        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit
       End If
       If optArchive.Checked Then
         Me.Text = MMessage.FindMessage(0, ELabel.EArchiveQuoteTitle)
         TableMessage = MMessage.FindMessage(0, ELabel.EArchiveQuoteMess)
-        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWArchiveTable
+        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTArchive
       End If
       If optCancel.Checked Then
         Me.Text = MMessage.FindMessage(0, ELabel.ECancelQuoteTitle)
         TableMessage = MMessage.FindMessage(0, ELabel.ECancelQuoteMess)
-        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWCancelTable
+        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTCancel
       End If
     Else
       If optCurrent.Checked Then
         Me.Text = MMessage.FindMessage(0, ELabel.ECurrentTitle)
         TableMessage = MMessage.FindMessage(0, ELabel.ECurrentMess)
-        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWCurrentTable
+        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent
       End If
       If optEdit.Checked Then
         Me.Text = MMessage.FindMessage(0, ELabel.EEditTitle)
         TableMessage = MMessage.FindMessage(0, ELabel.EEditMess)
-        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWEditionTable
+        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit
       End If
       If optArchive.Checked Then
         Me.Text = MMessage.FindMessage(0, ELabel.EArchiveTitle)
         TableMessage = MMessage.FindMessage(0, ELabel.EArchiveMess)
-        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWArchiveTable
+        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTArchive
       End If
       If optCancel.Checked Then
         Me.Text = MMessage.FindMessage(0, ELabel.ECancelTitle)
         TableMessage = MMessage.FindMessage(0, ELabel.ECancelMess)
-        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWCancelTable
+        OrderTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTCancel
       End If
     End If
 

@@ -115,18 +115,18 @@ Friend Class frmPaymentOrderList
     Private Sub LoadMessage()
         ' TL must already be set by InitGrid, because the column captions below go through it.
         Select Case PaymentTable
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCurrent
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent
                 Me.Text = GGlobal.MMessage.FindMessage(5, ELabel.ECurrentTitle)
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCancel
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCancel
                 Me.Text = GGlobal.MMessage.FindMessage(5, ELabel.ECancelTitle)
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGEncash
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash
                 Me.Text = GGlobal.MMessage.FindMessage(5, ELabel.EEncashTitle)
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGArchive
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTArchive
                 Me.Text = GGlobal.MMessage.FindMessage(5, ELabel.EArchiveTitle)
             ' The transfer tables set no title of their own. The local database suffix is still
             ' appended to whatever Me.Text holds.
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTWGPTransferRefund
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTWGPTransferTicket
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTTransferRefund
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTTransferTicket
         End Select
 
         Me.Text = Me.Text & IIf(GGC.IsLocalDB(), GGlobal.GetLocalDBTitle(), "")
@@ -244,7 +244,7 @@ Friend Class frmPaymentOrderList
         ' so it has to be set before the query is built.
         If GSelLimit.Code <> "" Then
             myLimit.Code.Value = GSelLimit.Code
-            AdvancedCriteria = myLimit.Find(GGC.CompanyCode, myLimit.Code, DallaBex.GDeclaration.ERefCriteriaType.ECTRefOrdTicketPay)
+            AdvancedCriteria = myLimit.Find(GGC.CompanyCode, myLimit.Code, DallaBex.GDeclaration.ERefCriteriaType.ERCTPaymentOrder)
         End If
 
         MyReq = GGC.MakeQueryUnicode(MakeReq(Status))
@@ -316,17 +316,17 @@ Friend Class frmPaymentOrderList
         ' The other tables delete the selected orders after a single confirmation.
         Select Case PaymentTable
 
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGEncash
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash
 
                 Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
                 Re = UpdateCancelReason(NoDeleteConfirm)
                 Me.Cursor = System.Windows.Forms.Cursors.Default
 
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCurrent, _
-                DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCancel, _
-                DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGArchive
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent, _
+                DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCancel, _
+                DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTArchive
 
-                NoDeleteConfirm = (GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EMB_EXCLAM_YESNO) <> MsgBoxResult.Yes)
+                NoDeleteConfirm = (GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ConfirmDelete) <> MsgBoxResult.Yes)
                 If NoDeleteConfirm = False Then
                     Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
                     For Each Vk In MyList.SelBookmarks
@@ -340,8 +340,8 @@ Friend Class frmPaymentOrderList
                     Me.Cursor = System.Windows.Forms.Cursors.Default
                 End If
 
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTWGPTransferRefund, _
-            DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTWGPTransferTicket
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTTransferRefund, _
+            DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTTransferTicket
 
         End Select
 
@@ -353,7 +353,7 @@ Friend Class frmPaymentOrderList
 
             ' Cancelled encashed orders are handed over in GGC.CancelPaymentOrderList, and the
             ' form closes with that list filled.
-            If PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGEncash And GGC.CancelPaymentOrderList.Count > 0 Then
+            If PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash And GGC.CancelPaymentOrderList.Count > 0 Then
                 Me.Close()
                 Exit Sub
             End If
@@ -386,7 +386,7 @@ Friend Class frmPaymentOrderList
         ' The encashed table is not changed here. Orders are only collected in
         ' GGC.CancelPaymentOrderList, so no transaction is opened. For the other tables the moves
         ' run inside one transaction.
-        If PaymentTable <> DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGEncash Then
+        If PaymentTable <> DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash Then
             WasCancel = GGC.BeginTransaction()
         End If
         If WasCancel Then
@@ -423,8 +423,8 @@ Friend Class frmPaymentOrderList
                     'update reason
                     myPayOrd.CancelReason_ListCode.Value = AReason
 
-                    If PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCurrent Then
-                        WasCancel = myPayOrd.Transfer(DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCancel, False)
+                    If PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent Then
+                        WasCancel = myPayOrd.Transfer(DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCancel, False)
                     Else
                         GGC.CancelPaymentOrderList.Add(myPayOrd, Nothing, Nothing, Nothing)
                     End If
@@ -433,7 +433,7 @@ Friend Class frmPaymentOrderList
             Next Vk
         End If
 
-        If PaymentTable <> DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGEncash Then
+        If PaymentTable <> DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash Then
             ' The flag passed is True only if every step succeeded and the dialog was not
             ' cancelled.
             WasCancel = GGC.EndTransaction(WasCancel And Not AllCancel)
@@ -609,7 +609,7 @@ Friend Class frmPaymentOrderList
 
             ' Here the grid is refreshed only outside normal mode. Reactivating the form after the
             ' dialog also refreshes it through the Activated handler.
-            If (GGlobal.WindowMode <> DallaBex.GDeclaration.ECallMode.ECMNormal) Then
+            If (GGlobal.WindowMode <> DallaBex.GDeclaration.ECallMode.ECMSale) Then
                 RefreshList()
                 UpdateContext()
             End If
@@ -691,7 +691,7 @@ Err_EndMDI:
         ' passed on as Nothing.
         mk.Value = Trim(TL.Columns(CPCODE).CellText(MyList.SelBookmarks(1)))
         If mk.Value = "" Then mk = Nothing
-        GGlobal.MMessage.GetList((GFeature.EFSydeLor), myFollowup)
+        GGlobal.MMessage.GetList((ESydeLorDomain.EGWGCDprintPaymentOrderList), myFollowup)
         GU.ShowPrintList(myFollowup, S_, VTitle, True, "")
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         Re = GRC.Init()
@@ -833,7 +833,7 @@ Err_EndMDI:
 
 
         MyList.MultipleSelect = True
-        MyList.Req = GGC.MakeQueryUnicode(MakeReq(DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCurrent))
+        MyList.Req = GGC.MakeQueryUnicode(MakeReq(DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent))
         MyList.FontSize = 8
         MyList.Init(GGC.DSN)
 
@@ -915,11 +915,11 @@ Err_EndMDI:
         If MyList.RowCount > 0 Then
             ' This restores the row saved by frmPaymentOrderList_Closing. If that position cannot
             ' be reached, the error handler falls back to MovePrevious.
-            If GGlobal.GWGCI.GetCurRows(GDeclaration.EControlName.ECNPayFollowup) = "" Then
+            If GGlobal.GWGCI.GetCurRows(ESydeLorDomain.EGWGCDfrmPaymentOrderList) = "" Then
                 TL.MoveFirst()
             Else
                 On Error GoTo Err_notactivrow
-                TL.MoveRelative(0, GGlobal.GWGCI.GetCurRows(GDeclaration.EControlName.ECNPayFollowup))
+                TL.MoveRelative(0, GGlobal.GWGCI.GetCurRows(ESydeLorDomain.EGWGCDfrmPaymentOrderList))
             End If
         End If
         Exit Sub
@@ -995,10 +995,10 @@ Err_notactivrow:
         VB6.SetDefault(cmdNew, Not cmdOpen.Enabled)
 
         Select Case PaymentTable
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCurrent
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent
                 ' Encashing is offered only in normal window mode, with rows present and the
                 ' cashier right granted.
-                cmdEncash.Enabled = (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMNormal And TL.VisibleRows > 0 And GGlobal.GWGCI.AllowUpd) And (GGlobal.GWGCI.SCashier.Allow("SCRMOMEncashPayment"))
+                cmdEncash.Enabled = (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale And TL.VisibleRows > 0 And GGlobal.GWGCI.AllowUpd) And (GGlobal.GWGCI.SCashier.Allow("SCRMOMEncashPayment"))
 
                 cmdDelete.Enabled = TL.VisibleRows > 0 And GGlobal.GWGCI.AllowUpd And GGlobal.GWGCI.SCashier.Allow("SCRMOMDeletePayment")
 
@@ -1008,10 +1008,10 @@ Err_notactivrow:
 
                 cmdDelete.Text = GGlobal.MMessage.FindMessage(5, ELabel.EcmdDelete)
 
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGEncash
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash
                 cmdEncash.Enabled = False
 
-                cmdDelete.Enabled = (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMNormal And TL.VisibleRows > 0 And GGlobal.GWGCI.AllowUpd) And GGlobal.GWGCI.SCashier.Allow("SCRMOMDeletePayment")
+                cmdDelete.Enabled = (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale And TL.VisibleRows > 0 And GGlobal.GWGCI.AllowUpd) And GGlobal.GWGCI.SCashier.Allow("SCRMOMDeletePayment")
 
                 cmdNew.Enabled = False
 
@@ -1020,7 +1020,7 @@ Err_notactivrow:
                 ' In the encashed list the delete button cancels orders, hence its other caption.
                 cmdDelete.Text = GGlobal.MMessage.FindMessage(5, ELabel.EcmdCancel)
 
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCancel
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCancel
                 cmdEncash.Enabled = False
 
                 cmdDelete.Enabled = TL.VisibleRows > 0 And GGlobal.GWGCI.AllowUpd And GGlobal.GWGCI.SCashier.Allow("SCRMOMDeletePayment")
@@ -1031,7 +1031,7 @@ Err_notactivrow:
 
                 cmdDelete.Text = GGlobal.MMessage.FindMessage(5, ELabel.EcmdDelete)
 
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGArchive
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTArchive
                 cmdEncash.Enabled = False
 
                 cmdDelete.Enabled = TL.VisibleRows > 0 And GGlobal.GWGCI.AllowUpd And GGlobal.GWGCI.SCashier.Allow("SCRMOMDeletePayment")
@@ -1042,8 +1042,8 @@ Err_notactivrow:
 
                 cmdDelete.Text = GGlobal.MMessage.FindMessage(5, ELabel.EcmdDelete)
 
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTWGPTransferRefund
-            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTWGPTransferTicket
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTTransferRefund
+            Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTTransferTicket
         End Select
 
     End Sub
@@ -1051,7 +1051,7 @@ Err_notactivrow:
     Private Sub frmPaymentOrderList_Closing(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' The count and bookmark are saved so that RefreshList can put the cursor back on the same
         ' row next time.
-        GGlobal.GWGCI.SaveCurRows(GDeclaration.EControlName.ECNPayFollowup, (MyList.RowCount), CStr(TL.Bookmark))
+        GGlobal.GWGCI.SaveCurRows(ESydeLorDomain.EGWGCDfrmPaymentOrderList, (MyList.RowCount), CStr(TL.Bookmark))
     End Sub
 
     Private Sub frmPaymentOrderList_Closed(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Closed
@@ -1196,7 +1196,7 @@ Err_notactivrow:
         frmLimitList.CodeSelected = codeLCrit
         frmLimitList.GSelect = True
 
-        GGlobal.GWGCI.ShowLimitList(GGC.CompanyCode, GGlobal.GWGCI.AllowUpd, DallaBex.GDeclaration.ERefCriteriaType.ECTRefOrdTicketPay)
+        GGlobal.GWGCI.ShowLimitList(GGC.CompanyCode, GGlobal.GWGCI.AllowUpd, DallaBex.GDeclaration.ERefCriteriaType.ERCTPaymentOrder)
 
         ' The selector query is rebuilt after the list closes and before the chosen code is
         ' assigned.
@@ -1226,7 +1226,7 @@ Err_notactivrow:
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             myLimit.Code.Value = GSelLimit.Code
 
-            Found = myLimit.Find(GGC.CompanyCode, myLimit.Code, DallaBex.GDeclaration.ERefCriteriaType.ECTRefOrdTicketPay)
+            Found = myLimit.Find(GGC.CompanyCode, myLimit.Code, DallaBex.GDeclaration.ERefCriteriaType.ERCTPaymentOrder)
             If Found Then
                 GGlobal.GWGCI.ShowLimit(myLimit)
             End If
@@ -1309,7 +1309,7 @@ Err_notactivrow:
             Me.Text = GGlobal.MMessage.FindMessage(5, ELabel.EArchiveTitle)
             TableMessage = GGlobal.MMessage.FindMessage(5, ELabel.EArchiveMess)
 
-            PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGArchive
+            PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTArchive
 
             ChangeColor()
 
@@ -1327,7 +1327,7 @@ Err_notactivrow:
             Me.Text = GGlobal.MMessage.FindMessage(5, ELabel.ECancelTitle)
             TableMessage = GGlobal.MMessage.FindMessage(5, ELabel.ECancelMess)
 
-            PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCancel
+            PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCancel
 
             ChangeColor()
 
@@ -1345,7 +1345,7 @@ Err_notactivrow:
             Me.Text = GGlobal.MMessage.FindMessage(5, ELabel.ECurrentTitle)
             TableMessage = GGlobal.MMessage.FindMessage(5, ELabel.ECurrentMess)
 
-            PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCurrent
+            PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent
 
             ChangeColor()
 
@@ -1366,7 +1366,7 @@ Err_notactivrow:
             Me.Text = GGlobal.MMessage.FindMessage(5, ELabel.EEncashTitle)
             TableMessage = GGlobal.MMessage.FindMessage(5, ELabel.EEncashMess)
 
-            PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGEncash
+            PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash
 
             ChangeColor()
 
@@ -1587,30 +1587,30 @@ Err_notactivrow:
 
         myLimit.GetAllCriteria()
 
-        sql = myLimit.MakeQueryLimit(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCARefOrdTicketPay, "P.Code" _
-                ) & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAInsertDate, _
+        sql = myLimit.MakeQueryLimit(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderCode, "P.Code" _
+                ) & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderRecord, _
                     "P.InsertDate", GGC.BaseType) _
-                    & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrdDate, _
+                    & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderDate, _
                     "P.PaymentDate", GGC.BaseType) _
-                    & myLimit.MakeQueryLimit(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderTypeCode, _
+                    & myLimit.MakeQueryLimit(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderPaymentType, _
                      "P.PaymentTypeCode") _
-                    & myLimit.MakeQueryLimit(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderCurrencyCode, _
+                    & myLimit.MakeQueryLimit(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderCurrency, _
                     "P.CurrencyCode") _
-                    & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderEncashDate, _
+                    & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderEncash, _
                     "P.EncashDate", GGC.BaseType) _
-                    & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAEndValidityDate, _
+                    & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderEndValidity, _
                     "P.EndValidityDate", GGC.BaseType) _
-                    & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrdReasonListCode, _
+                    & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderCancelReason, _
                     "P.CancelReason_ListCode", True) _
-                    & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderCancelDate, _
+                    & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderCancel, _
                     "P.CancelDate", GGC.BaseType) _
-                    & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCARef, _
+                    & myLimit.MakeQueryLimitWithNull(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderExternalRef, _
                     "P.ExternalRef", False) _
                     & myLimit.MakeQueryLimit(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderClientCode, _
                     "P.Client_Code") _
-                    & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAAmount, _
+                    & myLimit.MakeQueryLimitNumeric(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderAmount, _
                     "P.Amount", GGC.BaseType) _
-                    & myLimit.MakeQueryLimitSum(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrdCode, _
+                    & myLimit.MakeQueryLimitSum(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCASummonPaymentOrders, _
                     myPayOrder.GetTableName(PaymentTable), "P.Code", False)
 
         Return sql
@@ -1624,14 +1624,14 @@ Err_notactivrow:
 
     Private Sub ChangeColor()
         ' The selected status is shown in blue and bold.
-        optArchive.ForeColor = IIf(PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGArchive, System.Drawing.Color.Blue, System.Drawing.Color.Black)
-        optCancel.ForeColor = IIf(PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCancel, System.Drawing.Color.Blue, System.Drawing.Color.Black)
-        optEncash.ForeColor = IIf(PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGEncash, System.Drawing.Color.Blue, System.Drawing.Color.Black)
-        optCurrent.ForeColor = IIf(PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCurrent, System.Drawing.Color.Blue, System.Drawing.Color.Black)
-        optArchive.Font = VB6.FontChangeBold(optArchive.Font, PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGArchive)
-        optCancel.Font = VB6.FontChangeBold(optCancel.Font, PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCancel)
-        optEncash.Font = VB6.FontChangeBold(optEncash.Font, PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGEncash)
-        optCurrent.Font = VB6.FontChangeBold(optCurrent.Font, PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPTGWGCurrent)
+        optArchive.ForeColor = IIf(PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTArchive, System.Drawing.Color.Blue, System.Drawing.Color.Black)
+        optCancel.ForeColor = IIf(PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCancel, System.Drawing.Color.Blue, System.Drawing.Color.Black)
+        optEncash.ForeColor = IIf(PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash, System.Drawing.Color.Blue, System.Drawing.Color.Black)
+        optCurrent.ForeColor = IIf(PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent, System.Drawing.Color.Blue, System.Drawing.Color.Black)
+        optArchive.Font = VB6.FontChangeBold(optArchive.Font, PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTArchive)
+        optCancel.Font = VB6.FontChangeBold(optCancel.Font, PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCancel)
+        optEncash.Font = VB6.FontChangeBold(optEncash.Font, PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash)
+        optCurrent.Font = VB6.FontChangeBold(optCurrent.Font, PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent)
     End Sub
 
     Private Sub AllBlockCriteria(ByRef CEnabled As Boolean)

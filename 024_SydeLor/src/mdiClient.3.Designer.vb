@@ -2510,7 +2510,8 @@ Partial Friend Class mdiClient
 		'
 		'ImgListBlocking
 		'
-		Me.ImgListBlocking.ImageStream = CType(resources.GetObject("ImgListBlocking.ImageStream"), System.Windows.Forms.ImageListStreamer)
+		' Placeholder: the list's images are not in the repository (its resx is missing); 3 blank images stand in.
+		Me.ImgListBlocking.Images.AddRange(System.Linq.Enumerable.Repeat(Of System.Drawing.Image)(New System.Drawing.Bitmap(16, 16), 3).ToArray())
 		Me.ImgListBlocking.TransparentColor = System.Drawing.Color.Transparent
 		Me.ImgListBlocking.Images.SetKeyName(0, "")
 		Me.ImgListBlocking.Images.SetKeyName(1, "")
@@ -2518,7 +2519,8 @@ Partial Friend Class mdiClient
 		'
 		'ImgListFavourite
 		'
-		Me.ImgListFavourite.ImageStream = CType(resources.GetObject("ImgListFavourite.ImageStream"), System.Windows.Forms.ImageListStreamer)
+		' Placeholder: the list's images are not in the repository (its resx is missing); 1 blank image stands in.
+		Me.ImgListFavourite.Images.AddRange(System.Linq.Enumerable.Repeat(Of System.Drawing.Image)(New System.Drawing.Bitmap(16, 16), 1).ToArray())
 		Me.ImgListFavourite.TransparentColor = System.Drawing.Color.Transparent
 		Me.ImgListFavourite.Images.SetKeyName(0, "SetAsFavorite.png")
 		'

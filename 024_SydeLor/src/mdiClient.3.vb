@@ -478,7 +478,7 @@ Partial Friend Class mdiClient
 		cmdAllocate.Text = MMessage.FindMessage(23, 57)
 		cmdUpdate.Text = MMessage.FindMessage(23, 55)
 		cmdBlock.Text = MMessage.FindMessage(23, 66)
-		cmdDelete.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.DLG_DELETE)
+		cmdDelete.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMDelete)
 		' Column 0 of the history grid holds InternalRef and gets no caption.
 		TDBGridHisto.Columns.Item(1).Caption = MMessage.FindMessage(23, 93)
 		TDBGridHisto.Columns.Item(2).Caption = MMessage.FindMessage(23, 36)

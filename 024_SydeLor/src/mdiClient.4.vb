@@ -194,8 +194,8 @@ Partial Friend Class mdiClient
     End Sub
 
     ''' <summary>
-    ''' Returns True when nbrBadge is zero or when no row 0 to nbrBadge-1 of X has a non-zero column
-    ''' 6. CInt is read as a Boolean here, so any non-zero value counts as set.
+    ''' Returns True when nbrBadge is zero or when no row 0 to nbrBadge-1 of X holds a valid card
+    ''' (column 6 is 0 for a valid card, the card's status otherwise).
     ''' </summary>
     Private Function NoneValid() As Boolean
         Dim idx As Short
@@ -204,7 +204,7 @@ Partial Friend Class mdiClient
         bNoneValid = True
         If nbrBadge > 0 Then
             For idx = 0 To nbrBadge - 1
-                If CInt(X.Value(idx, 6)) Then
+                If CInt(X.Value(idx, 6)) = 0 Then
                     bNoneValid = False
                     Exit For
                 End If
@@ -231,7 +231,7 @@ Partial Friend Class mdiClient
         strSql = strSql & " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
         ' Unlike the lists below, the customer type list has no blank entry and is ordered by
         ' label rather than by code.
-        strSql = strSql & " AND InfoList_Code" & New GBString(GD.GetSystemInfoList(EInfoListType.ILTCustType).Code).VBtoSQLEgal
+        strSql = strSql & " AND InfoList_Code" & New GBString(GD.GetSystemInfoList(EInfoListType.ESysClientType).Code).VBtoSQLEgal
         strSql = strSql & " ORDER BY Label"
 
         GComboCType.DSN = GD.DSN
@@ -282,7 +282,7 @@ Partial Friend Class mdiClient
         GComboIdentity.ListField = "LLabel"
 
         'Determine company order by contract customer 
-        Dim Company As GData.GCompany = GCompany.GetCompanyByCode(GGC.CompanyCode.Value)
+        Dim Company As GData.GCompany = GData.GCompany.GetCompanyByCode(GGC.CompanyCode.Value)
 
         ' With no cash desk model code, every contract customer of the company is listed.
         ' Otherwise only those held in TmpCDMContractCustomer for that model are listed. Both
@@ -295,9 +295,9 @@ Partial Friend Class mdiClient
             strSql = strSql & " ORDER BY"
 
             Select Case Company.B2BOrderBy
-                Case EOrderContractCustomer.OBNumCC
+                Case EOrderContractCustomer.EOCCCode
                     strSql = strSql & " Code"
-                Case EOrderContractCustomer.OBNameCC
+                Case EOrderContractCustomer.ECCName
                     strSql = strSql & " Name"
             End Select
         Else
@@ -308,9 +308,9 @@ Partial Friend Class mdiClient
             strSql = strSql & " AND CashDeskModel_Code" & GGC.CDMCode.VBtoSQLEgal
             strSql = strSql & " ORDER BY"
             Select Case Company.B2BOrderBy
-                Case EOrderContractCustomer.OBNumCC
+                Case EOrderContractCustomer.EOCCCode
                     strSql = strSql & " ContractCustomer_Code"
-                Case EOrderContractCustomer.OBNameCC
+                Case EOrderContractCustomer.ECCName
                     strSql = strSql & " ContractCustomer_Name"
             End Select
         End If
@@ -383,23 +383,23 @@ Partial Friend Class mdiClient
         ' bound value.
         GEcboAccCrit.Language = GB.Language
         GEcboAccCrit.DatabaseName = GGlobal.GWGCI.MDataBaseName
-        GEcboAccCrit.Domain = CStr(EDomainType.GUI_HistoAccount)
+        GEcboAccCrit.Domain = CStr(ESydeLorDomain.EGWGCDCritereList)
         GEcboAccCrit.BoundText = CStr(4)
 
 
         GEcboOpeCrit.Language = GB.Language
         GEcboOpeCrit.DatabaseName = GGlobal.GWGCI.MDataBaseName
-        GEcboOpeCrit.Domain = CStr(EDomainType.GUI_HistoAccount)
+        GEcboOpeCrit.Domain = CStr(ESydeLorDomain.EGWGCDCritereList)
         GEcboOpeCrit.BoundText = CStr(4)
 
         GEcboTaxCrit.Language = GB.Language
         GEcboTaxCrit.DatabaseName = GGlobal.GWGCI.MDataBaseName
-        GEcboTaxCrit.Domain = CStr(EDomainType.GUI_HistoAccount)
+        GEcboTaxCrit.Domain = CStr(ESydeLorDomain.EGWGCDCritereList)
         GEcboTaxCrit.BoundText = CStr(4)
 
         GEcboMOpeCrit.Language = GB.Language
         GEcboMOpeCrit.DatabaseName = GGlobal.GWGCI.MDataBaseName
-        GEcboMOpeCrit.Domain = CStr(EDomainType.GUI_HistoAccount)
+        GEcboMOpeCrit.Domain = CStr(ESydeLorDomain.EGWGCDCritereList)
         GEcboMOpeCrit.BoundText = CStr(4)
     End Sub
 

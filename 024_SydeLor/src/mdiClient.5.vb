@@ -140,13 +140,13 @@ Partial Friend Class mdiClient
         Dim BadgeHisto As New DallaBex.GBadgeHisto
         If TDBGridHisto.VisibleRows > 0 Then
             Select Case GGlobal.WindowMode
-                Case DallaBex.GDeclaration.ECallMode.eCallMenu
+                Case DallaBex.GDeclaration.ECallMode.ECMSearch
                     'Do Nothing
-                Case DallaBex.GDeclaration.ECallMode.eCallList, DallaBex.GDeclaration.ECallMode.eCallClient, DallaBex.GDeclaration.ECallMode.eCallSale, DallaBex.GDeclaration.ECallMode.eCallReserv
+                Case DallaBex.GDeclaration.ECallMode.ECMList, DallaBex.GDeclaration.ECallMode.ECMClient, DallaBex.GDeclaration.ECallMode.ECMSale, DallaBex.GDeclaration.ECallMode.ECMReservation
                     If cmdUpdate.Enabled Then
                         Call cmdUpdate_Click(cmdUpdate, New System.EventArgs())
                     End If
-                Case DallaBex.GDeclaration.ECallMode.eCallBadgeHisto
+                Case DallaBex.GDeclaration.ECallMode.ECMBadgeHisto
                     ' A negative bookmark means there is no current row to read a code from.
                     If TDBGridHisto.Bookmark >= 0 Then
                         Code.Value = TDBGridHisto.Columns(0).Text
@@ -290,7 +290,7 @@ Partial Friend Class mdiClient
             If initialAmount > 0 Then
                 ' The starting points are granted once per client. Any existing MileHisto row,
                 ' including this gift, blocks a second grant.
-                If BadgeHisto.CardType = GData.GDeclaration.ECardType.Miles AndAlso String.IsNullOrEmpty(BadgeHisto.MilesOwner_Code.Value) AndAlso Not DallaBexGGCGlobal_definst.GGC.Client.ExistAtLeastOneMileHisto Then
+                If BadgeHisto.CardType = GData.GDeclaration.ECardType.CT_MILE AndAlso String.IsNullOrEmpty(BadgeHisto.MilesOwner_Code.Value) AndAlso Not DallaBexGGCGlobal_definst.GGC.Client.ExistAtLeastOneMileHisto Then
                     ' The gift quantity is positive, so it appears in the Credit column of the
                     ' miles list.
                     AddInitialMilesAmount = (New DallaBex.GMileHisto() With {.ClientCode = New GBasic.GBString() With {.Value = DallaBexGGCGlobal_definst.GGC.Client.Code.Value},
@@ -302,7 +302,7 @@ Partial Friend Class mdiClient
                                          .CashDeskCompanyCode = New GBasic.GBString With {.Value = DallaBexGGCGlobal_definst.GGC.CompanyCode.Value},
                                          .StockCode = New GBasic.GBString(),
                                          .ContractCode = New GBasic.GBString(),
-                                         .OperationType = DallaBex.GDeclaration.EMileOperationType.Gift,
+                                         .OperationType = DallaBex.GDeclaration.EMileOperationType.EMOTGift,
                                          .Quantity = initialAmount,
                                          .Label = New GBasic.GBString() With {.Value = GGlobal.MMessage.FindMessage(23, ELabel.EMilesInitialAmount)}}).Add(True)
                 End If

@@ -97,8 +97,8 @@ Friend Class mdiFamily
 		cmdAdd.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMAdd)
 		cmdDelete.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMDelete)
 		cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMOK)
-		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMCancel)
-		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMhelp)
+		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GCancel)
+		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDHelp)
 
 	End Sub
     Sub loadCombo()
@@ -110,7 +110,7 @@ Friend Class mdiFamily
         tmpSQL = tmpSQL & " FROM tmpInfoLabel"
         tmpSQL = tmpSQL & " WHERE CompanyCode" & GGC.CConfig.FamilyType_CompanyCode.VBtoSQLEgal
         tmpSQL = tmpSQL & " AND InfoList_Code" & GGC.CConfig.FamilyTypeList.VBtoSQLEgal
-        tmpSQL = tmpSQL & " AND InfoType=" & GCardData.EInfoList.EInfoFamily
+        tmpSQL = tmpSQL & " AND InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList
         tmpSQL = tmpSQL & " UNION SELECT ' ' AS LCode, '' AS LLabel"
         tmpSQL = tmpSQL & " FROM tmpInfoLabel"
         tmpSQL = tmpSQL & " ORDER BY LCode"
@@ -184,11 +184,11 @@ Friend Class mdiFamily
         req = req & " WHERE ((M.CompanyCode=I.CompanyCode"
         req = req & " AND M.FamilyLink_ListCode=I.Code"
         req = req & " AND I.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal
-        req = req & " AND I.InfoType=" & GCardData.EInfoList.EInfoFamily & ")"
+        req = req & " AND I.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & ")"
         req = req & " OR (RTRIM(I.CompanyCode)=''"
         req = req & " AND M.FamilyLink_ListCode=I.Code"
         req = req & " AND I.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal
-        req = req & " AND I.InfoType=" & GCardData.EInfoList.EInfoFamily & "))"
+        req = req & " AND I.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & "))"
         req = req & WhereClause()
         req = req & " GROUP BY C.Code,C.CExternalRef,C.Name,C.Surname,I.Label,M.FamilyChef,C.SEX)"
 
@@ -201,10 +201,10 @@ Friend Class mdiFamily
         req = req & " WHERE NOT EXISTS (SELECT I.Code FROM tmpInfoLabel AS I "
         req = req & "WHERE ((M.CompanyCode=I.CompanyCode AND M.FamilyLink_ListCode=I.Code"
         req = req & " AND I.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal
-        req = req & " AND I.InfoType=" & GCardData.EInfoList.EInfoFamily
+        req = req & " AND I.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList
         req = req & ") OR (RTRIM(I.CompanyCode)=''AND M.FamilyLink_ListCode=I.Code "
         req = req & " AND I.InfoList_Code" & GGC.CConfig.FamilyLinkList.VBtoSQLEgal
-        req = req & " AND I.InfoType=" & GCardData.EInfoList.EInfoFamily & ")))"
+        req = req & " AND I.InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList & ")))"
         req = req & WhereClause()
         req = req & " GROUP BY C.Code,C.CExternalRef,C.Name,C.Surname,M.FamilyChef,C.SEX)"
         ' The ORDER BY is appended after the second SELECT, so it sorts the whole UNION by the
@@ -280,7 +280,7 @@ Friend Class mdiFamily
 			cmdOK.Enabled = AllowU
             ' In EComMode the new-client button follows GGC.AllowCreate. Otherwise UpdateContextM
             ' sets it from AllowUpd.
-            If GGlobal.WindowMode = ECallMode.EComMode Then
+            If GGlobal.WindowMode = ECallMode.ECMSelect Then
                 cmdNewCli.Enabled = GGC.AllowCreate
             End If
 
@@ -329,7 +329,7 @@ Friend Class mdiFamily
         cmdClient.Enabled = AllowUpd And TL.VisibleRows > 0 And MyList.SelBookmarks.Count < 2
         cmdDelete.Enabled = AllowUpd And MyList.SelBookmarks.Count > 0
         cmdAdd.Enabled = AllowUpd
-        If GGlobal.WindowMode <> ECallMode.EComMode Then
+        If GGlobal.WindowMode <> ECallMode.ECMSelect Then
             cmdNewCli.Enabled = AllowUpd
         End If
 
@@ -379,7 +379,7 @@ Friend Class mdiFamily
         ' only in that case.
         If Ret Then GGC.LastFamilyCode = GGC.LastFamilyCode - 1
 
-        If GGlobal.WindowMode = ECallMode.EComMode Then
+        If GGlobal.WindowMode = ECallMode.ECMSelect Then
             GGC.Family = Nothing
         End If
 
@@ -397,7 +397,7 @@ Friend Class mdiFamily
         lMCode = New GBasic.GBString
 
         bRet = True
-        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EYesNoExcla) = vbYes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ConfirmDelete) = vbYes Then
             ' Deletion stops at the first failure; members already deleted stay deleted, and the
             ' list is refreshed either way.
             For Each i In MyList.SelBookmarks
@@ -471,7 +471,7 @@ Friend Class mdiFamily
         End If
 
         ' In EComMode the dialog acts as a picker: the current row's client becomes GGC.Client.
-        If GGlobal.WindowMode = ECallMode.EComMode Then
+        If GGlobal.WindowMode = ECallMode.ECMSelect Then
             Dim cliCode As New GBasic.GBString
             cliCode.Value = TL.Columns.Item(CMCODE).Text
             GGC.Client = New GClient
@@ -557,7 +557,7 @@ Friend Class mdiFamily
 
         GGC.Family = New GFamily
 
-        If GGlobal.WindowMode = ECallMode.EComMode Then
+        If GGlobal.WindowMode = ECallMode.ECMSelect Then
             AllowUpd = GGC.AllowUpd
             CliAllowUpdate = GGC.AllowUpd
         Else
@@ -666,9 +666,9 @@ Friend Class mdiFamily
         ' In EComMode a double-click confirms the dialog. In ECrmMode it opens the member when
         ' cmdOpen is enabled.
         Select Case GGlobal.WindowMode
-            Case ECallMode.EComMode
+            Case ECallMode.ECMSelect
                 OKQuit()
-            Case ECallMode.ECrmMode
+            Case ECallMode.ECMSearch
 
                 If cmdOpen.Enabled Then
                     cmdOpen_Click(cmdOpen, New System.EventArgs)

@@ -135,7 +135,7 @@ Friend Class mdiOrder
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
         If (Modify Or Create) AndAlso (CStr(mskOrderDate.Text) <> "" Or mskOrderDate.Text <> GUIGUIGlobal_definst.GU.NODATE) Then
             ' Answering No keeps the form open with its edits.
-            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.MESSAGEYESNO) = MsgBoxResult.No Then Exit Sub
+            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EConfirmationUndoChange) = MsgBoxResult.No Then Exit Sub
         End If
 
         DialogResult = Windows.Forms.DialogResult.Cancel
@@ -161,7 +161,7 @@ Friend Class mdiOrder
     End Sub
     Private Sub cmdModify_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdModify.Click
         Dim Success As Boolean = True
-        If (Modify Or Create) And (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMNormal) Then
+        If (Modify Or Create) And (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale) Then
             Cursor = Windows.Forms.Cursors.WaitCursor
             Success = True
             Success = SaveOrder()
@@ -184,7 +184,7 @@ Friend Class mdiOrder
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
         Dim Success As Boolean = True
         ' Only cancel and normal modes save. Any other mode closes without writing.
-        If (Modify Or Create) And (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMCancel Or GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMNormal) Then
+        If (Modify Or Create) And (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMCancel Or GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale) Then
             Cursor = Windows.Forms.Cursors.WaitCursor
             Success = SaveOrder()
             Cursor = Windows.Forms.Cursors.Default
@@ -232,7 +232,7 @@ Friend Class mdiOrder
 
         ' The edition date is only kept for orders opened from the edit table. For every other
         ' table it is stored as null.
-        If WorkTable = DallaBex.GDeclaration.EOrderWorkTable.ETOrderEdit Then
+        If WorkTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit Then
             If GGlobal.GWGCI.StringIsDate(CStr(lblEditDateValue.Text)) Then
                 DallaBexGGCGlobal_definst.GGC.Order.EditionDate.Value = CStr(lblEditDateValue.Text)
             ElseIf lblEditDateValue.Text = GUIGUIGlobal_definst.GU.NODATE Or lblEditDateValue.Text = "" Then
@@ -244,7 +244,7 @@ Friend Class mdiOrder
 
         ' The cancel date and reason are only saved for the cancel table. Otherwise the reason is
         ' forced to "*" and the date to null.
-        If WorkTable = DallaBex.GDeclaration.EOrderWorkTable.ETOrderCancel Then
+        If WorkTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTCancel Then
             If GGlobal.GWGCI.StringIsDate(CStr(mskCancelDate.Text)) Then
                 DallaBexGGCGlobal_definst.GGC.Order.CancelDate.Value = CStr(mskCancelDate.Text)
             ElseIf mskCancelDate.Text = GUIGUIGlobal_definst.GU.NODATE Then
@@ -383,7 +383,7 @@ Friend Class mdiOrder
             If DallaBexGGCGlobal_definst.GGC.Order.ExpectedSaleDate.DateIsNull Then mskSaleDate.Text = GUIGUIGlobal_definst.GU.NODATE
             ' InternalStatus is a set of flags. The cancel frame shows whenever the cancelled bit
             ' is set, whatever other bits are set.
-            If (DallaBexGGCGlobal_definst.GGC.Order.InternalStatus And DallaBex.GDeclaration.EOrderInternalStatus.EOISCancelled) = DallaBex.GDeclaration.EOrderInternalStatus.EOISCancelled Then
+            If (DallaBexGGCGlobal_definst.GGC.Order.InternalStatus And DallaBex.GDeclaration.EOrderWorkTable.EOWTCancel) = DallaBex.GDeclaration.EOrderWorkTable.EOWTCancel Then
                 fraCancel.Visible = True
             Else
                 fraCancel.Visible = False
@@ -392,19 +392,19 @@ Friend Class mdiOrder
 
         Select Case DallaBexGGCGlobal_definst.GGC.Order.WorkTable
 
-            Case DallaBex.GDeclaration.EOrderWorkTable.ETOrderCancel
-                Me.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ETitleCancel)
+            Case DallaBex.GDeclaration.EOrderWorkTable.EOWTCancel
+                Me.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ETitleCancel)
 
 
-            Case DallaBex.GDeclaration.EOrderWorkTable.ETOrderArchivedBought
-                Me.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ETitleArchive)
+            Case DallaBex.GDeclaration.EOrderWorkTable.EOWTArchive
+                Me.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ETitleArchive)
 
-            Case DallaBex.GDeclaration.EOrderWorkTable.ETOrderCurrent
-                Me.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ETitleCurrent)
+            Case DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent
+                Me.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ETitleCurrent)
 
 
-            Case DallaBex.GDeclaration.EOrderWorkTable.ETOrderEdit
-                Me.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ETitleEdit)
+            Case DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit
+                Me.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ETitleEdit)
 
 
         End Select
@@ -481,58 +481,58 @@ Friend Class mdiOrder
 
     Private Sub LoadMessage()
 
-        fraId.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.EfraId)
-        lblCode.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblCode)
-        lblClient.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblClient)
-        lblB2B.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblB2B)
+        fraId.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.EfraId)
+        lblCode.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblCode)
+        lblClient.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblClient)
+        lblB2B.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblB2B)
 
-        SSTab1.TabPages.Item(0).Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ESSTab0)
-        lblStatus.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblStatus)
-        lblSource.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblSource)
-        fraOrder.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.EfraOrder)
-        lblOrderDate.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblOrderDate)
-        lblCreateDate.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblCreateDate)
-        lblEditDate.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblEditDate)
-        fraCancel.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.EfraCancel)
-        lblCancelDate.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblCancelDate)
-        lblReason.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblReason)
-        lblExternaRef.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblExternalRef)
-        lblComment.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblComment)
-        fraSale.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.EfraSale)
-        lblSaleDate.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblSaleDate)
-        lblSaleCDM.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblSaleCDM)
-        chkSend.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.EchkSend)
+        SSTab1.TabPages.Item(0).Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ESSTab0)
+        lblStatus.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblStatus)
+        lblSource.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblSource)
+        fraOrder.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.EfraOrder)
+        lblOrderDate.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblOrderDate)
+        lblCreateDate.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblCreateDate)
+        lblEditDate.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblEditDate)
+        fraCancel.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.EfraCancel)
+        lblCancelDate.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblCancelDate)
+        lblReason.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblReason)
+        lblExternaRef.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblExternalRef)
+        lblComment.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblComment)
+        fraSale.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.EfraSale)
+        lblSaleDate.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblSaleDate)
+        lblSaleCDM.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblSaleCDM)
+        chkSend.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.EchkSend)
 
-        SSTab1.TabPages.Item(1).Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ESSTab1)
-        fraAddress.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.EfraAddress)
-        lblPostCode.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblPostCode)
-        lblCity.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblCity)
-        lblCountry.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblCountry)
+        SSTab1.TabPages.Item(1).Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ESSTab1)
+        fraAddress.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.EfraAddress)
+        lblPostCode.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblPostCode)
+        lblCity.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblCity)
+        lblCountry.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblCountry)
 
-        SSTab1.TabPages.Item(2).Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ESSTab2)
-        lblHT.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblHT)
-        lblTVA.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblTVA)
-        lblTTC.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.ElblTTC)
-        cmdOK.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.EcmdOK)
-        cmdCancel.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.EcmdCancel)
-        cmdHelp.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.EcmdHelp)
+        SSTab1.TabPages.Item(2).Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ESSTab2)
+        lblHT.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblHT)
+        lblTVA.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblTVA)
+        lblTTC.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.ElblTTC)
+        cmdOK.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.EcmdOK)
+        cmdCancel.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.EcmdCancel)
+        cmdHelp.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.EcmdHelp)
 
     End Sub
 
     Private Sub loadMessTList()
 
         TList.Columns(CTPRINT).Caption = ""
-        TList.Columns(CTDATE).Caption = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.eCTDATE)
-        TList.Columns(CTQTE).Caption = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.eCTQTE)
-        TList.Columns(CTCODE).Caption = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.eCTCODE)
-        TList.Columns(CTLABEL).Caption = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.eCTLABEL)
-        TList.Columns(CTPG).Caption = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.eCTPG)
-        TList.Columns(CTPRI).Caption = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.eCTPRI)
-        TList.Columns(CTTAX).Caption = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.eCTTAX)
-        TList.Columns(CTAMO).Caption = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.eCTAMO)
-        cmdList.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.EcmdList)
-        cmdClean.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.EcmdClean)
-        cmdModify.Text = GGlobal.MMessage.FindMessage(DallaBex.GDeclaration.EMessageTable.EMTOrder, ELabel.EcmdModify)
+        TList.Columns(CTDATE).Caption = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.eCTDATE)
+        TList.Columns(CTQTE).Caption = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.eCTQTE)
+        TList.Columns(CTCODE).Caption = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.eCTCODE)
+        TList.Columns(CTLABEL).Caption = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.eCTLABEL)
+        TList.Columns(CTPG).Caption = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.eCTPG)
+        TList.Columns(CTPRI).Caption = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.eCTPRI)
+        TList.Columns(CTTAX).Caption = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.eCTTAX)
+        TList.Columns(CTAMO).Caption = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.eCTAMO)
+        cmdList.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.EcmdList)
+        cmdClean.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.EcmdClean)
+        cmdModify.Text = GGlobal.MMessage.FindMessage(GDeclaration.ESydeLorDomain.EGWGCDmdiOrder, ELabel.EcmdModify)
 
 
     End Sub
@@ -609,12 +609,12 @@ Friend Class mdiOrder
         Dim Res As String
 
         Res = ""
-        If DallaBexGGCGlobal_definst.GGC.BaseType = GBasic.GDeclaration.EDBDriverType.EDBTAccess Then
+        If DallaBexGGCGlobal_definst.GGC.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
             ' NumberOfPrinted is True when every ticket in the line has been printed (Quantity -
             ' RealNumberOfPrinted <= 0). The print column maps -1 to the print image and 0 to
             ' blank.
             Res = " SELECT (Quantity - RealNumberOfPrinted)<=0 AS NumberOfPrinted"
-        ElseIf DallaBexGGCGlobal_definst.GGC.BaseType = GBasic.GDeclaration.EDBDriverType.EDBTSQLServer Then
+        ElseIf DallaBexGGCGlobal_definst.GGC.BaseType = GBasic.GDeclaration.EDBDriverType.EDBSQLServer Then
             ' SIGN gives -1, 0 or 1, and CONVERT(bit, ...) turns any nonzero value into 1, which ~
             ' then inverts. For example, Quantity 3 with 3 printed gives 1, and 3 with 1 printed
             ' gives 0. A negative difference gives 0 here, while the Access expression gives True.
@@ -761,7 +761,7 @@ Friend Class mdiOrder
 
         ShowTabPageAdress(chkSend.Checked)
 
-        If WorkTable = DallaBex.GDeclaration.EOrderWorkTable.ETOrderEdit Then
+        If WorkTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit Then
             lblEditDate.Visible = True
             lblEditDateValue.Visible = True
         Else
@@ -801,10 +801,10 @@ Friend Class mdiOrder
     Private Sub updateContextTicket()
         ' This reads GGlobal.FormOrderList.optEdit, so the order list form must exist when this
         ' runs.
-        cmdModify.Enabled = (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMNormal And Not GGlobal.FormOrderList.optEdit.Checked And GGlobal.GWGCI.AllowUpd And AllowUpd And DallaBexGGCGlobal_definst.GGC.Order.WorkTable = DallaBex.GDeclaration.EOrderWorkTable.ETOrderCurrent)
+        cmdModify.Enabled = (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale And Not GGlobal.FormOrderList.optEdit.Checked And GGlobal.GWGCI.AllowUpd And AllowUpd And DallaBexGGCGlobal_definst.GGC.Order.WorkTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent)
         ' This reads cmdModify.Enabled, so it must stay after the cmdModify line. Payment also
         ' needs at least one visible ticket row.
-        cmdPayment.Enabled = (TList.VisibleRows > 0 And (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMNormal Or GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMDisplay) And GGlobal.GWGCI.AllowUpd And AllowUpd And cmdModify.Enabled)
+        cmdPayment.Enabled = (TList.VisibleRows > 0 And (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale Or GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMDisplay) And GGlobal.GWGCI.AllowUpd And AllowUpd And cmdModify.Enabled)
     End Sub
 #End Region
 

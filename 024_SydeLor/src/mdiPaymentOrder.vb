@@ -79,13 +79,13 @@ Friend Class mdiPaymentOrder
 	''' </summary>
 	Private Sub LoadMessage()
 		Select Case PaymentTable
-			Case DallaBex.GDeclaration.EPaymentOrderWorkTable.PaymentOrderArchive
+			Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTArchive
 				Me.Text = GGlobal.MMessage.FindMessage(6, 20)
-			Case DallaBex.GDeclaration.EPaymentOrderWorkTable.PaymentOrderCancel
+			Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCancel
 				Me.Text = GGlobal.MMessage.FindMessage(6, 21)
-			Case DallaBex.GDeclaration.EPaymentOrderWorkTable.PaymentOrderCurrent
+			Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent
 				Me.Text = GGlobal.MMessage.FindMessage(6, 22)
-			Case DallaBex.GDeclaration.EPaymentOrderWorkTable.PaymentOrderEncash
+			Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash
 				Me.Text = GGlobal.MMessage.FindMessage(6, 23)
 		End Select
 		Me.fraId.Text = GGlobal.MMessage.FindMessage(6, 1)
@@ -121,7 +121,7 @@ Friend Class mdiPaymentOrder
         If Modify Or Create Then
             If ((mskPayDate.Text <> "") Or (mskPayDate.Text <> UpgradeSupport.GUIGUIGlobal_definst.GU.NODATE)) Then
                 ' Answering No keeps the dialog open.
-                If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.msgConfirm) = MsgBoxResult.No Then
+                If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EConfirmationUndoChange) = MsgBoxResult.No Then
                     Exit Sub
                 End If
             End If
@@ -158,9 +158,9 @@ Friend Class mdiPaymentOrder
 		Success = True
 		' Saving happens only when something changed, or on creation, and only in a modification,
 		' duplication or creation call mode. Otherwise OK just closes the dialog.
-		If (Modify Or Create) And (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.cmMODIFICATION Or _
-			GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.cmDUPLICATION Or _
-			GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.cmCREATION) Then
+		If (Modify Or Create) And (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMModification Or _
+			GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMDuplication Or _
+			GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMCreation) Then
 			
 			Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 			Success = SavePayOrder
@@ -194,7 +194,7 @@ Friend Class mdiPaymentOrder
 				UpgradeSupport.DallaBexGGCGlobal_definst.GGC.PayOrder.PaymentDate.SetDateNull()
 			End If
 		End If
-		If Me.PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.PaymentOrderCancel Then
+		If Me.PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCancel Then
 			If GGlobal.GWGCI.StringIsDate((mskCancelDate.Text)) Then
 				UpgradeSupport.DallaBexGGCGlobal_definst.GGC.PayOrder.CancelDate.Value = CDate(Me.mskCancelDate.Text)
 			Else
@@ -368,7 +368,7 @@ Friend Class mdiPaymentOrder
 			
 			' InternalStatus is a bit set. The cancel frame is shown when the cancel bit is
 			' present, whatever other bits are set.
-			If (UpgradeSupport.DallaBexGGCGlobal_definst.GGC.PayOrder.InternalStatus And DallaBex.GDeclaration.EPayOrdeInternalStatus.EPOIS_Cancel) = DallaBex.GDeclaration.EPayOrdeInternalStatus.EPOIS_Cancel Then
+			If (UpgradeSupport.DallaBexGGCGlobal_definst.GGC.PayOrder.InternalStatus And DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCancel) = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCancel Then
 				fraCancel.Visible = True
 			Else
 				fraCancel.Visible = False
@@ -427,7 +427,7 @@ Friend Class mdiPaymentOrder
 		sSQL = sSQL & " FROM tmpInfoLabel"
 		sSQL = sSQL & " WHERE CompanyCode" & UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CompanyCode.VBtoSQLEgal
 		sSQL = sSQL & " AND InfoList_Code" & UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CConfig.OrderCancelReasonList.VBtoSQLEgal
-		sSQL = sSQL & " AND InfoType=" & GData.GGData.EInfoType.EITOutControl
+		sSQL = sSQL & " AND InfoType=" & DallaBex.GDeclaration.EInfoLabelType.EILTList
 		' Adds a row with code ' ' and an empty label, so the reason can be left unset.
 		sSQL = sSQL & " UNION SELECT ' ' as LCode, '' as LLabel"
 		sSQL = sSQL & " FROM tmpInfoLabel"
@@ -458,8 +458,8 @@ Friend Class mdiPaymentOrder
 		Dim bOk As Boolean
 		
 		' The encash date is shown only when the table is PaymentOrderEncash.
-		lblEncashDate.Visible = (PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.PaymentOrderEncash)
-		Me.mskEncashDate.Visible = (PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.PaymentOrderEncash)
+		lblEncashDate.Visible = (PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash)
+		Me.mskEncashDate.Visible = (PaymentTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash)
 		
 		bOk = AllowUpd
 		bOk = bOk And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(UpgradeSupport.GUIGUIGlobal_definst.GU.IsDateFieldValid(mskPayDate.Text) Or (mskPayDate.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.NODATE), lblPayDate)

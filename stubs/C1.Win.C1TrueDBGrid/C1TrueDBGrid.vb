@@ -397,7 +397,10 @@ Public Class C1DisplayColumn
             Return _grid.GridColumn(_index).Width
         End Get
         Set(ByVal value As Integer)
-            _grid.GridColumn(_index).Width = value
+            ' The grid takes columns narrower than a DataGridView's default minimum (a hidden-looking 1 pixel).
+            Dim column As Windows.Forms.DataGridViewColumn = _grid.GridColumn(_index)
+            If value < column.MinimumWidth Then column.MinimumWidth = Math.Max(2, value)
+            column.Width = Math.Max(column.MinimumWidth, value)
         End Set
     End Property
 
