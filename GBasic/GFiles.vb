@@ -110,6 +110,8 @@ Public Class GDrive
     ''' </summary>
     Public Function IsAccessible(Optional ByVal TestWrite As Boolean = False, Optional ByVal AskDisk As Boolean = False, Optional ByVal ShowMessage As Boolean = False) As Boolean
         Dim root As String = GGBasic.LocalPath(Value)
+        ' The drive of a path is its first three characters (D:\); on Unix, that of /data/... ("/da") is the root /.
+        If root IsNot Nothing AndAlso root.Length <= 3 AndAlso root.StartsWith("/") AndAlso Not Directory.Exists(root) Then root = "/"
         If String.IsNullOrEmpty(root) OrElse Not Directory.Exists(root) Then
             GBGlobal.GB.Error.InitWithString("Drive not accessible", GDeclaration.EErrorLevel.ELError, "GDrive", "IsAccessible", Value)
             Return False

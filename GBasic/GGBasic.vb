@@ -122,11 +122,15 @@ Public Class GGBasic
         End Get
     End Property
 
-    Public ReadOnly Property GPath() As String
+    ''' <summary>The data folder in use; set when the administration points it elsewhere.</summary>
+    Public Property GPath() As String
         Get
             If mvarGPath Is Nothing Then mvarGPath = GBasicCS.GG7.GetGPath()
             Return mvarGPath
         End Get
+        Set(ByVal Value As String)
+            mvarGPath = Value
+        End Set
     End Property
 
     Public ReadOnly Property GLocalPath() As String
@@ -552,7 +556,8 @@ Public Class GGBasic
         End Try
     End Function
 
-    Public Function DirIsAccessible(ByVal DirectoryName As String) As Boolean
+    ''' <summary>True when the folder exists; ShowMessage is accepted as callers pass it (no message is shown).</summary>
+    Public Function DirIsAccessible(ByVal DirectoryName As String, Optional ByVal ShowMessage As Boolean = False) As Boolean
         Return Not String.IsNullOrEmpty(DirectoryName) AndAlso IO.Directory.Exists(LocalPath(DirectoryName))
     End Function
 
@@ -575,10 +580,12 @@ Public Class GGBasic
                                                  End Sub)
     End Function
 
-    Public Sub DeleteFilesInDirectory(ByVal DirectoryName As String, ByVal Pattern As String)
+    ''' <summary>Deletes the files of the folder that match Pattern, but those named in ExceptFiles.</summary>
+    Public Sub DeleteFilesInDirectory(ByVal DirectoryName As String, ByVal Pattern As String, Optional ByVal ExceptFiles As Collection = Nothing)
         Dim d As String = LocalPath(DirectoryName)
         If Not IO.Directory.Exists(d) Then Return
         For Each f As String In IO.Directory.GetFiles(d, Pattern)
+            If ExceptFiles IsNot Nothing AndAlso ExceptFiles.Cast(Of Object).Any(Function(x) String.Equals(CStr(x), Path.GetFileName(f), StringComparison.OrdinalIgnoreCase)) Then Continue For
             FileOperation("DeleteFilesInDirectory", f, Sub() File.Delete(f))
         Next
     End Sub

@@ -12,3 +12,10 @@ CREATE TABLE InvoiceLine (Invoice_CompanyCode VARCHAR(10), Invoice_Code VARCHAR(
 -- The invoiced rides of the ride contracts (GInvoiceRide) and, per contract customer, up to when its rides were made into sales (GICRide's GShiftMakerFollowUp).
 CREATE TABLE InvoiceRide (CompanyCode VARCHAR(10), Invoice_Code VARCHAR(20), InvoiceDetail_Num INTEGER, PermissionId VARCHAR(40), SerialNumber VARCHAR(40), RideDate DATETIME);
 CREATE TABLE ShiftMakerFollowUp (CompanyCode VARCHAR(10), ContractCustomer_Code VARCHAR(20), LastShiftDate DATETIME);
+-- The company's invoicing settings, which GAdmin carries into a new season's database (Config with the company's logo).
+CREATE TABLE Config (CompanyCode VARCHAR(10), Logo BLOB);
+CREATE TABLE AdjAccount (CompanyCode VARCHAR(10));
+CREATE TABLE GroupConfig (CompanyCode VARCHAR(10));
+CREATE TABLE PaymentDateCalculation (CompanyCode VARCHAR(10));
+CREATE TABLE StartPaymentDateCalculation (CompanyCode VARCHAR(10));
+CREATE TABLE LetterConfig (CompanyCode VARCHAR(10));

@@ -42,15 +42,15 @@ Public Class GGAdmin
 					' The Message key in GAdmin.ini holds a path relative to G7Path.
 					Init = MMessage.Init(GBasicGBGlobal_definst.GB.G7Path & "\" & PathFile)
 					If Not Init Then
-						GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.ErrMNoMessagePath) & " GAdmin", Me.GetType.Name, Reflection.MethodInfo.GetCurrentMethod.Name, "")
+						GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMessage) & " GAdmin", Me.GetType.Name, Reflection.MethodInfo.GetCurrentMethod.Name, "")
 					End If
 				Else
-					GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.ErrCNoConfigPath) & " GAdmin.ini", Me.GetType.Name, Reflection.MethodInfo.GetCurrentMethod.Name, "")
+					GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMCannotInitFromIniFile) & " GAdmin.ini", Me.GetType.Name, Reflection.MethodInfo.GetCurrentMethod.Name, "")
 				End If
 			End If
 			If Init Then
 				Init = ConnectDB()
-				If Not Init Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.ErrCNoConfigPath) & " GAdmin.mdb", Me.GetType.Name, Reflection.MethodInfo.GetCurrentMethod.Name, "")
+				If Not Init Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMCannotInitFromIniFile) & " GAdmin.mdb", Me.GetType.Name, Reflection.MethodInfo.GetCurrentMethod.Name, "")
 			End If
 			If Init Then Init = MADMConfig.FindConfig(ADMConfig)
 			InitOK = True
@@ -67,7 +67,7 @@ Public Class GGAdmin
 			Dim data As GData.GConfig = GDataGDGlobal_definst.GD.GDConfig
 			data.StartDate.Value = seasontoUpdate.StartDate.Value
 			data.EndDate.Value = seasontoUpdate.EndDate.Value
-			data.Update()
+			data.Update(True)
 			LogFile.Log(GBasicCS.TraceLevel.Info, String.Format("Update active season period to [{0}]-[{1}]", data.StartDate.DateFormatString, data.EndDate.DateFormatString))
 			data = Nothing
 		End If
@@ -103,7 +103,7 @@ Public Class GGAdmin
 		' The mdb is looked up under GCurrentPath, while Init reads GAdmin.ini under GLocalPath.
 		Dim smDataBase As String = IO.Path.Combine(GBasicGBGlobal_definst.GB.GCurrentPath, "Admin", FILENAME)
 		If Not IO.File.Exists(smDataBase) Then
-			GBasicGBGlobal_definst.GB.Error.InitWithString("File GAdmin not found", GBasic.GDeclaration.EErrorLevel.Error, "GGAdmin", "ConnectDB", smDataBase)
+			GBasicGBGlobal_definst.GB.Error.InitWithString("File GAdmin not found", GBasic.GDeclaration.EErrorLevel.ELError, "GGAdmin", "ConnectDB", smDataBase)
 			Return False
 		End If
 		' A DSN named GAdmin is registered for the file, and MDB then opens it by that name. Any
@@ -134,6 +134,7 @@ Public Class GGAdmin
 		MCCashState = New GMCCashState
 		MLockDatabase = New GMLockDatabase
 		Cashier = New GData.GCashier
+		CashDesk = New GData.GCashDesk
 	End Sub
 	Public Sub New()
 		Class_Initialize_Renamed()
@@ -179,7 +180,7 @@ Public Class GGAdmin
 		' The current season is checked before anything is disconnected, so a missing season
 		' leaves every connection open.
 		If Not Season.FindCurrent() Then
-			GADMI.Error.InitWithString("La saison courante n'existe pas", GBasic.GDeclaration.EErrorLevel.Error, "GGAdmin", "ChangeTarget")
+			GADMI.Error.InitWithString("La saison courante n'existe pas", GBasic.GDeclaration.EErrorLevel.ELError, "GGAdmin", "ChangeTarget")
 			Return False
 		End If
 		LogFile.LogSection("Change target: Start")
@@ -386,17 +387,17 @@ Public Class LogFile
 	End Sub
 
 	Public Shared Sub LogChapter(ByVal title As String)
-		Log(GBasicCS.TraceLevel.Catastrophic, New String("-"c, 65))
-		Log(GBasicCS.TraceLevel.Catastrophic, title)
+		Log(GBasicCS.TraceLevel.Error, New String("-"c, 65))
+		Log(GBasicCS.TraceLevel.Error, title)
 	End Sub
 
 	''' <summary>
 	''' Section headers are framed by 80 '=' characters, while chapters use a single line of 65 '-'.
 	''' </summary>
 	Public Shared Sub LogSection(ByVal title As String)
-		Log(GBasicCS.TraceLevel.Catastrophic, New String("="c, 80))
-		Log(GBasicCS.TraceLevel.Catastrophic, title)
-		Log(GBasicCS.TraceLevel.Catastrophic, New String("="c, 80))
+		Log(GBasicCS.TraceLevel.Error, New String("="c, 80))
+		Log(GBasicCS.TraceLevel.Error, title)
+		Log(GBasicCS.TraceLevel.Error, New String("="c, 80))
 	End Sub
 
 End Class
@@ -421,7 +422,7 @@ Module GGlobal
 		' Single quotes are doubled because the path is placed inside a quoted Jet SQL literal,
 		' e.g. C:\Data's\GInvoicing.mdb becomes 'C:\Data''s\GInvoicing.mdb'.
 		Dim sourceDB As String = Replace(path, "'", "''")
-		LogFile.Log(GBasicCS.TraceLevel.Catastrophic, "Clean invoicing data")
+		LogFile.Log(GBasicCS.TraceLevel.Error, "Clean invoicing data")
 		CleanInvoicing = GBasicGBGlobal_definst.GB.MakeDirectory(GBasicGBGlobal_definst.GB.Temp)
 		If CleanInvoicing Then
 			' A fresh copy of the model database is filled in Temp. Only the six tables below are
@@ -495,7 +496,7 @@ Module GGlobal
 	Public Function CleanLastTicketNumberInRegistry() As Boolean
 		'For GBasic
 		CleanLastTicketNumberInRegistry = GBasicGBGlobal_definst.GB.LastTicketProducedStore(0)
-		LogFile.LogStatus(GBasicCS.TraceLevel.Catastrophic, "Clean last ticket number in registry", CleanLastTicketNumberInRegistry)
+		LogFile.LogStatus(GBasicCS.TraceLevel.Error, "Clean last ticket number in registry", CleanLastTicketNumberInRegistry)
 	End Function
 
 	Public Function CleanLastTicketNumberInGDeviceMDB(ByVal path As String) As Boolean
@@ -510,14 +511,14 @@ Module GGlobal
 			command = "DELETE FROM LastTicketNumber"
 			CleanLastTicketNumberInGDeviceMDB = gcMdb.ExecuteQuery(command)
 		End If
-		LogFile.LogStatus(GBasicCS.TraceLevel.Catastrophic, "Delete last ticket number", CleanLastTicketNumberInGDeviceMDB)
+		LogFile.LogStatus(GBasicCS.TraceLevel.Error, "Delete last ticket number", CleanLastTicketNumberInGDeviceMDB)
 	End Function
 
 	Public Function TranslateAllPeriods(ByRef path As String, ByRef nbDays As Integer, ByRef EndSeason As GBasic.GBDate) As Boolean
 		Dim gcMdb As New GBasic.GMDBDAO
 		Dim command As String
 
-		LogFile.Log(GBasicCS.TraceLevel.Catastrophic, String.Format("Translate calendar perdiods ({0} days)", nbDays))
+		LogFile.Log(GBasicCS.TraceLevel.Error, String.Format("Translate calendar perdiods ({0} days)", nbDays))
 		TranslateAllPeriods = gcMdb.Init(path)
 		If TranslateAllPeriods Then
 			' EndSeason is ByRef and is changed here for the caller too: it is moved to the last
@@ -583,7 +584,7 @@ Module GGlobal
 		DeleteAllDirectory = True
 		Try
 			' A directory that does not exist counts as deleted and returns True.
-			If IO.Directory.Exists(path) Then
+			If IO.Directory.Exists(GGBasic.LocalPath(path)) Then
 				DeleteAllDirectory = GBasicGBGlobal_definst.GB.DeleteAllDirectory(path)
 			End If
 		Catch ex As Exception
@@ -599,7 +600,7 @@ Module GGlobal
 		'copy a directory and all its contents
 		Try
 			' A missing source directory returns True, with nothing copied or logged.
-			If IO.Directory.Exists(rootPath) Then
+			If IO.Directory.Exists(GGBasic.LocalPath(rootPath)) Then
 				Dim res As Boolean = GBasicGBGlobal_definst.GB.CopyAllDirectory(rootPath, destPath, "*.*", True)
 				LogFile.LogStatus(GBasicCS.TraceLevel.Info, String.Format("Copy directory from [{0}] to [{1}]", rootPath, destPath), res)
 				Return res

@@ -24,7 +24,7 @@ Public Class GMFileSeason
         Dim res As Boolean
         Dim confirmation As Short
 
-        LogFile.Log(GBasicCS.TraceLevel.Debug, String.Format("Delete season data ({0})", season.Code.Value))
+        LogFile.Log(GBasicCS.TraceLevel.Verbose, String.Format("Delete season data ({0})", season.Code.Value))
 
         ' testSubDir is False, so a season whose DB or INI folder is already gone can still be
         ' deleted.
@@ -136,7 +136,7 @@ Public Class GMFileSeason
         GSL.ConnectDB()
         res = GSL.ResetSharedDB(True)
         GSL.DisconnectDB()
-        LogFile.LogStatus(GBasicCS.TraceLevel.Debug, "Reset shared data", res)
+        LogFile.LogStatus(GBasicCS.TraceLevel.Verbose, "Reset shared data", res)
 
         ClearCashStates(clearAllCS)
 
@@ -182,7 +182,7 @@ Public Class GMFileSeason
         Dim res As Boolean
         Dim language As String
 
-        LogFile.Log(GBasicCS.TraceLevel.Debug, "Create season data")
+        LogFile.Log(GBasicCS.TraceLevel.Verbose, "Create season data")
         ' créer les répertoires selon le modèle
         res = GB.MakeDirectory(season.path.Value & "\" & season.Code.Value)
         If res Then
@@ -226,7 +226,7 @@ Public Class GMFileSeason
 
         On Error GoTo hell
 
-        If clearAll Then LogFile.Log(GBasicCS.TraceLevel.Debug, "Clear shift files")
+        If clearAll Then LogFile.Log(GBasicCS.TraceLevel.Verbose, "Clear shift files")
 
         dir.Root = GB.GCurrentPath & "\DB"
         res = dir.FindFirstSubDirectory(folder)
@@ -301,13 +301,13 @@ hell:
         protectedFiles = CopyAllProtected(currentPath, dest, tmpDir)
 
         ' Copy and clear of the DB subdirectory as long as all modifications for transferring the DB are not made
-        LogFile.Log(GBasicCS.TraceLevel.Debug, String.Format("Clean destination path [{0}]", dest))
+        LogFile.Log(GBasicCS.TraceLevel.Verbose, String.Format("Clean destination path [{0}]", dest))
         ' Clears dest before copying so that no files from an older season stay mixed with the
         ' incoming ones.
         DeleteData(dest)
 
         ' Manage copy of actual season data to the new season
-        LogFile.Log(GBasicCS.TraceLevel.Debug, String.Format("Copy season data to [{0}]", dest))
+        LogFile.Log(GBasicCS.TraceLevel.Verbose, String.Format("Copy season data to [{0}]", dest))
         If res Then
             res = GGlobal.CopyAllDirectory(currentPath, dest, "INI")
         End If
@@ -332,7 +332,7 @@ hell:
         ' Manage deletion of actual season data if successfully copied
         ' and of all the subdirectories if asked
         If res Then
-            LogFile.Log(GBasicCS.TraceLevel.Debug, String.Format("Delete root content in [{0}]", currentPath))
+            LogFile.Log(GBasicCS.TraceLevel.Verbose, String.Format("Delete root content in [{0}]", currentPath))
             GGlobal.DeleteAllDirectory(currentPath + "\DB")
             GGlobal.DeleteAllDirectory(currentPath & "\" & "INI")
             GGlobal.DeleteAllDirectory(currentPath & "\" & "Secteurs")
@@ -352,12 +352,12 @@ hell:
                 ' kept beside the season data survive.
                 If System.IO.Directory.GetFiles(currentPath).Length = 0 And _
                    System.IO.Directory.GetDirectories(currentPath).Length = 0 Then
-                    LogFile.Log(GBasicCS.TraceLevel.Debug, String.Format("Delete (empty) root directory [{0}]", currentPath))
+                    LogFile.Log(GBasicCS.TraceLevel.Verbose, String.Format("Delete (empty) root directory [{0}]", currentPath))
                     GGlobal.DeleteAllDirectory(currentPath)
                 End If
             End If
         Else
-            LogFile.Log(GBasicCS.TraceLevel.Debug, String.Format("Undo copy to destination path [{0}]", dest))
+            LogFile.Log(GBasicCS.TraceLevel.Verbose, String.Format("Undo copy to destination path [{0}]", dest))
             DeleteData(dest)
         End If
 
@@ -429,11 +429,11 @@ hell:
         If res Then
             ' Shell returns the process id. Waiting on it makes each version tool finish before
             ' the next step runs.
-            res1 = Shell(GGBasic.GetExePath & "\G7Version.exe -admin", AppWinStyle.NormalFocus)
+            res1 = Shell(IO.Path.Combine(GGBasic.GetExePath, "G7Version.exe") & " -admin", AppWinStyle.NormalFocus)
             GB.FSystem.WaitForEndOfProcess(res1)
         End If
         If res Then
-            res1 = Shell(GGBasic.GetExePath & "\GVersion.exe -admin", AppWinStyle.NormalFocus)
+            res1 = Shell(IO.Path.Combine(GGBasic.GetExePath, "GVersion.exe") & " -admin", AppWinStyle.NormalFocus)
             GB.FSystem.WaitForEndOfProcess(res1)
         End If
 
@@ -467,7 +467,7 @@ hell:
         Dim inv_src As String, inv_dest As String
         Dim invServer As String = ""
 
-        LogFile.Log(GBasicCS.TraceLevel.Debug, String.Format("Create season data from {0}", SModel.Code.Value))
+        LogFile.Log(GBasicCS.TraceLevel.Verbose, String.Format("Create season data from {0}", SModel.Code.Value))
 
         ' verification des accês aux répertoires donnés
         If Not IsSeasonAccessible(SModel, True) Then
@@ -666,7 +666,7 @@ hell:
         If res Then
             GB.GPath = newpath
         End If
-        LogFile.LogStatus(GBasicCS.TraceLevel.Debug, String.Format("Update GPath to [{0}]", newpath), res)
+        LogFile.LogStatus(GBasicCS.TraceLevel.Verbose, String.Format("Update GPath to [{0}]", newpath), res)
 
         ChangeGPath = res
     End Function
@@ -684,7 +684,7 @@ hell:
         If res Then
             GB.GCurrentPath = newpath
         End If
-        LogFile.LogStatus(GBasicCS.TraceLevel.Debug, String.Format("Update GCurrentPath to [{0}]", newpath), res)
+        LogFile.LogStatus(GBasicCS.TraceLevel.Verbose, String.Format("Update GCurrentPath to [{0}]", newpath), res)
 
         ChangeGCurrentPath = res
     End Function
@@ -709,7 +709,7 @@ hell:
         If res Then
             GD.GSharedPath = newpath
         End If
-        LogFile.LogStatus(GBasicCS.TraceLevel.Debug, String.Format("Update GSharedPath to [{0}]", newpath), res)
+        LogFile.LogStatus(GBasicCS.TraceLevel.Verbose, String.Format("Update GSharedPath to [{0}]", newpath), res)
 
         ChangeGSharedPath = res
     End Function
@@ -728,13 +728,13 @@ hell:
         save = config.ReadSection("SharedDB", num, srclist, descList)
         If save Then
             For i = 0 To num - 1
-                If dsn.Find(srclist(i), GBasic.GDeclaration.EDBDriverType.DBAccess) Then
+                If dsn.Find(srclist(i), GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess) Then
                     bdd.Value = dsn.AccessDBQ
                     ' Only the file name of the current DBQ is kept and re-rooted under
                     ' newpath\DB. Example: "D:\Old\DB\GData.mdb" with newpath "E:\Cur" becomes
                     ' "E:\Cur\DB\GData.mdb".
                     dsn.InitAccess(srclist(i), newpath & "\DB\" & Right(bdd.Value, Len(bdd.Value) - bdd.LastPosition("\")))
-                    save = SaveDSN(dsn, GBasic.GDeclaration.EDBDriverType.DBAccess)
+                    save = SaveDSN(dsn, GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess)
                 End If
             Next
         End If
@@ -760,7 +760,7 @@ hell:
         Dim descList() As String                            ' liste des sources de données sous forme descriptives
         Dim save As Boolean
 
-        LogFile.Log(GBasicCS.TraceLevel.Debug, "Update all season DSN")
+        LogFile.Log(GBasicCS.TraceLevel.Verbose, "Update all season DSN")
 
         ' modification de la config existante pour toutes les DSN de type ACCESS 
         ' pour ce qui concerne les chemins des fichiers liés
@@ -768,10 +768,10 @@ hell:
         save = config.ReadSection("DSN", num, srclist, descList)
         If save Then
             For i = 0 To num - 1
-                If dsn.Find(descList(i), GBasic.GDeclaration.EDBDriverType.DBAccess) Then
+                If dsn.Find(descList(i), GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess) Then
                     bdd.Value = dsn.AccessDBQ
                     dsn.InitAccess(descList(i), newpath & "\DB\" & Right(bdd.Value, Len(bdd.Value) - bdd.LastPosition("\")))
-                    save = SaveDSN(dsn, GBasic.GDeclaration.EDBDriverType.DBAccess)
+                    save = SaveDSN(dsn, GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess)
                 End If
             Next
         End If
@@ -870,7 +870,7 @@ hell:
             Return False
         End If
 
-        LogFile.Log(GBasicCS.TraceLevel.Debug, _
+        LogFile.Log(GBasicCS.TraceLevel.Verbose, _
                     "RenameSqlBase <{0}> to <{1}> on server <{2}> : Success", _
                     dbName, newName, server)
 
@@ -887,9 +887,9 @@ hell:
         res = DSN.Save(False)
 
         Select Case type
-            Case GBasic.GDeclaration.EDBDriverType.DBAccess
+            Case GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess
                 LogFile.LogStatus(GBasicCS.TraceLevel.Verbose, String.Format("Update DSN {0} to [{1}]", DSN.Name, DSN.AccessDBQ), res)
-            Case GBasic.GDeclaration.EDBDriverType.DBRemoteServer
+            Case GBasic.GDeclaration.EDBDriverType.EDBSQLServer
                 LogFile.LogStatus(GBasicCS.TraceLevel.Verbose, String.Format("Update DSN {0} to database {2} on server [{1}]", DSN.Name, DSN.SQLServer, DSN.SQLDatabase), res)
         End Select
 
@@ -913,14 +913,14 @@ hell:
         Dim fi As IO.FileInfo
         Dim save As Boolean
 
-        LogFile.Log(GBasicCS.TraceLevel.Debug, "Save all protected")
+        LogFile.Log(GBasicCS.TraceLevel.Verbose, "Save all protected")
         tmpDir = IO.Path.Combine(IO.Path.GetTempPath, CStr(GB.InternalRef))
 
         save = config.ReadSection("ProtectedDB", num, srclist, descList)
         If save Then
             IO.Directory.CreateDirectory(tmpDir)
             For i = 0 To num - 1
-                If dsn.Find(srclist(i), GBasic.GDeclaration.EDBDriverType.DBAccess) Then
+                If dsn.Find(srclist(i), GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess) Then
                     fi = New IO.FileInfo(dsn.AccessDBQ)
                     Try
                         If dsn.AccessDBQ.ToUpper.StartsWith(IO.Path.Combine(path1, "DB").ToUpper) _
@@ -948,7 +948,7 @@ hell:
 
         If String.IsNullOrEmpty(tmpDir) Then Exit Sub
 
-        LogFile.Log(GBasicCS.TraceLevel.Debug, "Restore all protected")
+        LogFile.Log(GBasicCS.TraceLevel.Verbose, "Restore all protected")
         Try
             For Each f As String In protectedFiles
                 fi = New IO.FileInfo(f)
@@ -978,7 +978,7 @@ hell:
         res = config.ReadSection("ProtectedDB", num, srclist, descList)
         If res Then
             For i = 0 To num - 1
-                If dsn.Find(srclist(i), GBasic.GDeclaration.EDBDriverType.DBAccess) Then
+                If dsn.Find(srclist(i), GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess) Then
                     mdb = New GBasic.GMDB
                     DBlist.Add(mdb)
                     res = mdb.Init(srclist(i))
@@ -1008,7 +1008,7 @@ hell:
         save = config.ReadSection("ProtectedDB", num, srclist, descList)
         If save Then
             For i = 0 To num - 1
-                If dsn.Find(srclist(i), GBasic.GDeclaration.EDBDriverType.DBAccess) Then
+                If dsn.Find(srclist(i), GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess) Then
                     file.Path = dsn.AccessDBQ
                     outLine = outLine & "DB" & "\" & file.GetName
                 End If
@@ -1137,7 +1137,7 @@ hell:
     ''' The result reflects only the read. An empty source table inserts nothing and still counts as
     ''' success.
     ''' </summary>
-    Private Function CopyTable(ByVal TableName As String, ByVal Src As GBasic.GMDB, ByVal Dst As GBasic.GMDB) As Boolean
+    Friend Function CopyTable(ByVal TableName As String, ByVal Src As GBasic.GMDB, ByVal Dst As GBasic.GMDB) As Boolean
         Dim data As New DataTable
         Dim res As Boolean
         res = Src.ExecuteQueryWithResultNoNbr(String.Format("SELECT * FROM {0}", TableName), data)

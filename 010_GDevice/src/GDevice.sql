@@ -5,3 +5,5 @@ CREATE TABLE RequestField (Request_Id INTEGER, Num INTEGER, FieldType SMALLINT, 
 CREATE TABLE RequestBackground (Request_Id INTEGER, Num INTEGER, BackgroundCode VARCHAR(20));
 CREATE TABLE RequestTicketCode (Request_Id INTEGER, Num INTEGER, TicketCode VARCHAR(20), PermissionUPID VARCHAR(40), PermissionSerialNumber VARCHAR(40), DomainNumber INTEGER);
 CREATE TABLE RequestMoreInfo (Request_Id INTEGER, Num INTEGER, CompanyCode VARCHAR(10), Code VARCHAR(20), Value VARCHAR(255));
+-- The last ticket numbers of the cash desk (GAdmin empties it when a season starts).
+CREATE TABLE LastTicketNumber (CompanyCode VARCHAR(10), CashDeskCode VARCHAR(10), Number INTEGER);

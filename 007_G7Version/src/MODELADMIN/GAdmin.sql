@@ -5,3 +5,4 @@ CREATE TABLE IXNOREL (VersionNumber VARCHAR(20), VersionDate DATETIME);
 INSERT INTO IXNOREL (VersionNumber, VersionDate) VALUES ('17.0.0', NULL);
 CREATE TABLE Season (Code VARCHAR(10) NOT NULL PRIMARY KEY, Label VARCHAR(50), StartDate DATETIME, EndDate DATETIME);
 INSERT INTO Season (Code, Label, StartDate, EndDate) VALUES ('DEFAULT', 'Default season', NULL, NULL);
+CREATE TABLE Config (Administrator VARCHAR(50), Password VARCHAR(50));

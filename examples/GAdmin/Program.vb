@@ -1,0 +1,82 @@
+Imports Microsoft.Win32
+
+''' <summary>
+''' A site of its own in the folder given (run with a registry of its own): G7Path with the models,
+''' the current season 2026 in GCurrentPath and season 2025 stored in the seasons' folder. It runs
+''' GGAdmin.Init, creates season 2027 from the current one, activates it (007 upgrades it), moves
+''' season 2026 out and back, changes the data target, compacts the databases, checks one cash
+''' state that the sales table lacks, and prints the seasons, the folders and the check's result.
+''' With --show it opens each screen of GGAdmin.
+''' </summary>
+Module Program
+    Private root As String
+
+    Function Main(ByVal args() As String) As Integer
+        root = Path.GetFullPath(args(0))
+        Site.Setup(root)
+        GBGlobal.GB.SetNoMsgBoxForError()
+        Dim admin As New GGAdmin
+        admin.IsCentral = True
+        Check(admin.Init(), "GGAdmin.Init")
+        Console.WriteLine("Init: administrator " & admin.ADMConfig.Administrator.Value & ", current season " & GBGlobal.GB.ActiveSeasonCode)
+        Dim company As New GBString("1")
+        Check(admin.InitGA(company) AndAlso admin.InitGI(company) AndAlso admin.InitGT(), "InitGA/GI/GT")
+        Dim files As New GMFileSeason
+
+        Dim current As New GSeason
+        Check(current.FindCurrent(), "FindCurrent")
+        Dim season As New GSeason
+        season.Code.Value = "2027" : season.Label.Value = "Season 2027"
+        season.StartDate.Value = current.StartDate.Value.AddYears(1) : season.EndDate.Value = current.EndDate.Value.AddYears(1)
+        season.path.Value = Path.Combine(root, "seasons") : season.Status.Value = GSeason.TStatus.Stored
+        Check(New GMSeason().Add(season), "Season 2027")
+        Check(files.CreateFrom(season, current), "CreateFrom")
+        Console.WriteLine("CreateFrom 2026: " & season.FullPath & " holds " & String.Join(", ", Directory.GetFileSystemEntries(season.FullPath, "*", SearchOption.AllDirectories).Select(Function(f) f.Substring(season.FullPath.Length + 1)).OrderBy(Function(f) f)))
+
+        admin.DisconnectAll()
+        Check(files.Activate(season), "Activate 2027")
+        Console.WriteLine("Activate 2027: GPath " & GBGlobal.GB.GPath & ", active season " & GBGlobal.GB.ActiveSeasonCode & ", local data version " & Site.Ini(Path.Combine(root, "local", "LOCALINI", "2027", "GDevice.INI"), "Ixnorel", "Version"))
+        Console.Write("  " & File.ReadAllText(Path.Combine(root, "local", "Log", "GVersion.log")))
+
+        Check(files.CloseCurrent(current, False), "CloseCurrent 2026")
+        Console.WriteLine("CloseCurrent 2026: " & current.FullPath & " holds " & String.Join(", ", Directory.GetDirectories(current.FullPath).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f)) & "; GCurrentPath holds " & String.Join(", ", Directory.GetDirectories(GBGlobal.GB.GCurrentPath).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f)))
+        current.Status.Value = GSeason.TStatus.Stored
+        Check(files.SetCurrent(current), "SetCurrent 2026")
+        Check(current.FindCurrent() AndAlso files.Activate(current), "Activate 2026")
+        Console.WriteLine("SetCurrent 2026 and Activate: GPath " & GBGlobal.GB.GPath & ", active season " & GBGlobal.GB.ActiveSeasonCode & ", " & current.FullPath &  " holds " & Directory.GetFileSystemEntries(current.FullPath).Length & " entries")
+        admin.ConnectAll()
+
+        Check(admin.ChangeTarget(Path.Combine(root, "target"), True), "ChangeTarget")
+        Console.WriteLine("ChangeTarget: GPath " & GBGlobal.GB.GPath & ", GCurrentPath " & GBGlobal.GB.GCurrentPath & ", DSN GData -> " & GDsn.GetDSN("GData").AccessDBQ & ", old folder " & If(Directory.Exists(Path.Combine(root, "current", "DB")), "still holds DB", "emptied"))
+
+        Console.WriteLine("Compact: " & New GMCompactDB().Compact("1"))
+
+        Dim cashStateFile As String = Path.Combine(GBGlobal.GB.GPath, "DB", "1", "20261215", "1-ANNA-CAISSE-01-1.ini")
+        Directory.CreateDirectory(Path.GetDirectoryName(cashStateFile))
+        File.WriteAllText(cashStateFile, "[General]" & vbCrLf & "AccountingDate=2026-12-15" & vbCrLf & "User=ANNA" & vbCrLf & "CashDesk=01" & vbCrLf & "CashDeskModel=CAISSE" & vbCrLf & "PositionNumber=1" & vbCrLf & "Status=3" & vbCrLf & "[Trans]" & vbCrLf & "Sender=02" & vbCrLf)
+        Dim ok As Boolean = admin.CheckSCashState(company, New GConfig(cashStateFile))
+        Console.WriteLine("CheckSCashState (not in SCashState): " & ok & ", Trans Receiver written " & Site.Ini(cashStateFile, "Trans", "Receiver"))
+
+        Console.WriteLine("Seasons:")
+        For Each s As GSeason In New GMSeason().List()
+            Console.WriteLine("  " & s.Code.Value & " " & s.Label.Value & " " & s.StartDate.DateFormatStringDB & " - " & s.EndDate.DateFormatStringDB & " " & CType(s.Status.Value, GSeason.TStatus).ToString() & " in " & s.GetDataPath())
+        Next
+        Console.WriteLine("Folders: GPath " & GBGlobal.GB.GPath & ", GCurrentPath " & GBGlobal.GB.GCurrentPath & ", GSharedPath " & GBasicCS.GG7.GetGSharedPath() & ", seasons " & String.Join(", ", Directory.GetDirectories(Path.Combine(root, "seasons")).Select(Function(f) Path.GetFileName(f))))
+
+        If args.Contains("--show") Then
+            admin.ShowCSAnalyserList(company)
+            admin.ShowAccountAnalyser(company)
+            admin.ShowDBConfig(GData.GDeclaration.EDatabaseDescriptor.EDDDallaBex, company, GAccount.GAGlobal.GA, GAdmin.GDeclaration.EDBCreateMode.EDBCCreate, True, "Accounting", New GBString)
+            admin.ShowDBCreate()
+            admin.ShowDBTransfert()
+            admin.ShowToolsEncryption()
+        End If
+        admin.DisconnectAll()
+        admin.DisconnectDB()
+        Return 0
+    End Function
+
+    Sub Check(ByVal ok As Boolean, ByVal what As String)
+        If Not ok Then Throw New InvalidOperationException(what & " failed: " & GBGlobal.GB.Error.ToString())
+    End Sub
+End Module
