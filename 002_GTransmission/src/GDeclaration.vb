@@ -23,8 +23,8 @@ Public Module GDeclaration
     ''' <summary>The means of a transmission configuration (TransmissionConfig.CurrentTransmission).</summary>
     Public Enum ECurrentTransmission
         CTNone = 0
-        ENetworkPath = 1
-        CTModem = 2
+        CTModem = 1
+        ENetworkPath = 2
         EMessageExchange = 3
     End Enum
 

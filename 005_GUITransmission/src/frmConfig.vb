@@ -105,12 +105,12 @@ Friend Class frmConfig
             .Values.Add(myValueItem)
 
             myValueItem = New C1.Win.C1TrueDBGrid.ValueItem
-            myValueItem.Value = GTransmission.GDeclaration.ECurrentTransmission.ENetworkPath
+            myValueItem.Value = GTransmission.GDeclaration.ECurrentTransmission.CTModem
             myValueItem.DisplayValue = MMessage.FindMessage(3, 1)
             .Values.Add(myValueItem)
 
             myValueItem = New C1.Win.C1TrueDBGrid.ValueItem
-            myValueItem.Value = GTransmission.GDeclaration.ECurrentTransmission.CTModem
+            myValueItem.Value = GTransmission.GDeclaration.ECurrentTransmission.ENetworkPath
             myValueItem.DisplayValue = MMessage.FindMessage(3, 2)
             .Values.Add(myValueItem)
 

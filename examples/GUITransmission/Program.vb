@@ -4,7 +4,7 @@ Imports Microsoft.Win32
 ''' Sets up one workstation of the transmission program (005) in the registry of the process, which
 ''' the caller makes its own (HOME and MONO_REGISTRY_PATH): GUITransmissionExample root site, where
 ''' site is "master" or a cash desk code. G7Path is root/g7 (the models as the build ships them),
-''' GPath root/site, GLocalPath root/site-local, season 2026. GData (an Access DSN): company 1, the
+''' GPath root/site, GLocalPath root/site-local (with DallaBex.ini), season 2026. GData (an Access DSN): company 1, the
 ''' cash desks 01 and 02, profile TRANS with the right STransmission, cashiers ANNA (profile TRANS)
 ''' and LEO (no profile), both with the password snow. On the master, GTransmission's configuration
 ''' of cash desk 02: its network folder is root/02.
@@ -24,6 +24,10 @@ Module Program
         Directory.CreateDirectory(Path.Combine(data, "ini"))
         File.WriteAllText(Path.Combine(data, "ini", "GSeason.ini"), "[Season]" & vbCrLf & "Code=2026" & vbCrLf)
         File.Copy(Path.Combine(bin, "DB", "GData.ini"), Path.Combine(data, "ini", "GData.ini"), True)
+        ' DallaBex (the customers): its ini, from which the program's start makes the DSN DallaBex, and its model.
+        Directory.CreateDirectory(Path.Combine(data & "-local", "LocalIni"))
+        File.Copy(Path.Combine(bin, "DallaBex.ini"), Path.Combine(data & "-local", "LocalIni", "DallaBex.ini"), True)
+        File.Copy(Path.Combine(bin, "ModelDB", "DallaBex.mdb"), Path.Combine(g7, "modeldb", "DallaBex.mdb"), True)
         Using key As RegistryKey = Registry.Users.CreateSubKey(".Default\Software\IXNOREL\GENERAL")
             key.SetValue("G7Path", g7)
             key.SetValue("GPath", data)

@@ -15,7 +15,7 @@ Public Class WorkstationFixture
     Implements IDisposable
 
     Private Const General As String = ".Default\Software\IXNOREL\GENERAL"
-    Private ReadOnly _dsns() As String = {"GData", "GSafe", "GDevice", "GTransmission", "GDCBlock", "GDCRide", "GDCBedDay", "GDCComm", "GDCReservation", "GSCashState"}
+    Private ReadOnly _dsns() As String = {"GData", "GSafe", "GDevice", "GTransmission", "DallaBex", "DallaBexLocal", "GDCBlock", "GDCRide", "GDCBedDay", "GDCComm", "GDCReservation", "GSCashState"}
     Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "guitransmissionsite" & Guid.NewGuid().ToString("N").Substring(0, 8))
     Private ReadOnly _saved As New Dictionary(Of String, Object)
     Private ReadOnly _savedDsns As New List(Of GDsn)
@@ -188,6 +188,51 @@ Public Class WorkstationTests
         Finally
             GGlobal.bBatchMode = False
             GGlobal.UI.CashDesk = New GData.GCashDesk
+            _site.UseSite("02")
+        End Try
+    End Sub
+    <Fact>
+    Public Sub PartialCustomerExportAndImportKeepACustomer()
+        ' Cash desk 02 exports the customers of the period to a disk (a folder here); the master
+        ' takes the disk in, into its DallaBex database as the program's start there makes it.
+        Dim disk As String = Path.Combine(_site.Root, "disk") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(disk)
+        Using mdb As New GMDB
+            Assert.True(mdb.Init("DallaBex") AndAlso mdb.ExecuteQueryWithParameters("INSERT INTO Client (CompanyCode, Code, Name, InsertDate, UpdateDate) VALUES (@p0, @p1, @p2, @p3, @p3)", "1", "C42", "Frost", Date.Now.AddHours(-1)))
+        End Using
+        GGlobal.GTrans = New GTransGlobal
+        ' The period's Send is pressed; the disk's folder dialog and the messages are answered OK.
+        Using frm As New frmTransmission, timer As New Timer With {.Interval = 300}
+            AddHandler timer.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot frm).ToArray()
+                                           If f.GetType().Name <> "FrmPartialDate" Then
+                                               f.DialogResult = DialogResult.OK
+                                           ElseIf f.Tag Is Nothing Then
+                                               f.Tag = "sent" : f.BeginInvoke(New Action(AddressOf DirectCast(f.Controls.Find("CmdSend", True)(0), Button).PerformClick))
+                                           End If
+                                       Next
+                                   End Sub
+            timer.Start()
+            frm.Show()
+            GBGlobal.GB.Drive = disk
+            frm.mnuSndPartCustDK_Click(Nothing, Nothing)
+            Assert.True(File.Exists(disk & "client.zip"))
+
+            _site.UseSite("master")
+            Dim master As String = Path.Combine(_site.Root, "master", "DB", "DallaBex.MDB")
+            Directory.CreateDirectory(Path.GetDirectoryName(master))
+            File.Copy(Path.Combine(_site.Root, "g7", "modeldb", "DallaBex.mdb"), master, True)
+            Assert.True(GDsn.MakeDsnAccess("DallaBex", master).Save(False))
+            GBGlobal.GB.Drive = disk
+            frm.mnuRcvPartCustDK_Click(Nothing, Nothing)
+        End Using
+        Try
+            Using mdb As New GMDB
+                Dim rs As GMDBResultSet = Nothing
+                Assert.True(mdb.Init("DallaBex") AndAlso mdb.ExecuteQueryWithParameters("SELECT Name FROM Client WHERE Code = @p0", rs, 0, "C42"))
+                Assert.Equal("Frost", CStr(rs.rdoColumns("Name").Value))
+            End Using
+        Finally
             _site.UseSite("02")
         End Try
     End Sub
