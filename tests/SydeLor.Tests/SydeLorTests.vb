@@ -1,0 +1,400 @@
+Imports Microsoft.Win32
+Imports C1.Win.C1TrueDBGrid
+
+''' <summary>
+''' A workstation of its own, as the host sets it up (company 1, cashier ANNA, the card printer of
+''' stubs/GDeviceHosts, the access control on), SydeLor's Init once, and two customers: Martin
+''' Anna (cards 3-4002000111 and 3-4002000333, two sales, two permissions used, an order and a
+''' payment order) and Durand Paul (card 3-4002000222), with the limit DUR (name Durand).
+''' </summary>
+Public Class SydeLorFixture
+    Implements IDisposable
+
+    Private Const General As String = ".Default\Software\IXNOREL\GENERAL"
+    Private ReadOnly _dsns() As String = {"DallaBex", "DallaBexLocal", "GData", "GSafe", "GDevice", "GGQuery", "GCard", "SD370", "GDCBlock", "GDCRide", "GDCBedDay", "GDCReservation", "GDCComm"}
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "sydelortest" & Guid.NewGuid().ToString("N").Substring(0, 8))
+    Public ReadOnly GWGC As SydeLor.GSydeLor = New SydeLor.GWGCGlobal().GWGC
+    Public ReadOnly GGC As DallaBex.GDallaBex = New DallaBex.GGCGlobal().GGC
+    Private ReadOnly _saved As New Dictionary(Of String, Object)
+    Private ReadOnly _savedDsns As New List(Of GDsn)
+
+    Public Sub New()
+        ' The screens read back the dates they show as dd/mm/yyyy, in the suite's own locale.
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("fr-FR")
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
+        Environment.SetEnvironmentVariable("GDEVICE_SPOOL", Path.Combine(Root, "Spool"))
+        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
+            For Each name As String In {"G7Path", "GPath", "GLocalPath"}
+                _saved(name) = key.GetValue(name)
+                key.SetValue(name, Root)
+            Next
+        End Using
+        For Each name As String In _dsns
+            Dim dsn As GDsn = GDsn.GetDSN(name)
+            If dsn IsNot Nothing Then _savedDsns.Add(dsn) : dsn.Delete()
+        Next
+        Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
+        For Each folder As String In {"ini", "LocalIni", "ModelDB", Path.Combine("Model", "ActionPad")}
+            Directory.CreateDirectory(Path.Combine(Root, folder))
+        Next
+        File.Copy(Path.Combine(bin, "DB", "GData.ini"), Path.Combine(Root, "ini", "GData.ini"))
+        File.Copy(Path.Combine(bin, "GSDControl.ini"), Path.Combine(Root, "ini", "GSDControl.ini"))
+        Call New GConfig(Path.Combine(Root, "ini", "GSDControl.ini")).WriteInteger("AccessControl", "Type", 1)
+        For Each name As String In {"DallaBex.ini", "SydeLor.ini", "GDevice.ini"}
+            File.Copy(Path.Combine(bin, name), Path.Combine(Root, "LocalIni", name))
+        Next
+        File.Copy(Path.Combine(bin, "ModelDB", "DallaBex.mdb"), Path.Combine(Root, "ModelDB", "DallaBex.mdb"))
+        ' The forms' pictures, blank placeholders here.
+        Directory.CreateDirectory(Path.Combine(Root, "Picture"))
+        For Each picture As String In Directory.GetFiles(Path.Combine(bin, "Picture"))
+            File.Copy(picture, Path.Combine(Root, "Picture", Path.GetFileName(picture)))
+        Next
+        Dim device As New GConfig(Path.Combine(Root, "LocalIni", "GDevice.ini"))
+        device.WriteInteger("Device", "NumberOfPrinter", 1)
+        device.WriteInteger("Printer1", "Type", CShort(GDevice.GDeclaration.EPrinterType.Other))
+        device.WriteString("Printer1", "Name", "CardPrinter")
+        device.WriteInteger("Device", "NumberOfCompany", 1)
+        device.WriteString("Company1", "Company", "1")
+        device.WriteString("Company1", "CARD", "1," & CInt(GDevice.GDeclaration.EPaperSource.ePrintedCardProductionList))
+        GDsn.MakeDsnAccess("GDevice", Path.Combine(Root, "DB", "GDevice.MDB")).Save(False)
+        Execute("GDevice", "INSERT INTO PrinterType (Code, Label, Driver) VALUES (@p0, 'Stand-in', 'GDeviceHosts.StandInPrinter')", CInt(GDevice.GDeclaration.EPrinterType.Other))
+
+        GBGlobal.GB.SetNoMsgBoxForError()
+        Dim gd As GData.GGData = New GData.GDGlobal().GD
+        Assert.True(gd.Init() AndAlso gd.RepairServices(), GBGlobal.GB.Error.ToString())
+        Dim company As New GData.GCompany
+        company.Code.Value = "1" : company.Name.Value = "Ski area"
+        Assert.True(company.AddNew(True) AndAlso company.Init(True), GBGlobal.GB.Error.ToString())
+        Dim support As New GData.GSupport
+        support.CompanyCode.Value = "1" : support.Code.Value = "CARD" : support.Label.Value = "Card"
+        Assert.True(support.AddNew(True), GBGlobal.GB.Error.ToString())
+        Assert.True((New GDevice.GDevGlobal()).GDev.Init(), GBGlobal.GB.Error.ToString())
+        Assert.True(GWGC.Init(), GBGlobal.GB.Error.ToString())
+        GGC.CompanyCode.Value = "1" : GGC.CashDeskCode.Value = "01" : GGC.UserCode.Value = "ANNA"
+        GGC.CConfig.CardSystemCode.Value = CStr(CInt(GGCardSystem.GDeclaration.ECardSystem.ECSSell))
+
+        AddClient("010000001", "Martin", "Anna", "3-4002000111", "3-4002000333")
+        AddClient("010000002", "Durand", "Paul", "3-4002000222")
+        ' Anna's sales: one on each card, ten and forty days ago.
+        For Each sale As Object() In {New Object() {1, "3-4002000111", -10}, New Object() {2, "3-4002000333", -40}}
+            Execute(GGC.DSN, "INSERT INTO ClientSaleOperation (CompanyCode, CashState_InternalRef, InternalRef, ClientCompanyCode, ClientCode, AccountingDate, OperationDate, TicketCode, TicketUsage, TicketLabel, TicketQuantity, TicketPrice, RateTax, Amount, TaxAmount, PriceGroupCode)" &
+                    " VALUES ('1', 7, @p0, '1', '010000001', @p1, @p1, 'DAY', 1, 'Day pass', 1, 40, 0, 40, 0, 'STAND')", sale(0), Today.AddDays(sale(2)))
+            Execute(GGC.DSN, "INSERT INTO ClientSaleMoreInfo (ClientSaleOperation_CompanyCode, ClientSaleOperation_CashStateRef, ClientSaleOperation_InternalRef, Info, MoreInfoCode, NumOrder) VALUES ('1', '7', @p0, @p1, 'CARD', 1)", sale(0), sale(1))
+        Next
+        ' Two permissions of Anna's first card at the access control, last used ten and forty days ago.
+        For Each permission As Object() In {New Object() {"1_1_1", "DAY", -10}, New Object() {"1_1_2", "WEEK", -40}}
+            Execute("SD370", "INSERT INTO ACSkiPermission (PermissionId, SDChid, SDSerialNumber, CompanyCode, TicketCode, TicketUsage, SDCustomerType, SDValidity, StartValidityDate, EndValidityDate, LastUseDate, IsDeposit) VALUES (@p0, 3, '4002000111', '1', @p1, 1, 1, 1, @p2, @p3, @p2, 0)",
+                    permission(0), permission(1), Today.AddDays(permission(2)), Today.AddDays(60))
+        Next
+        Dim order As New DallaBex.GOrder
+        order.CompanyCode.Value = "1" : order.Code.Value = "010000000001" : order.Client_Code.Value = "010000001" : order.OrderDate.Value = Today
+        Assert.True(order.AddNew(True), GBGlobal.GB.Error.ToString())
+        Dim line As New DallaBex.GSOOrder
+        line.CompanyCode.Value = "1" : line.InternalRef = GBGlobal.GB.InternalRef() : line.OrderCompanyCode.Value = "1" : line.Order_Code.Value = order.Code.Value
+        line.ClientCompanyCode.Value = "1" : line.Client_Code.Value = "010000001" : line.TicketLabel.Value = "Day pass" : line.Quantity = 1
+        Assert.True(line.AddNew(True), GBGlobal.GB.Error.ToString())
+        Dim payment As New DallaBex.GPaymentOrder
+        payment.CompanyCode.Value = "1" : payment.Code.Value = "010000000001" : payment.Client_Code.Value = "010000001" : payment.Amount.Value = 40 : payment.PaymentDate.Value = Today
+        Assert.True(payment.AddNew(True), GBGlobal.GB.Error.ToString())
+        Dim limit As New DallaBex.GLimit
+        limit.CompanyCode.Value = "1" : limit.Code.Value = "DUR" : limit.Label.Value = "Durand" : limit.CriteriaTypeCode = DallaBex.GDeclaration.ERefCriteriaType.ERCTClient
+        Assert.True(limit.AddNew(True), GBGlobal.GB.Error.ToString())
+        Dim criterion As New DallaBex.GLimitCriteria
+        criterion.CompanyCode.Value = "1" : criterion.Limit_Code.Value = "DUR" : criterion.Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAClientName
+        criterion.Comparison = DallaBex.GDeclaration.EComparison.ECEgal : criterion.Val.Value = "Durand"
+        Assert.True(GGC.AddNewLimitCriteria(criterion, True), GBGlobal.GB.Error.ToString())
+    End Sub
+
+    Public Sub AddClient(ByVal code As String, ByVal name As String, ByVal surname As String, ByVal ParamArray cards() As String)
+        Dim client As New DallaBex.GClient
+        client.CompanyCode.Value = "1" : client.Code.Value = code : client.Name.Value = name : client.SurName.Value = surname : client.Town.Value = "Tignes"
+        client.CardQuantity = DallaBex.GDeclaration.ECardQuantity.ECQMoreCard
+        Assert.True(client.AddNew(True), GBGlobal.GB.Error.ToString())
+        For Each serial As String In cards
+            Dim card As New DallaBex.GBadgeHisto
+            card.CompanyCode.Value = "1" : card.Client_Code.Value = code : card.NumBadge.Value = serial
+            card.Valid.Value = True : card.DeliveryDate.Value = Today : card.EndValidityDate.Value = Today.AddYears(1)
+            card.CardSystemCode = GGCardSystem.GDeclaration.ECardSystem.ECSSell
+            Assert.True(card.AddNew(True), GBGlobal.GB.Error.ToString())
+        Next
+    End Sub
+
+    Public Sub Execute(ByVal dsn As String, ByVal sql As String, ByVal ParamArray values() As Object)
+        Using db As New GMDB
+            Assert.True(db.Init(dsn) AndAlso db.ExecuteQueryWithParameters(sql, values), GBGlobal.GB.Error.ToString())
+        End Using
+    End Sub
+
+    ''' <summary>The first column of each row of the query.</summary>
+    Public Function Query(ByVal dsn As String, ByVal sql As String, ByVal ParamArray values() As Object) As List(Of String)
+        Dim rows As New List(Of String)
+        Dim rs As GMDBResultSet = Nothing
+        Using db As New GMDB
+            Assert.True(db.Init(dsn) AndAlso db.ExecuteQueryWithParameters(sql, rs, 0, values), GBGlobal.GB.Error.ToString())
+            Do While Not rs.EOF
+                rows.Add(CStr(rs.rdoColumns(0).Value))
+                rs.MoveNext()
+            Loop
+        End Using
+        Return rows
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        GWGC.DisconnectAll()
+        Call New GData.GDGlobal().GD.DisconnectDB()
+        For Each name As String In _dsns
+            GDsn.GetDSN(name)?.Delete()
+        Next
+        For Each dsn As GDsn In _savedDsns
+            dsn.Save(False)
+        Next
+        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
+            For Each name As String In _saved.Keys
+                If _saved(name) Is Nothing Then key.DeleteValue(name, False) Else key.SetValue(name, _saved(name))
+            Next
+        End Using
+        Try
+            Directory.Delete(Root, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+End Class
+
+''' <summary>
+''' Works the program's windows as a person would: each step acts on the window of its name once
+''' that window is the last one open, from the window's messages (so a dialog it opens lets the
+''' next steps run). A step that waits 30 seconds closes the windows and fails the test.
+''' </summary>
+Public Class Script
+    Private ReadOnly _pending As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
+    Private WithEvents Clock As New Timer With {.Interval = 300}
+    Private _waited As Integer
+    Public Stuck As String
+
+    Public Function [On](ByVal window As String, ByVal act As Action(Of Form)) As Script
+        _pending.Enqueue(New KeyValuePair(Of String, Action(Of Form))(window, act))
+        Clock.Start()
+        Return Me
+    End Function
+
+    Private Sub Clock_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Clock.Tick
+        Dim top As Form = Nothing
+        For Each f As Form In Application.OpenForms
+            If f.Visible Then top = f
+        Next
+        If _pending.Count = 0 And top Is Nothing Then Clock.Stop() : Return
+        If top IsNot Nothing AndAlso _pending.Count > 0 AndAlso (top.Name = _pending.Peek().Key OrElse top.GetType().Name = _pending.Peek().Key) Then
+            _waited = 0
+            Dim act As Action(Of Form) = _pending.Dequeue().Value
+            top.BeginInvoke(New Action(Sub()
+                                           Try
+                                               act(top)
+                                           Catch ex As Exception
+                                               If Stuck Is Nothing Then Stuck = ex.ToString()
+                                           End Try
+                                       End Sub))
+        ElseIf _waited * Clock.Interval >= 20000 Then
+            If Stuck Is Nothing Then Stuck = If(_pending.Count = 0, "nothing", _pending.Peek().Key) & " awaited, " & If(top Is Nothing, "no window", top.Name & " " & top.GetType().Name & " " & top.Text) & " open"
+            If top IsNot Nothing Then top.Close() Else _pending.Clear()
+        Else
+            _waited += 1
+        End If
+    End Sub
+
+    Public Shared Function Find(Of T As Control)(ByVal f As Form, ByVal name As String) As T
+        Return CType(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    Public Shared Sub Click(ByVal f As Form, ByVal name As String)
+        Find(Of Button)(f, name).PerformClick()
+    End Sub
+
+    ''' <summary>The texts of a column of the grid's rows.</summary>
+    Public Shared Function Rows(ByVal f As Form, ByVal grid As String, ByVal column As Integer) As String()
+        Dim g As C1TrueDBGrid = Find(Of C1TrueDBGrid)(f, grid)
+        Dim texts As New List(Of String)
+        For i As Integer = 0 To g.VisibleRows - 1
+            texts.Add(g.Columns(column).CellText(i))
+        Next
+        Return texts.ToArray()
+    End Function
+End Class
+
+Public Class SydeLorTests
+    Implements IClassFixture(Of SydeLorFixture)
+
+    Private ReadOnly _f As SydeLorFixture
+    Private ReadOnly _script As New Script
+
+    Public Sub New(ByVal fixture As SydeLorFixture)
+        _f = fixture
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
+    End Sub
+
+    Private Sub ShowList()
+        _f.GWGC.ShowClient(Nothing, _f.GGC.CompanyCode, True, True, True, True, True, True, New GBString, DallaBex.GDeclaration.ECallMode.ECMSearch)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+    End Sub
+
+    Private Sub ShowSheet(ByVal code As String)
+        _f.GWGC.ShowFormClient(_f.GGC.CompanyCode, True, True, True, True, True, New GBString(code))
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+    End Sub
+
+    Private Function Search(ByVal f As Form, ByVal field As String, ByVal text As String) As String()
+        Script.Find(Of Control)(f, field).Text = text
+        Script.Click(f, "cmdFind")
+        Return Script.Rows(f, "TDBGrid1", 0)
+    End Function
+
+    <Fact>
+    Public Sub Search_FindsByNameAndByCard()
+        Dim byName(), byCard() As String
+        _script.On("frmClientList", Sub(f)
+                                        byName = Search(f, "GMaskName", "Durand")
+                                        Script.Find(Of Control)(f, "GMaskName").Text = ""
+                                        byCard = Search(f, "GMaskNum", "3-4002000333")
+                                        Script.Click(f, "cmdClose")
+                                    End Sub)
+        ShowList()
+        Assert.Equal({"010000002"}, byName)
+        Assert.Equal({"010000001"}, byCard)
+    End Sub
+
+    <Fact>
+    Public Sub Search_ByLimit_TheLimitsCriteriaMakeTheQuery()
+        Dim found() As String
+        _script.On("frmClientList", Sub(f)
+                                        CType(Script.Find(Of Control)(f, "GSelLimit"), GXSelector.GSelector).Code = "DUR"
+                                        Script.Click(f, "cmdFind")
+                                        found = Script.Rows(f, "TDBGrid1", 0)
+                                        Script.Click(f, "cmdClose")
+                                    End Sub)
+        ShowList()
+        Assert.Equal({"010000002"}, found)
+    End Sub
+
+    <Fact>
+    Public Sub Load_FillsTheSheetFromTheCustomer()
+        Dim fields As String = Nothing
+        _script.On("mdiClient", Sub(f)
+                                    fields = String.Join("|", Script.Find(Of Control)(f, "lblCodeValue").Text, Script.Find(Of Control)(f, "mskName").Text,
+                                                         Script.Find(Of Control)(f, "mskSurname").Text, Script.Find(Of Control)(f, "mskTown").Text,
+                                                         Script.Find(Of RadioButton)(f, "optMoreCard").Checked, Script.Find(Of Button)(f, "cmdOK").Enabled)
+                                    Script.Click(f, "cmdCancel")
+                                End Sub)
+        ShowSheet("010000002")
+        Assert.Equal("010000002|Durand|Paul|Tignes|True|True", fields)
+    End Sub
+
+    <Fact>
+    Public Sub CmdOK_SavesAChange_AndRefusesACustomerWithoutAName()
+        Dim okWithoutName As Boolean = True
+        _script.On("mdiClient", Sub(f)
+                                    Script.Find(Of Control)(f, "mskTown").Text = "Val d'Isere"
+                                    Script.Find(Of CheckBox)(f, "chkNPAI").CheckState = CheckState.Checked
+                                    Script.Click(f, "cmdOK")
+                                End Sub)
+        ShowSheet("010000001")
+        Assert.Equal({"Val d'Isere|1"}, _f.Query(_f.GGC.DSN, "SELECT Town || '|' || NPAI FROM Client WHERE Code='010000001'"))
+
+        _script.On("mdiClient", Sub(f)
+                                    Script.Find(Of Control)(f, "mskSurname").Text = "Nobody"
+                                    okWithoutName = Script.Find(Of Button)(f, "cmdOK").Enabled
+                                    Script.Click(f, "cmdOK")
+                                    Script.Click(f, "cmdCancel")
+                                End Sub)
+        _f.GWGC.ShowClient(Nothing, _f.GGC.CompanyCode, True, True, True, True, True, True, New GBString, DallaBex.GDeclaration.ECallMode.ECMSearch, Nothing, "", False)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.False(okWithoutName)
+        Assert.Empty(_f.Query(_f.GGC.DSN, "SELECT Code FROM Client WHERE SurName='Nobody'"))
+    End Sub
+
+    <Fact>
+    Public Sub CmdCreate_MakesACard_AndCmdBlock_BlocksIt()
+        Dim folder As String = Path.Combine(_f.Root, "Spool", "CardPrinter")
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, "card.txt"), "3-4002000777")
+        _script.On("mdiClient", Sub(f)
+                                    Script.Find(Of TabControl)(f, "SSTab").SelectedIndex = 2
+                                    Script.Click(f, "cmdCreate")
+                                End Sub) _
+               .On("frmBadgeUpdate", Sub(f)
+                                         Script.Find(Of Control)(f, "mskEndDate").Text = New GBDate(Today.AddYears(1)).DateFormatString
+                                         Script.Click(f, "cmdOK")
+                                     End Sub) _
+               .On("mdiClient", Sub(f) Script.Click(f, "cmdBlock")) _
+               .On("frmBadgeBlocked", Sub(f) Script.Click(f, "cmdOK")) _
+               .On("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes) _
+               .On("mdiClient", Sub(f) Script.Click(f, "cmdCancel"))
+        ShowSheet("010000002")
+        Assert.Equal({"010000002|0"}, _f.Query(_f.GGC.DSN, "SELECT Client_Code || '|' || Valid FROM BadgeHisto WHERE NumBadge='3-4002000777'"))
+        Assert.Equal({"4002000777"}, _f.Query("SD370", "SELECT SDSerialNumber FROM ACSkiBlockKeycard WHERE SDChid=3"))
+    End Sub
+
+    <Fact>
+    Public Sub CmdDelete_RemovesACard()
+        _script.On("mdiClient", Sub(f)
+                                    Script.Find(Of TabControl)(f, "SSTab").SelectedIndex = 2
+                                    Script.Click(f, "cmdDelete")
+                                End Sub) _
+               .On("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes) _
+               .On("mdiClient", Sub(f) Script.Click(f, "cmdCancel"))
+        _f.AddClient("010000009", "Blanc", "Eve", "3-4002000999")
+        ShowSheet("010000009")
+        Assert.Empty(_f.Query(_f.GGC.DSN, "SELECT NumBadge FROM BadgeHisto WHERE Client_Code='010000009'"))
+    End Sub
+
+    <Fact>
+    Public Sub CmdList_FiltersTheSaleHistoryByCard()
+        Dim all(), onCard() As String
+        _script.On("mdiClient", Sub(f)
+                                    Script.Find(Of TabControl)(f, "SSTab").SelectedIndex = 3
+                                    Script.Click(f, "cmdList")
+                                    all = Script.Rows(f, "TDBGridSale", 9)
+                                    Script.Find(Of Control)(f, "cboNumBadge").Text = "3-4002000111"
+                                    Script.Click(f, "cmdList")
+                                    onCard = Script.Rows(f, "TDBGridSale", 9)
+                                    Script.Click(f, "cmdCancel")
+                                End Sub)
+        ShowSheet("010000001")
+        Assert.Equal(2, all.Length)
+        Assert.Equal({"1"}, onCard)
+    End Sub
+
+    <Fact>
+    Public Sub CmdConso_ShowsTheCardsConsumptionOverTwoDates()
+        _script.On("mdiClient", Sub(f)
+                                    Script.Find(Of TabControl)(f, "SSTab").SelectedIndex = 4
+                                    Script.Find(Of Control)(f, "cboNumCard").Text = "3-4002000111"
+                                    Script.Find(Of Control)(f, "mskDateDeb").Text = New GBDate(Today.AddDays(-20)).DateFormatString
+                                    Script.Find(Of Control)(f, "mskDateEnd").Text = New GBDate(Today).DateFormatString
+                                    Script.Click(f, "cmdConso")
+                                    Script.Click(f, "cmdCancel")
+                                End Sub)
+        ShowSheet("010000001")
+        Dim page As String = File.ReadAllText(Path.Combine(_f.Root, "PRINT", "Consumption.htm"))
+        Assert.Contains("<td>DAY</td>", page)
+        Assert.DoesNotContain("WEEK", page)
+    End Sub
+
+    <Fact>
+    Public Sub OrderAndPaymentLists_ShowACustomersOrders()
+        Dim orders(), payments() As String
+        Dim cashier As New GData.GCashier
+        For Each list As String In {"frmOrderList", "frmPaymentOrderList"}
+            Dim name As String = list
+            _script.On(name, Sub(f)
+                                 Script.Find(Of Control)(f, "mskClientCode").Text = "010000001"
+                                 Script.Click(f, "cmdList")
+                                 If name = "frmOrderList" Then orders = Script.Rows(f, "TDBGrid1", 1) Else payments = Script.Rows(f, "TDBGrid1", 1)
+                                 Script.Click(f, "cmdClose")
+                             End Sub)
+        Next
+        _f.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, New GBString, cashier, True, "", False)
+        _f.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, New GBString, cashier, True)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({"010000000001"}, orders)
+        Assert.Equal({"010000000001"}, payments)
+    End Sub
+End Class
