@@ -66,6 +66,7 @@ Public Class GMMessage
     ''' <summary>Fills List with the messages of Domain, in the order of their numbers.</summary>
     Public Sub GetList(ByVal Domain As Integer, ByRef List As GCollectionGMessage)
         If List Is Nothing Then List = New GCollectionGMessage
+        List.Domain = Domain
         If Not _domains.ContainsKey(Domain) Then Return
         For Each message As GMessage In _domains(Domain)
             List.Add(message)
@@ -118,12 +119,17 @@ Public Class GMessage
     End Property
 End Class
 
-''' <summary>The messages of a domain as GMMessage.GetList gives them; items are numbered from 1.</summary>
+''' <summary>
+''' The messages of a domain as GMMessage.GetList gives them; items are numbered from 1. An item
+''' that the store lacks reads as its domain and place, as a missing message does.
+''' </summary>
 Public Class GCollectionGMessage
     Private ReadOnly _items As New List(Of GMessage)
+    Friend Domain As Integer
 
     Default Public ReadOnly Property Item(ByVal Index As Integer) As GMessage
         Get
+            If Index > _items.Count Then Return New GMessage(Index, Domain & "." & Index)
             Return _items(Index - 1)
         End Get
     End Property

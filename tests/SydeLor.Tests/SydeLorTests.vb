@@ -381,20 +381,27 @@ Public Class SydeLorTests
     <Fact>
     Public Sub OrderAndPaymentLists_ShowACustomersOrders()
         Dim orders(), payments() As String
+        Dim status As String = Nothing
         Dim cashier As New GData.GCashier
         For Each list As String In {"frmOrderList", "frmPaymentOrderList"}
             Dim name As String = list
             _script.On(name, Sub(f)
                                  Script.Find(Of Control)(f, "mskClientCode").Text = "010000001"
                                  Script.Click(f, "cmdList")
-                                 If name = "frmOrderList" Then orders = Script.Rows(f, "TDBGrid1", 1) Else payments = Script.Rows(f, "TDBGrid1", 1)
+                                 If name = "frmOrderList" Then orders = Script.Rows(f, "TDBGrid1", 1) Else payments = Script.Rows(f, "TDBGrid1", 1) : Script.Click(f, "cmdOpen")
                                  Script.Click(f, "cmdClose")
                              End Sub)
         Next
+        ' The payment order's sheet, its status from message list 7 (empty here: it reads as its place).
+        _script.On("mdiPaymentOrder", Sub(f)
+                                          status = Script.Find(Of Label)(f, "lblInternalStatus").Text
+                                          f.Close()
+                                      End Sub)
         _f.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, New GBString, cashier, True, "", False)
         _f.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, New GBString, cashier, True)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
         Assert.Equal({"010000000001"}, orders)
         Assert.Equal({"010000000001"}, payments)
+        Assert.Equal("7.1", status)
     End Sub
 End Class
