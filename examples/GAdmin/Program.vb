@@ -66,7 +66,7 @@ Module Program
         If args.Contains("--show") Then
             admin.ShowCSAnalyserList(company)
             admin.ShowAccountAnalyser(company)
-            admin.ShowDBConfig(GData.GDeclaration.EDatabaseDescriptor.EDDDallaBex, company, GAccount.GAGlobal.GA, GAdmin.GDeclaration.EDBCreateMode.EDBCCreate, True, "Accounting", New GBString)
+            admin.ShowDBConfig(GData.GDeclaration.EDatabaseDescriptor.EDDDallaBex, company, New DallaBex.GGCGlobal().GGC, GAdmin.GDeclaration.EDBCreateMode.EDBCCreate, True, "Accounting", New GBString)
             admin.ShowDBCreate()
             admin.ShowDBTransfert()
             admin.ShowToolsEncryption()
