@@ -1,5 +1,3 @@
-Imports Microsoft.Win32
-
 ''' <summary>
 ''' GData on a workstation of its own (a folder in the temporary folder): GD.Init creates the data
 ''' layer's databases, then a company, a cashier, a currency, a ticket and a price group are added
@@ -9,43 +7,18 @@ Imports Microsoft.Win32
 ''' without it, the Access DSN that GD.Init makes (an SQLite file).
 ''' </summary>
 Module Program
-    Private Const General As String = ".Default\Software\IXNOREL\GENERAL"
     Private ReadOnly Dsns() As String = {"GDataExample", "GSafe", "GDevice", "GDCBlock", "GDCRide", "GDCBedDay", "GDCReservation", "GDCComm"}
 
     Function Main(ByVal args() As String) As Integer
         Dim root As String = Path.Combine(Path.GetTempPath(), "gdata-example")
         If Directory.Exists(root) Then Directory.Delete(root, True)
-        Dim saved As New Dictionary(Of String, Object)
-        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
-            For Each name As String In {"G7Path", "GPath", "GLocalPath"}
-                saved(name) = key.GetValue(name)
-                key.SetValue(name, root)
-            Next
-        End Using
-        Dim savedDsns As New List(Of GDsn)
-        For Each name As String In Dsns
-            Dim dsn As GDsn = GDsn.GetDSN(name)
-            If dsn IsNot Nothing Then
-                savedDsns.Add(dsn)
-                dsn.Delete()
-            End If
-        Next
+        Dim workstation As New PutAside(root, {"G7Path", "GPath", "GLocalPath"}, Dsns)
         Try
             Return Run(root, args.Length > 0 AndAlso args(0).Equals("sqlserver", StringComparison.OrdinalIgnoreCase))
         Finally
             Dim gd As GGData = New GDGlobal().GD
             gd.DisconnectDB()
-            For Each name As String In Dsns
-                GDsn.GetDSN(name)?.Delete()
-            Next
-            For Each dsn As GDsn In savedDsns
-                dsn.Save(False)
-            Next
-            Using key As RegistryKey = Registry.Users.CreateSubKey(General)
-                For Each name As String In saved.Keys
-                    If saved(name) Is Nothing Then key.DeleteValue(name, False) Else key.SetValue(name, saved(name))
-                Next
-            End Using
+            workstation.Dispose()
         End Try
     End Function
 

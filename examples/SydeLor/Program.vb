@@ -1,4 +1,3 @@
-Imports Microsoft.Win32
 
 ''' <summary>
 ''' The host's part of SydeLor, the customer screens (the cash desk program is not in the
@@ -10,7 +9,6 @@ Imports Microsoft.Win32
 ''' and blocked; then what the databases hold is printed. Without it the windows stay for a person.
 ''' </summary>
 Module Program
-    Private Const General As String = ".Default\Software\IXNOREL\GENERAL"
     Private ReadOnly Dsns() As String = {"DallaBex", "DallaBexLocal", "GData", "GSafe", "GDevice", "GGQuery", "GCard", "SD370", "GDCBlock", "GDCRide", "GDCBedDay", "GDCReservation", "GDCComm"}
     Private Const NewCard As String = "3-4002000777"
 
@@ -18,35 +16,14 @@ Module Program
         Dim root As String = Path.Combine(Path.GetTempPath(), "sydelor-example")
         If Directory.Exists(root) Then Directory.Delete(root, True)
         Environment.SetEnvironmentVariable("GDEVICE_SPOOL", Path.Combine(root, "Spool"))
-        Dim saved As New Dictionary(Of String, Object)
-        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
-            For Each name As String In {"G7Path", "GPath", "GLocalPath"}
-                saved(name) = key.GetValue(name)
-                key.SetValue(name, root)
-            Next
-        End Using
-        Dim savedDsns As New List(Of GDsn)
-        For Each name As String In Dsns
-            Dim dsn As GDsn = GDsn.GetDSN(name)
-            If dsn IsNot Nothing Then savedDsns.Add(dsn) : dsn.Delete()
-        Next
+        Dim workstation As New PutAside(root, {"G7Path", "GPath", "GLocalPath"}, Dsns)
         Try
             Return Run(root, args.Contains("--script"))
         Finally
             Call New SydeLor.GWGCGlobal().GWGC.DisconnectAll()
             Call New GData.GDGlobal().GD.DisconnectDB()
             Call New GDevice.GDevGlobal().GDev.DisconnectDB()
-            For Each name As String In Dsns
-                GDsn.GetDSN(name)?.Delete()
-            Next
-            For Each dsn As GDsn In savedDsns
-                dsn.Save(False)
-            Next
-            Using key As RegistryKey = Registry.Users.CreateSubKey(General)
-                For Each name As String In saved.Keys
-                    If saved(name) Is Nothing Then key.DeleteValue(name, False) Else key.SetValue(name, saved(name))
-                Next
-            End Using
+            workstation.Dispose()
         End Try
     End Function
 

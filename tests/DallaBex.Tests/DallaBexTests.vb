@@ -1,4 +1,3 @@
-Imports Microsoft.Win32
 Imports DallaBex
 Imports DallaBex.GDeclaration
 
@@ -10,25 +9,14 @@ Imports DallaBex.GDeclaration
 Public Class DallaBexFixture
     Implements IDisposable
 
-    Private Const General As String = ".Default\Software\IXNOREL\GENERAL"
     Public Const Dsn As String = "DallaBexTests"
     Private ReadOnly _dsns() As String = {Dsn, Dsn & "Local", "GData", "GSafe", "GDevice", "GGQuery", "GDCBlock", "GDCRide", "GDCBedDay", "GDCReservation", "GDCComm"}
     Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "dallabextest" & Guid.NewGuid().ToString("N").Substring(0, 8))
     Public ReadOnly GGC As GDallaBex = New GGCGlobal().GGC
-    Private ReadOnly _saved As New Dictionary(Of String, Object)
-    Private ReadOnly _savedDsns As New List(Of GDsn)
+    Private ReadOnly _putAside As PutAside
 
     Public Sub New()
-        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
-            For Each name As String In {"G7Path", "GPath", "GLocalPath"}
-                _saved(name) = key.GetValue(name)
-                key.SetValue(name, Root)
-            Next
-        End Using
-        For Each name As String In _dsns
-            Dim saved As GDsn = GDsn.GetDSN(name)
-            If saved IsNot Nothing Then _savedDsns.Add(saved) : saved.Delete()
-        Next
+        _putAside = New PutAside(Root, {"G7Path", "GPath", "GLocalPath"}, _dsns)
         Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
         For Each folder As String In {"ini", "LocalIni", "ModelDB", Path.Combine("Model", "ActionPad")}
             Directory.CreateDirectory(Path.Combine(Root, folder))
@@ -90,17 +78,7 @@ Public Class DallaBexFixture
     Public Sub Dispose() Implements IDisposable.Dispose
         GGC.DisconnectDB()
         Call New GData.GDGlobal().GD.DisconnectDB()
-        For Each name As String In _dsns
-            GDsn.GetDSN(name)?.Delete()
-        Next
-        For Each saved As GDsn In _savedDsns
-            saved.Save(False)
-        Next
-        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
-            For Each name As String In _saved.Keys
-                If _saved(name) Is Nothing Then key.DeleteValue(name, False) Else key.SetValue(name, _saved(name))
-            Next
-        End Using
+        _putAside.Dispose()
         Try
             Directory.Delete(Root, True)
         Catch ex As IOException

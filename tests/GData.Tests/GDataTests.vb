@@ -1,4 +1,3 @@
-Imports Microsoft.Win32
 
 ''' <summary>
 ''' A workstation of its own (registry folders, GData.ini as shipped, empty data folder) on which
@@ -9,26 +8,15 @@ Imports Microsoft.Win32
 Public Class GDataFixture
     Implements IDisposable
 
-    Private Const General As String = ".Default\Software\IXNOREL\GENERAL"
     Private Const Dsn As String = "GDataTests"
     Private ReadOnly _dsns() As String = {Dsn, "GSafe", "GDevice", "GDCBlock", "GDCRide", "GDCBedDay", "GDCReservation", "GDCComm"}
     Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "gdatatest" & Guid.NewGuid().ToString("N").Substring(0, 8))
     Public ReadOnly GD As GGData = New GDGlobal().GD
     Public ReadOnly InitResult As Boolean
-    Private ReadOnly _saved As New Dictionary(Of String, Object)
-    Private ReadOnly _savedDsns As New List(Of GDsn)
+    Private ReadOnly _putAside As PutAside
 
     Public Sub New()
-        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
-            For Each name As String In {"G7Path", "GPath", "GLocalPath"}
-                _saved(name) = key.GetValue(name)
-                key.SetValue(name, Root)
-            Next
-        End Using
-        For Each name As String In _dsns
-            Dim saved As GDsn = GDsn.GetDSN(name)
-            If saved IsNot Nothing Then _savedDsns.Add(saved) : saved.Delete()
-        Next
+        _putAside = New PutAside(Root, {"G7Path", "GPath", "GLocalPath"}, _dsns)
         Directory.CreateDirectory(Path.Combine(Root, "ini"))
         Directory.CreateDirectory(Path.Combine(Root, "Model", "ActionPad"))
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DB", "GData.ini"), Path.Combine(Root, "ini", "GData.ini"))
@@ -150,17 +138,7 @@ Public Class GDataFixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         GD.DisconnectDB()
-        For Each name As String In _dsns
-            GDsn.GetDSN(name)?.Delete()
-        Next
-        For Each saved As GDsn In _savedDsns
-            saved.Save(False)
-        Next
-        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
-            For Each name As String In _saved.Keys
-                If _saved(name) Is Nothing Then key.DeleteValue(name, False) Else key.SetValue(name, _saved(name))
-            Next
-        End Using
+        _putAside.Dispose()
         Directory.Delete(Root, True)
     End Sub
 End Class

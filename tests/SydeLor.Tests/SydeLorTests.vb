@@ -1,4 +1,3 @@
-Imports Microsoft.Win32
 Imports C1.Win.C1TrueDBGrid
 
 ''' <summary>
@@ -10,29 +9,18 @@ Imports C1.Win.C1TrueDBGrid
 Public Class SydeLorFixture
     Implements IDisposable
 
-    Private Const General As String = ".Default\Software\IXNOREL\GENERAL"
     Private ReadOnly _dsns() As String = {"DallaBex", "DallaBexLocal", "GData", "GSafe", "GDevice", "GGQuery", "GCard", "SD370", "GDCBlock", "GDCRide", "GDCBedDay", "GDCReservation", "GDCComm"}
     Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "sydelortest" & Guid.NewGuid().ToString("N").Substring(0, 8))
     Public ReadOnly GWGC As SydeLor.GSydeLor = New SydeLor.GWGCGlobal().GWGC
     Public ReadOnly GGC As DallaBex.GDallaBex = New DallaBex.GGCGlobal().GGC
-    Private ReadOnly _saved As New Dictionary(Of String, Object)
-    Private ReadOnly _savedDsns As New List(Of GDsn)
+    Private ReadOnly _putAside As PutAside
 
     Public Sub New()
         ' The screens read back the dates they show as dd/mm/yyyy, in the suite's own locale.
         Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("fr-FR")
         Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
         Environment.SetEnvironmentVariable("GDEVICE_SPOOL", Path.Combine(Root, "Spool"))
-        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
-            For Each name As String In {"G7Path", "GPath", "GLocalPath"}
-                _saved(name) = key.GetValue(name)
-                key.SetValue(name, Root)
-            Next
-        End Using
-        For Each name As String In _dsns
-            Dim dsn As GDsn = GDsn.GetDSN(name)
-            If dsn IsNot Nothing Then _savedDsns.Add(dsn) : dsn.Delete()
-        Next
+        _putAside = New PutAside(Root, {"G7Path", "GPath", "GLocalPath"}, _dsns)
         Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
         For Each folder As String In {"ini", "LocalIni", "ModelDB", Path.Combine("Model", "ActionPad")}
             Directory.CreateDirectory(Path.Combine(Root, folder))
@@ -142,17 +130,7 @@ Public Class SydeLorFixture
     Public Sub Dispose() Implements IDisposable.Dispose
         GWGC.DisconnectAll()
         Call New GData.GDGlobal().GD.DisconnectDB()
-        For Each name As String In _dsns
-            GDsn.GetDSN(name)?.Delete()
-        Next
-        For Each dsn As GDsn In _savedDsns
-            dsn.Save(False)
-        Next
-        Using key As RegistryKey = Registry.Users.CreateSubKey(General)
-            For Each name As String In _saved.Keys
-                If _saved(name) Is Nothing Then key.DeleteValue(name, False) Else key.SetValue(name, _saved(name))
-            Next
-        End Using
+        _putAside.Dispose()
         Try
             Directory.Delete(Root, True)
         Catch ex As IOException
