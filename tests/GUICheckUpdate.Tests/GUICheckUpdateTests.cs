@@ -143,6 +143,19 @@ namespace GUICheckUpdate.Tests
         }
 
         [Fact]
+        public void UpToDate_NothingOffered_DownloadOntoPackInFolderGoesOn()
+        {
+            string folder = Packs("ServicePack-V12.3.0-SP3", "Patch-V12.3.0-SP3b", "HotFix-V12.3.0-SP3c");
+            FlexUpdate[] all = FlexUpdate.FindUpdates(folder, _installed);
+            Assert.Null(FlexUpdate.FindUpdates(folder, all[2].Version));
+
+            Field("CurrentVersion", _installed);
+            Assert.True((bool)Call("InitUI"));
+            Assert.True((bool)_program.GetMethod("DownloadUpdates").Invoke(null, new object[] { null, all, false }));
+            Assert.Equal(3, Directory.GetFiles(folder).Length);
+        }
+
+        [Fact]
         public void FromFilenameOrUri_RefusesBadName_FindUpdatesPassesOverIt()
         {
             Assert.Throws<FormatException>(() => FlexVersion.FromFilenameOrUri("Flexible-ServicePack-V12.3.0_SP4.exe"));

@@ -186,7 +186,7 @@ namespace GUICheckUpdate
                         continue;
                     }
 
-                    if (latestUpdate == null || version.CompareTo(latestUpdate.Version) > 0)
+                    if (version.CompareTo(searchFrom) > 0 && (latestUpdate == null || version.CompareTo(latestUpdate.Version) > 0))
                     {
                         latestUpdate = new FlexUpdate(filename, version);
                     }

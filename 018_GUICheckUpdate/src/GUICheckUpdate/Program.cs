@@ -301,6 +301,7 @@ namespace GUICheckUpdate
 
         if (frmDownload.DownloadFile(remoteArchivePath, localTmpPath, header))
         {
+          File.Delete(localPath);
           File.Move(localTmpPath, localPath);
         }
         else
