@@ -1,5 +1,6 @@
-''' <summary>The example's site, on which GGAdmin.Init runs once.</summary>
+''' <summary>The example's site, on which GGAdmin.Init runs once; Dispose removes it.</summary>
 Public Class SiteFixture
+    Implements IDisposable
     Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "gadmintest" & Guid.NewGuid().ToString("N").Substring(0, 8))
     Public ReadOnly Admin As New GGAdmin
 
@@ -8,6 +9,12 @@ Public Class SiteFixture
         GBGlobal.GB.SetNoMsgBoxForError()
         Admin.IsCentral = True
         Assert.True(Admin.Init(), GBGlobal.GB.Error.ToString())
+    End Sub
+
+    ''' <summary>The site, and the copy of GInvoicing.mdb that CleanInvoicing (CreateFrom) leaves in the temporary folder.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Root, True)
+        File.Delete(Path.Combine(GBGlobal.GB.Temp, "GInvoicing.mdb"))
     End Sub
 
     Public Function Current() As GSeason

@@ -19,10 +19,14 @@ Public Class HandShakeTests
         listener.Stop()
     End Function
 
+    ''' <summary>The folders and files a test made in the temporary folder; Dispose removes them.</summary>
+    Private ReadOnly made As New List(Of String)
+
     ''' <summary>An ini with the [HS2] settings that Send and the stand-in read.</summary>
-    Private Shared Function Settings(ByVal transmitType As EACHS2TransmitType) As GBasic.GConfig
+    Private Function Settings(ByVal transmitType As EACHS2TransmitType) As GBasic.GConfig
         Dim root As String = Path.Combine(Path.GetTempPath(), "hs2test" & Guid.NewGuid().ToString("N").Substring(0, 8))
         Directory.CreateDirectory(root)
+        made.Add(root)
         File.WriteAllText(Path.Combine(root, "GHandShake.ini"), String.Join(vbCrLf, {"[HS2]", "TransmitType=" & CInt(transmitType),
             "ServerName=127.0.0.1", "ServerPort=" & FreePort(), "Directory=" & Path.Combine(root, "Exchange"), "IssuerID=1", "ReceiverID=2"}))
         Return New GBasic.GConfig(Path.Combine(root, "GHandShake.ini"))
@@ -39,6 +43,9 @@ Public Class HandShakeTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         server?.Stop()
+        For Each p As String In made
+            If Directory.Exists(p) Then Directory.Delete(p, True) Else File.Delete(p)
+        Next
     End Sub
 
     <Fact>
@@ -53,6 +60,7 @@ Public Class HandShakeTests
         request.AddBlacklistRecord(blocking)
 
         Dim first As String = Path.GetTempFileName(), second As String = Path.GetTempFileName()
+        made.AddRange({first, second})
         Assert.True(request.Save(first))
         Dim loaded As GRequest = GRequest.Load(first)
         Assert.NotNull(loaded)
