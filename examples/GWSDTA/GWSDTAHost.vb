@@ -12,17 +12,45 @@ Imports System.Web.Hosting
 Public Class GWSDTAHost
     Inherits MarshalByRefObject
 
+    ''' <summary>The site this program serves.</summary>
+    Private Shared _site As GWSDTAHost
+
     ''' <summary>Serves the site on 127.0.0.1:Port until the listener is stopped.</summary>
     Public Shared Function Start(ByVal Site As String, ByVal Port As Integer) As HttpListener
         ' ApplicationHost creates this class in the site's domain, which loads it from the site's Bin.
         Dim assembly As String = GetType(GWSDTAHost).Assembly.Location
         File.Copy(assembly, Path.Combine(Site, "Bin", Path.GetFileName(assembly)), True)
         Dim host As GWSDTAHost = DirectCast(ApplicationHost.CreateApplicationHost(GetType(GWSDTAHost), "/", Site), GWSDTAHost)
+        _site = host
         Dim listener As New HttpListener
         listener.Prefixes.Add("http://127.0.0.1:" & Port & "/")
         listener.Start()
         Call New Thread(Sub() Serve(listener, host)) With {.IsBackground = True}.Start()
         Return listener
+    End Function
+
+    ''' <summary>
+    ''' Stops serving and unloads the site's domain (its application ends), then removes what
+    ''' ASP.NET made for it in the temporary folder, and that folder's &lt;user&gt;-temp-aspnet-n when empty.
+    ''' </summary>
+    Public Shared Sub [Stop](ByVal Listener As HttpListener)
+        Listener.Stop()
+        Dim folders() As String = _site.TempFolders()
+        AppDomain.Unload(_site.Domain())
+        For Each folder As String In folders
+            If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        Next
+        If Not Directory.EnumerateFileSystemEntries(Path.GetDirectoryName(folders(1))).Any() Then Directory.Delete(Path.GetDirectoryName(folders(1)))
+    End Sub
+
+    Public Function Domain() As AppDomain
+        Return AppDomain.CurrentDomain
+    End Function
+
+    ''' <summary>The site's code folder and the copies of its assemblies, which ASP.NET makes in the temporary folder.</summary>
+    Public Function TempFolders() As String()
+        Dim setup As AppDomainSetup = AppDomain.CurrentDomain.SetupInformation
+        Return {HttpRuntime.CodegenDir, Path.Combine(setup.CachePath, setup.ApplicationName)}
     End Function
 
     Private Shared Sub Serve(ByVal Listener As HttpListener, ByVal Host As GWSDTAHost)

@@ -7,10 +7,13 @@ Imports Microsoft.Win32
 ''' missing). The data: company 1 with two day tickets priced in its price group STAND; the web
 ''' login WEB (password web-secret) of cash desk 90 and contract WEB; the reseller WEBSHOP as a
 ''' partner of the DTA database; a keycard 3-0012345678 with a day permission in the access control.
+''' The site runs from a copy in Root; the HS2 handshake is turned on by StartHS2.
 ''' </summary>
 Public Class GWSDTAWorkstation
     Private Const General As String = ".Default\Software\IXNOREL\GENERAL"
     Public Const Keycard As String = "3-0012345678"
+    ''' <summary>The keycard's permission (its serial number, GGSDControl.MakePSNR).</summary>
+    Public Const Permission As String = "3-12-90-1"
     ''' <summary>The DSNs of the service's databases, all made again on Root/DB.</summary>
     Public Shared ReadOnly Dsns() As String = {"GData", "GSafe", "GDevice", "GSale", "GGQuery", "GDCBlock", "GDCRide", "GDCBedDay", "GDCReservation", "GDCComm", "DallaBex", "DallaBexLocal", "GDta", "SD370", "GWSDTAService"}
 
@@ -98,6 +101,46 @@ Public Class GWSDTAWorkstation
         End Using
         control.DisconnectDB()
     End Sub
+
+    ''' <summary>
+    ''' The site (the service as built, bin/GWSDTA/Debug, or the folder given) copied to Root/Site,
+    ''' its flow log (web.config's logPath) in Root/Log; the copy's folder.
+    ''' </summary>
+    Public Shared Function CopySite(ByVal Root As String, Optional ByVal Site As String = Nothing) As String
+        Site = Path.GetFullPath(If(Site, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "GWSDTA", "Debug")))
+        Dim copy As String = Path.Combine(Root, "Site")
+        For Each file As String In Directory.GetFiles(Site, "*", SearchOption.AllDirectories)
+            Dim target As String = Path.Combine(copy, file.Substring(Site.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            IO.File.Copy(file, target, True)
+        Next
+        Dim config As New Xml.XmlDocument
+        config.Load(Path.Combine(copy, "web.config"))
+        DirectCast(config.SelectSingleNode("/configuration/appSettings/add[@key='logPath']"), Xml.XmlElement).SetAttribute("value", Path.Combine(Root, "Log"))
+        config.Save(Path.Combine(copy, "web.config"))
+        Return copy
+    End Function
+
+    ''' <summary>
+    ''' Turns GSDControl.ini's HS2 handshake on (by socket, on its [HS2] settings) and starts the HS2
+    ''' stand-in there, holding the keycard with its permission as the access control's server would.
+    ''' With Nac, that server is the whole access control ([AccessControl] Type 0: the NAC back end).
+    ''' </summary>
+    Public Shared Function StartHS2(ByVal Root As String, ByVal Nac As Boolean) As HS2Server.StandInServer
+        Dim ini As String = Path.Combine(Root, "ini", "GSDControl.ini")
+        Dim config As New GConfig(ini)
+        config.WriteString("HS2", "TransmitType", CStr(CInt(GHandShake.GGlobal.EACHS2TransmitType.EACHS2TTSocket)))
+        If Nac Then config.WriteString("AccessControl", "Type", "0")
+        Dim server As New HS2Server.StandInServer(ini)
+        server.Start()
+        Dim record As New GHandShake.GWhiteListRecord With {.Action = GHandShake.GGlobal.EACHS2Action.EACHS2AInsert}
+        record.SetCodingAndUTID(Keycard)
+        record.AddPermission(New GHandShake.GPermission With {.UPId = Permission})
+        Dim request As New GHandShake.GRequest(config.HS2IssuerID, config.HS2ReceiverID)
+        request.AddWhitelistRecord(record)
+        Check(request.Send(config).Status = GHandShake.GResponseView.StatusEnum.Success)
+        Return server
+    End Function
 
     Private Shared Sub Check(ByVal ok As Boolean)
         If Not ok Then Throw New InvalidOperationException(GBGlobal.GB.Error.ToString())

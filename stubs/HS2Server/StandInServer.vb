@@ -2,7 +2,8 @@
 ' had here). It listens on 127.0.0.1 on the port and watches the folder that the [HS2] section of
 ' the given ini names (the settings GRequest.Send reads: ServerPort, Directory), and answers each
 ' TSData request with an HSHData answer made from it. It holds, in memory, what the requests give
-' it: TSProperties, whitelisted tickets with their permissions, and blockings. Each inquiry about
+' it: TSProperties, whitelisted tickets with their permissions, and blockings (a permission's on
+' the ticket that holds that permission). Each inquiry about
 ' a held ticket is answered with the ticket and its permissions (and their Blocked state); an
 ' inquiry, deletion or update about something it holds nothing for gets an Error in the answer.
 Imports System.Net
@@ -255,13 +256,19 @@ Public Class StandInServer
         Loop
     End Sub
 
-    ''' <summary>A blocking of a ticket the server doesn't hold yet makes it hold that ticket.</summary>
+    ''' <summary>
+    ''' A permission blocking goes to the held ticket that holds that permission (the access control
+    ''' knows a permission by its id), whatever ticket the record names; any other, or one of a
+    ''' permission held nowhere, to the record's ticket. A blocking of a ticket the server doesn't
+    ''' hold yet makes it hold that ticket.
+    ''' </summary>
     Private Sub TakeBlacklist(ByVal data As GTSData, ByVal reply As GHSHData)
         Dim record As GBlackListRecord = data.GetFirstBlacklistRecord
         Do While record IsNot Nothing
             Dim blocking As Boolean = record.Action <> EACHS2Action.EACHS2ADelete
             Dim ticket As HeldTicket = Nothing
-            If Not mvarTickets.TryGetValue(record.UTID, ticket) AndAlso blocking Then
+            If record.BlockingType = EACHS2BlockingType.EACHS2BTPermissionBlocking Then ticket = mvarTickets.Values.FirstOrDefault(Function(t) t.Permissions.ContainsKey(record.UPID))
+            If ticket Is Nothing AndAlso Not mvarTickets.TryGetValue(record.UTID, ticket) AndAlso blocking Then
                 ticket = New HeldTicket With {.Coding = record.Coding}
                 mvarTickets(record.UTID) = ticket
             End If

@@ -26,21 +26,20 @@ Public Class ServiceFixture
             If saved IsNot Nothing Then _savedDsns.Add(saved)
         Next
         GWSDTAWorkstation.Setup(Root)
-        Dim site As String = Path.Combine(Root, "Site")
-        For Each file As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "GWSDTA", "Debug"), "*", SearchOption.AllDirectories)
-            Dim target As String = Path.Combine(site, file.Substring(file.IndexOf("GWSDTA" & Path.DirectorySeparatorChar & "Debug") + 13))
-            Directory.CreateDirectory(Path.GetDirectoryName(target))
-            IO.File.Copy(file, target)
-        Next
+        Dim site As String = GWSDTAWorkstation.CopySite(Root)
         Dim config As String = Path.Combine(site, "web.config")
-        IO.File.WriteAllText(config, IO.File.ReadAllText(config).Replace("""soapTrace"" value=""false""", """soapTrace"" value=""true""").Replace("/Ixnorel7/Log/GWSDTA", Path.Combine(Root, "Log")))
-        Dim free As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        free.Start()
-        Dim port As Integer = CType(free.LocalEndpoint, IPEndPoint).Port
-        free.Stop()
+        IO.File.WriteAllText(config, IO.File.ReadAllText(config).Replace("""soapTrace"" value=""false""", """soapTrace"" value=""true"""))
+        Dim port As Integer = FreePort()
         _listener = GWSDTAHost.Start(site, port)
         Url = "http://127.0.0.1:" & port & "/ContractorService.asmx"
     End Sub
+
+    Public Shared Function FreePort() As Integer
+        Dim free As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        free.Start()
+        FreePort = CType(free.LocalEndpoint, IPEndPoint).Port
+        free.Stop()
+    End Function
 
     ''' <summary>Calls the web method with the body's elements, as WEB with that password (no header with Nothing); the SOAP answer.</summary>
     Public Function Soap(ByVal Method As String, ByVal Body As String, Optional ByVal Password As String = "web-secret") As String
@@ -58,7 +57,7 @@ Public Class ServiceFixture
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        _listener.Stop()
+        GWSDTAHost.Stop(_listener)
         For Each name As String In _saved.Keys
             Using key As RegistryKey = Registry.Users.CreateSubKey(Suite & Path.GetDirectoryName(name))
                 If _saved(name) Is Nothing Then key.DeleteValue(Path.GetFileName(name), False) Else key.SetValue(Path.GetFileName(name), _saved(name))
@@ -139,6 +138,26 @@ Public Class ContractorServiceTests
         Assert.Contains(permission, _service.Soap("GetPermissions", "<Identification>" & Keycard & "</Identification><OnlyValidOnes>false</OnlyValidOnes>"))
         Assert.Contains("<IdentificationErrorList />", _service.Soap("UnblockIdentifications", "<Identifications><Identification xmlns=""http://www.torvozo.com/contractor/dtaservice/v9/common"">" & Keycard & "</Identification></Identifications>"))
         Assert.Contains(permission, _service.Soap("GetPermissions", valid))
+    End Sub
+
+    ''' <summary>W370 with the HS2 handshake on (for this test only), to the stand-in holding the keycard and its permission.</summary>
+    <Fact>
+    Public Sub BlockedPermissionIsLeftOutOfTheValidOnesUntilUnblocked()
+        Dim config As New GConfig(Path.Combine(_service.Root, "ini", "GSDControl.ini"))
+        config.WriteString("HS2", "ServerPort", CStr(ServiceFixture.FreePort()))
+        Dim server As HS2Server.StandInServer = GWSDTAWorkstation.StartHS2(_service.Root, False)
+        Try
+            Dim valid As String = "<Identification>" & Keycard & "</Identification><OnlyValidOnes>true</OnlyValidOnes>"
+            Dim permission As String = ">" & GWSDTAWorkstation.Permission & "</SerialNumber>"
+            Assert.Contains(permission, _service.Soap("GetPermissions", valid))
+            Assert.Contains("<PermissionErrorList />", _service.Soap("BlockPermissions", "<BlockPermissionCallItems><BlockPermissionCallItem xmlns=""http://www.torvozo.com/contractor/dtaservice/v9/permission""><PermissionSerialNumber xmlns=""http://www.torvozo.com/contractor/dtaservice/v9_1/permission"">" & GWSDTAWorkstation.Permission & "</PermissionSerialNumber></BlockPermissionCallItem></BlockPermissionCallItems>"))
+            Assert.DoesNotContain(permission, _service.Soap("GetPermissions", valid))
+            Assert.Contains("<PermissionErrorList />", _service.Soap("UnblockPermissions", "<PermissionSerialNumbers><PermissionSerialNumber xmlns=""http://www.torvozo.com/contractor/dtaservice/v9/permission"">" & GWSDTAWorkstation.Permission & "</PermissionSerialNumber></PermissionSerialNumbers>"))
+            Assert.Contains(permission, _service.Soap("GetPermissions", valid))
+        Finally
+            server.Stop()
+            config.WriteString("HS2", "TransmitType", "0")
+        End Try
     End Sub
 
     <Fact>
