@@ -1,0 +1,27 @@
+' A second row of a code that GData's database holds is refused by the table's key (GData.sql).
+
+Partial Public Class GDataTests
+
+    <Fact>
+    Public Sub SecondCashierOrCurrencyOfACode_IsRefused_AndTheFirstStillLogsInOrIsFound()
+        Dim other As New GCashier
+        other.CompanyCode.Value = "1" : other.Code.Value = "BOB" : other.Name.Value = "Robert" : other.Password.Value = "rain"
+        other.Profile_CompanyCode.Value = "1" : other.Profile_Code.Value = "SELL" : other.Valid.Value = True
+        other.Calendar_CompanyCode.Value = "1" : other.Calendar_Code.Value = "OLD" : other.Calendar_Type.Value = GDeclaration.ECalendarType.ECATPrice
+        Assert.False(other.AddNew(True))
+        Assert.Contains("UNIQUE constraint failed: Cashier.CompanyCode, Cashier.Code", GBGlobal.GB.Error.ToString())
+        Dim bob As New GCashier
+        Assert.True(_f.GD.FindCashierAndAdministrator(_company, New GBString("BOB"), New GBString("snow"), bob))
+        Assert.Equal("BOB", bob.Name.Value)
+
+        Dim currency As New GCurrency With {.CurrencyType = GDeclaration.ECurrencyType.ECTIn}
+        currency.CompanyCode.Value = "1" : currency.Code.Value = "752" : currency.CodeAlpha.Value = "kr" : currency.CodeIso.Value = "SEK"
+        currency.Label.Value = "Other krona" : currency.CFormat.Value = "0.00"
+        currency.CurrencyPrecision.Value = 0.01 : currency.CashPrecision.Value = 0.01 : currency.BusinessRound.Value = 0.01
+        Assert.False(currency.AddNew(True))
+        Assert.Contains("UNIQUE constraint failed: TCurrency.CompanyCode, TCurrency.Code", GBGlobal.GB.Error.ToString())
+        Dim krona As New GCurrency
+        Assert.True(_f.GD.FindCurrency(_company, New GBString("752"), krona))
+        Assert.Equal("Krona", krona.Label.Value)
+    End Sub
+End Class
