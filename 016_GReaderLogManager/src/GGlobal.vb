@@ -123,11 +123,10 @@ Public Class GGReaderLogManager
             If Not result Then Return False
 
             ' Mail cc
-            result = GGlobal.Config.ReadString("Mail", "Cc", "", GGlobal.MailCc)
+            GGlobal.Config.ReadString("Mail", "Cc", "", GGlobal.MailCc)
 
             Dim domainsText As String = String.Empty
-            result = GGlobal.Config.ReadString("Domain", "Domains", "", domainsText)
-            If Not result Then
+            If Not GGlobal.Config.ReadString("Domain", "Domains", "", domainsText) Then
                 domainsToExtract = Nothing
             Else
                 domainsToExtract = New List(Of Integer)

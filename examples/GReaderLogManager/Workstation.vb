@@ -43,7 +43,7 @@ Public Class Workstation
         Dim ini As New GConfig(Path.Combine(Root, "ini", "GReaderLogManager.ini"))
         ini.WriteString("Frequency", "NumberOfDays", CStr(NumberOfDays))
         ini.WriteString("Frequency", "Offset", CStr(Offset))
-        ini.WriteString("Domain", "Domains", Domains)
+        If Domains IsNot Nothing Then ini.WriteString("Domain", "Domains", Domains)
         ini.WriteString("Mail", "To", MailTo)
         ini.WriteString("Mail", "Cc", MailCc)
 
