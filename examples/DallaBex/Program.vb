@@ -2,8 +2,8 @@
 ''' DallaBex on a workstation of its own (a folder in the temporary folder): GGC.Init, two
 ''' customers, a family with the first as its head, a card each, a miles credit, an order with two
 ''' lines and a payment order; a customer found by name and by card; a card blocked; the order and
-''' payment totals and the balance; the switch to the local database and back. A customer without
-''' a name is refused. With the argument "sqlserver" DallaBex's DSN is a SQL Server DSN (the
+''' payment totals and the balance; the switch to the local database and back. A second customer
+''' of a code and a customer without a name are refused. With the argument "sqlserver" DallaBex's DSN is a SQL Server DSN (the
 ''' MariaDB database DallaBex); without it, the Access DSN that GGC.Init makes (an SQLite file).
 ''' </summary>
 Module Program
@@ -44,6 +44,10 @@ Module Program
         Dim anna As GClient = NewClient("010000001", "Martin", "Anna")
         Dim leo As GClient = NewClient("010000002", "Martin", "Leo")
         If Not anna.AddNew(True) OrElse Not leo.AddNew(True) Then Return Fail("customers")
+        ' A second customer of Anna's code: the table's key refuses it, and Anna is still found.
+        Dim added As Boolean = NewClient(anna.Code.Value, "Other", "Anna").AddNew(True)
+        Dim first As New GClient
+        Console.WriteLine("Second customer " & anna.Code.Value & ", AddNew: " & added & If(added, "", " (" & GBGlobal.GB.Error.ToString() & ")") & "; found: " & ggc.FindClient(company, anna.Code, first) & " " & first.Name.Value & " " & first.SurName.Value)
         Dim family As New GFamily
         family.CompanyCode.Value = "1" : family.Code.Value = "010000001" : family.Label.Value = "Martin"
         If Not family.AddNew(True) Then Return Fail("family")

@@ -1,8 +1,9 @@
 ''' <summary>
 ''' GData on a workstation of its own (a folder in the temporary folder): GD.Init creates the data
 ''' layer's databases, then a company, a cashier, a currency, a ticket and a price group are added
-''' through GData's classes, the cashier logs in, the ticket's price for a date and the first page
-''' of the ticket pad are read, and a wrong password is refused.
+''' through GData's classes (a second cashier and a second currency of the same codes are refused),
+''' the cashier logs in, the ticket's price for a date and the first page of the ticket pad are
+''' read, and a wrong password is refused.
 ''' With the argument "sqlserver" GData's DSN is a SQL Server DSN (the MariaDB database GData);
 ''' without it, the Access DSN that GD.Init makes (an SQLite file).
 ''' </summary>
@@ -80,6 +81,22 @@ Module Program
         currency.BusinessRound.Value = 0.01
         If Not currency.AddNew(True) Then Return Fail("currency")
         If Not gd.FindCurrency(currency.CompanyCode, currency.Code, gd.MainCurrency) Then Return Fail("FindCurrency")
+
+        ' A second cashier and a second currency of the same codes: the tables' keys refuse them.
+        Dim twin As New GCashier
+        twin.CompanyCode.Value = "1" : twin.Code.Value = "ANNA" : twin.Name.Value = "Another Anna" : twin.Password.Value = "rain"
+        twin.Profile_CompanyCode.Value = "1" : twin.Profile_Code.Value = "AA" : twin.Valid.Value = True
+        Dim added As Boolean = twin.AddNew(True)
+        Console.WriteLine("Second cashier ANNA, AddNew: " & added & If(added, "", " (" & GBGlobal.GB.Error.ToString() & ")"))
+        Dim twinCurrency As New GCurrency With {.CurrencyType = GData.GDeclaration.ECurrencyType.ECTIn}
+        twinCurrency.CompanyCode.Value = "1" : twinCurrency.Code.Value = "752" : twinCurrency.CodeAlpha.Value = "kr" : twinCurrency.CodeIso.Value = "SEK"
+        twinCurrency.Label.Value = "Other krona" : twinCurrency.CFormat.Value = "0.00"
+        twinCurrency.CurrencyPrecision.Value = 0.01 : twinCurrency.CashPrecision.Value = 0.01 : twinCurrency.BusinessRound.Value = 0.01
+        added = twinCurrency.AddNew(True)
+        Console.WriteLine("Second currency 752, AddNew: " & added & If(added, "", " (" & GBGlobal.GB.Error.ToString() & ")"))
+        Dim stays As New GCurrency
+        If Not gd.FindCurrency(currency.CompanyCode, currency.Code, stays) Then Return Fail("FindCurrency 752")
+        Console.WriteLine("Currency 752 found: " & stays.Label.Value)
 
         ' A day ticket: its product type, customer type and unit, then the ticket (code made from them).
         Dim product As New GProductType With {.SortOrder = 1}
