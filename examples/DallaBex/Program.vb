@@ -3,8 +3,9 @@
 ''' customers, a family with the first as its head, a card each, a miles credit, an order with two
 ''' lines and a payment order; a customer found by name and by card; a card blocked; the order and
 ''' payment totals and the balance; the switch to the local database and back. A second customer
-''' of a code and a customer without a name are refused. With the argument "sqlserver" DallaBex's DSN is a SQL Server DSN (the
-''' MariaDB database DallaBex); without it, the Access DSN that GGC.Init makes (an SQLite file).
+''' of a code and a customer without a name are refused. With the argument "sqlserver" DallaBex's
+''' DSN is a SQL Server DSN (the MariaDB database DallaBex); without it, the Access DSN that
+''' GGC.Init makes (an SQLite file).
 ''' </summary>
 Module Program
     Private ReadOnly Dsns() As String = {"DallaBex", "DallaBexLocal", "GData", "GSafe", "GDevice", "GDCBlock", "GDCRide", "GDCBedDay", "GDCReservation", "GDCComm"}
