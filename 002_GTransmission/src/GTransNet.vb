@@ -200,11 +200,11 @@ Public Class GTransNet
         Return Folder.Trim("\"c) & "\" & Name.Trim("\"c)
     End Function
 
-    ''' <summary>The FTP address of a path on the server of Config: ftp://NetworkPath/path.</summary>
+    ''' <summary>The FTP address of a path on the server of Config: ftp://NetworkPath/path, each name of path escaped.</summary>
     Private Shared Function Uri(ByVal Config As GTransmissionConfig, ByVal RemotePath As String) As Uri
         Dim root As String = Config.NetworkPath.Value.Replace("\"c, "/"c).TrimEnd("/"c)
         If Not root.StartsWith("ftp://", StringComparison.OrdinalIgnoreCase) Then root = "ftp://" & root
-        Return New Uri(root & "/" & RemotePath.Replace("\"c, "/"c))
+        Return New Uri(root & "/" & String.Join("/", Array.ConvertAll(RemotePath.Split("\"c, "/"c), AddressOf System.Uri.EscapeDataString)))
     End Function
 
     Private Shared Function Request(ByVal Config As GTransmissionConfig, ByVal RemotePath As String, ByVal Method As String) As FtpWebRequest

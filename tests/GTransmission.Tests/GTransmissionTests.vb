@@ -203,12 +203,13 @@ Public Class GTransmissionTests
     ''' <summary>
     ''' The local servers of .ci/services: FTP (FTP_SERVER, default localhost:2121, user and password
     ''' transmission, files in FTP_FOLDER, default /tmp/enterprise-ftp) and SMTP (SMTP_SERVER, default
-    ''' localhost, SMTP_PORT 2525, messages in MAIL_FOLDER/new, default /tmp/enterprise-mail).
+    ''' localhost, SMTP_PORT 2525, messages in MAIL_FOLDER/new, default /tmp/enterprise-mail). The
+    ''' file's name begins with #, as every model's code does.
     ''' </summary>
     <Fact>
     Public Sub FtpAndMailDestinationsDeliverAFile()
         Dim setting As Func(Of String, String, String) = Function(variable, value) If(Environment.GetEnvironmentVariable(variable), value)
-        Dim name As String = "GT" & Guid.NewGuid().ToString("N").Substring(0, 8) & ".g7data"
+        Dim name As String = "#GT" & Guid.NewGuid().ToString("N").Substring(0, 8) & ".g7data"
         Dim local As String = Path.Combine(_site.Root, name)
         File.WriteAllText(local, "package")
         Dim ftp As New GTransmissionConfig
@@ -217,7 +218,9 @@ Public Class GTransmissionTests
         Dim net As GTransNet = _site.GT.TransNet
         Assert.True(net.SelectDestination(ftp, New GData.GCashDesk) AndAlso net.IsDestinationOK(TD.EPathType.EPTWorkTrans, "", "") AndAlso
                     net.SendFile(TD.EPathType.EPTWorkTrans, local, name, GTransNet.ECheckCopy.ECCNone, True), _site.GT.Error.ToString())
-        Assert.Equal("package", File.ReadAllText(Path.Combine(setting("FTP_FOLDER", "/tmp/enterprise-ftp"), "WorkTrans", name)))
+        Dim sent As String = Path.Combine(setting("FTP_FOLDER", "/tmp/enterprise-ftp"), "WorkTrans", name)
+        Assert.Equal("package", File.ReadAllText(sent))
+        File.Delete(sent)
 
         Dim mail As GConfigMail = _site.GT.ConfigMail
         mail.Sender = "site@localhost" : mail.SmtpServer = setting("SMTP_SERVER", "localhost") : mail.SmtpPort = CInt(setting("SMTP_PORT", "2525"))
