@@ -1095,6 +1095,8 @@ Err:
         Dim strDrive As String
         'Let user select drive
         strDrive = GUI.GGUI.ShowFolders(Nothing, GBasicGBGlobal_definst.GB.Drive)
+        ' The callers join the drive and a file name, as with a root (A:\): a folder gets its separator.
+        If strDrive.Length > 0 AndAlso Not strDrive.EndsWith(IO.Path.DirectorySeparatorChar) Then strDrive &= IO.Path.DirectorySeparatorChar
         'Save Drive letter
         If strDrive.Length > 0 AndAlso strDrive.CompareTo(GBasicGBGlobal_definst.GB.Drive) <> 0 Then
             If GBasicGBGlobal_definst.GB.Config.WriteString("FloppyDisk", "Drive", strDrive) Then
