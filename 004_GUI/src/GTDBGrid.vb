@@ -6,7 +6,7 @@ Public Class GTDBGrid
     Private Const TwipsPerPixel As Integer = 15
     Public Property List As C1.Win.C1TrueDBGrid.C1TrueDBGrid
     Public Property Req As String = ""
-    ''' <summary>True: each Refresh makes the columns from the query's fields; False keeps the columns the form mapped.</summary>
+    ''' <summary>True: a grid whose form has mapped no column gets the query's fields as columns; the columns the form mapped always stay.</summary>
     Public Property bResetGrid As Boolean = True
     Private _database As GBasic.GMDB
 
@@ -26,8 +26,7 @@ Public Class GTDBGrid
         Dim table As New DataTable
         If Req <> "" AndAlso Not _database.ExecuteQueryWithResultNoNbr(Req, table) Then table = New DataTable
         RowCount = table.Rows.Count
-        If bResetGrid Then
-            List.Columns.Clear()
+        If bResetGrid AndAlso List.ColumnCount = 0 Then
             For i As Integer = 0 To table.Columns.Count - 1
                 List.Columns(i).DataField = table.Columns(i).ColumnName
                 List.Columns(i).Caption = table.Columns(i).ColumnName
@@ -104,6 +103,10 @@ Public Class GTDBGrid
         Public WriteOnly Property DataField As String
             Set(ByVal value As String)
                 _grid.Columns(_index).DataField = value
+                ' The grid reads a column's field when it is bound: bound again, the column shows its new field.
+                Dim source As Object = _grid.DataSource
+                _grid.DataSource = Nothing
+                _grid.DataSource = source
             End Set
         End Property
 

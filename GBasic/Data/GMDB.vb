@@ -527,7 +527,8 @@ Public Class GMDB
     ''' SELECT ... INTO t FROM ... becomes CREATE TABLE t AS SELECT ... FROM ...; and, on SQLite
     ''' (Access), Jet's other Access file, t IN 'file', is attached for the statement, and
     ''' UPDATE t INNER JOIN j ON c SET t.a = j.a becomes UPDATE t SET a = j.a FROM j WHERE c;
-    ''' on SQLite, Jet's integer division a \ b and a mod b become a / b and a % b.
+    ''' on SQLite, Jet's integer division a \ b and a mod b become a / b and a % b;
+    ''' Jet's IsNull(x) becomes (x IS NULL) on both engines.
     ''' </summary>
     Friend Shared Function AdaptQuery(ByVal query As String, ByVal access As Boolean) As String
         If query Is Nothing Then Return Nothing
@@ -607,6 +608,15 @@ Public Class GMDB
                     i += 1
                 Loop
                 Dim word As String = query.Substring(start, i - start)
+                If word.Equals("IsNull", StringComparison.OrdinalIgnoreCase) AndAlso NextNonSpace(query, i) = "("c Then
+                    Dim first As Integer = query.IndexOf("("c, i)
+                    Dim last As Integer = ClosingParenthesis(query, first)
+                    If last > 0 AndAlso SplitTopLevel(query.Substring(first + 1, last - first - 1)).Count = 1 Then
+                        query = query.Substring(0, start) & "(" & query.Substring(first + 1, last - first - 1) & " IS NULL)" & query.Substring(last + 1)
+                        i = start
+                        Continue Do
+                    End If
+                End If
                 If access AndAlso word.Equals("mod", StringComparison.OrdinalIgnoreCase) Then word = "%"
                 result.Append(If((Not access AndAlso ServerReservedWords.Contains(word)) OrElse word.Equals("Limit", StringComparison.OrdinalIgnoreCase), "[" & word & "]", word))
                 If word.Equals("SELECT", StringComparison.OrdinalIgnoreCase) Then
@@ -705,6 +715,26 @@ Public Class GMDB
         Next
         parts.Add(list.Substring(start).Trim())
         Return parts
+    End Function
+
+    ''' <summary>The place of the parenthesis that closes the one at open, outside literals and [names]; -1 if none.</summary>
+    Private Shared Function ClosingParenthesis(ByVal sql As String, ByVal open As Integer) As Integer
+        Dim depth As Integer
+        Dim literal As Char = ControlChars.NullChar
+        For i As Integer = open To sql.Length - 1
+            Dim c As Char = sql(i)
+            If literal <> ControlChars.NullChar Then
+                If c = literal Then literal = ControlChars.NullChar
+            ElseIf c = "'"c OrElse c = """"c OrElse c = "["c Then
+                literal = If(c = "["c, "]"c, c)
+            ElseIf c = "("c Then
+                depth += 1
+            ElseIf c = ")"c Then
+                depth -= 1
+                If depth = 0 Then Return i
+            End If
+        Next
+        Return -1
     End Function
 
     Private Shared Function PreviousNonSpace(ByVal buffer As Text.StringBuilder) As Char

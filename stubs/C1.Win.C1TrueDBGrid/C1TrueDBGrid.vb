@@ -100,7 +100,8 @@ Public Class C1TrueDBGrid
             Return RowTemplate.Height
         End Get
         Set(ByVal value As Integer)
-            If value > 0 Then RowTemplate.Height = value
+            ' Mono draws no text in a row lower than its font and the cell's borders.
+            If value > 0 Then RowTemplate.Height = Math.Max(value, Font.Height + 2)
         End Set
     End Property
 

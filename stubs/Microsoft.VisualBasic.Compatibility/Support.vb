@@ -36,7 +36,8 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
             If TypeOf Expression Is String AndAlso (Style.Contains("@") OrElse Style.Contains("&")) Then Return FormatString(CStr(Expression), Style)
             ' As VB6's Format, a string that reads as a date (and not as a number) is formatted as that date.
             If TypeOf Expression Is String AndAlso Not IsNumeric(Expression) AndAlso IsDate(Expression) Then Return CDate(Expression).ToString(DateStyle(Style), CultureInfo.CurrentCulture)
-            Return Strings.Format(Expression, Style)
+            ' As VB6's Format, a string that reads as a number is formatted as that number.
+            Return Strings.Format(If(TypeOf Expression Is String AndAlso IsNumeric(Expression), CDbl(Expression), Expression), Style)
         End Function
 
         Private Function DateStyle(ByVal Style As String) As String

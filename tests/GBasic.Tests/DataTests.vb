@@ -64,6 +64,21 @@ Public Class DataTests
     End Sub
 
     <Theory, InlineData("Access"), InlineData("SQLServer")>
+    Public Sub JetIsNullRunsOnBothEngines(ByVal engine As String)
+        Using db As GBasic.GMDB = _f.Open(engine)
+            Assert.True(db.ExecuteQueryWithParameters("INSERT INTO [Order] ([Code], [Label]) VALUES (@p0, @p1)", "A", " Anna "))
+            Insert(db, "B")
+            ' As the family list names a member (Jet), with a CASE that both engines know in place of IIf.
+            Dim rs As GBasic.GMDBResultSet = Nothing, count As Integer
+            Assert.True(db.ExecuteQueryWithResult("SELECT RTRIM([Code])+' '+CASE WHEN NOT IsNull(LTRIM(RTRIM([Label]))) THEN LTRIM(RTRIM([Label])) ELSE '-' END AS Name FROM [Order] WHERE IsNull([Photo]) ORDER BY [Code]", rs, count), GBasic.GBGlobal.GB.Error.ToString())
+            Assert.Equal(2, count)
+            Assert.Equal("A Anna", rs.rdoColumns("Name").Value)
+            rs.MoveNext()
+            Assert.Equal("B -", rs.rdoColumns("Name").Value)
+        End Using
+    End Sub
+
+    <Theory, InlineData("Access"), InlineData("SQLServer")>
     Public Sub PadViewIsRebuiltAndReadOnBothEngines(ByVal engine As String)
         Using db As GBasic.GMDB = _f.Open(engine)
             Assert.True(db.ExecuteQueryWithParameters("INSERT INTO [Order] ([Code], [Label]) VALUES (@p0, @p1)", New GBasic.GBString("A"), New GBasic.GBString("")))

@@ -93,6 +93,29 @@ Public Class GUITests
     End Sub
 
     <Fact>
+    Public Sub GridKeepsTheColumnsItsFormMappedOnTheQuerysFields()
+        File.WriteAllBytes(Path.Combine(_folder, "Data.mdb"), New Byte() {})
+        Using db As New GBasic.GMDB
+            Assert.True(db.Init(DsnName("Access")))
+            Assert.True(db.ExecuteQuery("CREATE TABLE Client (Code VARCHAR(10), Name VARCHAR(40))"))
+            Assert.True(db.ExecuteQuery("INSERT INTO Client VALUES ('C1', 'Martin'), ('C2', 'Dupont')"))
+        End Using
+        ' As the order lists do: Init on the query, then each column mapped to a field and captioned.
+        Dim grid As New C1.Win.C1TrueDBGrid.C1TrueDBGrid With {.BindingContext = New BindingContext}
+        Dim list As New GTDBGrid With {.List = grid, .Req = "SELECT Code, Name FROM Client ORDER BY Code"}
+        Assert.True(list.Init(DsnName("Access")))
+        list.MapColumn(0).DataField = "Name"
+        list.MapColumn(0).Width = 1500
+        list.MapColumn(1).DataField = "Code"
+        grid.Columns(0).Caption = "Client"
+        Assert.Equal("Martin", grid.Columns(0).CellText(0))
+        list.Req = "SELECT Code, Name FROM Client WHERE Code = 'C2'"
+        list.Refresh()
+        Assert.Equal({"Client", "Dupont", "C2"}, {grid.Columns(0).Caption, grid.Columns(0).CellText(0), grid.Columns(1).CellText(0)})
+        Assert.Equal(100, grid.Splits(0).DisplayColumns(0).Width)
+    End Sub
+
+    <Fact>
     Public Sub MailReachesTheServerWithItsAttachment()
         Dim attachment As String = Path.Combine(_folder, "ReaderLog.csv")
         File.WriteAllText(attachment, "card;date" & vbLf)
