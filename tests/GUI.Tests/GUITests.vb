@@ -71,15 +71,20 @@ Public Class GUITests
         Assert.Equal(Drawing.Color.Red, endLabel.ForeColor)
     End Sub
 
-    <Fact>
-    Public Sub GridShowsTheRowsOfItsQuery()
+    ''' <summary>A grid on the table Client (C1 Martin, C2 Dupont, C3 Durand) of the Access DSN.</summary>
+    Private Function ClientGrid() As C1.Win.C1TrueDBGrid.C1TrueDBGrid
         File.WriteAllBytes(Path.Combine(_folder, "Data.mdb"), New Byte() {})
         Using db As New GBasic.GMDB
             Assert.True(db.Init(DsnName("Access")))
             Assert.True(db.ExecuteQuery("CREATE TABLE Client (Code VARCHAR(10), Name VARCHAR(40))"))
             Assert.True(db.ExecuteQuery("INSERT INTO Client VALUES ('C1', 'Martin'), ('C2', 'Dupont'), ('C3', 'Durand')"))
         End Using
-        Dim grid As New C1.Win.C1TrueDBGrid.C1TrueDBGrid With {.BindingContext = New BindingContext}
+        Return New C1.Win.C1TrueDBGrid.C1TrueDBGrid With {.BindingContext = New BindingContext}
+    End Function
+
+    <Fact>
+    Public Sub GridShowsTheRowsOfItsQuery()
+        Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = ClientGrid()
         Dim list As New GTDBGrid With {.List = grid, .bResetGrid = False, .Req = "SELECT Code, Name FROM Client WHERE Code <> 'C2' ORDER BY Code"}
         list.MultipleSelect = True
         list.MapColumn(1).DataField = "Name"
@@ -94,14 +99,8 @@ Public Class GUITests
 
     <Fact>
     Public Sub GridKeepsTheColumnsItsFormMappedOnTheQuerysFields()
-        File.WriteAllBytes(Path.Combine(_folder, "Data.mdb"), New Byte() {})
-        Using db As New GBasic.GMDB
-            Assert.True(db.Init(DsnName("Access")))
-            Assert.True(db.ExecuteQuery("CREATE TABLE Client (Code VARCHAR(10), Name VARCHAR(40))"))
-            Assert.True(db.ExecuteQuery("INSERT INTO Client VALUES ('C1', 'Martin'), ('C2', 'Dupont')"))
-        End Using
         ' As the order lists do: Init on the query, then each column mapped to a field and captioned.
-        Dim grid As New C1.Win.C1TrueDBGrid.C1TrueDBGrid With {.BindingContext = New BindingContext}
+        Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = ClientGrid()
         Dim list As New GTDBGrid With {.List = grid, .Req = "SELECT Code, Name FROM Client ORDER BY Code"}
         Assert.True(list.Init(DsnName("Access")))
         list.MapColumn(0).DataField = "Name"
