@@ -82,7 +82,7 @@ Public Class SydeLorFixture
         line.ClientCompanyCode.Value = "1" : line.Client_Code.Value = "010000001" : line.TicketLabel.Value = "Day pass" : line.Quantity = 1
         Assert.True(line.AddNew(True), GBGlobal.GB.Error.ToString())
         Dim payment As New DallaBex.GPaymentOrder
-        payment.CompanyCode.Value = "1" : payment.Code.Value = "010000000001" : payment.Client_Code.Value = "010000001" : payment.Amount.Value = 40 : payment.PaymentDate.Value = Today
+        payment.CompanyCode.Value = "1" : payment.Code.Value = "010000000001" : payment.Client_Code.Value = "010000001" : payment.Amount.Value = 40 : payment.PaymentDate.Value = Today : payment.CurrencyCode.Value = "EUR" : payment.Currency_CompanyCode.Value = "1"
         Assert.True(payment.AddNew(True), GBGlobal.GB.Error.ToString())
         Dim limit As New DallaBex.GLimit
         limit.CompanyCode.Value = "1" : limit.Code.Value = "DUR" : limit.Label.Value = "Durand" : limit.CriteriaTypeCode = DallaBex.GDeclaration.ERefCriteriaType.ERCTClient
