@@ -148,7 +148,7 @@ Friend Class mdiFamily
         MyList.MapColumn(CMCHEF).Alignment = C1.Win.C1TrueDBGrid.AlignHorzEnum.Center
         ' Translate shows the picture for cells whose text is "True" and nothing for "False".
         With TL.Columns.Item(CMCHEF).ValueItems
-            .Values.Add(New C1.Win.C1TrueDBGrid.ValueItem(CStr(True), System.Drawing.Image.FromFile(GBasicGBGlobal_definst.GB.G7Path & "\Picture\NewChef.png")))
+            .Values.Add(New C1.Win.C1TrueDBGrid.ValueItem(CStr(True), System.Drawing.Image.FromFile(GBasic.GGBasic.LocalPath(GBasicGBGlobal_definst.GB.G7Path & "\Picture\NewChef.png"))))
             .Values.Add(New C1.Win.C1TrueDBGrid.ValueItem(CStr(False), ""))
             .Translate = True
         End With
@@ -691,9 +691,9 @@ Friend Class mdiFamily
         If TL.VisibleRows > 0 AndAlso IsDBNull(TL.Columns.Item(CMSEX).Value) = False Then
             picMember.Visible = True
             If TL.Columns.Item(CMSEX).Value = "F" Then
-                picMember.Image = System.Drawing.Image.FromFile(GBasicGBGlobal_definst.GB.G7Path & "\Picture\NewGirl.png")
+                picMember.Image = System.Drawing.Image.FromFile(GBasic.GGBasic.LocalPath(GBasicGBGlobal_definst.GB.G7Path & "\Picture\NewGirl.png"))
             Else
-                picMember.Image = System.Drawing.Image.FromFile(GBasicGBGlobal_definst.GB.G7Path & "\Picture\NewBoy.png")
+                picMember.Image = System.Drawing.Image.FromFile(GBasic.GGBasic.LocalPath(GBasicGBGlobal_definst.GB.G7Path & "\Picture\NewBoy.png"))
             End If
 
         End If

@@ -311,15 +311,16 @@ Friend Class mdiOrder
     Private Sub mdiOrder_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Dim MyDate As New GBasic.GBDate
         Dim i As Boolean
-        bComponentsLoaded = True
 
         Cursor = Windows.Forms.Cursors.WaitCursor
 
         LoadMessage()
         ' Address is present in the designer, so this call always removes it and selects index 0.
         ' The form therefore opens on the first page unless bShowTabPageTicket selects Tickets
-        ' below.
+        ' below. Mono selects Tickets while Address is removed, before any order is loaded, so
+        ' the tab handler is let run only after.
         ShowTabPageAdress(False)
+        bComponentsLoaded = True
 
         ' A fresh GOrder replaces the shared order each time this form loads.
         DallaBexGGCGlobal_definst.GGC.Order = New DallaBex.GOrder
@@ -553,7 +554,7 @@ Friend Class mdiOrder
         With TL.Columns(CTPRINT).ValueItems
             ' Image.FromFile throws if this picture is missing, which stops the grid from being
             ' built.
-            .Values.Add(New C1.Win.C1TrueDBGrid.ValueItem(-1, System.Drawing.Image.FromFile(GBasicGBGlobal_definst.GB.G7Path & "\Picture\NewMiniPrint.png")))
+            .Values.Add(New C1.Win.C1TrueDBGrid.ValueItem(-1, System.Drawing.Image.FromFile(GBasic.GGBasic.LocalPath(GBasicGBGlobal_definst.GB.G7Path & "\Picture\NewMiniPrint.png"))))
             .Values.Add(New C1.Win.C1TrueDBGrid.ValueItem(0, ""))
             .Translate = True
         End With
