@@ -338,7 +338,7 @@ Public Class GMOrder
         Order.PostCode.SQLToVB(result.rdoColumns("PostCode"))
         Order.Town.SQLToVB(result.rdoColumns("Town"))
         Order.Country_ListCode.SQLToVB(result.rdoColumns("Country_ListCode"))
-        Order.ExpectedSaleDate.Value = result.rdoColumns("ExpectedSaleDate").Value
+        Order.ExpectedSaleDate.SQLToVB(result.rdoColumns("ExpectedSaleDate"))
         If IsDBNull(result.rdoColumns("EditionDate").Value) Then
             Order.EditionDate.SetDateTimeNull()
         Else
