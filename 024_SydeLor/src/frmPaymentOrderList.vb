@@ -570,13 +570,16 @@ Friend Class frmPaymentOrderList
         ' With a client code in the criteria, the client is looked up instead of asking the user
         ' to pick or create one.
         If mskClientCode.Text <> "" Then
-            SuccessClient = GGC.FindClient(GGC.CompanyCode, ClientCode, GGC.Client)
+            GGC.Client = New DallaBex.GClient
+            SuccessClient = GGC.FindClient(GGC.CompanyCode, New GBasic.GBString(mskClientCode.Text), GGC.Client)
         Else
             'Find or Create a client
             myClientCode.Value = ""
             GGlobal.GWGCI.ShowClient(GGlobal.GWGCI.FuncDisplayStatus, GGC.CompanyCode, GGC.AllowUpd, GGC.AllowUpdLoyalty, _
             GGC.AllowBlock, GGC.AllowDelete, GGC.AllowClone, GGC.AllowCreate, myClientCode, DallaBex.GDeclaration.ECallMode.ECMWithoutCriteria, Nothing, _
             "", True, 0, Nothing)
+            ' The payment order window saves in the list's mode, not in the customer list's.
+            GGlobal.WindowMode = nWindowMode
         End If
         Me.Cursor = System.Windows.Forms.Cursors.Default
 
