@@ -2526,7 +2526,6 @@ Partial Friend Class mdiClient
 		'
 		'mdiClient
 		'
-		Me.AutoScaleBaseSize = New System.Drawing.Size(5, 14)
 		Me.BackColor = System.Drawing.SystemColors.Control
 		Me.CancelButton = Me.cmdCancel
 		Me.ClientSize = New System.Drawing.Size(802, 560)
