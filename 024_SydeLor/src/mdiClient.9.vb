@@ -256,7 +256,7 @@ Partial Friend Class mdiClient
 
     ''' <summary>
     ''' A valid card is blocked through frmBadgeBlocked (its history and the access control); a
-    ''' blocked card is made valid again.
+    ''' blocked card is made valid again, in the access control too.
     ''' </summary>
     Private Sub cmdBlock_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBlock.Click
         Dim BadgeHisto As New DallaBex.GBadgeHisto
@@ -276,7 +276,13 @@ Partial Friend Class mdiClient
             BadgeHisto.Valid.Value = True
             BadgeHisto.CauseDate.SetDateTimeNull()
             BadgeHisto.Cause_ListCode.Value = ""
-            If Not BadgeHisto.Update(True) Then GUI.GErrorMessage.Display(GGC.Error)
+            Dim IDPart() As String = BadgeHisto.NumBadge.Value.Split("-"c)
+            If Not BadgeHisto.Update(True) Then
+                GUI.GErrorMessage.Display(GGC.Error)
+            ElseIf IDPart.Length > 1 AndAlso GGlobal.GWGCI.IsControlAllowed AndAlso GSDControl.GAccessControl.CurrentAccessControl IsNot Nothing Then
+                ' Unblocked in the access control too, where frmBadgeBlocked blocked it.
+                GSDControl.GAccessControl.CurrentAccessControl.UnblockDataCarrier(GGC.CompanyCode.Value, New GSDControl.DataCarrierIdView(CInt(IDPart(0)), IDPart(1)))
+            End If
         End If
         CurrentNumBadge = BadgeHisto.NumBadge.Value
         LoadHisto()
