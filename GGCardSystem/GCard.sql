@@ -7,3 +7,7 @@ CREATE TABLE ManagementModel (CompanyCode VARCHAR(10) NOT NULL, Code VARCHAR(10)
 INSERT INTO CardSystem (Code, Label, Type, WriteClientId, NeedsTskPrinting, DefaultEndValidity, DefaultCardType) VALUES (1, 'Sell', 2, 0, 1, NULL, 0);
 INSERT INTO CardComponent (CardSystemCode, CardType, Label, ContractCode, ContractLabel) VALUES (1, 1, 'Miles', '', '');
 INSERT INTO CardComponent (CardSystemCode, CardType, Label, ContractCode, ContractLabel) VALUES (1, 2, 'Link', '', '');
+-- The IntegraTM card system (the automatic one, whose cards frmBadgeUpdateMulti makes several at once), with the same card types.
+INSERT INTO CardSystem (Code, Label, Type, WriteClientId, NeedsTskPrinting, DefaultEndValidity, DefaultCardType) VALUES (2, 'IntegraTM', 2, 0, 0, NULL, 0);
+INSERT INTO CardComponent (CardSystemCode, CardType, Label, ContractCode, ContractLabel) VALUES (2, 1, 'Miles', '', '');
+INSERT INTO CardComponent (CardSystemCode, CardType, Label, ContractCode, ContractLabel) VALUES (2, 2, 'Link', '', '');
