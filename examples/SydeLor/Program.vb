@@ -2,23 +2,31 @@
 ''' <summary>
 ''' The host's part of SydeLor, the customer screens (the cash desk program is not in the
 ''' repository): a workstation of its own (a folder in the temporary folder) with company 1, the
-''' cashier ANNA, two customers with a card each, a card printer whose reader is the stand-in of
-''' stubs/GDeviceHosts, and the access control on (its SD370 database); then GWGC.Init and
-''' ShowClient, the customer list. With --script the windows are worked as a person would: a
-''' customer searched by name, the sheet opened, the mailing box changed and saved, a card created
-''' and blocked; then what the databases hold is printed. Without it the windows stay for a person.
+''' cashier ANNA, two customers with a card each, two orders with a line each, two payment orders,
+''' a family, a card printer whose reader is the stand-in of stubs/GDeviceHosts, and the access
+''' control on (its SD370 database); then GWGC.Init and the entry point named by the argument
+''' (ShowClient, the customer list, by default). With --script the windows are worked as a person
+''' would (for ShowClient: a customer searched by name, the sheet opened, the mailing box changed
+''' and saved, a card created, blocked and unblocked, the photo window opened; the other entry
+''' points: see Steps); then what the databases hold is printed. Without it the windows stay for a
+''' person.
 ''' </summary>
 Module Program
     Private ReadOnly Dsns() As String = {"DallaBex", "DallaBexLocal", "GData", "GSafe", "GDevice", "GGQuery", "GCard", "SD370", "GDCBlock", "GDCRide", "GDCBedDay", "GDCReservation", "GDCComm"}
     Private Const NewCard As String = "3-4002000777"
+    Private ReadOnly Entries() As String = {"ShowClient", "ShowOrderList", "ShowPayOrderList", "ShowArchiveOrder", "ShowFamily", "ShowCommuteDB", "ShowLimitList", "ShowWebLogin", "ShowCreateMultiCards"}
 
     Function Main(ByVal args() As String) As Integer
+        Dim entry As String = If(args.FirstOrDefault(Function(a) Not a.StartsWith("--")), "ShowClient")
+        If Not Entries.Contains(entry) Then Console.WriteLine("Entry points: " & String.Join(", ", Entries)) : Return 2
+        ' The screens read back the dates they show as dd/mm/yyyy, in the suite's own locale.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
         Dim root As String = Path.Combine(Path.GetTempPath(), "sydelor-example")
         If Directory.Exists(root) Then Directory.Delete(root, True)
         Environment.SetEnvironmentVariable("GDEVICE_SPOOL", Path.Combine(root, "Spool"))
         Dim workstation As New PutAside(root, {"G7Path", "GPath", "GLocalPath"}, Dsns)
         Try
-            Return Run(root, args.Contains("--script"))
+            Return Run(root, args.Contains("--script"), entry)
         Finally
             Call New SydeLor.GWGCGlobal().GWGC.DisconnectAll()
             Call New GData.GDGlobal().GD.DisconnectDB()
@@ -27,7 +35,7 @@ Module Program
         End Try
     End Function
 
-    Private Function Run(ByVal root As String, ByVal script As Boolean) As Integer
+    Private Function Run(ByVal root As String, ByVal script As Boolean, ByVal entry As String) As Integer
         ' The settings as shipped: GData.ini, DallaBex.ini, SydeLor.ini, GDevice.ini with the card
         ' printer, GSDControl.ini with the access control on; the model database.
         Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
@@ -59,7 +67,8 @@ Module Program
             db.ExecuteQueryWithParameters("INSERT INTO PrinterType (Code, Label, Driver) VALUES (@p0, @p1, @p2)", CInt(GDevice.GDeclaration.EPrinterType.Other), "Stand-in card printer", "GDeviceHosts.StandInPrinter")
         End Using
 
-        ' The host's data: company 1 with its services, the cashier ANNA and the card support.
+        ' The host's data: company 1 with its services, the cashier ANNA (profile AA, which company 1
+        ' allows every service) and the card support.
         GBGlobal.GB.SetNoMsgBoxForError()
         Dim gd As GData.GGData = New GData.GDGlobal().GD
         If Not gd.Init() OrElse Not gd.RepairServices() Then Return Fail("GD.Init")
@@ -70,6 +79,7 @@ Module Program
         cashier.CompanyCode.Value = "1" : cashier.Code.Value = "ANNA" : cashier.Name.Value = "Anna"
         cashier.Profile_CompanyCode.Value = "1" : cashier.Profile_Code.Value = "AA" : cashier.Valid.Value = True
         If Not cashier.AddNew(True) Then Return Fail("cashier")
+        If Not gd.FindCashier(company.Code, cashier.Code, cashier) OrElse Not cashier.Allow("SCRMOMCreateUpdatePayment") Then Return Fail("cashier's profile")
         Dim support As New GData.GSupport
         support.CompanyCode.Value = "1" : support.Code.Value = "CARD" : support.Label.Value = "Card"
         If Not support.AddNew(True) Then Return Fail("support")
@@ -92,10 +102,75 @@ Module Program
             If Not client.AddNew(True) OrElse Not card.AddNew(True) Then Return Fail("customer " & customer(0))
         Next
         ggc.LastClientCode = 2
+        ' An order with a line and a payment order of each customer; the family Martin, Anna its head.
+        For Each o As String() In {New String() {"010000000001", "010000001", "Day pass", "40"}, New String() {"010000000002", "010000002", "Week pass", "200"}}
+            Dim order As New DallaBex.GOrder
+            order.CompanyCode.Value = "1" : order.Code.Value = o(0) : order.Client_Code.Value = o(1) : order.OrderDate.Value = Today
+            Dim line As New DallaBex.GSOOrder
+            line.CompanyCode.Value = "1" : line.InternalRef = GBGlobal.GB.InternalRef() : line.OrderCompanyCode.Value = "1" : line.Order_Code.Value = o(0)
+            line.ClientCompanyCode.Value = "1" : line.Client_Code.Value = o(1) : line.TicketLabel.Value = o(2) : line.Quantity = 1
+            Dim payment As New DallaBex.GPaymentOrder
+            payment.CompanyCode.Value = "1" : payment.Code.Value = o(0) : payment.Client_Code.Value = o(1) : payment.Amount.Value = CDbl(o(3)) : payment.PaymentDate.Value = Today
+            If Not order.AddNew(True) OrElse Not line.AddNew(True) OrElse Not payment.AddNew(True) Then Return Fail("order " & o(0))
+        Next
+        Dim family As New DallaBex.GFamily
+        family.CompanyCode.Value = "1" : family.Code.Value = "F01" : family.Label.Value = "Martin"
+        Dim member As New DallaBex.GMember
+        member.CompanyCode.Value = "1" : member.Family_Code.Value = "F01" : member.Client_Code.Value = "010000001" : member.FamilyChef.Value = True
+        ' A saved search of the customer list: the limit DUR, customers named Durand.
+        Dim limit As New DallaBex.GLimit
+        limit.CompanyCode.Value = "1" : limit.Code.Value = "DUR" : limit.Label.Value = "Durand" : limit.CriteriaTypeCode = DallaBex.GDeclaration.ERefCriteriaType.ERCTClient
+        If Not family.AddNew(True) OrElse Not member.AddNew(True) OrElse Not limit.AddNew(True) Then Return Fail("family")
 
-        If script Then Steps(root)
-        gwgc.ShowClient(AddressOf Console.WriteLine, ggc.CompanyCode, True, True, True, True, True, True, New GBString, DallaBex.GDeclaration.ECallMode.ECMSearch)
+        If script Then Steps(root, entry)
+        Dim outList As Collection = Nothing
+        Select Case entry
+            Case "ShowClient"
+                gwgc.ShowClient(AddressOf Console.WriteLine, ggc.CompanyCode, True, True, True, True, True, True, New GBString, DallaBex.GDeclaration.ECallMode.ECMSearch)
+            Case "ShowOrderList"
+                gwgc.ShowOrderList(AddressOf Console.WriteLine, DallaBex.GDeclaration.ECallMode.ECMSale, ggc.CompanyCode, New GBString, cashier, True, "", True)
+            Case "ShowPayOrderList"
+                gwgc.ShowPayOrderList(AddressOf Console.WriteLine, DallaBex.GDeclaration.ECallMode.ECMModification, ggc.CompanyCode, New GBString, cashier, True)
+            Case "ShowArchiveOrder"
+                Dim clients As New DallaBex.GCollectionGClient
+                For Each code As String In {"010000001", "010000002"}
+                    Dim client As New DallaBex.GClient
+                    If ggc.FindClient(ggc.CompanyCode, New GBString(code), client) Then clients.Add(client)
+                Next
+                gwgc.ShowArchiveOrder(clients)
+            Case "ShowFamily"
+                gwgc.ShowFamily(AddressOf Console.WriteLine, DallaBex.GDeclaration.ECallMode.ECMSearch, ggc.CompanyCode, cashier, True)
+            Case "ShowCommuteDB"
+                gwgc.ShowCommuteDB(ggc.CompanyCode)
+            Case "ShowLimitList"
+                gwgc.ShowLimitList(ggc.CompanyCode, True, DallaBex.GDeclaration.ERefCriteriaType.ERCTClient)
+            Case "ShowWebLogin"
+                gwgc.ShowWebLogin(New DallaBex.GWebLogin)
+            Case "ShowCreateMultiCards"
+                ' The company's miles contract M1: its price group WINTER, whose ticket group W holds
+                ' the day pass DAY of the cash desk model 01.
+                Dim winter As New GData.GPriceGroup With {.PGType = GData.GDeclaration.EPriceGroupType.EPGDescribed, .Calendar_Type = GData.GDeclaration.ECalendarType.ECATPrice}
+                winter.CompanyCode.Value = "1" : winter.Code.Value = "WINTER" : winter.Label.Value = "Winter" : winter.Sale.Value = True
+                winter.Calendar_CompanyCode.Value = "1" : winter.Calendar_Code.Value = "STAND"
+                winter.Group_CompanyCode.Value = "1" : winter.Group_Type.Value = "TARIF" : winter.Group_Code.Value = "W"
+                If Not winter.AddNew(True) Then Return Fail("price group")
+                Using db As New GMDB
+                    If Not db.Init(gd.DSN) OrElse Not db.ExecuteQueryWithParameters("INSERT INTO GroupTicket (CompanyCode, Group_CompanyCode, Group_Type, Group_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit) VALUES (@p0, @p0, @p1, @p2, @p0, @p3, 1)", "1", "TARIF", "W", "DAY") OrElse
+                       Not db.ExecuteQueryWithParameters("INSERT INTO TmpCDMTicket (CashDeskModel_CompanyCode, CashDeskModel_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Ticket_MaxUnit, Ticket_Label, Ticket_Usage) VALUES (@p0, @p1, @p0, @p2, 1, 1, @p3, 1)", "1", "01", "DAY", "Day pass") Then Return Fail("tickets")
+                    If Not db.Init("GCard") OrElse Not db.ExecuteQueryWithParameters("INSERT INTO ManagementModel (CompanyCode, Code, Label, CardType, PriceGroupCode) VALUES (@p0, @p1, @p2, @p3, @p4)", "1", "M1", "Miles contract", CInt(GData.GDeclaration.ECardType.CT_MILE), "WINTER") Then Return Fail("contract")
+                End Using
+                Dim model As New GData.GCashDeskModel
+                model.CompanyCode.Value = "1" : model.Code.Value = "01"
+                Dim inList As New Collection
+                inList.Add(ggc.CompanyCode, "CompanyCode") : inList.Add(10, "WarningQuantity") : inList.Add(model, "CashDeskModel")
+                gwgc.ShowCreateMultiCards(inList, outList)
+        End Select
 
+        If outList IsNot Nothing Then Console.WriteLine("The host is asked for " & outList("TicketQuantity").Value & " card(s) of ticket " & outList("TicketCode").Value & " for " & outList("ClientName").Value & ", card system " & outList("BadgeHisto").CardSystemCode & ", card type " & outList("BadgeHisto").CardType & ", contract " & outList("BadgeHisto").ContractCode.Value & " (" & outList("Action").Value & ")")
+        Print("Orders (code, customer, comment):", ggc.DSN, "SELECT Code || ' ' || Client_Code || ' ' || IFNULL(Comment, '') FROM CurrentOrder ORDER BY Code")
+        Print("Payment orders (code, customer, amount):", ggc.DSN, "SELECT Code || ' ' || Client_Code || ' ' || Amount FROM CurrentPaymentOrder ORDER BY Code")
+        Print("Families (code, label, members):", ggc.DSN, "SELECT F.Code || ' ' || F.Label || ' ' || IFNULL((SELECT GROUP_CONCAT(Client_Code) FROM Member M WHERE M.Family_Code = F.Code), '') FROM Family F ORDER BY F.Code")
+        Print("Web logins:", ggc.DSN, "SELECT [User] || ' ' || CashDeskCode FROM WebLogin")
         Console.WriteLine("The customer database holds:")
         Using db As New GMDB
             Dim rs As GMDBResultSet = Nothing
@@ -111,22 +186,118 @@ Module Program
                 rs.MoveNext()
             Loop
         End Using
-        Console.WriteLine("The access control blocks:")
-        Using db As New GMDB
-            Dim rs As GMDBResultSet = Nothing
-            db.Init("SD370")
-            db.ExecuteQueryWithParameters("SELECT SDChid, SDSerialNumber, Reason FROM ACSkiBlockKeycard", rs, 0)
-            Do While Not rs.EOF
-                Console.WriteLine("  keycard " & rs.rdoColumns("SDChid").Value & "-" & rs.rdoColumns("SDSerialNumber").Value)
-                rs.MoveNext()
-            Loop
-        End Using
+        Print("The access control blocks:", "SD370", "SELECT SDChid || '-' || SDSerialNumber FROM ACSkiBlockKeycard")
         Return 0
     End Function
 
+    ''' <summary>Prints the first column of each row of the query.</summary>
+    Private Sub Print(ByVal title As String, ByVal dsn As String, ByVal sql As String)
+        Console.WriteLine(title)
+        Using db As New GMDB
+            Dim rs As GMDBResultSet = Nothing
+            If Not db.Init(dsn) OrElse Not db.ExecuteQueryWithParameters(sql, rs, 0) Then Console.WriteLine("  " & GBGlobal.GB.Error.ToString()) : Return
+            Do While Not rs.EOF
+                Console.WriteLine("  " & CStr(rs.rdoColumns(0).Value))
+                rs.MoveNext()
+            Loop
+        End Using
+    End Sub
+
     ''' <summary>What a person does in the windows, each step on the window of its name once it is on top.</summary>
-    Private Sub Steps(ByVal root As String)
+    Private Sub Steps(ByVal root As String, ByVal entry As String)
         Dim script As New Script
+        Select Case entry
+            Case "ShowOrderList"
+                ' The first order opened, a comment written and saved.
+                script.Add("frmOrderList", Sub(f)
+                                               Console.WriteLine("Orders listed: " & Grid(f).VisibleRows)
+                                               Click(f, "cmdOpen")
+                                           End Sub)
+                script.Add("mdiOrder", Sub(f)
+                                           Find(f, "mskComment").Text = "Skis delivered at the hotel"
+                                           Click(f, "cmdOK")
+                                       End Sub)
+                script.Add("frmOrderList", Sub(f) Click(f, "cmdClose"))
+            Case "ShowPayOrderList"
+                ' A payment order for the customer code typed in the criteria, then one for a
+                ' customer picked in the customer list.
+                script.Add("frmPaymentOrderList", Sub(f)
+                                                      Console.WriteLine("Payment orders listed: " & Grid(f).VisibleRows)
+                                                      Find(f, "mskClientCode").Text = "010000002"
+                                                      Click(f, "cmdNew")
+                                                  End Sub)
+                script.Add("mdiPaymentOrder", Sub(f)
+                                                  CObj(Find(f, "GcboPayType")).SelectedIndex = 0
+                                                  Find(f, "mskAmount").Text = "55"
+                                                  Click(f, "cmdOK")
+                                              End Sub)
+                script.Add("frmPaymentOrderList", Sub(f)
+                                                      Find(f, "mskClientCode").Text = ""
+                                                      Click(f, "cmdNew")
+                                                  End Sub)
+                script.Add("frmClientList", Sub(f)
+                                                Find(f, "GMaskName").Text = "Martin"
+                                                Click(f, "cmdFind")
+                                                Click(f, "cmdOpen")
+                                            End Sub)
+                script.Add("mdiPaymentOrder", Sub(f)
+                                                  CObj(Find(f, "GcboPayType")).SelectedIndex = 0
+                                                  Find(f, "mskAmount").Text = "70"
+                                                  Click(f, "cmdOK")
+                                              End Sub)
+                script.Add("frmPaymentOrderList", Sub(f) Click(f, "cmdClose"))
+            Case "ShowFamily"
+                ' A new family, Durand, with Durand Paul as its head.
+                script.Add("frmFamilyList", Sub(f) Click(f, "cmdNew"))
+                script.Add("mdiFamily", Sub(f)
+                                            Find(f, "mskLabel").Text = "Durand"
+                                            Click(f, "cmdAdd")
+                                        End Sub)
+                script.Add("frmMember", Sub(f)
+                                            Find(f, "txtClientCode").Text = "010000002"
+                                            CType(Find(f, "chkFamilyChef"), CheckBox).Checked = True
+                                            Click(f, "cmdOK")
+                                        End Sub)
+                script.Add("mdiFamily", Sub(f) Click(f, "cmdOK"))
+                script.Add("frmFamilyList", Sub(f) Click(f, "cmdClose"))
+            Case "ShowArchiveOrder"
+                script.Add("frmArchiveOrder", Sub(f) Click(f, "cmdOK"))
+            Case "ShowCommuteDB"
+                ' To the local database and back.
+                script.Add("frmCommuteDB", Sub(f)
+                                               Click(f, "cmdOK")
+                                               Console.WriteLine("Local database: " & New DallaBex.GGCGlobal().GGC.IsLocalDB())
+                                               Click(f, "cmdOK")
+                                               Console.WriteLine("Local database: " & New DallaBex.GGCGlobal().GGC.IsLocalDB())
+                                               Click(f, "cmdCancel")
+                                           End Sub)
+            Case "ShowLimitList"
+                script.Add("frmLimitList", Sub(f)
+                                               Console.WriteLine("Limits listed: " & Grid(f).VisibleRows)
+                                               Click(f, "cmdClose")
+                                           End Sub)
+            Case "ShowWebLogin"
+                script.Add("frmWebLogin", Sub(f)
+                                              Find(f, "txtUser").Text = "hotel.alpina"
+                                              Find(f, "txtCashDesk").Text = "01"
+                                              Click(f, "cmdOK")
+                                          End Sub)
+            Case "ShowCreateMultiCards"
+                script.Add("frmBadgeUpdateMulti", Sub(f)
+                                                      Console.WriteLine("Card system " & Find(f, "cboCardSystem").Text & ", card type " & Find(f, "cboCardType").Text & ", contract " & Find(f, "cboContract").Text)
+                                                      Find(f, "mskClientName").Text = "Ski club"
+                                                      CType(Find(f, "cboCardType"), ComboBox).SelectedIndex = 1
+                                                      CObj(Find(f, "GcmbTicket")).SelectedIndex = 0
+                                                      Find(f, "mskEndDate").Text = New GBDate(Today.AddYears(1)).DateFormatString
+                                                      Find(f, "GTicketQuantity").Text = "3"
+                                                      Click(f, "cmdOK")
+                                                  End Sub)
+            Case Else
+                ShowClientSteps(script, root)
+        End Select
+    End Sub
+
+    Private Sub ShowClientSteps(ByVal script As Script, ByVal root As String)
         script.Add("frmClientList", Sub(f)
                                         Find(f, "GMaskName").Text = "Durand"
                                         Click(f, "cmdFind")
@@ -161,6 +332,18 @@ Module Program
         script.Add("frmBadgeBlocked", Sub(f) Click(f, "cmdOK"))
         ' Block the card in the access control as well.
         script.Add("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes)
+        ' Unblocked again, here and in the access control; then the photo window of the first tab.
+        script.Add("mdiClient", Sub(f)
+                                    Print("The access control blocks:", "SD370", "SELECT SDChid || '-' || SDSerialNumber FROM ACSkiBlockKeycard")
+                                    Click(f, "cmdBlock")
+                                    Print("Unblocked; the access control blocks:", "SD370", "SELECT SDChid || '-' || SDSerialNumber FROM ACSkiBlockKeycard")
+                                    CType(Find(f, "SSTab"), TabControl).SelectedIndex = 0
+                                    Click(f, "cmdCapture")
+                                End Sub)
+        script.Add("Form", Sub(f)
+                               Console.WriteLine("Photo window: " & f.Text)
+                               f.Close()
+                           End Sub)
         script.Add("mdiClient", Sub(f) Click(f, "cmdCancel"))
         script.Add("frmClientList", Sub(f) Click(f, "cmdClose"))
     End Sub

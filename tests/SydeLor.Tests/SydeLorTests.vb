@@ -382,4 +382,146 @@ Public Class SydeLorTests
         Assert.Equal({"010000000001"}, payments)
         Assert.Equal("7.1", status)
     End Sub
+
+    ''' <summary>The cashier AA that company 1 was made with, allowed all its services.</summary>
+    Private Function Cashier() As GData.GCashier
+        Dim found As New GData.GCashier
+        Assert.True(New GData.GDGlobal().GD.FindCashier(_f.GGC.CompanyCode, New GBString("AA"), found), GBGlobal.GB.Error.ToString())
+        Return found
+    End Function
+
+    <Fact>
+    Public Sub OrderList_CmdOpen_OpensTheOrderSheet_WhichSaves()
+        _script.On("frmOrderList", Sub(f) Script.Click(f, "cmdOpen")) _
+               .On("mdiOrder", Sub(f)
+                                   Script.Find(Of Control)(f, "mskComment").Text = "At the hotel"
+                                   Script.Click(f, "cmdOK")
+                               End Sub) _
+               .On("frmOrderList", Sub(f) Script.Click(f, "cmdClose"))
+        _f.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSale, _f.GGC.CompanyCode, New GBString, Cashier(), True, "", False)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({"At the hotel"}, _f.Query(_f.GGC.DSN, "SELECT Comment FROM CurrentOrder WHERE Code='010000000001'"))
+    End Sub
+
+    <Fact>
+    Public Sub FamilyList_CmdNew_OpensTheFamilySheet_WhichSavesTheFamilyAndItsHead()
+        _f.AddClient("010000006", "Morel", "Jean")
+        _script.On("frmFamilyList", Sub(f) Script.Click(f, "cmdNew")) _
+               .On("mdiFamily", Sub(f)
+                                    Script.Find(Of Control)(f, "mskLabel").Text = "Morel"
+                                    Script.Click(f, "cmdAdd")
+                                End Sub) _
+               .On("frmMember", Sub(f)
+                                    Script.Find(Of Control)(f, "txtClientCode").Text = "010000006"
+                                    Script.Find(Of CheckBox)(f, "chkFamilyChef").Checked = True
+                                    Script.Click(f, "cmdOK")
+                                End Sub) _
+               .On("mdiFamily", Sub(f) Script.Click(f, "cmdOK")) _
+               .On("frmFamilyList", Sub(f) Script.Click(f, "cmdClose"))
+        _f.GWGC.ShowFamily(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, Cashier(), True)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({"Morel|1"}, _f.Query(_f.GGC.DSN, "SELECT F.Label || '|' || M.FamilyChef FROM Family F, Member M WHERE M.Family_Code = F.Code AND M.Client_Code='010000006'"))
+    End Sub
+
+    <Fact>
+    Public Sub PaymentOrderList_CmdNew_MakesAnOrder_ForATypedCode_AndForACustomerPickedInTheList()
+        _f.AddClient("010000007", "Roux", "Lea")
+        For Each pick As String() In {New String() {"010000002", "55"}, New String() {"", "70"}}
+            Dim code As String = pick(0), amount As String = pick(1)
+            _script.On("frmPaymentOrderList", Sub(f)
+                                                  Script.Find(Of Control)(f, "mskClientCode").Text = code
+                                                  Script.Click(f, "cmdNew")
+                                              End Sub)
+            If code = "" Then _script.On("frmClientList", Sub(f)
+                                                              Search(f, "GMaskName", "Roux")
+                                                              Script.Click(f, "cmdOpen")
+                                                          End Sub)
+            _script.On("mdiPaymentOrder", Sub(f)
+                                              CType(Script.Find(Of Control)(f, "GcboPayType"), GXComboBox.GComboBox).SelectedIndex = 0
+                                              Script.Find(Of Control)(f, "mskAmount").Text = amount
+                                              Script.Click(f, "cmdOK")
+                                          End Sub)
+        Next
+        _script.On("frmPaymentOrderList", Sub(f) Script.Click(f, "cmdClose"))
+        _f.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMModification, _f.GGC.CompanyCode, New GBString, Cashier(), True)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({"010000002|55", "010000007|70"}, _f.Query(_f.GGC.DSN, "SELECT Client_Code || '|' || CAST(Amount AS INTEGER) FROM CurrentPaymentOrder WHERE Amount IN (55, 70) ORDER BY Client_Code"))
+    End Sub
+
+    <Fact>
+    Public Sub Sheet_ShowsWhole_AndCmdCaptureOpensThePhotoWindow()
+        Dim outside As New List(Of String)
+        Dim photo As String = Nothing
+        _script.On("mdiClient", Sub(f)
+                                    ' Each button within the client area of its tab page.
+                                    For Each name As String In {"cmdCapture", "cmdList", "cmdClean", "cmdConso"}
+                                        Dim c As Control = Script.Find(Of Control)(f, name)
+                                        Dim r As Drawing.Rectangle = c.Bounds
+                                        Dim p As Control = c.Parent
+                                        Do Until TypeOf p Is TabPage
+                                            r.Offset(p.Location)
+                                            p = p.Parent
+                                        Loop
+                                        If Not p.ClientRectangle.Contains(r) Then outside.Add(name)
+                                    Next
+                                    Script.Click(f, "cmdCapture")
+                                End Sub) _
+               .On("Form", Sub(f)
+                               photo = f.Text
+                               f.Close()
+                           End Sub) _
+               .On("mdiClient", Sub(f) Script.Click(f, "cmdCancel"))
+        ShowSheet("010000001")
+        Assert.Empty(outside)
+        Assert.NotNull(photo)
+    End Sub
+
+    <Fact>
+    Public Sub CmdBlock_OnABlockedCard_UnblocksItInTheAccessControlToo()
+        _f.AddClient("010000008", "Petit", "Leo", "3-4002000888")
+        _f.Execute(_f.GGC.DSN, "UPDATE BadgeHisto SET Valid = 0 WHERE NumBadge = @p0", "3-4002000888")
+        _f.Execute("SD370", "INSERT INTO ACSkiBlockKeycard (SDChid, SDSerialNumber, StartDate, EndDate, Reason) VALUES (3, @p0, @p1, @p2, 'Lost')", "4002000888", Today.AddDays(-1), Today.AddYears(1))
+        _script.On("mdiClient", Sub(f)
+                                    Script.Find(Of TabControl)(f, "SSTab").SelectedIndex = 2
+                                    Script.Click(f, "cmdBlock")
+                                    Script.Click(f, "cmdCancel")
+                                End Sub)
+        ShowSheet("010000008")
+        Assert.Equal({"010000008|1"}, _f.Query(_f.GGC.DSN, "SELECT Client_Code || '|' || Valid FROM BadgeHisto WHERE NumBadge='3-4002000888'"))
+        Assert.Empty(_f.Query("SD370", "SELECT SDSerialNumber FROM ACSkiBlockKeycard WHERE SDSerialNumber='4002000888'"))
+    End Sub
+
+    <Fact>
+    Public Sub ShowCreateMultiCards_OffersTheCardSystemsTypes_AndAsksForSeveralCards()
+        ' The company's miles contract M1: its price group WINTER, whose ticket group W holds the
+        ' day pass DAY of the cash desk model 01.
+        Dim gd As GData.GGData = New GData.GDGlobal().GD
+        Dim winter As New GData.GPriceGroup With {.PGType = GData.GDeclaration.EPriceGroupType.EPGDescribed, .Calendar_Type = GData.GDeclaration.ECalendarType.ECATPrice}
+        winter.CompanyCode.Value = "1" : winter.Code.Value = "WINTER" : winter.Label.Value = "Winter" : winter.Sale.Value = True
+        winter.Calendar_CompanyCode.Value = "1" : winter.Calendar_Code.Value = "STAND"
+        winter.Group_CompanyCode.Value = "1" : winter.Group_Type.Value = "TARIF" : winter.Group_Code.Value = "W"
+        Assert.True(winter.AddNew(True), GBGlobal.GB.Error.ToString())
+        _f.Execute(gd.DSN, "INSERT INTO GroupTicket (CompanyCode, Group_CompanyCode, Group_Type, Group_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit) VALUES ('1', '1', 'TARIF', 'W', '1', 'DAY', 1)")
+        _f.Execute(gd.DSN, "INSERT INTO TmpCDMTicket (CashDeskModel_CompanyCode, CashDeskModel_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Ticket_MaxUnit, Ticket_Label, Ticket_Usage) VALUES ('1', '01', '1', 'DAY', 1, 1, 'Day pass', 1)")
+        _f.Execute("GCard", "INSERT INTO ManagementModel (CompanyCode, Code, Label, CardType, PriceGroupCode) VALUES ('1', 'M1', 'Miles contract', 1, 'WINTER')")
+        Dim lists As String = Nothing
+        _script.On("frmBadgeUpdateMulti", Sub(f)
+                                              Dim types As ComboBox = Script.Find(Of ComboBox)(f, "cboCardType")
+                                              lists = Script.Find(Of ComboBox)(f, "cboCardSystem").Text & ":" & String.Join(",", types.Items.Cast(Of Object).Select(Function(i) types.GetItemText(i)))
+                                              types.SelectedIndex = 1
+                                              Script.Find(Of GXCombo.GCombo)(f, "GcmbTicket").SelectedIndex = 0
+                                              Script.Find(Of Control)(f, "mskClientName").Text = "Ski club"
+                                              Script.Find(Of Control)(f, "GTicketQuantity").Text = "3"
+                                              Script.Find(Of Control)(f, "mskEndDate").Text = New GBDate(Today.AddYears(1)).DateFormatString
+                                              Script.Click(f, "cmdOK")
+                                          End Sub)
+        Dim model As New GData.GCashDeskModel
+        model.CompanyCode.Value = "1" : model.Code.Value = "01"
+        Dim inList As New Collection, outList As Collection = Nothing
+        inList.Add(_f.GGC.CompanyCode, "CompanyCode") : inList.Add(10, "WarningQuantity") : inList.Add(model, "CashDeskModel")
+        _f.GWGC.ShowCreateMultiCards(inList, outList)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal("IntegraTM:,Miles,Link", lists)
+        Assert.Equal("cmdOK_Click 3 M1", outList("Action").Value & " " & outList("TicketQuantity").Value & " " & outList("BadgeHisto").ContractCode.Value)
+    End Sub
 End Class
