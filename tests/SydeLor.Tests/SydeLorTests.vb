@@ -478,7 +478,7 @@ Public Class SydeLorTests
 
     <Fact>
     Public Sub CmdBlock_OnABlockedCard_UnblocksItInTheAccessControlToo()
-        _f.AddClient("010000008", "Petit", "Leo", "3-4002000888")
+        _f.AddClient("010000008", "Lenoir", "Leo", "3-4002000888")
         _f.Execute(_f.GGC.DSN, "UPDATE BadgeHisto SET Valid = 0 WHERE NumBadge = @p0", "3-4002000888")
         _f.Execute("SD370", "INSERT INTO ACSkiBlockKeycard (SDChid, SDSerialNumber, StartDate, EndDate, Reason) VALUES (3, @p0, @p1, @p2, 'Lost')", "4002000888", Today.AddDays(-1), Today.AddYears(1))
         _script.On("mdiClient", Sub(f)
