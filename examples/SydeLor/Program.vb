@@ -110,7 +110,7 @@ Module Program
             line.CompanyCode.Value = "1" : line.InternalRef = GBGlobal.GB.InternalRef() : line.OrderCompanyCode.Value = "1" : line.Order_Code.Value = o(0)
             line.ClientCompanyCode.Value = "1" : line.Client_Code.Value = o(1) : line.TicketLabel.Value = o(2) : line.Quantity = 1
             Dim payment As New DallaBex.GPaymentOrder
-            payment.CompanyCode.Value = "1" : payment.Code.Value = o(0) : payment.Client_Code.Value = o(1) : payment.Amount.Value = CDbl(o(3)) : payment.PaymentDate.Value = Today
+            payment.CompanyCode.Value = "1" : payment.Code.Value = o(0) : payment.Client_Code.Value = o(1) : payment.Amount.Value = CDbl(o(3)) : payment.PaymentDate.Value = Today : payment.CurrencyCode.Value = "EUR" : payment.Currency_CompanyCode.Value = "1"
             If Not order.AddNew(True) OrElse Not line.AddNew(True) OrElse Not payment.AddNew(True) Then Return Fail("order " & o(0))
         Next
         Dim family As New DallaBex.GFamily
@@ -169,7 +169,7 @@ Module Program
         If outList IsNot Nothing Then Console.WriteLine("The host is asked for " & outList("TicketQuantity").Value & " card(s) of ticket " & outList("TicketCode").Value & " for " & outList("ClientName").Value & ", card system " & outList("BadgeHisto").CardSystemCode & ", card type " & outList("BadgeHisto").CardType & ", contract " & outList("BadgeHisto").ContractCode.Value & " (" & outList("Action").Value & ")")
         Print("Orders (code, customer, comment):", ggc.DSN, "SELECT Code || ' ' || Client_Code || ' ' || IFNULL(Comment, '') FROM CurrentOrder ORDER BY Code")
         Print("Payment orders (code, customer, amount):", ggc.DSN, "SELECT Code || ' ' || Client_Code || ' ' || Amount FROM CurrentPaymentOrder ORDER BY Code")
-        Print("Families (code, label, members):", ggc.DSN, "SELECT F.Code || ' ' || F.Label || ' ' || IFNULL((SELECT GROUP_CONCAT(Client_Code) FROM Member M WHERE M.Family_Code = F.Code), '') FROM Family F ORDER BY F.Code")
+        Print("Families (code, label, mailing, members):", ggc.DSN, "SELECT F.Code || ' ' || F.Label || ' ' || F.Mailing || ' ' || IFNULL((SELECT GROUP_CONCAT(Client_Code) FROM Member M WHERE M.Family_Code = F.Code), '') FROM Family F ORDER BY F.Code")
         Print("Web logins:", ggc.DSN, "SELECT [User] || ' ' || CashDeskCode FROM WebLogin")
         Console.WriteLine("The customer database holds:")
         Using db As New GMDB
@@ -247,7 +247,17 @@ Module Program
                                               End Sub)
                 script.Add("frmPaymentOrderList", Sub(f) Click(f, "cmdClose"))
             Case "ShowFamily"
-                ' A new family, Durand, with Durand Paul as its head.
+                ' The family Martin opened from the list, its mailing box ticked and saved; then a
+                ' new family, Durand, with Durand Paul as its head.
+                script.Add("frmFamilyList", Sub(f)
+                                                Click(f, "cmdList")
+                                                Console.WriteLine("Families listed: " & Grid(f).VisibleRows)
+                                                Click(f, "cmdOpen")
+                                            End Sub)
+                script.Add("mdiFamily", Sub(f)
+                                            CType(Find(f, "chkMailing"), CheckBox).CheckState = CheckState.Checked
+                                            Click(f, "cmdOK")
+                                        End Sub)
                 script.Add("frmFamilyList", Sub(f) Click(f, "cmdNew"))
                 script.Add("mdiFamily", Sub(f)
                                             Find(f, "mskLabel").Text = "Durand"
