@@ -221,30 +221,24 @@ Module Program
             Case "ShowPayOrderList"
                 ' A payment order for the customer code typed in the criteria, then one for a
                 ' customer picked in the customer list.
-                script.Add("frmPaymentOrderList", Sub(f)
-                                                      Console.WriteLine("Payment orders listed: " & Grid(f).VisibleRows)
-                                                      Find(f, "mskClientCode").Text = "010000002"
-                                                      Click(f, "cmdNew")
+                For Each pick As String() In {New String() {"010000002", "55"}, New String() {"", "70"}}
+                    Dim code As String = pick(0), amount As String = pick(1)
+                    script.Add("frmPaymentOrderList", Sub(f)
+                                                          Console.WriteLine("Payment orders listed: " & Grid(f).VisibleRows)
+                                                          Find(f, "mskClientCode").Text = code
+                                                          Click(f, "cmdNew")
+                                                      End Sub)
+                    If code = "" Then script.Add("frmClientList", Sub(f)
+                                                                      Find(f, "GMaskName").Text = "Martin"
+                                                                      Click(f, "cmdFind")
+                                                                      Click(f, "cmdOpen")
+                                                                  End Sub)
+                    script.Add("mdiPaymentOrder", Sub(f)
+                                                      CObj(Find(f, "GcboPayType")).SelectedIndex = 0
+                                                      Find(f, "mskAmount").Text = amount
+                                                      Click(f, "cmdOK")
                                                   End Sub)
-                script.Add("mdiPaymentOrder", Sub(f)
-                                                  CObj(Find(f, "GcboPayType")).SelectedIndex = 0
-                                                  Find(f, "mskAmount").Text = "55"
-                                                  Click(f, "cmdOK")
-                                              End Sub)
-                script.Add("frmPaymentOrderList", Sub(f)
-                                                      Find(f, "mskClientCode").Text = ""
-                                                      Click(f, "cmdNew")
-                                                  End Sub)
-                script.Add("frmClientList", Sub(f)
-                                                Find(f, "GMaskName").Text = "Martin"
-                                                Click(f, "cmdFind")
-                                                Click(f, "cmdOpen")
-                                            End Sub)
-                script.Add("mdiPaymentOrder", Sub(f)
-                                                  CObj(Find(f, "GcboPayType")).SelectedIndex = 0
-                                                  Find(f, "mskAmount").Text = "70"
-                                                  Click(f, "cmdOK")
-                                              End Sub)
+                Next
                 script.Add("frmPaymentOrderList", Sub(f) Click(f, "cmdClose"))
             Case "ShowFamily"
                 ' The family Martin opened from the list, its mailing box ticked and saved; then a
