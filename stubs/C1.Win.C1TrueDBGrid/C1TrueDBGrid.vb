@@ -62,6 +62,7 @@ Public Class C1TrueDBGrid
     Public ReadOnly Property Splits As New List(Of Split) From {New Split(Me)}
     Private ReadOnly _columns As New C1DataColumnCollection(Me)
     Private _lastRow As Integer = -1
+    Private _undoing As Boolean
 
     Public Sub New()
         AutoGenerateColumns = False
@@ -207,15 +208,31 @@ Public Class C1TrueDBGrid
         End If
     End Sub
 
+    ''' <summary>A check box's new value goes through BeforeColUpdate first (a cancel puts the old one back).</summary>
     Protected Overrides Sub OnCellValueChanged(ByVal e As DataGridViewCellEventArgs)
         MyBase.OnCellValueChanged(e)
-        If e.RowIndex >= 0 AndAlso CurrentCell IsNot Nothing AndAlso e.RowIndex = CurrentCell.RowIndex Then RaiseEvent AfterColUpdate(Me, New ColEventArgs(e.ColumnIndex))
+        If e.RowIndex < 0 OrElse CurrentCell Is Nothing OrElse e.RowIndex <> CurrentCell.RowIndex OrElse _undoing Then Return
+        If TypeOf CurrentCell Is DataGridViewCheckBoxCell Then
+            Dim args As New BeforeColUpdateEventArgs(e.ColumnIndex)
+            RaiseEvent BeforeColUpdate(Me, args)
+            If args.Cancel Then
+                _undoing = True : CurrentCell.Value = Not CBool(CurrentCell.Value) : _undoing = False
+                Return
+            End If
+        End If
+        RaiseEvent AfterColUpdate(Me, New ColEventArgs(e.ColumnIndex))
     End Sub
 
     Protected Overrides Sub OnCurrentCellDirtyStateChanged(ByVal e As EventArgs)
         MyBase.OnCurrentCellDirtyStateChanged(e)
         ' A check box is updated as soon as it is clicked, as the TrueDBGrid does.
         If IsCurrentCellDirty AndAlso TypeOf CurrentCell Is DataGridViewCheckBoxCell Then CommitEdit(DataGridViewDataErrorContexts.Commit)
+    End Sub
+
+    Protected Overrides Sub OnCellContentClick(ByVal e As DataGridViewCellEventArgs)
+        MyBase.OnCellContentClick(e)
+        ' Mono makes no check box dirty: the click's edit is ended here, which updates it.
+        If IsCurrentCellInEditMode AndAlso TypeOf CurrentCell Is DataGridViewCheckBoxCell Then EndEdit()
     End Sub
 
     Protected Overrides Sub OnCellFormatting(ByVal e As DataGridViewCellFormattingEventArgs)
