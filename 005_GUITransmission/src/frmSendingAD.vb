@@ -159,8 +159,9 @@ Friend Class frmSendingAD
 
         ' Changing the box from its unchecked default raises CheckStateChanged. That selects every
         ' cash state and re-enables Transmit if any is flagged. It must come after LoadCashState
-        ' and after bComponentsLoaded is set, or the handler does nothing.
-        chkAllSelect.Checked = True
+        ' and after bComponentsLoaded is set, or the handler does nothing. It is set through CheckState:
+        ' under Mono, setting Checked raises only CheckedChanged.
+        chkAllSelect.CheckState = CheckState.Checked
 
     End Sub
 	
