@@ -4,14 +4,15 @@ Imports Microsoft.Win32
 ''' The IER 512 driver on a workstation of its own (a folder in the temporary folder): one printer
 ''' of the type whose driver is GIER512.GGIER512, on COM1 (the stand-in printer of stubs/MSCommLib),
 ''' and the access control of GSDControl, which controls the ticket DAY. A request with a text field
-''' and a barcode is printed; the driver adds the access-control barcode. Prints the frames the
-''' printer received.
+''' and a barcode is printed; the driver adds the access-control barcode. With the argument test it
+''' then does the device setup program's part: the driver's configure-and-test form, on the same
+''' printer. Prints the frames the printer received.
 ''' </summary>
 Module Program
     Private Const General As String = ".Default\Software\IXNOREL\GENERAL"
     Private ReadOnly Dsns As String() = {"GIER512Example", "GIER512ExampleSD370"}
 
-    Function Main() As Integer
+    Function Main(ByVal args() As String) As Integer
         Dim root As String = Path.Combine(Path.GetTempPath(), "gier512-example")
         If Directory.Exists(root) Then Directory.Delete(root, True)
         Environment.SetEnvironmentVariable("GDEVICE_SPOOL", Path.Combine(root, "Spool"))
@@ -23,7 +24,7 @@ Module Program
             Next
         End Using
         Try
-            Return Run(root)
+            Return Run(root, args.Contains("test"))
         Finally
             Using key As RegistryKey = Registry.Users.CreateSubKey(General)
                 For Each name As String In saved.Keys
@@ -38,7 +39,7 @@ Module Program
         End Try
     End Function
 
-    Private Function Run(ByVal root As String) As Integer
+    Private Function Run(ByVal root As String, ByVal test As Boolean) As Integer
         Dim program As String = AppDomain.CurrentDomain.BaseDirectory
         ' GDevice.ini as shipped with the IER 512 printer on COM1 for company SKI's support DAY; GIER512.ini
         ' as shipped, printing the readable text of the access-control barcode.
@@ -101,6 +102,12 @@ Module Program
         GTskPrinting.StartTskPrinting()
         Dim printed As Boolean = request.WaitingStatus("DAY", support.Printer.PrinterName, support.PrinterCode)
         Console.WriteLine("Request " & request.BuildFileName() & ": " & request.Status.ToString() & ", " & request.NumberOfPrinted & " printed")
+        If test Then
+            Dim driver As New GIER512.GGIER512(support.Printer)
+            If Not driver.Init(False, "") Then Return Fail("GGIER512.Init")
+            driver.ConfigureAndTest(True)
+            driver.Dispose()
+        End If
 
         Console.WriteLine("The printer received:")
         For Each frame As String In Directory.GetFiles(Path.Combine(root, "Spool", "COM1"), "*.prn")
