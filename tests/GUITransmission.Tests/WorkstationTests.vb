@@ -234,6 +234,8 @@ Public Class WorkstationTests
             End Using
         Finally
             _site.UseSite("02")
+            ' The reception unzipped the disk's customers into the temporary folder.
+            GBGlobal.GB.DeleteAllDirectory(GBGlobal.GB.Temp & "\geski7")
         End Try
     End Sub
 End Class
