@@ -170,9 +170,7 @@ Public Class GBasicFile
         Dim f As String = Path.Replace("\"c, "/"c)
         Dim name As String = IO.Path.GetFileName(f)
         If name.Contains("*") OrElse name.Contains("?") Then
-            Dim folder As String = GGBasic.LocalPath(IO.Path.GetDirectoryName(f))
-            If Not Directory.Exists(folder) Then Return
-            For Each file As String In Directory.GetFiles(folder, name)
+            For Each file As String In GGBasic.GetFiles(IO.Path.GetDirectoryName(f), name)
                 TryDelete(file)
             Next
         ElseIf IO.File.Exists(LocalFile) Then

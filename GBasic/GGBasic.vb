@@ -580,11 +580,26 @@ Public Class GGBasic
                                                  End Sub)
     End Function
 
+    ''' <summary>
+    ''' The files of the folder (found as LocalPath finds it) whose names fit Pattern whatever their
+    ''' letter case, as on Windows: * is any characters, ? one, *.* any name. None when there is no such folder.
+    ''' </summary>
+    Public Shared Function GetFiles(ByVal DirectoryName As String, ByVal Pattern As String) As String()
+        Dim d As String = If(String.IsNullOrEmpty(DirectoryName), ".", LocalPath(DirectoryName))
+        If Not IO.Directory.Exists(d) Then Return New String() {}
+        Return IO.Directory.GetFiles(d).Where(Function(f) FitsPattern(Path.GetFileName(f), Pattern)).ToArray()
+    End Function
+
+    Private Shared Function FitsPattern(ByVal Name As String, ByVal Pattern As String) As Boolean
+        Dim p As String = If(String.IsNullOrEmpty(Pattern), "*", Pattern.Replace("*.*", "*"))
+        Return Text.RegularExpressions.Regex.IsMatch(Name, "^" & Text.RegularExpressions.Regex.Escape(p).Replace("\*", ".*").Replace("\?", ".") & "$", Text.RegularExpressions.RegexOptions.IgnoreCase)
+    End Function
+
     ''' <summary>Deletes the files of the folder that match Pattern, but those named in ExceptFiles.</summary>
     Public Sub DeleteFilesInDirectory(ByVal DirectoryName As String, ByVal Pattern As String, Optional ByVal ExceptFiles As Collection = Nothing)
         Dim d As String = LocalPath(DirectoryName)
         If Not IO.Directory.Exists(d) Then Return
-        For Each f As String In IO.Directory.GetFiles(d, Pattern)
+        For Each f As String In GetFiles(d, Pattern)
             If ExceptFiles IsNot Nothing AndAlso ExceptFiles.Cast(Of Object).Any(Function(x) String.Equals(CStr(x), Path.GetFileName(f), StringComparison.OrdinalIgnoreCase)) Then Continue For
             FileOperation("DeleteFilesInDirectory", f, Sub() File.Delete(f))
         Next
@@ -599,7 +614,7 @@ Public Class GGBasic
 
     Private Shared Sub CopyTree(ByVal src As String, ByVal dest As String, ByVal pattern As String, ByVal overwrite As Boolean)
         IO.Directory.CreateDirectory(dest)
-        For Each f As String In IO.Directory.GetFiles(src, pattern)
+        For Each f As String In GetFiles(src, pattern)
             Dim target As String = Path.Combine(dest, Path.GetFileName(f))
             If overwrite OrElse Not File.Exists(target) Then File.Copy(f, target, True)
         Next
@@ -615,7 +630,7 @@ Public Class GGBasic
         Return FileOperation("CopyFilesInDirectory", Source, Sub()
                                                                  Dim dest As String = LocalPath(Destination)
                                                                  IO.Directory.CreateDirectory(dest)
-                                                                 For Each f As String In IO.Directory.GetFiles(src, Pattern)
+                                                                 For Each f As String In GetFiles(src, Pattern)
                                                                      File.Copy(f, Path.Combine(dest, Path.GetFileName(f)), True)
                                                                  Next
                                                              End Sub)
@@ -723,7 +738,7 @@ Public Class GGBasic
         Return FileOperation("UnZIP", ZipFile, Sub()
                                                    Using archive As ZipArchive = New ZipArchive(File.OpenRead(zipName), ZipArchiveMode.Read)
                                                        For Each entry As ZipArchiveEntry In archive.Entries
-                                                           If entry.Name = "" OrElse Not (entry.Name Like If(String.IsNullOrEmpty(Pattern), "*", Pattern.Replace("*.*", "*"))) Then Continue For
+                                                           If entry.Name = "" OrElse Not FitsPattern(entry.Name, Pattern) Then Continue For
                                                            Dim target As String = Path.Combine(dest, entry.FullName.Replace("\"c, "/"c).Replace("/"c, Path.DirectorySeparatorChar))
                                                            If Not Overwrite AndAlso File.Exists(target) Then Continue For
                                                            IO.Directory.CreateDirectory(Path.GetDirectoryName(target))

@@ -1,14 +1,20 @@
 ' Stand-ins for members of Microsoft.VisualBasic's FileSystem that this program calls with paths
 ' written as on Windows (gdata.mdb for DB\GData.MDB, ModelDB for modeldb): where file names are case
-' sensitive (Linux), each path is first found whatever its letter case, through GBasic's LocalPath.
-' On Windows each one is the member itself.
+' sensitive (Linux), each path is first found whatever its letter case, through GBasic's LocalPath,
+' and Dir's pattern (*.ini, *.mdb) fits the names whatever their case, through GBasic's GetFiles, as
+' on Windows. 008_GAdmin builds this file too, for its Dir. On Windows each one does what the member does.
 Friend Module FileSystemStandIn
+    Private mvarFound As New Queue(Of String)
+
+    ''' <summary>The first file of the folder that fits the name or pattern, "" when none; Dir() gives the next ones.</summary>
     Function Dir(ByVal PathName As String, Optional ByVal Attributes As FileAttribute = FileAttribute.Normal) As String
-        Return FileSystem.Dir(GBasic.GGBasic.LocalPath(PathName), Attributes)
+        Dim p As String = PathName.Replace("\"c, "/"c)
+        mvarFound = New Queue(Of String)(Array.ConvertAll(GBasic.GGBasic.GetFiles(IO.Path.GetDirectoryName(p), IO.Path.GetFileName(p)), Function(f) IO.Path.GetFileName(f)))
+        Return Dir()
     End Function
 
     Function Dir() As String
-        Return FileSystem.Dir()
+        Return If(mvarFound.Count = 0, "", mvarFound.Dequeue())
     End Function
 
     Function FileLen(ByVal PathName As String) As Long

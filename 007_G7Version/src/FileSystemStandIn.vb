@@ -1,7 +1,7 @@
 ' Stand-ins for members of Microsoft.VisualBasic's FileSystem that this program's jobs need and that
 ' Mono's run-time library does otherwise than Windows. On Windows each one is the member itself.
 ' - Dir: a pattern such as "folder\*.INI" matches the names whatever their case (GAdmin.ini,
-'   GAdmin.mdb, GDrvDTA.Ini...), where file names are case sensitive (Linux).
+'   GAdmin.mdb, GDrvDTA.Ini...), where file names are case sensitive (Linux), through GBasic's GetFiles.
 ' - FileOpen (Input), LineInput, EOF, FileClose: a file that begins with a byte-order mark is read
 '   in that encoding (GTransmission.ini is Unicode), as on Windows.
 Friend Module FileSystemStandIn
@@ -13,17 +13,7 @@ Friend Module FileSystemStandIn
     Function Dir(ByVal PathName As String, Optional ByVal Attributes As FileAttribute = FileAttribute.Normal) As String
         If OnWindows Then Return FileSystem.Dir(PathName, Attributes)
         Dim p As String = PathName.Replace("\"c, "/"c)
-        Dim folder As String = IO.Path.GetDirectoryName(p)
-        If folder = "" Then folder = "."
-        Dim pattern As String = IO.Path.GetFileName(p)
-        If pattern = "*.*" Then pattern = "*"
-        Dim fits As New Text.RegularExpressions.Regex("^" & Text.RegularExpressions.Regex.Escape(pattern).Replace("\*", ".*").Replace("\?", ".") & "$", Text.RegularExpressions.RegexOptions.IgnoreCase)
-        mvarFound.Clear()
-        If IO.Directory.Exists(folder) Then
-            For Each f As String In IO.Directory.GetFiles(folder)
-                If fits.IsMatch(IO.Path.GetFileName(f)) Then mvarFound.Enqueue(IO.Path.GetFileName(f))
-            Next
-        End If
+        mvarFound = New Queue(Of String)(Array.ConvertAll(GBasic.GGBasic.GetFiles(IO.Path.GetDirectoryName(p), IO.Path.GetFileName(p)), Function(f) IO.Path.GetFileName(f)))
         Return Dir()
     End Function
 
