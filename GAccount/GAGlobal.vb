@@ -13,8 +13,8 @@ End Class
 ''' The accounting database of a company: the closings of the cash desks (CashState) and their
 ''' operations, stock, papers and errors. GAccount reads GPath\INI\GAccount.ini ([Database] GAccount
 ''' = the start of the DSN name, default GAccount); the company's DSN is that name followed by the
-''' company code. A DSN that does not exist becomes an Access DSN to GPath\DB\&lt;company&gt;\GAccount.MDB
-''' (schema GAccount.sql).
+''' company code. Each connection makes it an Access DSN to GPath\DB\&lt;company&gt;\GAccount.MDB
+''' (schema GAccount.sql), so it follows the data when GAdmin moves them; a SQL Server DSN is kept.
 ''' </summary>
 Public Class GGAccount
     Inherits GDatabaseLibrary
@@ -73,14 +73,15 @@ Public Class GGAccount
 End Class
 
 ''' <summary>
-''' A company's database of the suite's accounting or invoicing library: Init finds (or makes) its
-''' DSN and connects; the queries go to it and their failures to Error.
+''' A company's database of the suite's accounting or invoicing library: Init names its DSN and
+''' connects (ConnectDB points an Access DSN at GPath); the queries go to it and their failures to Error.
 ''' </summary>
 Public MustInherit Class GDatabaseLibrary
     Private ReadOnly mvarName As String
     Private ReadOnly mvarError As New GError
     Private mvarMDB As GMDB
     Private mvarDSN As String = ""
+    Private mvarCompany As String = ""
 
     Protected Sub New(ByVal Name As String)
         mvarName = Name
@@ -90,10 +91,8 @@ Public MustInherit Class GDatabaseLibrary
         Dim gb As GGBasic = GBGlobal.GB
         Dim prefix As String = ""
         Call New GConfig(gb.ConcatDirectoryFile(gb.GPath, "INI\" & mvarName & ".ini")).ReadString("Database", mvarName, mvarName, prefix)
-        mvarDSN = prefix & Trim(CompanyCode.Value)
-        If GDsn.GetDSN(mvarDSN) Is Nothing Then
-            GDsn.MakeDsnAccess(mvarDSN, gb.ConcatDirectoryFile(gb.GPath, "DB\" & Trim(CompanyCode.Value) & "\" & mvarName & ".MDB")).Save(False)
-        End If
+        mvarCompany = Trim(CompanyCode.Value)
+        mvarDSN = prefix & mvarCompany
         Return ConnectDB()
     End Function
 
@@ -125,6 +124,10 @@ Public MustInherit Class GDatabaseLibrary
     Public Function ConnectDB() As Boolean
         DisconnectDB()
         If mvarDSN = "" Then Return False
+        Dim made As GDsn = GDsn.GetDSN(mvarDSN)
+        If made Is Nothing OrElse made.Type = GDeclaration.EDBDriverType.EDDriverADOAccess Then
+            GDsn.MakeDsnAccess(mvarDSN, GBGlobal.GB.ConcatDirectoryFile(GBGlobal.GB.GPath, "DB\" & mvarCompany & "\" & mvarName & ".MDB")).Save(False)
+        End If
         Dim db As New GMDB
         If Not db.Init(mvarDSN) Then Return Failed("ConnectDB", mvarDSN)
         mvarMDB = db

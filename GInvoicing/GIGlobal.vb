@@ -12,8 +12,8 @@ End Class
 ''' <summary>
 ''' The invoicing database of a company (invoices and their lines). GInvoicing reads
 ''' GPath\INI\GInvoicing.ini ([Database] GInvoicing = the start of the DSN name, default GInvoicing);
-''' the company's DSN is that name followed by the company code. A DSN that does not exist becomes
-''' an Access DSN to GPath\DB\&lt;company&gt;\GInvoicing.MDB (schema GInvoicing.sql).
+''' the company's DSN is that name followed by the company code. Each connection makes it an Access
+''' DSN to GPath\DB\&lt;company&gt;\GInvoicing.MDB (schema GInvoicing.sql); a SQL Server DSN is kept.
 ''' </summary>
 Public Class GGInvoicing
     Inherits GAccount.GDatabaseLibrary

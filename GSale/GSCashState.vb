@@ -106,9 +106,9 @@ Partial Public Class GGSale
     End Sub
 
     ''' <summary>
-    ''' The turnover of the open cash state: the sum of its operations in the main currency and in
-    ''' the second currency (each a currency with a Code, e.g. GData's GCurrency; Nothing gives 0).
-    ''' Detail is accepted as callers pass it.
+    ''' The turnover of the open cash state: the sum of its sales (as GAccount.LoadSCashStates counts
+    ''' them) in the main currency and in the second currency (each a currency with a Code, e.g.
+    ''' GData's GCurrency; Nothing gives 0). Detail is accepted as callers pass it.
     ''' </summary>
     Public Function CalculateTurnOver(ByVal MainCurrency As Object, ByVal SecondCurrency As Object, ByRef TurnOver As Double, ByRef TurnOver2 As Double, Optional ByVal Detail As Boolean = False) As Boolean
         TurnOver = 0
@@ -119,7 +119,7 @@ Partial Public Class GGSale
             If currencies(i) Is Nothing Then Continue For
             Dim rs As GMDBResultSet = Nothing
             Dim n As Integer
-            If Not mvarCashStateDB.ExecuteQueryWithParameters("SELECT SUM(Amount) AS Total FROM SOperation WHERE SCashState_InternalRef = @p0 AND CurrencyCode = @p1", rs, n, mvarSCashState.InternalRef, currencies(i).Code) Then Return False
+            If Not mvarCashStateDB.ExecuteQueryWithParameters("SELECT SUM(Amount) AS Total FROM SOperation WHERE SCashState_InternalRef = @p0 AND CurrencyCode = @p1 AND OperationType = @p2", rs, n, mvarSCashState.InternalRef, currencies(i).Code, CInt(GDeclaration.EOperation.Sale)) Then Return False
             Dim total As Double = If(IsDBNull(rs.rdoColumns("Total").Value), 0, CDbl(rs.rdoColumns("Total").Value))
             If i = 0 Then TurnOver = total Else TurnOver2 = total
         Next

@@ -5,7 +5,7 @@ Public Class frmAccountAnalyser
     Inherits Form
 
     Public CompanyCode As New GBString
-    Friend WithEvents grdCashStates As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True}
+    Friend WithEvents grdCashStates As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False, .AllowUserToDeleteRows = False}
 
     Public Sub New()
         Text = "Accounting"

@@ -26,7 +26,12 @@ Public Class frmCSAnalyserList
             Dim cashState As New GConfig
             Dim status As String = "", receiver As String = ""
             cashState.Init(file)
-            Dim ok As Boolean = GADMI.CheckSCashState(CompanyCode, cashState)
+            Dim ok As Boolean
+            Try
+                ok = GADMI.CheckSCashState(CompanyCode, cashState)
+            Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+                ok = False ' a value that is not a number, such as PositionNumber=x
+            End Try
             cashState.ReadString("General", "Status", "", status, False)
             cashState.ReadString("Trans", "Receiver", "", receiver, False)
             lstCashStates.Items.Add(New ListViewItem(New String() {file.Substring(folder.Length + 1), If(ok, "checked", "unreadable"), status, receiver}))

@@ -154,7 +154,7 @@ Public Class GTransmissionTests
         Using mdb As New GMDB
             Assert.True(mdb.Init(made.Name), GBGlobal.GB.Error.ToString())
             mdb.ExecuteQueryWithParameters("INSERT INTO SCashState (CompanyCode, InternalRef, UserCode, CashDeskCode, CashDeskModelCode, PositionNumber, AccountingDate, Status) VALUES ('1', 'S-9', 'ANNA', '02', 'M1', 1, @p0, 4)", day)
-            mdb.ExecuteQueryWithParameters("INSERT INTO SOperation (SCashState_InternalRef, Amount, CurrencyCode) VALUES ('S-9', 45, 'EUR')")
+            mdb.ExecuteQueryWithParameters("INSERT INTO SOperation (SCashState_InternalRef, OperationType, Amount, CurrencyCode) VALUES ('S-9', @p0, 45, 'EUR')", CInt(GSale.GDeclaration.EOperation.Sale))
         End Using
         Directory.CreateDirectory(folder)
         File.Move(Path.Combine(_site.Root, "GSale.MDB"), Path.Combine(folder, "1-ANNA-M1-02-1.mdb"))
