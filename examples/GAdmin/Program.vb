@@ -6,7 +6,8 @@ Imports Microsoft.Win32
 ''' GGAdmin.Init, creates season 2027 from the current one, activates it (007 upgrades it), moves
 ''' season 2026 out and back, changes the data target, compacts the databases, checks one cash
 ''' state that the sales table lacks, and prints the seasons, the folders and the check's result.
-''' With --show it opens each screen of GGAdmin.
+''' Two shifts of the day are loaded into accounting first. With --show it opens each screen of
+''' GGAdmin, and prints what the cash-state screen wrote into the day's cash-state files.
 ''' </summary>
 Module Program
     Private root As String
@@ -21,6 +22,9 @@ Module Program
         Console.WriteLine("Init: administrator " & admin.ADMConfig.Administrator.Value & ", current season " & GBGlobal.GB.ActiveSeasonCode)
         Dim company As New GBString("1")
         Check(admin.InitGA(company) AndAlso admin.InitGI(company) AndAlso admin.InitGT(), "InitGA/GI/GT")
+        Dim shifts As New GSale.GCollectionGSCashState
+        shifts.Add(Site.Shift(New Date(2026, 12, 15), 91)) : shifts.Add(Site.Shift(New Date(2026, 12, 15), 40))
+        Check(GAccount.GAGlobal.GA.LoadSCashStates(shifts, False, 0, 0, 0, 0), "LoadSCashStates")
         Dim files As New GMFileSeason
 
         Dim current As New GSeason
@@ -32,6 +36,11 @@ Module Program
         Check(New GMSeason().Add(season), "Season 2027")
         Check(files.CreateFrom(season, current), "CreateFrom")
         Console.WriteLine("CreateFrom 2026: " & season.FullPath & " holds " & String.Join(", ", Directory.GetFileSystemEntries(season.FullPath, "*", SearchOption.AllDirectories).Select(Function(f) f.Substring(season.FullPath.Length + 1)).OrderBy(Function(f) f)))
+        Using db As New GMDBDAO
+            Dim rs As DAO.Recordset = Nothing
+            Check(db.Init(Path.Combine(season.FullPath, "DB", "GData.MDB")) AndAlso db.ExecuteQueryWithResult("SELECT StartDate, EndDate FROM Period", rs, 0) AndAlso Not rs.EOF, "Period of 2027")
+            Console.WriteLine("  its GData's period (2026-12-20 - 2027-01-05 in 2026): " & CDate(rs.Fields("StartDate").Value).ToString("yyyy-MM-dd") & " - " & CDate(rs.Fields("EndDate").Value).ToString("yyyy-MM-dd"))
+        End Using
 
         admin.DisconnectAll()
         Check(files.Activate(season), "Activate 2027")
@@ -47,13 +56,21 @@ Module Program
         admin.ConnectAll()
 
         Check(admin.ChangeTarget(Path.Combine(root, "target"), True), "ChangeTarget")
-        Console.WriteLine("ChangeTarget: GPath " & GBGlobal.GB.GPath & ", GCurrentPath " & GBGlobal.GB.GCurrentPath & ", DSN GData -> " & GDsn.GetDSN("GData").AccessDBQ & ", old folder " & If(Directory.Exists(Path.Combine(root, "current", "DB")), "still holds DB", "emptied"))
+        Console.WriteLine("ChangeTarget: GPath " & GBGlobal.GB.GPath & ", GCurrentPath " & GBGlobal.GB.GCurrentPath & ", old folder " & If(Directory.Exists(Path.Combine(root, "current", "DB")), "still holds DB", "emptied"))
+        For Each dsn As String In {"GAdmin", "GData", "GSafe", "GDevice", "GSale", "GAccount1", "GInvoicing1"}
+            Console.WriteLine("  DSN " & dsn & " -> " & GGBasic.LocalPath(GDsn.GetDSN(dsn).AccessDBQ))
+        Next
+        Dim loaded As GMDBResultSet = Nothing, count As Integer
+        Check(GAccount.GAGlobal.GA.ExecuteQueryWithResult("SELECT InternalRef FROM CashState", loaded, count), "CashState")
+        Console.WriteLine("  accounting (GAccount1) holds " & count & " shifts")
 
-        Console.WriteLine("Compact: " & New GMCompactDB().Compact("1"))
+        Console.WriteLine("Compact: " & New GMCompactDB().Compact("1") & ", " & String.Join(", ", Directory.GetFiles(Path.Combine(GBGlobal.GB.GPath, "DB"), "*.bak", SearchOption.AllDirectories).Select(Function(f) f.Substring(GBGlobal.GB.GPath.Length + 1)).OrderBy(Function(f) f)))
 
-        Dim cashStateFile As String = Path.Combine(GBGlobal.GB.GPath, "DB", "1", "20261215", "1-ANNA-CAISSE-01-1.ini")
-        Directory.CreateDirectory(Path.GetDirectoryName(cashStateFile))
-        File.WriteAllText(cashStateFile, "[General]" & vbCrLf & "AccountingDate=2026-12-15" & vbCrLf & "User=ANNA" & vbCrLf & "CashDesk=01" & vbCrLf & "CashDeskModel=CAISSE" & vbCrLf & "PositionNumber=1" & vbCrLf & "Status=3" & vbCrLf & "[Trans]" & vbCrLf & "Sender=02" & vbCrLf)
+        ' The cash states of the day: the two shifts' files, one of a shift that the sales table lacks and one that cannot be read.
+        Dim day As String = Path.Combine(GBGlobal.GB.GPath, "DB", "1", "20261215")
+        Dim cashStateFile As String = Path.Combine(day, "1-PAUL-CAISSE-02-1.ini")
+        File.WriteAllText(cashStateFile, "[General]" & vbCrLf & "AccountingDate=2026-12-15" & vbCrLf & "User=PAUL" & vbCrLf & "CashDesk=02" & vbCrLf & "CashDeskModel=CAISSE" & vbCrLf & "PositionNumber=1" & vbCrLf & "Status=3" & vbCrLf & "[Trans]" & vbCrLf & "Sender=02" & vbCrLf)
+        File.WriteAllText(Path.Combine(day, "1-ANNA-CAISSE-01-0.ini"), File.ReadAllText(Path.Combine(day, "1-ANNA-CAISSE-01-1.ini")).Replace("PositionNumber=1", "PositionNumber=x"))
         Dim ok As Boolean = admin.CheckSCashState(company, New GConfig(cashStateFile))
         Console.WriteLine("CheckSCashState (not in SCashState): " & ok & ", Trans Receiver written " & Site.Ini(cashStateFile, "Trans", "Receiver"))
 
@@ -65,6 +82,9 @@ Module Program
 
         If args.Contains("--show") Then
             admin.ShowCSAnalyserList(company)
+            For Each f As String In Directory.GetFiles(day, "*.ini").OrderBy(Function(x) x)
+                Console.WriteLine("  " & Path.GetFileName(f) & ": Turnover " & Site.Ini(f, "General", "Turnover") & ", Receiver " & Site.Ini(f, "Trans", "Receiver"))
+            Next
             admin.ShowAccountAnalyser(company)
             admin.ShowDBConfig(GData.GDeclaration.EDatabaseDescriptor.EDDDallaBex, company, New DallaBex.GGCGlobal().GGC, GAdmin.GDeclaration.EDBCreateMode.EDBCCreate, True, "Accounting", New GBString)
             admin.ShowDBCreate()

@@ -4,7 +4,8 @@ Imports Microsoft.Win32
 ''' The site: G7Path (root/g7) with 007's models and the empty model databases, the current season
 ''' 2026 in root/current (GPath and GCurrentPath), season 2025 stored in root/seasons/2025, the
 ''' workstation's local data in root/local (GAdmin.ini, LOCALINI/2026 at version 16.0.0), the
-''' shared data in root/shared; GAdmin.mdb with both seasons and the administrator admin / snow.
+''' shared data in root/shared; GAdmin.mdb with both seasons and the administrator admin / snow;
+''' GData with the euro as main currency and a period of the season.
 ''' </summary>
 Public Class Site
     Public Shared Sub Setup(ByVal root As String)
@@ -42,7 +43,7 @@ Public Class Site
         Directory.CreateDirectory(Path.Combine(local, "Admin"))
         File.WriteAllText(Path.Combine(local, "Admin", "GAdmin.ini"), "[Database]" & vbCrLf & "Message=Message\GMGAdmin.mdb" & vbCrLf &
                           "[Season]" & vbCrLf & "Path=" & Path.Combine(root, "seasons") & vbCrLf &
-                          "[DSN]" & vbCrLf & "1=GData" & vbCrLf & "2=GSafe" & vbCrLf & "3=GDevice" & vbCrLf & "4=GAccount1" & vbCrLf & "5=GInvoicing1" & vbCrLf & "[SharedDB]" & vbCrLf & "GSale=GSale.MDB" & vbCrLf)
+                          "[DSN]" & vbCrLf & "1=GData" & vbCrLf & "2=GSafe" & vbCrLf & "3=GDevice" & vbCrLf & "[SharedDB]" & vbCrLf & "GSale=GSale.MDB" & vbCrLf)
         Directory.CreateDirectory(Path.Combine(local, "LOCALINI", "2026"))
         File.WriteAllText(Path.Combine(local, "LOCALINI", "2026", "GDevice.INI"), "[Ixnorel]" & vbCrLf & "Version=16.0.0" & vbCrLf)
         File.Copy(Path.Combine(local, "LOCALINI", "2026", "GDevice.INI"), Path.Combine(local, "LOCALINI", "GDevice.INI"), True)
@@ -61,11 +62,38 @@ Public Class Site
             Next
         End Using
         GDsn.GetDSN("GAdminSite").Delete()
+        ' GData: the main currency (978, the euro) and a period of the season, which CreateFrom moves into the new season.
+        GDsn.MakeDsnAccess("GDataSite", Path.Combine(root, "current", "DB", "GData.MDB")).Save(False)
+        Using db As New GMDB
+            Check(db.Init("GDataSite") AndAlso db.ExecuteQuery("INSERT INTO Config (MainCurrency_CompanyCode, MainCurrency_Code) VALUES ('1', '978')") AndAlso
+                  db.ExecuteQuery("INSERT INTO TCurrency (CompanyCode, Code, CodeAlpha, Label, CurrencyType, BusinessRoundRule, CashRoundRule) VALUES ('1', '978', 'EUR', 'Euro', 0, 0, 0)") AndAlso
+                  db.ExecuteQueryWithParameters("INSERT INTO Period (CompanyCode, Calendar_Type, Calendar_Code, InternalRef, StartDate, EndDate) VALUES ('1', 1, 'SEASON', 1, @p0, @p1)", New Date(2026, 12, 20), New Date(2027, 1, 5)), "GData.MDB")
+        End Using
+        GDsn.GetDSN("GDataSite").Delete()
         ' Company 1's invoicing database, which CreateFrom cleans into the new season.
         Using db As New GMDBDAO
             Check(db.Init(Path.Combine(root, "current", "DB", "1", "GInvoicing.mdb")) AndAlso db.ExecuteQuery("INSERT INTO Config (CompanyCode) VALUES ('1')") AndAlso db.ExecuteQuery("INSERT INTO Invoice (CompanyCode, Code) VALUES ('1', 'F-1')"), "GInvoicing.mdb")
         End Using
     End Sub
+
+    ''' <summary>
+    ''' A shift of ANNA at cash desk 01 (model CAISSE) closed on the day, in GPath\DB\1\yyyyMMdd: a sale
+    ''' of the amount in euros and its payment. Its cash-state file (the .ini beside it) names it.
+    ''' </summary>
+    Public Shared Function Shift(ByVal day As Date, ByVal amount As Double) As GSale.GSCashState
+        Dim gsl As GSale.GGSale = New GSale.GSLGlobal().GSL
+        Check(gsl.CreateCurrentSCashState(New GBString("1"), New GBString("ANNA"), New GBString("CAISSE"), New GBString("01")), "ANNA's shift")
+        For Each kind As GSale.GDeclaration.EOperation In {GSale.GDeclaration.EOperation.Sale, GSale.GDeclaration.EOperation.Payment}
+            Dim operation As New GSale.GSOperation With {.InternalRef = kind, .OperationType = kind, .Quantity = 1}
+            operation.Amount.Value = amount : operation.CurrencyCode.Value = "978"
+            Check(gsl.AddNewUpdateSOperation(operation), "operation")
+        Next
+        Check(gsl.StopCashDesk(New GBDate(day)), "StopCashDesk")
+        Dim cs As GSale.GSCashState = gsl.SCashState
+        File.WriteAllText(Path.ChangeExtension(GGBasic.LocalPath(cs.FileName), ".ini"), "[General]" & vbCrLf & "AccountingDate=" & day.ToString("yyyy-MM-dd") & vbCrLf & "User=ANNA" & vbCrLf &
+                          "CashDesk=01" & vbCrLf & "CashDeskModel=CAISSE" & vbCrLf & "PositionNumber=" & cs.PositionNumber & vbCrLf & "Status=0" & vbCrLf)
+        Return cs
+    End Function
 
     Public Shared Function Ini(ByVal file As String, ByVal section As String, ByVal key As String) As String
         Dim value As String = ""
