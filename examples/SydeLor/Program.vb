@@ -31,6 +31,7 @@ Module Program
             Call New SydeLor.GWGCGlobal().GWGC.DisconnectAll()
             Call New GData.GDGlobal().GD.DisconnectDB()
             Call New GDevice.GDevGlobal().GDev.DisconnectDB()
+            Torvozo.Internationalization.ResourceFileManager.MyInstance.Dispose()
             workstation.Dispose()
         End Try
     End Function

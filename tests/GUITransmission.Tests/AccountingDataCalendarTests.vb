@@ -17,23 +17,7 @@ Public Class ClosedShiftsFixture
 
     Public Sub New()
         Try
-            Dim gsl As GSale.GGSale = GSaleGSLGlobal_definst.GSL
-            Dim one As New GBString("1")
-            For Each day As Date In {First, First.AddDays(1)}
-                Assert.True(gsl.CreateCurrentSCashState(one, New GBString("ANNA"), New GBString("M1"), New GBString("02")))
-                Assert.True(gsl.StopCashDesk(New GBDate(day)))
-            Next
-            Using mdb As New GMDB
-                Assert.True(mdb.Init("GData") AndAlso mdb.ExecuteQueryWithParameters("INSERT INTO Transmission (CompanyCode, Code, TFunction, Master_CompanyCode, Master_Code) VALUES (@p0, @p1, @p2, @p0, @p3)", "1", "02", CInt(GData.GDeclaration.ETransmissionDirection.ETDexport), "01"))
-            End Using
-            Dim master As New GTransmission.GTransmissionConfig
-            master.CompanyCode.Value = "1" : master.CashDeskCode.Value = "01"
-            master.Current = TD.ECurrentTransmission.ENetworkPath
-            master.NetworkPath.Value = Path.Combine(Root, "master")
-            Assert.True(master.AddNew(True))
-            Directory.CreateDirectory(Path.Combine(Root, "master", "ini"))
-            File.WriteAllText(Path.Combine(Root, "master", "ini", "GSeason.ini"), "[Season]" & vbCrLf & "Code=2026" & vbCrLf)
-            Assert.True(GDataGDGlobal_definst.GD.FindCashDesk(one, New GBString("02"), GGlobal.UI.CashDesk))
+            CloseTwoShiftsForTheMaster(First)
         Catch
             Dispose()
             Throw

@@ -61,6 +61,30 @@ Public Class WorkstationFixture
         GBGlobal.GB.Init(False)
     End Sub
 
+    ''' <summary>
+    ''' ANNA's shifts at cash desk 02 closed on First and the day after; cash desk 01, its master for the
+    ''' accounting data, is reached through the master's folder; cash desk 02 is chosen.
+    ''' </summary>
+    Public Sub CloseTwoShiftsForTheMaster(ByVal First As Date)
+        Dim gsl As GSale.GGSale = GSaleGSLGlobal_definst.GSL
+        Dim one As New GBString("1")
+        For Each day As Date In {First, First.AddDays(1)}
+            Assert.True(gsl.CreateCurrentSCashState(one, New GBString("ANNA"), New GBString("M1"), New GBString("02")))
+            Assert.True(gsl.StopCashDesk(New GBDate(day)))
+        Next
+        Using mdb As New GMDB
+            Assert.True(mdb.Init("GData") AndAlso mdb.ExecuteQueryWithParameters("INSERT INTO Transmission (CompanyCode, Code, TFunction, Master_CompanyCode, Master_Code) VALUES (@p0, @p1, @p2, @p0, @p3)", "1", "02", CInt(GData.GDeclaration.ETransmissionDirection.ETDexport), "01"))
+        End Using
+        Dim master As New GTransmission.GTransmissionConfig
+        master.CompanyCode.Value = "1" : master.CashDeskCode.Value = "01"
+        master.Current = TD.ECurrentTransmission.ENetworkPath
+        master.NetworkPath.Value = Path.Combine(Root, "master")
+        Assert.True(master.AddNew(True))
+        Directory.CreateDirectory(Path.Combine(Root, "master", "ini"))
+        File.WriteAllText(Path.Combine(Root, "master", "ini", "GSeason.ini"), "[Season]" & vbCrLf & "Code=2026" & vbCrLf)
+        Assert.True(GDataGDGlobal_definst.GD.FindCashDesk(one, New GBString("02"), GGlobal.UI.CashDesk))
+    End Sub
+
     ''' <summary>Runs show; each message box that opens meanwhile is answered OK. Gives how many opened.</summary>
     Public Shared Function Answering(ByVal show As Action) As Integer
         Dim boxes As New HashSet(Of Form)
@@ -147,25 +171,7 @@ Public Class WorkstationTests
 
     <Fact>
     Public Sub AccountingDataOfAChosenDayAreSentToTheMasterAndReceivedThere()
-        ' ANNA's shifts at cash desk 02 closed on 1 and 2 December; cash desk 01, its master for the
-        ' accounting data, is reached through the master's folder.
-        Dim gsl As GSale.GGSale = GSaleGSLGlobal_definst.GSL
-        Dim one As New GBString("1")
-        For Each day As Integer In {1, 2}
-            Assert.True(gsl.CreateCurrentSCashState(one, New GBString("ANNA"), New GBString("M1"), New GBString("02")))
-            Assert.True(gsl.StopCashDesk(New GBDate(New Date(2026, 12, day))))
-        Next
-        Using mdb As New GMDB
-            Assert.True(mdb.Init("GData") AndAlso mdb.ExecuteQueryWithParameters("INSERT INTO Transmission (CompanyCode, Code, TFunction, Master_CompanyCode, Master_Code) VALUES (@p0, @p1, @p2, @p0, @p3)", "1", "02", CInt(GData.GDeclaration.ETransmissionDirection.ETDexport), "01"))
-        End Using
-        Dim master As New GTransmission.GTransmissionConfig
-        master.CompanyCode.Value = "1" : master.CashDeskCode.Value = "01"
-        master.Current = TD.ECurrentTransmission.ENetworkPath
-        master.NetworkPath.Value = Path.Combine(_site.Root, "master")
-        Assert.True(master.AddNew(True))
-        Directory.CreateDirectory(Path.Combine(_site.Root, "master", "ini"))
-        File.WriteAllText(Path.Combine(_site.Root, "master", "ini", "GSeason.ini"), "[Season]" & vbCrLf & "Code=2026" & vbCrLf)
-        Assert.True(GDataGDGlobal_definst.GD.FindCashDesk(one, New GBString("02"), GGlobal.UI.CashDesk))
+        _site.CloseTwoShiftsForTheMaster(New Date(2026, 12, 1))
         Try
             ' As ConnectBatch runs AUTO:#CASH,SEND,NETWORK,20261201-1-ANNA-M1-02-1.
             GGlobal.bBatchMode = True
@@ -173,7 +179,7 @@ Public Class WorkstationTests
             GGlobal.GTrans.LoadTransmissionModels()
             Assert.True(GGlobal.GetBatchSCashState("20261201-1-ANNA-M1-02-1"))
             Dim chosen As New GSale.GCollectionGSCashState
-            chosen.Add(gsl.SCashState)
+            chosen.Add(GSaleGSLGlobal_definst.GSL.SCashState)
             Call New GBatchTrans().InitModel("#CASH", TD.ETransDir.ETransDirSend, TD.ETransMode.ETransModeNetwork, chosen)
             Dim workTrans As String = Path.Combine(_site.Root, "master", "WorkTrans")
             Assert.Equal({"1-CashState-01-2026-20261201-1-ANNA-M1-02-1.g7data"}, Directory.GetFiles(workTrans).Select(Function(f) Path.GetFileName(f)))

@@ -14,7 +14,13 @@ Partial Public Class GuiKDReaderTests
         Const folder As String = "/tmp/enterprise-print"
         Dim before As New HashSet(Of String)(If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf"), {}))
         Dim report As New ReportBuilder(Path.Combine("DesignReport", "GuiKDReader", "GuiKDReaderReport.txt"))
-        GUI.GGUI.PrintText(report.MakeReport(_f.Card, Read.ReadPermissions(_f.Card)), New Font(FontFamily.GenericSansSerif, 10), Nothing, False)
+        ' CUPS lays the printer's PPD, which Mono reads and keeps, in TMPDIR: here the site's folder, which the fixture removes.
+        Environment.SetEnvironmentVariable("TMPDIR", _f.Root)
+        Try
+            GUI.GGUI.PrintText(report.MakeReport(_f.Card, Read.ReadPermissions(_f.Card)), New Font(FontFamily.GenericSansSerif, 10), Nothing, False)
+        Finally
+            Environment.SetEnvironmentVariable("TMPDIR", Nothing)
+        End Try
         Dim card As String = "Card " & _f.Card.Descriptor.ToStringWithLuhnNumber()
         For i As Integer = 1 To 60
             For Each pdf As String In If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf"), {})

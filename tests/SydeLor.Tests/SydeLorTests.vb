@@ -130,6 +130,7 @@ Public Class SydeLorFixture
     Public Sub Dispose() Implements IDisposable.Dispose
         GWGC.DisconnectAll()
         Call New GData.GDGlobal().GD.DisconnectDB()
+        Torvozo.Internationalization.ResourceFileManager.MyInstance.Dispose()
         _putAside.Dispose()
         Try
             Directory.Delete(Root, True)
