@@ -110,7 +110,9 @@ Module Program
         End If
 
         Console.WriteLine("The printer received:")
-        For Each frame As String In Directory.GetFiles(Path.Combine(root, "Spool", "COM1"), "*.prn")
+        Dim frames As String() = Directory.GetFiles(Path.Combine(root, "Spool", "COM1"), "*.prn")
+        Array.Sort(frames, StringComparer.Ordinal) ' <nnnn>-frame.prn: in the order of their numbers, as sent
+        For Each frame As String In frames
             Console.WriteLine("--- " & Path.GetFileName(frame))
             For Each b As Byte In File.ReadAllBytes(frame)
                 Console.Write(If(b = 10 OrElse b = 13 OrElse (b >= 32 AndAlso b < 127), ChrW(b), "<" & b.ToString("X2") & ">"))

@@ -82,6 +82,15 @@ namespace GUICheckUpdate.Tests
         }
 
         [Fact]
+        public void CountMonoInstances_ProcessesEndingMeanwhile_PassedOver()
+        {
+            MethodInfo count = _program.GetMethod("CountMonoInstances", BindingFlags.Static | BindingFlags.NonPublic);
+            using (Process shell = Process.Start(new ProcessStartInfo("sh", "-c \"for i in $(seq 2000); do /bin/true; done\"") { UseShellExecute = false }))
+                while (!shell.HasExited)
+                    Assert.True((int)count.Invoke(null, new object[] { "xunit.console.exe" }) >= 1);
+        }
+
+        [Fact]
         public void FindUpdates_ServicePackThenPatchesThenHotfix_StopsAtGap()
         {
             string folder = Packs("ServicePack-V12.3.0-SP1", "ServicePack-V12.3.0-SP3", "Patch-V12.3.0-SP3a", "Patch-V12.3.0-SP3b",

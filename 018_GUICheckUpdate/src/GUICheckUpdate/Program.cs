@@ -89,6 +89,7 @@ namespace GUICheckUpdate
     /// <summary>
     /// The other copies under Mono: their processes bear the runtime's name (mono-sgen), so that
     /// GetProcessesByName finds none of them; their command lines (/proc/id/cmdline) name the program.
+    /// A process that ends while it is read is no other copy.
     /// </summary>
     private static int CountMonoInstances(string exeName)
     {
@@ -112,6 +113,7 @@ namespace GUICheckUpdate
         }
         catch (IOException) { }
         catch (UnauthorizedAccessException) { }
+        catch (InvalidOperationException) { }
       }
       return count;
     }
