@@ -518,7 +518,7 @@ Public Class GMDB
     ''' The one place where the SQL of the code is adapted to the engines here, for what they
     ''' cannot parse, outside 'literals', "names" and [names]:
     ''' SELECT [DISTINCT] TOP n ... becomes SELECT [DISTINCT] ... LIMIT n at the end of that SELECT;
-    ''' + or Jet's &amp; beside a string literal (string concatenation) becomes ||;
+    ''' + or Jet's &amp; beside a string literal or a string function (LTRIM, RTRIM, TRIM, CStr) joins texts: it becomes ||;
     ''' on SQLite, the SELECTs of CREATE VIEW v AS (SELECT ...) [UNION (SELECT ...)], and of a query
     ''' (SELECT ...) UNION (SELECT ...) [ORDER BY ...], lose their parentheses, which SQLite cannot parse;
     ''' on MariaDB (SQL Server), the column names Usage, RegExp and MaxValue, which it reserves, are bracketed,
@@ -528,7 +528,8 @@ Public Class GMDB
     ''' (Access), Jet's other Access file, t IN 'file', is attached for the statement, and
     ''' UPDATE t INNER JOIN j ON c SET t.a = j.a becomes UPDATE t SET a = j.a FROM j WHERE c;
     ''' on SQLite, Jet's integer division a \ b and a mod b become a / b and a % b;
-    ''' Jet's IsNull(x) becomes (x IS NULL) on both engines.
+    ''' Jet's IsNull(x) becomes (x IS NULL) on both engines, and so do x = NULL and x &lt;&gt; NULL
+    ''' (IS NOT NULL), as GBasic writes the null date, outside the assignments of a SET.
     ''' </summary>
     Friend Shared Function AdaptQuery(ByVal query As String, ByVal access As Boolean) As String
         If query Is Nothing Then Return Nothing
@@ -574,6 +575,7 @@ Public Class GMDB
         Dim limits As New Stack(Of KeyValuePair(Of Integer, String))
         Dim depth As Integer
         Dim i As Integer
+        Dim assigning As Boolean
         Do While i < query.Length
             Dim c As Char = query(i)
             If c = "'"c OrElse c = """"c OrElse c = "["c Then
@@ -596,9 +598,12 @@ Public Class GMDB
                 depth -= 1
                 result.Append(c)
                 i += 1
-            ElseIf (c = "+"c OrElse c = "&"c) AndAlso (PreviousNonSpace(result) = "'"c OrElse NextNonSpace(query, i + 1) = "'"c) Then
+            ElseIf (c = "+"c OrElse c = "&"c) AndAlso (PreviousNonSpace(result) = "'"c OrElse NextNonSpace(query, i + 1) = "'"c OrElse TextCallBefore.IsMatch(result.ToString()) OrElse TextCallAfter.IsMatch(query, i + 1)) Then
                 result.Append("||")
                 i += 1
+            ElseIf (c = "<"c OrElse (c = "="c AndAlso Not assigning AndAlso "<>!".IndexOf(query(Math.Max(i - 1, 0))) < 0)) AndAlso NullComparison.IsMatch(query, i) Then
+                result.Append(If(c = "<"c, " IS NOT NULL", " IS NULL"))
+                i += NullComparison.Match(query, i).Length
             ElseIf access AndAlso c = "\"c Then
                 result.Append("/"c)
                 i += 1
@@ -618,6 +623,7 @@ Public Class GMDB
                     End If
                 End If
                 If access AndAlso word.Equals("mod", StringComparison.OrdinalIgnoreCase) Then word = "%"
+                If word.Equals("SET", StringComparison.OrdinalIgnoreCase) OrElse word.Equals("WHERE", StringComparison.OrdinalIgnoreCase) Then assigning = word.Equals("SET", StringComparison.OrdinalIgnoreCase)
                 result.Append(If((Not access AndAlso ServerReservedWords.Contains(word)) OrElse word.Equals("Limit", StringComparison.OrdinalIgnoreCase), "[" & word & "]", word))
                 If word.Equals("SELECT", StringComparison.OrdinalIgnoreCase) Then
                     Dim top As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(query.Substring(i), "^(\s+(?:DISTINCT|ALL))?\s+TOP\s+(\d+)\b", Text.RegularExpressions.RegexOptions.IgnoreCase)
@@ -653,6 +659,10 @@ Public Class GMDB
     Private Shared ReadOnly ServerReservedWords As New HashSet(Of String)({"Usage", "RegExp", "MaxValue"}, StringComparer.OrdinalIgnoreCase)
     Private Shared ReadOnly AlterTableAdd As New Text.RegularExpressions.Regex("^(?<head>\s*ALTER\s+TABLE\s+(?:\[[^\]]+\]|\w+)\s+ADD\s+)(?!CONSTRAINT\b)(?<columns>.+?)\s*;?\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline)
     Private Shared ReadOnly DropTable As New Text.RegularExpressions.Regex("^\s*DROP\s+TABLE\s+(?<name>\[[^\]]+\]|\w+)\s*;?\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase)
+    ''' <summary>A call of a string function that ends the SQL read so far, or that starts at the place given.</summary>
+    Private Shared ReadOnly TextCallBefore As New Text.RegularExpressions.Regex("\b(?:LTRIM|RTRIM|TRIM|CStr)\s*\((?>[^()']+|'[^']*'|\((?<d>)|\)(?<-d>))*(?(d)(?!))\)\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase)
+    Private Shared ReadOnly TextCallAfter As New Text.RegularExpressions.Regex("\G\s*(?:LTRIM|RTRIM|TRIM|CStr)\s*\(", Text.RegularExpressions.RegexOptions.IgnoreCase)
+    Private Shared ReadOnly NullComparison As New Text.RegularExpressions.Regex("\G(?:<>|=)\s*NULL\b", Text.RegularExpressions.RegexOptions.IgnoreCase)
     Private Shared ReadOnly FromOtherFile As New Text.RegularExpressions.Regex("\bFROM\s+(?<table>\[[^\]]+\]|\w+)\s+IN\s+'(?<file>(?:[^']|'')*)'", Text.RegularExpressions.RegexOptions.IgnoreCase)
 
     ''' <summary>

@@ -79,6 +79,31 @@ Public Class DataTests
     End Sub
 
     <Theory, InlineData("Access"), InlineData("SQLServer")>
+    Public Sub PlusBesideAStringFunctionJoinsTexts_BetweenNumbersAdds(ByVal engine As String)
+        Using db As GBasic.GMDB = _f.Open(engine)
+            Assert.True(db.ExecuteQueryWithParameters("INSERT INTO [Order] ([Code], [Label]) VALUES (@p0, @p1)", "AB", "1"))
+            ' As the sale history's Label column (SydeLor's mdiClient): code, usage as text, label.
+            Dim rs As GBasic.GMDBResultSet = Nothing, count As Integer
+            Dim usage As String = GBasic.GBGlobal.GB.SQLConverter.GCStr(db.BaseType, "[Label]+1")
+            Assert.True(db.ExecuteQueryWithResult("SELECT LTRIM(RTRIM([Code]))+LTRIM(RTRIM(" & usage & "))+' '+LTRIM(RTRIM([Code])) AS Label, [Label]+1 AS Next FROM [Order]", rs, count), GBasic.GBGlobal.GB.Error.ToString())
+            Assert.Equal("AB2 AB", rs.rdoColumns("Label").Value)
+            Assert.Equal(2, CInt(rs.rdoColumns("Next").Value))
+        End Using
+    End Sub
+
+    <Theory, InlineData("Access"), InlineData("SQLServer")>
+    Public Sub ComparisonWithNullIsATestOfNull_AssignmentStays(ByVal engine As String)
+        Using db As GBasic.GMDB = _f.Open(engine)
+            Insert(db, "A", "B")
+            Dim rs As GBasic.GMDBResultSet = Nothing, count As Integer
+            Assert.True(db.ExecuteQuery("UPDATE [Order] SET [Label] = 'x', [Photo] = NULL WHERE [Code] = 'A' AND [Label] = NULL"), GBasic.GBGlobal.GB.Error.ToString())
+            Assert.True(db.ExecuteQueryWithResult("SELECT [Code] FROM [Order] WHERE [Label] <> NULL AND [Photo] = NULL", rs, count), GBasic.GBGlobal.GB.Error.ToString())
+            Assert.Equal(1, count)
+            Assert.Equal("A", rs.rdoColumns("Code").Value)
+        End Using
+    End Sub
+
+    <Theory, InlineData("Access"), InlineData("SQLServer")>
     Public Sub PadViewIsRebuiltAndReadOnBothEngines(ByVal engine As String)
         Using db As GBasic.GMDB = _f.Open(engine)
             Assert.True(db.ExecuteQueryWithParameters("INSERT INTO [Order] ([Code], [Label]) VALUES (@p0, @p1)", New GBasic.GBString("A"), New GBasic.GBString("")))
