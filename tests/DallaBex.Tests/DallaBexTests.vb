@@ -189,6 +189,20 @@ Public Class DallaBexTests
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
+    Public Sub Archive_MovesAnEncashedPaymentPaidByTheArchiveDate(ByVal sqlServer As Boolean)
+        _f.UseEngine(sqlServer)
+        Dim client As GClient = _f.AddClient("320000001", "Garnier")
+        Dim payment As New GPaymentOrder With {.WorkTable = EPaymentOrderWorkTable.EPOWTEncash}
+        payment.CompanyCode.Value = "1" : payment.Code.Value = "320000001" : payment.Client_Code.Value = client.Code.Value
+        payment.Amount.Value = 30 : payment.PaymentDate.Value = Today.AddDays(-1)
+        Assert.True(payment.AddNew(True), GBGlobal.GB.Error.ToString())
+        ' As ShowArchiveOrder's OK does (frmArchiveOrder).
+        Assert.True(client.TransferSaleAndPayment(New GBDate(Today), EOrderWorkTable.EOWTEdit, EOrderWorkTable.EOWTArchive, EPaymentOrderWorkTable.EPOWTEncash, EPaymentOrderWorkTable.EPOWTArchive, True), GBGlobal.GB.Error.ToString())
+        Assert.True(New GPaymentOrder().Find(EPaymentOrderWorkTable.EPOWTArchive, _company, payment.Code))
+        Assert.False(New GPaymentOrder().Find(EPaymentOrderWorkTable.EPOWTEncash, _company, payment.Code))
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
     Public Sub Limit_NameCriterion_BecomesTheWhereClause(ByVal sqlServer As Boolean)
         _f.UseEngine(sqlServer)
         _f.AddClient("270000001", "Marchand")

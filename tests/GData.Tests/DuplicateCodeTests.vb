@@ -24,4 +24,17 @@ Partial Public Class GDataTests
         Assert.True(_f.GD.FindCurrency(_company, New GBString("752"), krona))
         Assert.Equal("Krona", krona.Label.Value)
     End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub SecondPriceGroupOfACode_IsRefused_AndTheFirstIsStillFound(ByVal sqlServer As Boolean)
+        _f.UseEngine(sqlServer)
+        Dim other As New GPriceGroup With {.PGType = GDeclaration.EPriceGroupType.EPGDescribed, .Calendar_Type = GDeclaration.ECalendarType.ECATPrice}
+        other.CompanyCode.Value = "1" : other.Code.Value = "WINTER" : other.Label.Value = "Other winter"
+        other.Calendar_CompanyCode.Value = "1" : other.Calendar_Code.Value = "STAND"
+        Assert.False(other.AddNew(True))
+        Assert.Contains(If(sqlServer, "Duplicate entry '1-WINTER'", "UNIQUE constraint failed: PriceGroup.CompanyCode, PriceGroup.Code"), GBGlobal.GB.Error.ToString())
+        Dim winter As New GPriceGroup
+        Assert.True(_f.GD.FindPriceGroup(_company, New GBString("WINTER"), winter), GBGlobal.GB.Error.ToString())
+        Assert.Equal("Winter", winter.Label.Value)
+    End Sub
 End Class
