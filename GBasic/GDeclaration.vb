@@ -62,14 +62,17 @@ Public Module GDeclaration
         ETEmpty = 0
     End Enum
 
-    ''' <summary>Message domains that fill the criteria combos.</summary>
+    ''' <summary>
+    ''' Message domains that fill the criteria combos, those of SydeLor's message file where its
+    ''' screens bind them: EGWGCDCriteriaList and EGWGCDSendToHome.
+    ''' </summary>
     Public Enum EComboDomain
         EDMEgal = 1
-        EDMInfoDeviceModel = 2
+        EDMInfoDeviceModel = 3
     End Enum
 
-    ''' <summary>Message domain of the date criteria combos.</summary>
-    Public Const ELEDate As Integer = 3
+    ''' <summary>Message domain of the date criteria combos: SydeLor's EGWGCDCriteriaList, as its payment-order list binds it.</summary>
+    Public Const ELEDate As Integer = 1
 
     ''' <summary>Compression of ZIPFiles: EZFStore stores, EZFMin compresses least.</summary>
     Public Enum EZipFactor

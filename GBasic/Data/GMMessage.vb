@@ -1,7 +1,8 @@
 ''' <summary>
 ''' The texts of a message database (GM&lt;program&gt;.mdb, table Message: Domain, Code, Message),
-''' read once by Init. A missing file is created from the schema GMessage.sql; a message that the
-''' store lacks reads as its domain and number, e.g. "27.3".
+''' read once by Init. A missing file is created from the schema named like it, where its program
+''' ships one with rows (GMSydeLor.sql), else from GMessage.sql; a message that the store lacks
+''' reads as its domain and number, e.g. "27.3".
 ''' </summary>
 Public Class GMMessage
     ''' <summary>
@@ -29,7 +30,9 @@ Public Class GMMessage
         _domains.Clear()
         _source = DataBaseName
         Try
-            Using connection As Mono.Data.Sqlite.SqliteConnection = GMDB.OpenAccessFile(DataBaseName, "GMessage")
+            ' A program that ships its message file's rows (GM<program>.sql beside its code) has it made from them.
+            Dim schema As String = IO.Path.GetFileNameWithoutExtension(GGBasic.LocalPath(DataBaseName))
+            Using connection As Mono.Data.Sqlite.SqliteConnection = GMDB.OpenAccessFile(DataBaseName, If(GMDB.FindSchema(schema) Is Nothing, "GMessage", schema))
                 Dim table As New DataTable
                 Using command As Common.DbCommand = connection.CreateCommand()
                     command.CommandText = "SELECT Domain, Code, Message FROM Message ORDER BY Domain, Code"

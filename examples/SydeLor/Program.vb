@@ -2,14 +2,14 @@
 ''' <summary>
 ''' The host's part of SydeLor, the customer screens (the cash desk program is not in the
 ''' repository): a workstation of its own (a folder in the temporary folder) with company 1, the
-''' cashier ANNA, two customers with a card each, two orders with a line each, two payment orders,
-''' a family, a card printer whose reader is the stand-in of stubs/GDeviceHosts, and the access
-''' control on (its SD370 database); then GWGC.Init and the entry point named by the argument
-''' (ShowClient, the customer list, by default). With --script the windows are worked as a person
-''' would (for ShowClient: a customer searched by name, the sheet opened, the mailing box changed
-''' and saved, a card created, blocked and unblocked, the photo window opened; the other entry
-''' points: see Steps); then what the databases hold is printed. Without it the windows stay for a
-''' person.
+''' cashier ANNA, two customers with a card each, two sales, two orders with a line each, two
+''' payment orders, a family, a saved search, a card printer whose reader is the stand-in of
+''' stubs/GDeviceHosts, and the access control on (its SD370 database); then GWGC.Init and the entry
+''' point named by the argument (ShowClient, the customer list, by default). With --script the
+''' windows are worked as a person would (for ShowClient: a customer searched by name, the sheet
+''' opened, its sale history listed for an accounting date, the mailing box changed and saved, a
+''' card created, blocked and unblocked, the photo window opened; the other entry points: see
+''' Steps); then what the databases hold is printed. Without it the windows stay for a person.
 ''' </summary>
 Module Program
     Private ReadOnly Dsns() As String = {"DallaBex", "DallaBexLocal", "GData", "GSafe", "GDevice", "GGQuery", "GCard", "SD370", "GDCBlock", "GDCRide", "GDCBedDay", "GDCReservation", "GDCComm"}
@@ -103,13 +103,22 @@ Module Program
             If Not client.AddNew(True) OrElse Not card.AddNew(True) Then Return Fail("customer " & customer(0))
         Next
         ggc.LastClientCode = 2
-        ' An order with a line and a payment order of each customer; the family Martin, Anna its head.
+        ' Durand Paul's sales: a day pass ten days ago and a week pass forty days ago.
+        For Each s As Object() In {New Object() {"DAY", "Day pass", 40, -10}, New Object() {"WEEK", "Week pass", 200, -40}}
+            Dim sale As New DallaBex.GClientSaleOperation
+            sale.CompanyCode.Value = "1" : sale.CashState_InternalRef.Value = "7" : sale.InternalRef = GBGlobal.GB.InternalRef()
+            sale.ClientCompanyCode.Value = "1" : sale.ClientCode.Value = "010000002" : sale.AccountingDate.Value = Today.AddDays(s(3)) : sale.OperationDate.Value = Today.AddDays(s(3))
+            sale.TicketCode.Value = s(0) : sale.TicketLabel.Value = s(1) : sale.TicketQuantity = 1 : sale.TicketPrice.Value = s(2) : sale.Amount.Value = s(2) : sale.TaxAmount.Value = 0
+            If Not sale.AddNew(True) Then Return Fail("sale " & s(0))
+        Next
+        ' An order with a line from today and a payment order of each customer (Martin's order sent
+        ' to her home); the family Martin, Anna its head.
         For Each o As String() In {New String() {"010000000001", "010000001", "Day pass", "40"}, New String() {"010000000002", "010000002", "Week pass", "200"}}
             Dim order As New DallaBex.GOrder
-            order.CompanyCode.Value = "1" : order.Code.Value = o(0) : order.Client_Code.Value = o(1) : order.OrderDate.Value = Today
+            order.CompanyCode.Value = "1" : order.Code.Value = o(0) : order.Client_Code.Value = o(1) : order.OrderDate.Value = Today : order.SendToHome.Value = o(1) = "010000001"
             Dim line As New DallaBex.GSOOrder
             line.CompanyCode.Value = "1" : line.InternalRef = GBGlobal.GB.InternalRef() : line.OrderCompanyCode.Value = "1" : line.Order_Code.Value = o(0)
-            line.ClientCompanyCode.Value = "1" : line.Client_Code.Value = o(1) : line.TicketLabel.Value = o(2) : line.Quantity = 1
+            line.ClientCompanyCode.Value = "1" : line.Client_Code.Value = o(1) : line.TicketLabel.Value = o(2) : line.Quantity = 1 : line.StartValidityDate.Value = Today
             Dim payment As New DallaBex.GPaymentOrder
             payment.CompanyCode.Value = "1" : payment.Code.Value = o(0) : payment.Client_Code.Value = o(1) : payment.Amount.Value = CDbl(o(3)) : payment.PaymentDate.Value = Today : payment.CurrencyCode.Value = "EUR" : payment.Currency_CompanyCode.Value = "1"
             If Not order.AddNew(True) OrElse Not line.AddNew(True) OrElse Not payment.AddNew(True) Then Return Fail("order " & o(0))
@@ -145,6 +154,7 @@ Module Program
                 gwgc.ShowCommuteDB(ggc.CompanyCode)
             Case "ShowLimitList"
                 gwgc.ShowLimitList(ggc.CompanyCode, True, DallaBex.GDeclaration.ERefCriteriaType.ERCTClient)
+                If script Then gwgc.ShowClient(AddressOf Console.WriteLine, ggc.CompanyCode, True, True, True, True, True, True, New GBString, DallaBex.GDeclaration.ECallMode.ECMSearch)
             Case "ShowWebLogin"
                 gwgc.ShowWebLogin(New DallaBex.GWebLogin)
             Case "ShowCreateMultiCards"
@@ -209,12 +219,37 @@ Module Program
         Dim script As New Script
         Select Case entry
             Case "ShowOrderList"
-                ' The first order opened, a comment written and saved.
+                ' The criteria lists: the orders of today's date, then before it; those sent to
+                ' home, then the others. The first order opened: on its last tab (Tickets) its lines
+                ' from today, then after it; a comment written and saved.
                 script.Add("frmOrderList", Sub(f)
                                                Console.WriteLine("Orders listed: " & Grid(f).VisibleRows)
+                                               Console.WriteLine("Order date criteria: " & Items(f, "GEcboOrderCrit") & "; sent to home: " & Items(f, "GEcboSendToHome"))
+                                               Find(f, "mskOrderDate").Text = New GBDate(Today).DateFormatString
+                                               For Each code As String In {"4", "0"}
+                                                   Dim label As String = Choose(f, "GEcboOrderCrit", code)
+                                                   Click(f, "cmdList")
+                                                   Console.WriteLine("Orders of an order date " & label & " today: " & Grid(f).VisibleRows)
+                                               Next
+                                               Click(f, "cmdClean")
+                                               For Each code As String In {"0", "1"}
+                                                   Dim label As String = Choose(f, "GEcboSendToHome", code)
+                                                   Click(f, "cmdList")
+                                                   Console.WriteLine("Orders sent to home " & label & ": " & Grid(f).VisibleRows & ", first " & Grid(f).Columns(1).Text)
+                                               Next
+                                               Click(f, "cmdClean")
                                                Click(f, "cmdOpen")
                                            End Sub)
                 script.Add("mdiOrder", Sub(f)
+                                           Dim tabs As TabControl = Find(f, "SSTab1")
+                                           tabs.SelectedIndex = tabs.TabCount - 1
+                                           Find(f, "mskStartDate").Text = New GBDate(Today).DateFormatString
+                                           For Each code As String In {"4", "2"}
+                                               Dim label As String = Choose(f, "GEcboStartCrit", code)
+                                               Click(f, "cmdList")
+                                               Console.WriteLine("Order lines of a start date " & label & " today: " & Grid(f, "TList").VisibleRows)
+                                           Next
+                                           Click(f, "cmdClean")
                                            Find(f, "mskComment").Text = "Skis delivered at the hotel"
                                            Click(f, "cmdOK")
                                        End Sub)
@@ -226,6 +261,19 @@ Module Program
                     Dim code As String = pick(0), amount As String = pick(1)
                     script.Add("frmPaymentOrderList", Sub(f)
                                                           Console.WriteLine("Payment orders listed: " & Grid(f).VisibleRows)
+                                                          If code <> "" Then
+                                                              ' The payment date criteria, with the customer's code: today's
+                                                              ' date, then after it.
+                                                              Console.WriteLine("Payment date criteria: " & Items(f, "GEcboPayCrit"))
+                                                              Find(f, "mskClientCode").Text = code
+                                                              Find(f, "mskPayDate").Text = New GBDate(Today).DateFormatString
+                                                              For Each criterion As String In {"4", "2"}
+                                                                  Dim label As String = Choose(f, "GEcboPayCrit", criterion)
+                                                                  Click(f, "cmdList")
+                                                                  Console.WriteLine("Payment orders of a payment date " & label & " today: " & Grid(f).VisibleRows)
+                                                              Next
+                                                              Click(f, "cmdClean")
+                                                          End If
                                                           Find(f, "mskClientCode").Text = code
                                                           Click(f, "cmdNew")
                                                       End Sub)
@@ -277,10 +325,32 @@ Module Program
                                                Click(f, "cmdCancel")
                                            End Sub)
             Case "ShowLimitList"
+                ' The saved search DUR opened and given a criterion: the customer's name (26.1),
+                ' equal to (27.2) Durand; saved. Then the customer list with DUR.
                 script.Add("frmLimitList", Sub(f)
                                                Console.WriteLine("Limits listed: " & Grid(f).VisibleRows)
-                                               Click(f, "cmdClose")
+                                               Click(f, "cmdOpen")
                                            End Sub)
+                script.Add("frmLimit", Sub(f) Click(f, "cmdAdd"))
+                script.Add("frmLimitCriteria", Sub(f)
+                                                   Dim criteria As ComboBox = Find(f, "cmbCriteria")
+                                                   Console.WriteLine("Criteria offered: " & criteria.Items.Count & ", first " & criteria.GetItemText(criteria.Items(0)))
+                                                   criteria.SelectedIndex = criteria.FindStringExact("26.1")
+                                                   Console.WriteLine("Comparisons offered: " & Items(f, "GEComparison") & ", chosen " & Find(f, "GEComparison").Controls.OfType(Of ComboBox)().First().Text)
+                                                   Find(f, "txtVal").Text = "Durand"
+                                                   Click(f, "cmdOK")
+                                               End Sub)
+                script.Add("frmLimit", Sub(f)
+                                           Console.WriteLine("Criteria of DUR: " & Grid(f, "List").VisibleRows & ", " & Grid(f, "List").Columns(0).Text & " " & Grid(f, "List").Columns(2).Text)
+                                           Click(f, "cmdOK")
+                                       End Sub)
+                script.Add("frmLimitList", Sub(f) Click(f, "cmdClose"))
+                script.Add("frmClientList", Sub(f)
+                                                CType(Find(f, "GSelLimit"), GXSelector.GSelector).Code = "DUR"
+                                                Click(f, "cmdFind")
+                                                Console.WriteLine("Customers of the saved search DUR: " & Grid(f).VisibleRows & ", first " & Grid(f).Columns(0).Text & " " & Grid(f).Columns(1).Text)
+                                                Click(f, "cmdClose")
+                                            End Sub)
             Case "ShowWebLogin"
                 script.Add("frmWebLogin", Sub(f)
                                               Find(f, "txtUser").Text = "hotel.alpina"
@@ -312,6 +382,15 @@ Module Program
         script.Add("mdiClient", Sub(f)
                                     Dim mailing As CheckBox = Find(f, "chkMailing")
                                     Console.WriteLine("Sheet " & f.Text & ": " & Find(f, "mskName").Text & " " & Find(f, "mskSurname").Text & ", mailing " & mailing.Checked)
+                                    ' The sale history of the day pass's accounting date, then all of it again.
+                                    CType(Find(f, "SSTab"), TabControl).SelectedIndex = 3
+                                    Console.WriteLine("Accounting date criteria: " & Items(f, "GEcboAccCrit"))
+                                    Find(f, "mskAccDate").Text = New GBDate(Today.AddDays(-10)).DateFormatString
+                                    Dim label As String = Choose(f, "GEcboAccCrit", "4")
+                                    Click(f, "cmdList")
+                                    Console.WriteLine("Sales of an accounting date " & label & " " & Find(f, "mskAccDate").Text & ": " & Grid(f, "TDBGridSale").VisibleRows & ", " & Grid(f, "TDBGridSale").Columns(0).Text)
+                                    Click(f, "cmdClean")
+                                    Console.WriteLine("Sales after Clean: " & Grid(f, "TDBGridSale").VisibleRows)
                                     mailing.CheckState = If(mailing.Checked, CheckState.Unchecked, CheckState.Checked)
                                     Click(f, "cmdOK")
                                 End Sub)
@@ -364,6 +443,17 @@ Module Program
     Private Sub Click(ByVal f As Form, ByVal name As String)
         CType(Find(f, name), Button).PerformClick()
     End Sub
+
+    ''' <summary>The labels of a list of the suite (GXComboBox), such as a criteria list.</summary>
+    Private Function Items(ByVal f As Form, ByVal name As String) As String
+        Return String.Join(" ", Find(f, name).Controls.OfType(Of ComboBox)().First().Items.Cast(Of Object)())
+    End Function
+
+    ''' <summary>Chooses the item of a code in a list of the suite; gives its label.</summary>
+    Private Function Choose(ByVal f As Form, ByVal name As String, ByVal code As String) As String
+        CObj(Find(f, name)).BoundText = code
+        Return Find(f, name).Controls.OfType(Of ComboBox)().First().Text
+    End Function
 
     ''' <summary>
     ''' Runs each step on the window named for it once that window is the last one open; a step

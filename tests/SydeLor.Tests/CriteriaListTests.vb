@@ -1,0 +1,93 @@
+' The criteria lists, filled from the rows that SydeLor's and DallaBex's message files ship, on the
+' workstation of SydeLorTests' fixture.
+Partial Public Class SydeLorTests
+
+    ''' <summary>Chooses the item of a code in a criteria list; gives its label ("" when the list lacks it).</summary>
+    Private Shared Function Choose(ByVal f As Form, ByVal list As String, ByVal code As String) As String
+        Dim combo As GXComboBox.GComboBox = Script.Find(Of GXComboBox.GComboBox)(f, list)
+        combo.BoundText = code
+        Return If(combo.SelectedIndex < 0, "", CType(combo.SelectedItem, GItem).Label)
+    End Function
+
+    <Fact>
+    Public Sub SaleHistory_FilteredByAnAccountingDate_ListsThatDaysSales()
+        Dim label As String = Nothing, dates() As String = Nothing
+        _script.On("mdiClient", Sub(f)
+                                    Script.Find(Of TabControl)(f, "SSTab").SelectedIndex = 3
+                                    Script.Find(Of Control)(f, "mskAccDate").Text = New GBDate(Today.AddDays(-10)).DateFormatString
+                                    label = Choose(f, "GEcboAccCrit", "4")
+                                    Script.Click(f, "cmdList")
+                                    dates = Script.Rows(f, "TDBGridSale", 0)
+                                    Script.Click(f, "cmdCancel")
+                                End Sub)
+        ShowSheet("010000001")
+        Assert.Equal("24.4", label)
+        Assert.Equal({Today.AddDays(-10).ToString("d")}, dates)
+    End Sub
+
+    <Fact>
+    Public Sub LimitCriteria_OffersTheCustomerCriteria_AndTheCustomerListIsFilteredByTheNewCriterion()
+        Dim offered As String = Nothing, found() As String = Nothing
+        _script.On("frmLimitList", Sub(f) Script.Click(f, "cmdNew")) _
+               .On("frmLimit", Sub(f)
+                                   Script.Find(Of Control)(f, "mskCode").Text = "MAR"
+                                   Script.Find(Of Control)(f, "txtLabel").Text = "Martin"
+                                   Script.Click(f, "cmdAdd")
+                               End Sub) _
+               .On("frmLimitCriteria", Sub(f)
+                                           Dim criteria As ComboBox = Script.Find(Of ComboBox)(f, "cmbCriteria")
+                                           criteria.SelectedIndex = criteria.FindStringExact("26.1")
+                                           offered = criteria.Items.Count & " " & Choose(f, "GEComparison", "4") & Choose(f, "GEComparison", "1") & " " & Choose(f, "GEComparison", "2")
+                                           Script.Find(Of Control)(f, "txtVal").Text = "Martin"
+                                           Script.Click(f, "cmdOK")
+                                       End Sub) _
+               .On("frmLimit", Sub(f) Script.Click(f, "cmdOK")) _
+               .On("frmLimitList", Sub(f) Script.Click(f, "cmdClose")) _
+               .On("frmClientList", Sub(f)
+                                        CType(Script.Find(Of Control)(f, "GSelLimit"), GXSelector.GSelector).Code = "MAR"
+                                        Script.Click(f, "cmdFind")
+                                        found = Script.Rows(f, "TDBGrid1", 0)
+                                        Script.Click(f, "cmdClose")
+                                    End Sub)
+        _f.GWGC.ShowLimitList(_f.GGC.CompanyCode, True, DallaBex.GDeclaration.ERefCriteriaType.ERCTClient)
+        ShowList()
+        ' The 35 customer criteria; a name is compared as different (1) or equal (2), not as greater (4).
+        Assert.Equal("35 27.1 27.2", offered)
+        Assert.Equal({"010000001"}, found)
+    End Sub
+
+    <Fact>
+    Public Sub OrderAndPaymentLists_CriteriaListsFilterByTheDate_AndBySendingToHome()
+        Dim orders As New List(Of String), payments As New List(Of String)
+        Dim cashier As New GData.GCashier
+        _script.On("frmOrderList", Sub(f)
+                                       Script.Find(Of Control)(f, "mskOrderDate").Text = New GBDate(Today).DateFormatString
+                                       For Each code As String In {"4", "0"}
+                                           orders.Add(Choose(f, "GEcboOrderCrit", code))
+                                           Script.Click(f, "cmdList")
+                                           orders.Add(String.Join(",", Script.Rows(f, "TDBGrid1", 1)))
+                                       Next
+                                       Script.Click(f, "cmdClean")
+                                       orders.Add(Choose(f, "GEcboSendToHome", "1"))
+                                       Script.Click(f, "cmdList")
+                                       orders.Add(String.Join(",", Script.Rows(f, "TDBGrid1", 1)))
+                                       Script.Click(f, "cmdClose")
+                                   End Sub) _
+               .On("frmPaymentOrderList", Sub(f)
+                                              ' A date alone is no criterion there: with the customer's code.
+                                              Script.Find(Of Control)(f, "mskClientCode").Text = "010000001"
+                                              Script.Find(Of Control)(f, "mskPayDate").Text = New GBDate(Today).DateFormatString
+                                              For Each code As String In {"4", "2"}
+                                                  payments.Add(Choose(f, "GEcboPayCrit", code))
+                                                  Script.Click(f, "cmdList")
+                                                  payments.Add(String.Join(",", Script.Rows(f, "TDBGrid1", 1)))
+                                              Next
+                                              Script.Click(f, "cmdClose")
+                                          End Sub)
+        _f.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, New GBString, cashier, True, "", False)
+        _f.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, New GBString, cashier, True)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({"1.4", "010000000001", "1.0", "", "3.1", "010000000001"}, orders)
+        Assert.Equal({"1.4", "010000000001", "1.2", ""}, payments)
+    End Sub
+End Class
