@@ -68,7 +68,7 @@ Partial Friend Class frmClientList
             DallaBexGGCGlobal_definst.GGC.Client.CompanyCode.Value = DallaBexGGCGlobal_definst.GGC.CompanyCode.Value
             DallaBexGGCGlobal_definst.GGC.Client.Code.Value = myCliCode.Value
             Me.Close()
-        Case DallaBex.GDeclaration.ECallMode.ECMSale, DallaBex.GDeclaration.ECallMode.ECMWithoutCriteria
+        Case DallaBex.GDeclaration.ECallMode.ECMSale, DallaBex.GDeclaration.ECallMode.ECMWithoutCriteria, DallaBex.GDeclaration.ECallMode.ECMFamily
             DallaBexGGCGlobal_definst.GGC.Client = New DallaBex.GClient
 
             ' The window stays open when the client is not found.

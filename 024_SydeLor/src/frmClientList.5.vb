@@ -485,7 +485,8 @@ L0:
 
                 Case DallaBex.GDeclaration.ECallMode.ECMSale, _
                      DallaBex.GDeclaration.ECallMode.ECMProgram, _
-                     DallaBex.GDeclaration.ECallMode.ECMModification
+                     DallaBex.GDeclaration.ECallMode.ECMModification, _
+                     DallaBex.GDeclaration.ECallMode.ECMFamily
 
                     ' Column 0 is bound to CCode in InitList, so its text is the client code.
                     LocCClientCode.Value = TL.Columns(0).Text

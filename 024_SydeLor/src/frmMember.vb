@@ -279,9 +279,7 @@ Friend Class frmMember
 		
 		txtClientName.Text = ""
 		ClientCode.Value = txtClientCode.Text
-		' The client is looked up only when exactly 7 characters are typed, even though MaxLength
-		' allows 9.
-		If Len(txtClientCode.Text) = 7 Then
+		If Len(txtClientCode.Text) = 9 Then
 			If DallaBexGGCGlobal_definst.GGC.FindClient(DallaBexGGCGlobal_definst.GGC.CompanyCode, ClientCode, Client) Then
 				txtClientName.Text = Client.SurName.Value & " " & Client.Name.Value
                 ' The icon changes only for a client who is not yet in any family.
@@ -303,7 +301,7 @@ Friend Class frmMember
 
         ' An unknown or incomplete code falls back to the client read at load time (m_oldCode). If
         ' that one is not found either, both boxes are cleared.
-        If Len(txtClientCode.Text) = 7 Then
+        If Len(txtClientCode.Text) = 9 Then
             ClientCode.Value = txtClientCode.Text
             If DallaBexGGCGlobal_definst.GGC.FindClient(DallaBexGGCGlobal_definst.GGC.CompanyCode, ClientCode, Client) Then
                 txtClientName.Text = Client.SurName.Value & " " & Client.Name.Value

@@ -2070,6 +2070,9 @@ Partial Friend Class mdiClient
 		Me.cmdList.Name = "cmdList"
 		Me.cmdList.RightToLeft = System.Windows.Forms.RightToLeft.No
 		Me.cmdList.Size = New System.Drawing.Size(73, 22)
+		' Mono keeps 4 pixels inside each side of a button for its caption and draws no line that does not
+		' fit whole there: the padding gives the caption's line its room in 22 pixels.
+		Me.cmdList.Padding = New System.Windows.Forms.Padding(0, -2, 0, -2)
 		Me.cmdList.TabIndex = 64
 		Me.cmdList.Text = "Lister"
 		Me.cmdList.UseVisualStyleBackColor = True
@@ -2085,6 +2088,7 @@ Partial Friend Class mdiClient
 		Me.cmdClean.Name = "cmdClean"
 		Me.cmdClean.RightToLeft = System.Windows.Forms.RightToLeft.No
 		Me.cmdClean.Size = New System.Drawing.Size(73, 22)
+		Me.cmdClean.Padding = New System.Windows.Forms.Padding(0, -2, 0, -2)
 		Me.cmdClean.TabIndex = 65
 		Me.cmdClean.Text = "Effacer"
 		Me.cmdClean.UseVisualStyleBackColor = True
@@ -2489,6 +2493,8 @@ Partial Friend Class mdiClient
 		Me.cmdMList.Name = "cmdMList"
 		Me.cmdMList.RightToLeft = System.Windows.Forms.RightToLeft.No
 		Me.cmdMList.Size = New System.Drawing.Size(73, 22)
+		' Room for the caption's line under Mono, as cmdList's.
+		Me.cmdMList.Padding = New System.Windows.Forms.Padding(0, -2, 0, -2)
 		Me.cmdMList.TabIndex = 3
 		Me.cmdMList.Text = "Lister"
 		Me.cmdMList.UseVisualStyleBackColor = True
@@ -2504,6 +2510,7 @@ Partial Friend Class mdiClient
 		Me.cmdMClean.Name = "cmdMClean"
 		Me.cmdMClean.RightToLeft = System.Windows.Forms.RightToLeft.No
 		Me.cmdMClean.Size = New System.Drawing.Size(73, 22)
+		Me.cmdMClean.Padding = New System.Windows.Forms.Padding(0, -2, 0, -2)
 		Me.cmdMClean.TabIndex = 4
 		Me.cmdMClean.Text = "Effacer"
 		Me.cmdMClean.UseVisualStyleBackColor = True

@@ -306,8 +306,20 @@ Module Program
                                             Find(f, "mskLabel").Text = "Durand"
                                             Click(f, "cmdAdd")
                                         End Sub)
+                ' Durand Paul picked by the search; then his code typed over it, and the box left for the
+                ' head-of-family box.
+                script.Add("frmMember", Sub(f) Click(f, "cmdClient"))
+                script.Add("frmClientList", Sub(f)
+                                                Find(f, "GMaskName").Text = "Durand"
+                                                Click(f, "cmdFind")
+                                                Click(f, "cmdOpen")
+                                            End Sub)
                 script.Add("frmMember", Sub(f)
+                                            Console.WriteLine("Member searched: " & Find(f, "txtClientCode").Text & " " & Find(f, "txtClientName").Text)
+                                            Find(f, "txtClientCode").Text = ""
                                             Find(f, "txtClientCode").Text = "010000002"
+                                            Find(f, "chkFamilyChef").Select()
+                                            Console.WriteLine("Member typed: " & Find(f, "txtClientCode").Text & " " & Find(f, "txtClientName").Text)
                                             CType(Find(f, "chkFamilyChef"), CheckBox).Checked = True
                                             Click(f, "cmdOK")
                                         End Sub)

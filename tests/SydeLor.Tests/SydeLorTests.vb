@@ -414,6 +414,8 @@ Public Class SydeLorTests
                                 End Sub) _
                .On("frmMember", Sub(f)
                                     Script.Find(Of Control)(f, "txtClientCode").Text = "010000006"
+                                    ' The box left, as a person leaves it: the code of 9 characters stays.
+                                    Script.Find(Of CheckBox)(f, "chkFamilyChef").Select()
                                     Script.Find(Of CheckBox)(f, "chkFamilyChef").Checked = True
                                     Script.Click(f, "cmdOK")
                                 End Sub) _
