@@ -405,25 +405,37 @@ Public Class SydeLorTests
     End Sub
 
     <Fact>
-    Public Sub FamilyList_CmdNew_OpensTheFamilySheet_WhichSavesTheFamilyAndItsHead()
+    Public Sub FamilyList_CmdNew_OpensTheFamilySheet_WhichSavesTheFamilyAndItsHead_TypedOrPickedInTheList()
         _f.AddClient("010000006", "Morel", "Jean")
-        _script.On("frmFamilyList", Sub(f) Script.Click(f, "cmdNew")) _
-               .On("mdiFamily", Sub(f)
-                                    Script.Find(Of Control)(f, "mskLabel").Text = "Morel"
-                                    Script.Click(f, "cmdAdd")
-                                End Sub) _
-               .On("frmMember", Sub(f)
-                                    Script.Find(Of Control)(f, "txtClientCode").Text = "010000006"
-                                    ' The box left, as a person leaves it: the code of 9 characters stays.
-                                    Script.Find(Of CheckBox)(f, "chkFamilyChef").Select()
-                                    Script.Find(Of CheckBox)(f, "chkFamilyChef").Checked = True
-                                    Script.Click(f, "cmdOK")
-                                End Sub) _
-               .On("mdiFamily", Sub(f) Script.Click(f, "cmdOK")) _
-               .On("frmFamilyList", Sub(f) Script.Click(f, "cmdClose"))
-        _f.GWGC.ShowFamily(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, Cashier(), True)
-        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
-        Assert.Equal({"Morel|1"}, _f.Query(_f.GGC.DSN, "SELECT F.Label || '|' || M.FamilyChef FROM Family F, Member M WHERE M.Family_Code = F.Code AND M.Client_Code='010000006'"))
+        _f.AddClient("010000004", "Garnier", "Luc")
+        ' Morel's code typed in frmMember; Garnier picked in the customer list that its search opens (mode ECMFamily).
+        For Each name As String In {"Morel", "Garnier"}
+            Dim family As String = name
+            _script.On("frmFamilyList", Sub(f) Script.Click(f, "cmdNew")) _
+                   .On("mdiFamily", Sub(f)
+                                        Script.Find(Of Control)(f, "mskLabel").Text = family
+                                        Script.Click(f, "cmdAdd")
+                                    End Sub)
+            If family = "Garnier" Then
+                _script.On("frmMember", Sub(f) Script.Click(f, "cmdClient")) _
+                       .On("frmClientList", Sub(f)
+                                                Search(f, "GMaskName", family)
+                                                Script.Click(f, "cmdOpen")
+                                            End Sub)
+            End If
+            _script.On("frmMember", Sub(f)
+                                        ' The box left, as a person leaves it: the code of 9 characters stays.
+                                        If family = "Morel" Then Script.Find(Of Control)(f, "txtClientCode").Text = "010000006"
+                                        Script.Find(Of CheckBox)(f, "chkFamilyChef").Select()
+                                        Script.Find(Of CheckBox)(f, "chkFamilyChef").Checked = True
+                                        Script.Click(f, "cmdOK")
+                                    End Sub) _
+                   .On("mdiFamily", Sub(f) Script.Click(f, "cmdOK")) _
+                   .On("frmFamilyList", Sub(f) Script.Click(f, "cmdClose"))
+            _f.GWGC.ShowFamily(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, Cashier(), True)
+            Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Next
+        Assert.Equal({"Garnier|1", "Morel|1"}, _f.Query(_f.GGC.DSN, "SELECT F.Label || '|' || M.FamilyChef FROM Family F, Member M WHERE M.Family_Code = F.Code AND M.Client_Code IN ('010000004', '010000006') ORDER BY F.Label"))
     End Sub
 
     <Fact>
