@@ -368,8 +368,8 @@ Public Class GMDB
 
     ''' <summary>
     ''' Opens the Access database at path, an SQLite file here. A file that does not exist yet is
-    ''' created from the schema named schemaName, or else from the schema named like the file
-    ''' (GData.MDB: GData.sql).
+    ''' created from the schema named like the file (GData.MDB: GData.sql), or else from the schema
+    ''' named schemaName (a message file GMSydeLor.mdb from GMSydeLor.sql, another from GMessage.sql).
     ''' </summary>
     Friend Shared Function OpenAccessFile(ByVal path As String, ByVal schemaName As String) As Mono.Data.Sqlite.SqliteConnection
         If String.IsNullOrEmpty(path) Then Throw New ArgumentException("No database file given")
@@ -377,7 +377,8 @@ Public Class GMDB
         Dim isNew As Boolean = Not IO.File.Exists(path)
         Dim schema As String = Nothing
         If isNew Then
-            schema = FindSchema(If(schemaName, IO.Path.GetFileNameWithoutExtension(path)))
+            schema = FindSchema(IO.Path.GetFileNameWithoutExtension(path))
+            If schema Is Nothing AndAlso schemaName IsNot Nothing Then schema = FindSchema(schemaName)
             If schema Is Nothing Then Throw New IO.FileNotFoundException("Database file not found, and no schema to create it: " & path)
             Dim folder As String = IO.Path.GetDirectoryName(IO.Path.GetFullPath(path))
             If Not IO.Directory.Exists(folder) Then IO.Directory.CreateDirectory(folder)

@@ -30,9 +30,7 @@ Public Class GMMessage
         _domains.Clear()
         _source = DataBaseName
         Try
-            ' A program that ships its message file's rows (GM<program>.sql beside its code) has it made from them.
-            Dim schema As String = IO.Path.GetFileNameWithoutExtension(GGBasic.LocalPath(DataBaseName))
-            Using connection As Mono.Data.Sqlite.SqliteConnection = GMDB.OpenAccessFile(DataBaseName, If(GMDB.FindSchema(schema) Is Nothing, "GMessage", schema))
+            Using connection As Mono.Data.Sqlite.SqliteConnection = GMDB.OpenAccessFile(DataBaseName, "GMessage")
                 Dim table As New DataTable
                 Using command As Common.DbCommand = connection.CreateCommand()
                     command.CommandText = "SELECT Domain, Code, Message FROM Message ORDER BY Domain, Code"
