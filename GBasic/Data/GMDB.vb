@@ -523,7 +523,7 @@ Public Class GMDB
     ''' on SQLite, the SELECTs of CREATE VIEW v AS (SELECT ...) [UNION (SELECT ...)], and of a query
     ''' (SELECT ...) UNION (SELECT ...) [ORDER BY ...], lose their parentheses, which SQLite cannot parse;
     ''' on MariaDB (SQL Server), the column names Usage, RegExp and MaxValue, which it reserves, are bracketed,
-    ''' and the table name Limit on both engines;
+    ''' and the table name Limit on both engines, and a select list's alias = expression becomes expression AS alias there;
     ''' ALTER TABLE t ADD a ..., b ... becomes one ADD per column (one statement per column on SQLite);
     ''' SELECT ... INTO t FROM ... becomes CREATE TABLE t AS SELECT ... FROM ...; and, on SQLite
     ''' (Access), Jet's other Access file, t IN 'file', is attached for the statement, and
@@ -623,6 +623,12 @@ Public Class GMDB
                         Continue Do
                     End If
                 End If
+                Dim aliased As Text.RegularExpressions.Match = AliasedExpression.Match(query, i)
+                If Not access AndAlso Not assigning AndAlso aliased.Success AndAlso AliasPlace.IsMatch(result.ToString()) Then
+                    query = query.Substring(0, start) & aliased.Groups("expression").Value.TrimEnd() & " AS " & word & query.Substring(i + aliased.Length)
+                    i = start
+                    Continue Do
+                End If
                 If access AndAlso word.Equals("mod", StringComparison.OrdinalIgnoreCase) Then word = "%"
                 If word.Equals("SET", StringComparison.OrdinalIgnoreCase) OrElse word.Equals("WHERE", StringComparison.OrdinalIgnoreCase) Then assigning = word.Equals("SET", StringComparison.OrdinalIgnoreCase)
                 result.Append(If((Not access AndAlso ServerReservedWords.Contains(word)) OrElse word.Equals("Limit", StringComparison.OrdinalIgnoreCase), "[" & word & "]", word))
@@ -663,6 +669,9 @@ Public Class GMDB
     ''' <summary>A call of a string function that ends the SQL read so far, or that starts at the place given.</summary>
     Private Shared ReadOnly TextCallBefore As New Text.RegularExpressions.Regex("\b(?:LTRIM|RTRIM|TRIM|CStr)\s*\((?>[^()']+|'[^']*'|\((?<d>)|\)(?<-d>))*(?(d)(?!))\)\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase)
     Private Shared ReadOnly TextCallAfter As New Text.RegularExpressions.Regex("\G\s*(?:LTRIM|RTRIM|TRIM|CStr)\s*\(", Text.RegularExpressions.RegexOptions.IgnoreCase)
+    ''' <summary>SQL Server's alias = expression of a select list: the = and the expression, up to the next comma, closing parenthesis or FROM at its level.</summary>
+    Private Shared ReadOnly AliasedExpression As New Text.RegularExpressions.Regex("\G\s*=\s*(?<expression>(?>'(?:[^']|'')*'|\[[^\]]*\]|\((?<d>)|\)(?<-d>)|(?(d)[^()'\[]|(?!\s*\bFROM\b)[^(),'\[]))+)", Text.RegularExpressions.RegexOptions.IgnoreCase)
+    Private Shared ReadOnly AliasPlace As New Text.RegularExpressions.Regex("(?:\bSELECT(?:\s+(?:DISTINCT|ALL))?|,)\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase)
     Private Shared ReadOnly NullComparison As New Text.RegularExpressions.Regex("\G(?:<>|=)\s*NULL\b", Text.RegularExpressions.RegexOptions.IgnoreCase)
     Private Shared ReadOnly FromOtherFile As New Text.RegularExpressions.Regex("\bFROM\s+(?<table>\[[^\]]+\]|\w+)\s+IN\s+'(?<file>(?:[^']|'')*)'", Text.RegularExpressions.RegexOptions.IgnoreCase)
 

@@ -103,6 +103,23 @@ Public Class DataTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SelectListAliasNamesItsExpressionOnMariaDB_ComparisonsStay()
+        Using db As GBasic.GMDB = _f.Open("SQLServer")
+            Insert(db, "A", "B", "C")
+            Assert.True(db.ExecuteQuery("UPDATE [Order] SET Label = ' Anna ', Photo = NULL WHERE Code = 'A'"), GBasic.GBGlobal.GB.Error.ToString())
+            ' As the family list names a member (SQL Server): Name = CASE ... END.
+            Dim rs As GBasic.GMDBResultSet = Nothing, count As Integer
+            Assert.True(db.ExecuteQueryWithResult("SELECT [Code], Name = CASE WHEN [Label] IS NULL THEN LTRIM(RTRIM([Code])) ELSE LTRIM(RTRIM([Code]))+' '+LTRIM(RTRIM([Label])) END, Head = CASE WHEN [Code] = 'A' THEN 1 ELSE 0 END FROM [Order] WHERE [Code] <> 'C' ORDER BY [Code]", rs, count), GBasic.GBGlobal.GB.Error.ToString())
+            Assert.Equal(2, count)
+            Assert.Equal("A Anna", rs.rdoColumns("Name").Value)
+            Assert.Equal(1, CInt(rs.rdoColumns("Head").Value))
+            rs.MoveNext()
+            Assert.Equal("B", rs.rdoColumns("Name").Value)
+            Assert.Equal(0, CInt(rs.rdoColumns("Head").Value))
+        End Using
+    End Sub
+
     <Theory, InlineData("Access"), InlineData("SQLServer")>
     Public Sub PadViewIsRebuiltAndReadOnBothEngines(ByVal engine As String)
         Using db As GBasic.GMDB = _f.Open(engine)
