@@ -59,6 +59,8 @@ Public Module GDeclaration
         ECNDDefaultData
         ECNDInfoListItemCode
         ECNDInfoListItemLabel
+        ' 127: the references of a saved search's Country criterion (SydeLor's frmLimitCriteria keeps the code in its LCType); DB/GMGData.sql ships its rows.
+        EGDDRefCriteria
     End Enum
 
     ''' <summary>GMPrinting's message domain.</summary>

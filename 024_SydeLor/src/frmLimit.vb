@@ -366,7 +366,7 @@ L0:
                         S = Limit.CriteriaList(i + 1).Val.Value
                 End Select
             Case DallaBex.GDeclaration.EDataType.EDTDate
-                S = DallaBexGGCGlobal_definst.GGC.MMessage.FindMessage(30, CInt(Limit.CriteriaList(i + 1).Val.Value))
+                S = If(Limit.CriteriaList(i + 1).LCType = DallaBex.GDeclaration.ELimitCriteriaType.ELCTDate, Limit.CriteriaList(i + 1).Val.Value, DallaBexGGCGlobal_definst.GGC.MMessage.FindMessage(30, CInt(Limit.CriteriaList(i + 1).Val.Value)))
             Case Else
                 ' Traitement specifique
                 Select Case (Limit.CriteriaList(i + 1).Criteria)

@@ -53,6 +53,8 @@ Friend Class frmLimitCriteria
         loadGEFormatDate()
         GEComparison.BoundText = CStr(2)
         GEFormatDate.BoundText = CStr(0)
+        ' The list raises no Change when it already held 0, so the reset runs its handler itself.
+        GEFormatDate_Change(GEFormatDate, New System.EventArgs())
         UpdateContext()
 
         txtVal.Text = ""
@@ -451,7 +453,7 @@ Friend Class frmLimitCriteria
     Private Sub loadGEComboRef()
         GEComboRef.Language = GBasicGBGlobal_definst.GB.Language
         GEComboRef.DatabaseName = GDataGDGlobal_definst.GD.MMessage.Source
-        GEComboRef.Domain = DallaBex.GDeclaration.EGGCDomain.EGGCGRefCriteriaAdvanced
+        GEComboRef.Domain = GData.GDeclaration.EGDDomain.EGDDRefCriteria
     End Sub
 
     ''' <summary>

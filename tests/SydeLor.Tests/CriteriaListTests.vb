@@ -1,4 +1,4 @@
-' The criteria lists, filled from the rows that SydeLor's and DallaBex's message files ship, on the
+' The criteria lists, filled from the rows that SydeLor's, DallaBex's and GData's message files ship, on the
 ' workstation of SydeLorTests' fixture.
 Partial Public Class SydeLorTests
 
@@ -54,6 +54,54 @@ Partial Public Class SydeLorTests
         ' The 35 customer criteria; a name is compared as different (1) or equal (2), not as greater (4).
         Assert.Equal("35 27.1 27.2", offered)
         Assert.Equal({"010000001"}, found)
+    End Sub
+
+    <Fact>
+    Public Sub LimitCriteria_ACountryWithItsReference_APostalCodeAfterADate_AndAFullBirthDate_AreSavedAndListed()
+        Dim reference As String = Nothing, afterADate As String = Nothing, listed() As String = Nothing
+        _script.On("frmLimitList", Sub(f) Script.Click(f, "cmdNew")) _
+               .On("frmLimit", Sub(f)
+                                   Script.Find(Of Control)(f, "mskCode").Text = "CTY"
+                                   Script.Find(Of Control)(f, "txtLabel").Text = "Country"
+                                   Script.Click(f, "cmdAdd")
+                               End Sub) _
+               .On("frmLimitCriteria", Sub(f)
+                                           ' The Country (26.5): a reference from GData's message file, kept in LCType.
+                                           Dim criteria As ComboBox = Script.Find(Of ComboBox)(f, "cmbCriteria")
+                                           criteria.SelectedIndex = criteria.FindStringExact("26.5")
+                                           reference = Choose(f, "GEComboRef", "8")
+                                           Script.Find(Of Control)(f, "txtVal").Text = "FR"
+                                           Script.Click(f, "cmdOK")
+                                       End Sub) _
+               .On("frmLimit", Sub(f) Script.Click(f, "cmdAdd")) _
+               .On("frmLimitCriteria", Sub(f)
+                                           ' The birth date (26.3), then the postal code (26.4): the date box gives way to the value box.
+                                           Dim criteria As ComboBox = Script.Find(Of ComboBox)(f, "cmbCriteria")
+                                           criteria.SelectedIndex = criteria.FindStringExact("26.3")
+                                           criteria.SelectedIndex = criteria.FindStringExact("26.4")
+                                           Script.Find(Of Control)(f, "txtVal").Text = "73320"
+                                           afterADate = Script.Find(Of Control)(f, "GMaskVal").Visible & "|" & Script.Find(Of Control)(f, "txtVal").Visible & "|" & Script.Find(Of Button)(f, "cmdOK").Enabled
+                                           Script.Click(f, "cmdOK")
+                                       End Sub) _
+               .On("frmLimit", Sub(f) Script.Click(f, "cmdAdd")) _
+               .On("frmLimitCriteria", Sub(f)
+                                           ' A full birth date (format 0), as typed.
+                                           Dim criteria As ComboBox = Script.Find(Of ComboBox)(f, "cmbCriteria")
+                                           criteria.SelectedIndex = criteria.FindStringExact("26.3")
+                                           Script.Find(Of Control)(f, "GMaskVal").Text = "15/06/1980"
+                                           Script.Click(f, "cmdOK")
+                                       End Sub) _
+               .On("frmLimit", Sub(f)
+                                   listed = Script.Rows(f, "List", 2)
+                                   Script.Click(f, "cmdOK")
+                               End Sub) _
+               .On("frmLimitList", Sub(f) Script.Click(f, "cmdClose"))
+        _f.GWGC.ShowLimitList(_f.GGC.CompanyCode, True, DallaBex.GDeclaration.ERefCriteriaType.ERCTClient)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal("127.8", reference)
+        Assert.Equal("False|True|True", afterADate)
+        Assert.Equal({"FR", "73320", "15/06/1980"}, listed)
+        Assert.Equal({"3|15/06/1980|0", "4|73320|0", "5|FR|8"}, _f.Query(_f.GGC.DSN, "SELECT Criteria || '|' || Val || '|' || LCType FROM LimitCriteria WHERE Limit_Code='CTY' ORDER BY Criteria"))
     End Sub
 
     <Fact>
