@@ -1297,6 +1297,8 @@ Partial Class mdiOrder
         Me.cmdClean.Name = "cmdClean"
         Me.cmdClean.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.cmdClean.Size = New System.Drawing.Size(73, 22)
+        ' Room for the caption's line under Mono, as the customer sheet's List and Clean have.
+        Me.cmdClean.Padding = New System.Windows.Forms.Padding(0, -2, 0, -2)
         Me.cmdClean.TabIndex = 47
         Me.cmdClean.Text = "Effacer"
         Me.cmdClean.UseVisualStyleBackColor = True
@@ -1312,6 +1314,7 @@ Partial Class mdiOrder
         Me.cmdList.Name = "cmdList"
         Me.cmdList.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.cmdList.Size = New System.Drawing.Size(73, 22)
+        Me.cmdList.Padding = New System.Windows.Forms.Padding(0, -2, 0, -2)
         Me.cmdList.TabIndex = 46
         Me.cmdList.Text = "Lister"
         Me.cmdList.UseVisualStyleBackColor = True

@@ -114,6 +114,12 @@ Friend Class mdiOrder
         MyBase.New()
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        ' Mono scales the form as it loads, before Load. Its TabControl then gives its pages their new
+        ' width at once, and their right-anchored controls would follow it before being scaled
+        ' themselves, so they would end past the page's right edge: the pages lay out after the scaling.
+        For Each page As TabPage In SSTab1.TabPages
+            page.SuspendLayout()
+        Next
     End Sub
 
 #Region "Check Non Modify"
@@ -314,6 +320,10 @@ Friend Class mdiOrder
 
         Cursor = Windows.Forms.Cursors.WaitCursor
 
+        ' The form is scaled now: the tab pages lay out (see New).
+        For Each page As TabPage In SSTab1.TabPages
+            page.ResumeLayout()
+        Next
         LoadMessage()
         ' Address is present in the designer, so this call always removes it and selects index 0.
         ' The form therefore opens on the first page unless bShowTabPageTicket selects Tickets

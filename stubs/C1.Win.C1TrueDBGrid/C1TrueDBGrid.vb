@@ -2,7 +2,8 @@
 ' the Windows Forms DataGridView with the members and events that GUI (GTDBGrid, GXArray) and the
 ' forms of 005 and 024 use. Columns are made on first use of their index and bound by DataField; a
 ' column whose NumberFormat is "FormatText Event" has its cells formatted by the FormatText event,
-' and a column whose ValueItems translate shows the DisplayValue of the item matching the cell.
+' another NumberFormat as Visual Basic's Format reads it, and a column whose ValueItems translate
+' shows the DisplayValue of the item matching the cell.
 ' Bookmarks are row indexes. The designer's layout settings (PropBag, print and preview settings,
 ' images) are kept and not used.
 Imports System.Drawing.Printing
@@ -254,8 +255,10 @@ Public Class C1TrueDBGrid
             RaiseEvent FormatText(Me, args)
             e.Value = args.Value
             e.FormattingApplied = True
-        ElseIf column.NumberFormat <> "" AndAlso Not e.FormattingApplied Then
-            e.CellStyle.Format = column.NumberFormat
+        ElseIf column.NumberFormat <> "" AndAlso Not e.FormattingApplied AndAlso Not IsDBNull(e.Value) Then
+            ' A named format ("Short Date", "Currency"...) or a pattern, as Visual Basic's Format reads it.
+            e.Value = Format(e.Value, column.NumberFormat)
+            e.FormattingApplied = True
         End If
         Dim style As Style = column.DisplayStyle
         If Not style.BackColor.IsEmpty Then e.CellStyle.BackColor = style.BackColor

@@ -79,7 +79,7 @@ Public Class SydeLorFixture
         Assert.True(order.AddNew(True), GBGlobal.GB.Error.ToString())
         Dim line As New DallaBex.GSOOrder
         line.CompanyCode.Value = "1" : line.InternalRef = GBGlobal.GB.InternalRef() : line.OrderCompanyCode.Value = "1" : line.Order_Code.Value = order.Code.Value
-        line.ClientCompanyCode.Value = "1" : line.Client_Code.Value = "010000001" : line.TicketLabel.Value = "Day pass" : line.Quantity = 1
+        line.ClientCompanyCode.Value = "1" : line.Client_Code.Value = "010000001" : line.TicketLabel.Value = "Day pass" : line.Quantity = 1 : line.StartValidityDate.Value = Today
         Assert.True(line.AddNew(True), GBGlobal.GB.Error.ToString())
         Dim payment As New DallaBex.GPaymentOrder
         payment.CompanyCode.Value = "1" : payment.Code.Value = "010000000001" : payment.Client_Code.Value = "010000001" : payment.Amount.Value = 40 : payment.PaymentDate.Value = Today : payment.CurrencyCode.Value = "EUR" : payment.Currency_CompanyCode.Value = "1"
@@ -402,6 +402,28 @@ Public Class SydeLorTests
         _f.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSale, _f.GGC.CompanyCode, New GBString, Cashier(), True, "", False)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
         Assert.Equal({"At the hotel"}, _f.Query(_f.GGC.DSN, "SELECT Comment FROM CurrentOrder WHERE Code='010000000001'"))
+    End Sub
+
+    <Fact>
+    Public Sub OrderSheet_TicketsTab_HoldsListCleanWithTheirCaptionsAndTheGrid_WhichShowsTheLinesStartDate()
+        Dim amiss As New List(Of String)
+        Dim start As String = Nothing
+        _script.On("frmOrderList", Sub(f) Script.Click(f, "cmdOpen")) _
+               .On("mdiOrder", Sub(f)
+                                   Dim tabs As TabControl = Script.Find(Of TabControl)(f, "SSTab1")
+                                   tabs.SelectedIndex = tabs.TabCount - 1
+                                   For Each name As String In {"cmdList", "cmdClean", "TList"}
+                                       Dim c As Control = Script.Find(Of Control)(f, name)
+                                       If Not tabs.SelectedTab.ClientRectangle.Contains(c.Bounds) OrElse (TypeOf c Is Button AndAlso ShowsNoCaption(c)) Then amiss.Add(name)
+                                   Next
+                                   start = CStr(Script.Find(Of DataGridView)(f, "TList").Rows(0).Cells(2).FormattedValue)
+                                   Script.Click(f, "cmdCancel")
+                               End Sub) _
+               .On("frmOrderList", Sub(f) Script.Click(f, "cmdClose"))
+        _f.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSale, _f.GGC.CompanyCode, New GBString, Cashier(), True, "", False)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Empty(amiss)
+        Assert.Equal(Today.ToString("d"), start)
     End Sub
 
     <Fact>
