@@ -6,6 +6,12 @@ Partial Class frmConfig
 		MyBase.New()
 		'This call is required by the Windows Form Designer.
 		InitializeComponent()
+		' Mono scales the form as it loads, before Load, and its TabControl gives its pages their new width at
+		' once: their right-anchored controls would follow it before being scaled themselves and end past the
+		' page's right edge, so the pages lay out after the scaling (as mdiOrder's, 024).
+		For Each page As System.Windows.Forms.TabPage In SSTab1.TabPages
+			page.SuspendLayout()
+		Next
 	End Sub
 	'Form overrides dispose to clean up the component list.
 	<System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)

@@ -463,6 +463,10 @@ Friend Class frmConfig
         ' Clears any Cal left from a Cancel whose exit was refused.
         Cal = False
 
+        ' The form is scaled now: the tab pages lay out (see New).
+        For Each page As TabPage In SSTab1.TabPages
+            page.ResumeLayout()
+        Next
         LoadMessage()
 
         mskLogo.Text = UI.PictureName
