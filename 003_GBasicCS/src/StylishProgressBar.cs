@@ -80,9 +80,12 @@ namespace GBasicCS
 						value = ProgressMinimum;
 					}
 					_progressValue = value;
-					// The percentage is measured against ProgressMaximum alone and truncated.
-					// Example: value 30 with maximum 120 gives 25.
-					_progressPercent = (int)((double)_progressValue / _progressMaximum * 100.0);
+					// The percentage is measured over the span from ProgressMinimum to ProgressMaximum
+					// and truncated, and is 0 when there is no span.
+					// Example: value 30 with range 0 to 120 gives 25.
+					_progressPercent = _progressMaximum > _progressMinimum
+						? (int)((double)(_progressValue - _progressMinimum) / (_progressMaximum - _progressMinimum) * 100.0)
+						: 0;
 					// OnResize is called to recompute _progressRectangle, the filled width, for
 					// the new value.
 					OnResize(EventArgs.Empty);
@@ -185,7 +188,7 @@ namespace GBasicCS
 				_progressRectangle =
 					new Rectangle(ClientRectangle.X,
 					              ClientRectangle.Y,
-					              ClientRectangle.Width*ProgressValue/(ProgressMaximum - ProgressMinimum),
+					              ClientRectangle.Width*(ProgressValue - ProgressMinimum)/(ProgressMaximum - ProgressMinimum),
 					              ClientRectangle.Height);
 			}
 		}
