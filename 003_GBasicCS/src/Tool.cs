@@ -75,7 +75,7 @@ namespace GBasicCS
                 uint length = 1024;
                 uint dwType;
                 string result = null;
-                StringBuilder pValueBuilder = new StringBuilder();
+                StringBuilder pValueBuilder = new StringBuilder((int)(length / 2));
 
                 if (RegQueryValueEx(lhKey, valueName, 0, out dwType, pValueBuilder, ref length) == 0)
                 {
@@ -201,7 +201,10 @@ namespace GBasicCS
             // The file stream is closed when the method returns.
             using (FileStream stream = new FileStream(path, FileMode.Open, FileAccess.Read))
             {
-                return new Bitmap(stream);
+                using (Bitmap loaded = new Bitmap(stream))
+                {
+                    return new Bitmap(loaded);
+                }
             }
         }
 
