@@ -29,7 +29,7 @@ namespace GBasicCS
                 public Int32 Size;
                 public Guid InterfaceClassGuid;
                 public Int32 Flags;
-                public Int32 Reserved;
+                public IntPtr Reserved;
             }
             [StructLayout(LayoutKind.Sequential, Pack = 1)]
             public struct DeviceInterfaceDetailData
@@ -136,9 +136,9 @@ namespace GBasicCS
                 if (!SetupDiGetDeviceInterfaceDetail(hInfoSet, ref oInterface, IntPtr.Zero, 0, ref nRequiredSize, IntPtr.Zero))
                 {
                     DeviceInterfaceDetailData oDetail = new DeviceInterfaceDetailData();
-                    // Size describes the fixed header (a 4-byte count plus one ANSI character),
-                    // not the length of the whole buffer.
-                    oDetail.Size = 5;
+                    // Size describes the fixed header (a 4-byte count plus one ANSI character,
+                    // padded to 8 in a 64-bit process), not the length of the whole buffer.
+                    oDetail.Size = IntPtr.Size == 8 ? 8 : 5;
                     if (SetupDiGetDeviceInterfaceDetail(hInfoSet, ref oInterface, ref oDetail, nRequiredSize, ref nRequiredSize, IntPtr.Zero))
                         return oDetail.DevicePath;
                 }
