@@ -166,7 +166,7 @@ namespace Torvozo.WebCam
                     m_WantOne = false;
 
                     //copy the buffer given by the grabber into our (global) video buffer
-                    CopyMemory(m_ipBuffer, pBuffer, BufferLen);
+                    CopyMemory(m_ipBuffer, pBuffer, Math.Min(BufferLen, Math.Abs(m_stride) * m_videoHeight));
                     // Signalled only after the copy has finished, so the waiting caller always
                     // sees a complete frame.
                     m_PictureReady.Set();
