@@ -454,7 +454,8 @@ namespace WebCamTestApp
 
 		private void copyLogToClipboardToolStripMenuItem_Click(object sender, EventArgs e)
 		{
-			Clipboard.SetText(txtDisplay.Text);
+			if (txtDisplay.Text.Length > 0)
+				Clipboard.SetText(txtDisplay.Text);
 		}
 
 
