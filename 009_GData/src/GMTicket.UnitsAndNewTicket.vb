@@ -127,7 +127,7 @@ Partial Friend Class GMTicket
     Public Function FindUnit(ByVal CompanyCode As GBString, ByVal Code As GBString, ByRef Unit As GUnit) As Boolean
         Dim SQLQuery As String
         Dim UnitResult As GMDBResultSet = Nothing
-        Dim GBModule1NumRows As Integer
+        Dim NumRows As Integer
         
         SQLQuery = " SELECT CompanyCode,Code,Label,RefUnit,NumberOfRefUnit,InsertDate,UpdateDate,ExternalRef"
         SQLQuery = SQLQuery & " FROM Unit "
@@ -135,11 +135,11 @@ Partial Friend Class GMTicket
         SQLQuery = SQLQuery & " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
         SQLQuery = SQLQuery & " AND Code" & Code.VBtoSQLEgal
         
-        FindUnit = MDB.ExecuteQueryWithResult(SQLQuery, UnitResult, GBModule1NumRows)
+        FindUnit = MDB.ExecuteQueryWithResult(SQLQuery, UnitResult, NumRows)
         
         If FindUnit Then
             ' Zero rows and several rows are both failures, and Unit is then left as passed in.
-            If GBModule1NumRows <> 1 Then
+            If NumRows <> 1 Then
                 GDI.Error.Init(MMessage, 5, 2, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicket", "FindUnit", CompanyCode.Value & Code.Value, "", 0, "")
                 FindUnit = False
             Else
@@ -158,14 +158,14 @@ Partial Friend Class GMTicket
     Public Function FindUnitByExternalRef(ByVal ExternalRef As GBString) As GGenericCollection(Of GUnit)
         Dim SQLQuery As String
         Dim UnitResult As GMDBResultSet = Nothing
-        Dim GBModule1NumRows As Integer
+        Dim NumRows As Integer
         
         SQLQuery = " SELECT CompanyCode,Code,Label,RefUnit,NumberOfRefUnit,InsertDate,UpdateDate,ExternalRef"
         SQLQuery = SQLQuery & " FROM Unit "
         
         SQLQuery = SQLQuery & " WHERE ExternalRef" & ExternalRef.VBtoSQLEgal
         
-        If MDB.ExecuteQueryWithResult(SQLQuery, UnitResult, GBModule1NumRows) Then
+        If MDB.ExecuteQueryWithResult(SQLQuery, UnitResult, NumRows) Then
             FindUnitByExternalRef = New GGenericCollection(Of GUnit)
             Do While Not UnitResult.EOF
                 Dim Unit As GUnit = New GUnit
@@ -182,7 +182,7 @@ Partial Friend Class GMTicket
     
     Public Function FindFirstUnit(ByVal Company As GCompany, ByVal WithSuppliers As Boolean, ByRef Unit As GUnit) As Boolean
         Dim SQLQuery As String
-        Dim GBModule1NumRows As Integer
+        Dim NumRows As Integer
         
         SQLQuery = " SELECT CompanyCode,Code,Label,RefUnit,NumberOfRefUnit,InsertDate,UpdateDate,ExternalRef"
         SQLQuery = SQLQuery & " FROM Unit "
@@ -193,10 +193,10 @@ Partial Friend Class GMTicket
         
         ' This uses the class-level cursor, not a local one, and on success leaves it open for
         ' FindNextUnit.
-        FindFirstUnit = MDB.ExecuteQueryWithResult(SQLQuery, UnitResult, GBModule1NumRows)
+        FindFirstUnit = MDB.ExecuteQueryWithResult(SQLQuery, UnitResult, NumRows)
         ' No rows, or a failed query (the count stays 0), closes the cursor and counts as failure,
         ' so an empty list is reported through GDI.Error too.
-        If GBModule1NumRows = 0 Then
+        If NumRows = 0 Then
             UnitResult?.Close()
             FindFirstUnit = False
         End If
@@ -246,11 +246,11 @@ Partial Friend Class GMTicket
     ''' day". An empty collection returns True without opening a transaction.
     ''' </summary>
     Public Function RebuildAllTicketsLabels(ByVal Tickets As GCollectionGTicket, ByVal GCommit As Boolean) As Boolean
-        Dim GBModule1Validity As GValidity = New GValidity
-        Dim GBModule1CustomerType As GCustomerType = New GCustomerType
-        Dim uProductType As GProductType = New GProductType
-        Dim GBModule1Unit As GUnit = New GUnit
-        Dim URefUnit As String = ""
+        Dim Validity As GValidity = New GValidity
+        Dim CustomerType As GCustomerType = New GCustomerType
+        Dim ProductType As GProductType = New GProductType
+        Dim Unit As GUnit = New GUnit
+        Dim UnitLabel As String = ""
 
         RebuildAllTicketsLabels = True
 
@@ -261,21 +261,21 @@ Partial Friend Class GMTicket
             ' The three lookup objects are reused across iterations; every Find overwrites them,
             ' so no value carries over from the previous ticket.
             For Each Ticket As GTicket In Tickets
-                If RebuildAllTicketsLabels Then RebuildAllTicketsLabels = GDI.FindCustomerType(Ticket.CustomerType_CompanyCode, Ticket.CustomerType_Code, GBModule1CustomerType)
-                If RebuildAllTicketsLabels Then RebuildAllTicketsLabels = GDI.FindProductType(Ticket.ProductType_CompanyCode, Ticket.ProductType_Code, uProductType)
+                If RebuildAllTicketsLabels Then RebuildAllTicketsLabels = GDI.FindCustomerType(Ticket.CustomerType_CompanyCode, Ticket.CustomerType_Code, CustomerType)
+                If RebuildAllTicketsLabels Then RebuildAllTicketsLabels = GDI.FindProductType(Ticket.ProductType_CompanyCode, Ticket.ProductType_Code, ProductType)
                 If RebuildAllTicketsLabels Then
                     ' A missing validity for this MinUnit is not an error, because the unit label
                     ' is used instead. Only a missing unit, product type or customer type fails
                     ' the run.
-                    If GDI.FindValidity(Ticket.Unit_CompanyCode, Ticket.Unit_Code, Ticket.MinUnit, GBModule1Validity) Then
-                        URefUnit = GBModule1Validity.Label.Value
+                    If GDI.FindValidity(Ticket.Unit_CompanyCode, Ticket.Unit_Code, Ticket.MinUnit, Validity) Then
+                        UnitLabel = Validity.Label.Value
                     Else
-                        If RebuildAllTicketsLabels Then RebuildAllTicketsLabels = GDI.FindUnit(Ticket.Unit_CompanyCode, Ticket.Unit_Code, GBModule1Unit)
-                        If RebuildAllTicketsLabels Then URefUnit = GBModule1Unit.Label.Value
+                        If RebuildAllTicketsLabels Then RebuildAllTicketsLabels = GDI.FindUnit(Ticket.Unit_CompanyCode, Ticket.Unit_Code, Unit)
+                        If RebuildAllTicketsLabels Then UnitLabel = Unit.Label.Value
                     End If
                 End If
                 If RebuildAllTicketsLabels Then
-                    Ticket.Label.Value = uProductType.Label.Value & " " & GBModule1CustomerType.Label.Value & " " + URefUnit
+                    Ticket.Label.Value = ProductType.Label.Value & " " & CustomerType.Label.Value & " " + UnitLabel
                     ' False keeps Update inside the transaction opened here, or the caller's one.
                     RebuildAllTicketsLabels = Ticket.Update(False)
                 End If
