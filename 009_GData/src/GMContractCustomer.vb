@@ -1424,14 +1424,14 @@ Friend Class GMContractCustomer
             ' Each caption is message group 2 at the enum member's position. Only columns named
             ' here get a caption, and a column that is not selected is simply skipped.
             Select Case column.ColumnName
-                Case "MyCode" : column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnCode)
-                Case "MyCompanyCode" : column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnCompanyCode)
-                Case "Name" : column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnName)
-                Case "PostCode" : column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnZipCode)
-                Case "Town" : column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnTown)
-                Case "Country" : column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnCountry)
-                Case "ContractCustomerTypeLabel" : column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnClientType)
-                Case "ExternalRef" : column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnExternalReference)
+                Case "MyCode" : column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnCode)
+                Case "MyCompanyCode" : column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnCompanyCode)
+                Case "Name" : column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnName)
+                Case "PostCode" : column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnZipCode)
+                Case "Town" : column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnTown)
+                Case "Country" : column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnCountry)
+                Case "ContractCustomerTypeLabel" : column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnClientType)
+                Case "ExternalRef" : column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnExternalReference)
             End Select
         Next
 

@@ -49,7 +49,7 @@ Friend Class GMMoreInfo
         Dim RS As GBasic.GMDBResultSet = Nothing
         Dim prefix As String
         List = New GBasic.GCollectionString
-        prefix = GGlobal.MMessage.FindMessage(7, 4)
+        prefix = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EMoreInfo)
 
         SQLQuery = "SELECT CompanyCode,Code"
         SQLQuery = SQLQuery & " FROM MoreInfo"

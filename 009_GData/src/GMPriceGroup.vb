@@ -1220,14 +1220,14 @@ Friend Class GMPriceGroup
         Dim Control As Boolean
         Control = True
         WithPriceGroup = False
-        Dim MBC1 As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ELblPriceGroup)
-        Dim MBC2 As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ELblContractCustomer)
-        Dim MBC3 As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ELblBedContract)
-        Dim MBC4 As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ELblBlockContract)
-        Dim MBC5 As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ElblBedDayContract)
-        Dim MBC6 As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ElblReservationContract)
-        Dim MBC7 As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ELblCashDeskModel)
-        Dim MBC8 As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ElblRideContract)
+        Dim MBC1 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblPriceGroup)
+        Dim MBC2 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblContractCustomer)
+        Dim MBC3 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblBedContract)
+        Dim MBC4 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblBlockContract)
+        Dim MBC5 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblBedDayContract)
+        Dim MBC6 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblReservationContract)
+        Dim MBC7 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblCashDeskModel)
+        Dim MBC8 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblRideContract)
         ' The main database is checked first. Each subsystem below is queried only when it is
         ' configured and every earlier query has succeeded.
         MySQL = " SELECT CompanyCode,Contract_Code FROM ContractPriceGroup "
@@ -2766,9 +2766,9 @@ Friend Class GMPriceGroup
             ' MyCompanyCode is selected only for companies with IsOtherConfigSuppliers. When the
             ' column is absent it simply gets no caption.
             Select Case column.ColumnName
-                Case "MyCompanyCode" : column.Caption = GGlobal.MMessage.FindMessage(8, Error_Renamed.EColumnCompanyCode)
-                Case "MyCode" : column.Caption = GGlobal.MMessage.FindMessage(8, Error_Renamed.EColumnCode)
-                Case "Label" : column.Caption = GGlobal.MMessage.FindMessage(8, Error_Renamed.EColumnName)
+                Case "MyCompanyCode" : column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EColumnCompanyCode)
+                Case "MyCode" : column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EColumnCode)
+                Case "Label" : column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EColumnName)
             End Select
         Next
 

@@ -197,19 +197,19 @@ Partial Friend Class GMTicket
             ' set. Columns not listed here keep their names as captions.
             Select Case column.ColumnName
                 Case "Name"
-                    column.Caption = GGlobal.MMessage.FindMessage(5, 21)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EColumnLabel)
                 Case "MyCode"
-                    column.Caption = GGlobal.MMessage.FindMessage(5, 22)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EColumnCode)
                 Case "MyCompanyCode"
-                    column.Caption = GGlobal.MMessage.FindMessage(5, 27)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EColumnCompanyCode)
                 Case "Ticket_Usage"
-                    column.Caption = GGlobal.MMessage.FindMessage(5, 23)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EColumnUsage)
                 Case "ProductCategoryLabel"
-                    column.Caption = GGlobal.MMessage.FindMessage(5, 24)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EColumnProductCategoryLabel)
                 Case "CustomerCategoryLabel"
-                    column.Caption = GGlobal.MMessage.FindMessage(5, 25)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EColumnConsumerCategoryLabel)
                 Case "ValidityCategoryLabel"
-                    column.Caption = GGlobal.MMessage.FindMessage(5, 26)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EColumnValidityCategoryLabel)
             End Select
         Next column
 

@@ -17,12 +17,12 @@ Partial Friend Class GMTicket
 
         ' These labels from message section 5 prefix each entry to show which kind of object
         ' refers to the ticket.
-        Dim RTicket As String = GGlobal.MMessage.FindMessage(5, 9)
-        Dim RGroup As String = GGlobal.MMessage.FindMessage(5, 10)
-        Dim RContract As String = GGlobal.MMessage.FindMessage(5, 11)
-        Dim RPrintingFormat As String = GGlobal.MMessage.FindMessage(5, 13)
-        Dim RSupport As String = GGlobal.MMessage.FindMessage(5, 14)
-        Dim RBedDay As String = GGlobal.MMessage.FindMessage(5, 15)
+        Dim RTicket As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblTicket)
+        Dim RGroup As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblGroup)
+        Dim RContract As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblPackage)
+        Dim RPrintingFormat As String = GGlobal.MMessage.FindMessage(MyDomain, 13)
+        Dim RSupport As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblSupport)
+        Dim RBedDay As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblBedDayContract)
 
         ' Each block below runs only while every earlier query succeeded. The first failure skips
         ' all remaining queries, including the group query, but entries already added to Codes
