@@ -3030,18 +3030,17 @@ Public Class GGData
                 ' The last parameter of each type wins. Usage must be passed as Short; a boxed
                 ' Integer does not match.
                 For Each p As Object In params
-                    Dim objp As Object = CType(p, Object)
-                    If TypeOf (objp) Is GContractCustomer Then
-                        contractcustomer = CType(objp, GContractCustomer)
+                    If TypeOf (p) Is GContractCustomer Then
+                        contractcustomer = CType(p, GContractCustomer)
                     Else
-                        If TypeOf (objp) Is GPriceGroup Then
-                            pricegroup = CType(objp, GPriceGroup)
+                        If TypeOf (p) Is GPriceGroup Then
+                            pricegroup = CType(p, GPriceGroup)
                         Else
-                            If TypeOf (objp) Is GTicket Then
-                                ticket = CType(objp, GTicket)
+                            If TypeOf (p) Is GTicket Then
+                                ticket = CType(p, GTicket)
                             Else
-                                If TypeOf (objp) Is Short Then
-                                    usage = CType(objp, Short?)
+                                If TypeOf (p) Is Short Then
+                                    usage = CType(p, Short?)
                                 End If
                             End If
                         End If
@@ -3126,18 +3125,17 @@ Public Class GGData
                 Dim ticket As GTicket = Nothing
                 Dim usage As Short? = Nothing
                 For Each p As Object In params
-                    Dim objp As Object = CType(p, Object)
-                    If TypeOf (objp) Is GContractCustomer Then
-                        contractcustomer = CType(objp, GContractCustomer)
+                    If TypeOf (p) Is GContractCustomer Then
+                        contractcustomer = CType(p, GContractCustomer)
                     Else
-                        If TypeOf (objp) Is GPriceGroup Then
-                            pricegroup = CType(objp, GPriceGroup)
+                        If TypeOf (p) Is GPriceGroup Then
+                            pricegroup = CType(p, GPriceGroup)
                         Else
-                            If TypeOf (objp) Is GTicket Then
-                                ticket = CType(objp, GTicket)
+                            If TypeOf (p) Is GTicket Then
+                                ticket = CType(p, GTicket)
                             Else
-                                If TypeOf (objp) Is Short Then
-                                    usage = CType(objp, Short?)
+                                If TypeOf (p) Is Short Then
+                                    usage = CType(p, Short?)
                                 End If
                             End If
                         End If
