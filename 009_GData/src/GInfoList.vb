@@ -294,10 +294,10 @@ Public Class GInfoList
     ' But : Vérifier la validité du lien liste/infos
     ' Entrée : list : codes d'information à contrôler pour la liste courante
     '
-    ' Fonctions appelées : GMMoreInfo::ContolLink
+    ' Fonctions appelées : GMMoreInfo::ControlLink
     '------------------------------------------------------------------------------------------------------------------------
     Public Sub ControlLink(ByRef list As GBasic.GCollectionString)
-        GGlobal.MMoreInfo.ContolLink(Me, list)
+        GGlobal.MMoreInfo.ControlLink(Me, list)
     End Sub
 
     Private Sub Class_Initialize_Renamed()

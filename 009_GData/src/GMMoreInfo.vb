@@ -43,7 +43,7 @@ Friend Class GMMoreInfo
     ''' Fills List with one "prefix : code" entry for each field that references InfoList. List is
     ''' always replaced by a new collection, which stays empty when no field is linked.
     ''' </summary>
-    Public Sub ContolLink(ByVal InfoList As GInfoList, ByRef List As GBasic.GCollectionString)
+    Public Sub ControlLink(ByVal InfoList As GInfoList, ByRef List As GBasic.GCollectionString)
         Dim rc As Boolean
         Dim SQLQuery As String
         Dim RS As GBasic.GMDBResultSet = Nothing
