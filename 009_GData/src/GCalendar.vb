@@ -156,11 +156,11 @@ Public Class GCalendar
     ''' set on this path.
     ''' </summary>
     Public Function AddNew(ByRef GCommit As Boolean) As Boolean
-        Dim idtest As Boolean
+        Dim valid As Boolean
         Dim result As Boolean
-        idtest = ValidateAddNew
-        result = idtest
-        If idtest Then
+        valid = ValidateAddNew
+        result = valid
+        If valid Then
             result = MPlanning.AddNewCalendar(Me, GCommit)
         End If
         AddNew = result

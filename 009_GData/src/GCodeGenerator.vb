@@ -530,15 +530,15 @@ Public Class GCodeGenerator
     ''' <returns>La table de Hash</returns>
     ''' <remarks></remarks>
     Private Shared Function GetHashTable(ByVal list As GItemList) As Hashtable
-        Dim hepp As Hashtable
+        Dim table As Hashtable
         ' Capacity is set to the list count so the table does not have to grow while it is filled.
-        hepp = New Hashtable(list.Count)
+        table = New Hashtable(list.Count)
         For Each Item As GItem In list
             ' Hashtable.Add throws ArgumentException on a duplicate key, so the list must not
             ' repeat a code. The ticket table skips duplicates instead.
-            hepp.Add(Item.Code, Item)
+            table.Add(Item.Code, Item)
         Next
-        Return hepp
+        Return table
     End Function
 
     ''' <summary>

@@ -1599,9 +1599,9 @@ Public Class GGData
     ''' </summary>
     Friend Shared Function CreateInstanceObject(ByVal assemblyString As String, ByVal classeName As String) As Object
 
-        Dim ass As System.Reflection.Assembly
+        Dim loadedAssembly As System.Reflection.Assembly
         Try
-            ass = System.Reflection.Assembly.Load(assemblyString)
+            loadedAssembly = System.Reflection.Assembly.Load(assemblyString)
         Catch
             MsgBox("Erreur LoadAssembly " & assemblyString)
             Return Nothing
@@ -1609,7 +1609,7 @@ Public Class GGData
 
         ' Example: ("GDCRide", "GGDCRide") creates GDCRide.GGDCRide through its public
         ' parameterless constructor.
-        Return ass.CreateInstance(assemblyString & "." & classeName, True)
+        Return loadedAssembly.CreateInstance(assemblyString & "." & classeName, True)
 
     End Function
 
@@ -2698,7 +2698,7 @@ Public Class GGData
         Dim Nbr As Integer
         Dim C As GAbstractGContract = Nothing
         Dim CCCode As New GBString
-        Dim Withgdc As GAbstractGDCComponent = Nothing
+        Dim gdcComponent As GAbstractGDCComponent = Nothing
         Dim cond As String = ""
         Dim Contactcustomer As GContractCustomer = New GContractCustomer()
         Dim bString As GBString = New GBString()
@@ -2741,15 +2741,15 @@ Public Class GGData
                     ' single price group on the contract itself.
                     Select Case rs.rdoColumns("contracttype").Value
                         Case EContractCUType.ECCUTBlockContract
-                            Withgdc = GDI.GDCB
+                            gdcComponent = GDI.GDCB
                         Case EContractCUType.ECCUTCommContract
-                            Withgdc = GDI.GDCComm
+                            gdcComponent = GDI.GDCComm
                         Case EContractCUType.ECCUTBedDayContract
-                            Withgdc = GDI.GDCBedDay
+                            gdcComponent = GDI.GDCBedDay
                         Case EContractCUType.ECCUTReservationContract
-                            Withgdc = GDI.GDCReservation
+                            gdcComponent = GDI.GDCReservation
                     End Select
-                    found = Withgdc.FindContract(CompanyCode, ContractCode, C)
+                    found = gdcComponent.FindContract(CompanyCode, ContractCode, C)
                     If rs.rdoColumns("contracttype").Value <> EContractCUType.ECCUTBedDayContract And rs.rdoColumns("contracttype").Value <> EContractCUType.ECCUTReservationContract Then
 
                         sSQL = "SELECT PriceGroup_CompanyCode,PriceGroup_Code FROM ContractPriceGroup"
@@ -2758,19 +2758,19 @@ Public Class GGData
                         sSQL = sSQL & " ORDER BY PriceGroup_CompanyCode"
 
                         Dim rs2 As GMDBResultSet = Nothing
-                        found = Withgdc.ExecuteQueryWithResult(sSQL, rs2, Nbr)
+                        found = gdcComponent.ExecuteQueryWithResult(sSQL, rs2, Nbr)
 
                         If found And Nbr <> 0 Then
 
                             Dim collectionGCAC As New GCollectionGCodeAndCompany
                             Do While Not rs2.EOF
-                                Dim gcac As New GCodeAndCompany
+                                Dim codeAndCompany As New GCodeAndCompany
                                 bString.SQLToVB(rs2.rdoColumns("PriceGroup_Code"))
-                                gcac.Code = bString.Value
+                                codeAndCompany.Code = bString.Value
                                 bString2.SQLToVB(rs2.rdoColumns("PriceGroup_CompanyCode"))
-                                gcac.CompanyCode = bString2.Value
+                                codeAndCompany.CompanyCode = bString2.Value
                                 rs2.MoveNext()
-                                collectionGCAC.Add(gcac)
+                                collectionGCAC.Add(codeAndCompany)
                             Loop
                             ' Turns the collected code/company pairs into an SQL condition on Code
                             ' and CompanyCode, appended after the type filter below.
@@ -2879,15 +2879,15 @@ Public Class GGData
             Return ""
         End If
 
-        Dim tcu As New GTicketCodeUsage(Request.CompanyCode.Value, permanentRTC.TicketCode)
-        Dim ticket As GTicket = GDataProxy.GetTicket(tcu)
+        Dim ticketCodeUsage As New GTicketCodeUsage(Request.CompanyCode.Value, permanentRTC.TicketCode)
+        Dim ticket As GTicket = GDataProxy.GetTicket(ticketCodeUsage)
 
         If ticket Is Nothing Then
             GBasicGBGlobal_definst.GB.Error.InitWithString("Ticket not found", EErrorLevel.ELError, Me.GetType().Name, MethodBase.GetCurrentMethod.Name, Request.BuildFileName & " TicketCode=" & permanentRTC.TicketCode)
             Return ""
         End If
 
-        Return PhotoFileName(permanentRTC.PermissionUPID, Request.SerialNumber.Value, ticket, tcu.Usage, endValidityDate, permanentRTC.DomainNumber)
+        Return PhotoFileName(permanentRTC.PermissionUPID, Request.SerialNumber.Value, ticket, ticketCodeUsage.Usage, endValidityDate, permanentRTC.DomainNumber)
 
     End Function
 
@@ -2906,7 +2906,7 @@ Public Class GGData
             Return ""
         End If
         Dim uuid As String = permissionSplit(0)
-        Dim cashDescode As String = permissionSplit(1)
+        Dim cashDeskCode As String = permissionSplit(1)
         Dim controlNumber As String = permissionSplit(2)
         Dim ticketUnitUsage As String
         If ticket IsNot Nothing Then
@@ -2915,7 +2915,7 @@ Public Class GGData
         Else
             ticketUnitUsage = "#00"
         End If
-        PhotoFileName = domainNumber.ToString & "_" & ticketUnitUsage & "_" & uuid & "_" & cashDescode & "_" & serialNumber & "_" & controlNumber & "_" & endValidityDate.ToString("yyyyMMdd") & ".jpg"
+        PhotoFileName = domainNumber.ToString & "_" & ticketUnitUsage & "_" & uuid & "_" & cashDeskCode & "_" & serialNumber & "_" & controlNumber & "_" & endValidityDate.ToString("yyyyMMdd") & ".jpg"
     End Function
 
     Private _IsLongProductCode As Boolean

@@ -276,13 +276,13 @@ Public Class GInfoList
     '------------------------------------------------------------------------------------------------------------------------
     Private Function ValidateAddNew() As Boolean
 
-        Dim Cr As Boolean
+        Dim Valid As Boolean
 
-        Cr = Mandatory()
-        If Not Cr Then Return False
+        Valid = Mandatory()
+        If Not Valid Then Return False
 
-        Cr = CheckUniqueness()
-        If Not Cr Then Return False
+        Valid = CheckUniqueness()
+        If Not Valid Then Return False
 
         Return True
 

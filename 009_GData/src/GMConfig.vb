@@ -7,21 +7,21 @@ Imports GBasic
 Friend Module GMConfig
     Private result As GMDBResultSet
     ''' <summary>
-    ''' Returns True only when the query succeeds and gl equals 1; otherwise Config is left
+    ''' Returns True only when the query succeeds and NumRows equals 1; otherwise Config is left
     ''' unchanged.
     ''' </summary>
     Public Function Find(ByRef Config As GConfig) As Boolean
-        Dim VTable As GMDBResultSet = Nothing
+        Dim ConfigResult As GMDBResultSet = Nothing
         Dim gQuery As String = "SELECT " & GetFieldList()
         gQuery &= " FROM Config"
 
-        Dim gl As Long
-        Find = GGlobal.MDB.ExecuteQueryWithResult(gQuery, VTable, gl)
+        Dim NumRows As Long
+        Find = GGlobal.MDB.ExecuteQueryWithResult(gQuery, ConfigResult, NumRows)
         ' A second row in Config makes Find return False, so AddNew must not run once a record
         ' exists.
-        Find = Find And (gl = 1)
+        Find = Find And (NumRows = 1)
         If Find Then
-            Call InitWithResult(VTable, Config)
+            Call InitWithResult(ConfigResult, Config)
         End If
     End Function
 

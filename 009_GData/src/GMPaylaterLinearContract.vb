@@ -136,7 +136,7 @@ Friend Class GMPaylaterLinearContract
 
         Dim result As Boolean
         Dim Contract As GPaylaterLinearContract
-        Dim TCRs As Integer
+        Dim NumRows As Integer
         Dim Sql As String
         Dim rs As GBasic.GMDBResultSet = Nothing
 
@@ -151,7 +151,7 @@ Friend Class GMPaylaterLinearContract
         Sql = Sql & " FROM PaylaterLinear "
         Sql = Sql & " WHERE CompanyCode" & Company.ConfigCodeToSQLEgal(WithSuppliers)
 
-        result = MDB.ExecuteQueryWithResult(Sql, rs, TCRs)
+        result = MDB.ExecuteQueryWithResult(Sql, rs, NumRows)
         ' rs can be Nothing even when the query succeeds, and then the list stays empty.
         If result AndAlso rs IsNot Nothing Then
             Do While Not rs.EOF
@@ -170,7 +170,7 @@ Friend Class GMPaylaterLinearContract
 
     Public Function FindContract(ByVal CompanyCode As GBasic.GBString, ByVal Code As GBasic.GBString, ByRef Contract As GPaylaterLinearContract) As Boolean
         Dim result As Boolean
-        Dim TCRs As Integer
+        Dim NumRows As Integer
         Dim Sql As String
         Dim rs As GBasic.GMDBResultSet = Nothing
 
@@ -181,10 +181,10 @@ Friend Class GMPaylaterLinearContract
         Sql = Sql & " FROM PaylaterLinear "
         Sql = Sql & " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
         Sql = Sql & " AND Code" & Code.VBtoSQLEgal
-        result = MDB.ExecuteQueryWithResult(Sql, rs, TCRs)
+        result = MDB.ExecuteQueryWithResult(Sql, rs, NumRows)
         ' Exactly one row is required. With no row or with duplicates, the call fails and Contract
         ' is not assigned. The failure is logged at information level.
-        If Not result OrElse TCRs <> 1 Then
+        If Not result OrElse NumRows <> 1 Then
             result = False
         Else
             result = True

@@ -606,7 +606,7 @@ Friend Class GMPriceGroup
     ''' </summary>
     Private Function InitTicket(ByVal PriceGroup As GPriceGroup, ByRef Ticket As GTicket) As Boolean
         Dim ParamTicket As New GParamTicket
-        Dim Founded As Boolean
+        Dim Found As Boolean
         InitTicket = True
         Ticket.CompanyCode.SQLToVB(MyResult.rdoColumns("CompanyCode").Value)
         Ticket.Code.SQLToVB(MyResult.rdoColumns("Code").Value)
@@ -624,10 +624,10 @@ Friend Class GMPriceGroup
         Ticket.Unit_Code.SQLToVB(MyResult.rdoColumns("Unit_Code").Value)
         Ticket.SortOrder = MyResult.rdoColumns("SortOrder").Value
         'param ticket reading ( for current price group and for "No price group" reserved price group)
-        Founded = GGlobal.MTicket.FindParamTicket(PriceGroup.CompanyCode, PriceGroup.Code, Ticket.CompanyCode, Ticket.Code, Ticket.MinUnit, ParamTicket)
-        If Not Founded Then
-            Founded = GGlobal.MTicket.FindParamTicket(Ticket.CompanyCode, GGlobal.GDI.ReservedPriceGroup, Ticket.CompanyCode, Ticket.Code, Ticket.MinUnit, ParamTicket)
-            If Not Founded Then
+        Found = GGlobal.MTicket.FindParamTicket(PriceGroup.CompanyCode, PriceGroup.Code, Ticket.CompanyCode, Ticket.Code, Ticket.MinUnit, ParamTicket)
+        If Not Found Then
+            Found = GGlobal.MTicket.FindParamTicket(Ticket.CompanyCode, GGlobal.GDI.ReservedPriceGroup, Ticket.CompanyCode, Ticket.Code, Ticket.MinUnit, ParamTicket)
+            If Not Found Then
                 InitTicket = False
             End If
         End If
@@ -1220,14 +1220,14 @@ Friend Class GMPriceGroup
         Dim Control As Boolean
         Control = True
         WithPriceGroup = False
-        Dim MBC1 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblPriceGroup)
-        Dim MBC2 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblContractCustomer)
-        Dim MBC3 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblBedContract)
-        Dim MBC4 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblBlockContract)
-        Dim MBC5 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblBedDayContract)
-        Dim MBC6 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblReservationContract)
-        Dim MBC7 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblCashDeskModel)
-        Dim MBC8 As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblRideContract)
+        Dim LblPriceGroup As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblPriceGroup)
+        Dim LblContractCustomer As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblContractCustomer)
+        Dim LblBedContract As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblBedContract)
+        Dim LblBlockContract As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblBlockContract)
+        Dim LblBedDayContract As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblBedDayContract)
+        Dim LblReservationContract As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblReservationContract)
+        Dim LblCashDeskModel As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblCashDeskModel)
+        Dim LblRideContract As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblRideContract)
         ' The main database is checked first. Each subsystem below is queried only when it is
         ' configured and every earlier query has succeeded.
         MySQL = " SELECT CompanyCode,Contract_Code FROM ContractPriceGroup "
@@ -1241,7 +1241,7 @@ Friend Class GMPriceGroup
             For i = 0 To MaxRows - 1
                 ' Each entry reads: label, a space, the trimmed company, " - ", then the trimmed
                 ' code.
-                Code = MBC2 + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Contract_Code").Value)
+                Code = LblContractCustomer + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Contract_Code").Value)
                 Codes.Add(Code)
                 MyResultBis.MoveNext()
             Next i
@@ -1258,7 +1258,7 @@ Friend Class GMPriceGroup
             End If
             If Control Then
                 For i = 0 To MaxRows - 1
-                    Code = MBC4 + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Contract_Code").Value)
+                    Code = LblBlockContract + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Contract_Code").Value)
                     Codes.Add(Code)
                     MyResultBis.MoveNext()
                 Next i
@@ -1276,7 +1276,7 @@ Friend Class GMPriceGroup
             End If
             If Control Then
                 For i = 1 To MaxRows
-                    Code = MBC5 + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Code").Value)
+                    Code = LblBedDayContract + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Code").Value)
                     Codes.Add(Code)
                     MyResultBis.MoveNext()
                 Next i
@@ -1295,7 +1295,7 @@ Friend Class GMPriceGroup
             End If
             If Control Then
                 For i = 1 To MaxRows
-                    Code = MBC8 + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Contract_Code").Value)
+                    Code = LblRideContract + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Contract_Code").Value)
                     Codes.Add(Code)
                     MyResultBis.MoveNext()
                 Next i
@@ -1313,7 +1313,7 @@ Friend Class GMPriceGroup
             End If
             If Control Then
                 For i = 1 To MaxRows
-                    Code = MBC8 + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Contract_Code").Value)
+                    Code = LblRideContract + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Contract_Code").Value)
                     Codes.Add(Code)
                     MyResultBis.MoveNext()
                 Next i
@@ -1330,7 +1330,7 @@ Friend Class GMPriceGroup
             End If
             If Control Then
                 For i = 1 To MaxRows
-                    Code = MBC6 + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Code").Value)
+                    Code = LblReservationContract + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Code").Value)
                     Codes.Add(Code)
                     MyResultBis.MoveNext()
                 Next i
@@ -1347,7 +1347,7 @@ Friend Class GMPriceGroup
         End If
         If Control Then
             For i = 0 To MaxRows - 1
-                Code = MBC7 + " " + Trim(MyResultBis.rdoColumns("CashDeskModel_CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("CashDeskModel_Code").Value)
+                Code = LblCashDeskModel + " " + Trim(MyResultBis.rdoColumns("CashDeskModel_CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("CashDeskModel_Code").Value)
                 Codes.Add(Code)
                 MyResultBis.MoveNext()
             Next i
@@ -1368,7 +1368,7 @@ Friend Class GMPriceGroup
         If Control Then
             For i = 0 To MaxRows - 1
                 WithPriceGroup = True
-                Code = MBC1 + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Code").Value)
+                Code = LblPriceGroup + " " + Trim(MyResultBis.rdoColumns("CompanyCode").Value) + " - " + Trim(MyResultBis.rdoColumns("Code").Value)
                 Codes.Add(Code)
                 MyResultBis.MoveNext()
             Next i

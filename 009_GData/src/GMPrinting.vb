@@ -2125,16 +2125,16 @@ Friend Class GMPrinting
     Public Function AddNewAdvertPeriod(ByVal Advert As GAdvert, ByVal StartDate As GBasic.GBDate, ByVal Message As GBasic.GBString, ByVal GCommit As Boolean) As Boolean
         Dim MyResult As Boolean ' Valeur de retour
         Dim SQLQuery As String
-        Dim LIR As Double ' InternalRef
+        Dim NewInternalRef As Double ' InternalRef
 
         ' Each period gets a fresh InternalRef from GB.InternalRef(), so several periods of one
         ' advert can be stored.
-        LIR = UpgradeSupport.GBasicGBGlobal_definst.GB.InternalRef()
+        NewInternalRef = UpgradeSupport.GBasicGBGlobal_definst.GB.InternalRef()
         MyResult = True
 
         SQLQuery = " INSERT INTO AdvertPeriod (CompanyCode,InternalRef,Advert_Code,StartDate,Message)"
         SQLQuery = SQLQuery & " VALUES (" & Advert.CompanyCode.VBtoSQL
-        SQLQuery = SQLQuery & "," & LIR
+        SQLQuery = SQLQuery & "," & NewInternalRef
         SQLQuery = SQLQuery & "," & Advert.Code.VBtoSQL
         SQLQuery = SQLQuery & "," & StartDate.DateVBtoSQL(MDB.BaseType)
         SQLQuery = SQLQuery & "," & Message.VBtoSQL
@@ -2777,16 +2777,16 @@ Friend Class GMPrinting
     Public Function LinkPaperStock(ByVal Paper As GPaper, ByVal LStockDate As GBasic.GBDate, ByVal LStartNum As Integer, ByVal LEndNum As Integer, ByVal LQuantity As Integer, ByVal GCommit As Boolean) As Boolean
 
         Dim MyResult As Boolean ' Valeur de retour
-        Dim LIR As Double
+        Dim NewInternalRef As Double
 
         Dim SQLQuery As String
         MyResult = True
         ' Each stock batch gets its own InternalRef, so one paper can have several batches.
-        LIR = UpgradeSupport.GBasicGBGlobal_definst.GB.InternalRef
+        NewInternalRef = UpgradeSupport.GBasicGBGlobal_definst.GB.InternalRef
 
         SQLQuery = " INSERT INTO Stock (CompanyCode,InternalRef,StockDate,StartNum,EndNum,Quantity,Paper_Code)"
         SQLQuery = SQLQuery & " VALUES (" & Paper.CompanyCode.VBtoSQL
-        SQLQuery = SQLQuery & "," & LIR
+        SQLQuery = SQLQuery & "," & NewInternalRef
         SQLQuery = SQLQuery & "," & LStockDate.DateVBtoSQL(MDB.BaseType)
         SQLQuery = SQLQuery & "," & LStartNum
         SQLQuery = SQLQuery & "," & LEndNum

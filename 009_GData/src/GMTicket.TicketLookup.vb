@@ -19,7 +19,7 @@ Partial Friend Class GMTicket
         ' refers to the ticket.
         Dim RTicket As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblTicket)
         Dim RGroup As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblGroup)
-        Dim RContract As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblPackage)
+        Dim RPackage As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblPackage)
         Dim RPrintingFormat As String = GGlobal.MMessage.FindMessage(MyDomain, 13)
         Dim RSupport As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblSupport)
         Dim RBedDay As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblBedDayContract)
@@ -79,7 +79,7 @@ Partial Friend Class GMTicket
             End If
 
             For Ind = 0 To RecordAffected - 1
-                Entry = RContract & " " & Trim(RS.rdoColumns("CompanyCode").Value) & " - " & Trim(RS.rdoColumns("PTicket_Code").Value)
+                Entry = RPackage & " " & Trim(RS.rdoColumns("CompanyCode").Value) & " - " & Trim(RS.rdoColumns("PTicket_Code").Value)
                 Codes.Add(Entry)
                 RS.MoveNext()
             Next Ind

@@ -360,13 +360,13 @@ Option Explicit On
     'get all the link tickets linked to the current ticket in the givent price group
     Public Function FindAllLinkTicketsInPG(ByVal priceGroup As GPriceGroup) As GLinkTicket()
         Dim Quantity As Short
-        Dim fisrt As Boolean
+        Dim firstDone As Boolean
         Dim ret As Boolean
         Dim Result As New List(Of GLinkTicket)
 
         ' The first pass starts the enumeration and every later pass continues it. The loop ends
         ' at the first failed find, and an empty array is returned when there is no link.
-        fisrt = False
+        firstDone = False
         While True
             ' New holders are made on each pass because the stored GLinkTicket keeps the LTicket
             ' reference. Reusing one object would make every entry point at the last link found.
@@ -377,8 +377,8 @@ Option Explicit On
             Dim QuantityDeducted As New GBasic.GBBoolean
             Dim MoreInfoLink As New GBasic.GBBoolean
             Dim SupportUsed As New GBasic.GBBoolean
-            If Not fisrt Then
-                fisrt = True
+            If Not firstDone Then
+                firstDone = True
                 ret = FindFirstLinkTicketInPG(priceGroup, LTicket, LinkTicketType, OnePrinting, FreeLink, QuantityDeducted, Quantity, MoreInfoLink, SupportUsed)
             Else
                 ret = FindNextLinkTicketInPG(LTicket, LinkTicketType, OnePrinting, FreeLink, QuantityDeducted, Quantity, MoreInfoLink, SupportUsed)
