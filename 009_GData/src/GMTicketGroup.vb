@@ -126,7 +126,7 @@ Friend Class GMTicketGroup
     ''' stays Nothing. Rows are appended to a list passed in; it is not cleared first.
     ''' </summary>
     Public Function FindAllProductGroups(companyCode As GBString, ByRef productGroups As List(Of GGroup)) As Boolean
-        Dim exit_Renamed As Boolean
+        Dim success As Boolean
         Dim sqlQuery As String
         Dim myResult As GMDBResultSet = Nothing
         Dim resultCounter As Integer
@@ -135,8 +135,8 @@ Friend Class GMTicketGroup
         sqlQuery += " FROM TGroup "
         sqlQuery = sqlQuery & " WHERE CompanyCode" & companyCode.VBtoSQLEgal
 
-        exit_Renamed = GGlobal.MDB.ExecuteQueryWithResult(sqlQuery, myResult, resultCounter)
-        If exit_Renamed AndAlso resultCounter > 0 Then
+        success = GGlobal.MDB.ExecuteQueryWithResult(sqlQuery, myResult, resultCounter)
+        If success AndAlso resultCounter > 0 Then
             If productGroups Is Nothing Then
                 ' The capacity is only a starting size and the list grows as rows are added. For
                 ' example, 5 rows give capacity 4, and the fifth Add enlarges it.
@@ -155,12 +155,12 @@ Friend Class GMTicketGroup
             myResult.Close()
         End If
 
-        If exit_Renamed = False Then
+        If success = False Then
             GGlobal.GDI.Error.Class = Me.GetType().FullName
             GGlobal.GDI.Error.Method = MethodBase.GetCurrentMethod().Name
             GGlobal.GDI.Error.Info = companyCode.Value
         End If
-        Return exit_Renamed
+        Return success
     End Function
 
     ''' <summary>
@@ -168,7 +168,7 @@ Friend Class GMTicketGroup
     ''' rules are the same.
     ''' </summary>
     Public Function FindAllProductGroups(companyCode As GBString, groupType As GBString, ByRef productGroups As List(Of GGroup)) As Boolean
-        Dim exit_Renamed As Boolean
+        Dim success As Boolean
         Dim sqlQuery As String
         Dim myResult As GMDBResultSet = Nothing
         Dim resultCounter As Integer
@@ -179,8 +179,8 @@ Friend Class GMTicketGroup
         sqlQuery = sqlQuery & " WHERE CompanyCode" & companyCode.VBtoSQLEgal
         sqlQuery = sqlQuery & " AND GroupType_Code" & groupType.VBtoSQLEgal
 
-        exit_Renamed = GGlobal.MDB.ExecuteQueryWithResult(sqlQuery, myResult, resultCounter)
-        If exit_Renamed AndAlso resultCounter > 0 Then
+        success = GGlobal.MDB.ExecuteQueryWithResult(sqlQuery, myResult, resultCounter)
+        If success AndAlso resultCounter > 0 Then
             If productGroups Is Nothing Then
                 productGroups = New List(Of GGroup)(resultCounter - 1)
             End If
@@ -197,12 +197,12 @@ Friend Class GMTicketGroup
             myResult.Close()
         End If
 
-        If exit_Renamed = False Then
+        If success = False Then
             GGlobal.GDI.Error.Class = Me.GetType().FullName
             GGlobal.GDI.Error.Method = MethodBase.GetCurrentMethod().Name
             GGlobal.GDI.Error.Info = companyCode.Value
         End If
-        Return exit_Renamed
+        Return success
     End Function
 
     Public Function FindGroup(ByVal CompanyCode As gbstring, ByVal GroupType As gbstring, ByVal Code As gbstring, ByRef Group As GGroup) As Boolean
@@ -238,7 +238,7 @@ Friend Class GMTicketGroup
     ''' </summary>
     Public Function FindGroupByExternalRef(ByVal ExternalRef As GBasic.gbstring) As GGenericCollection(Of GGroup)
 
-        Dim exit_Renamed As Boolean
+        Dim success As Boolean
         Dim sqlQuery As String
         Dim result As GMDBResultSet = Nothing
         FindGroupByExternalRef = Nothing
@@ -248,8 +248,8 @@ Friend Class GMTicketGroup
         sqlQuery += " FROM TGroup "
         sqlQuery += " WHERE ExternalRef" & ExternalRef.VBtoSQLEgal()
 
-        exit_Renamed = GGlobal.MDB.ExecuteQueryWithResult(sqlQuery, result, rc)
-        If exit_Renamed Then
+        success = GGlobal.MDB.ExecuteQueryWithResult(sqlQuery, result, rc)
+        If success Then
             FindGroupByExternalRef = New GGenericCollection(Of GGroup)
             ' Reading starts at the current position without MoveFirst, relying on the result set
             ' opening at its first row.
