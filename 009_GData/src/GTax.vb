@@ -112,10 +112,7 @@ Imports System.Runtime.InteropServices
     End Property
     Public Property Status() As Byte
         Get
-            Dim GReturnValue As Byte
-
-            GReturnValue = mvarStatus
-            Status = GReturnValue
+            Status = mvarStatus
         End Get
         Set(ByVal Value As Byte)
             mvarStatus = Value
@@ -123,10 +120,7 @@ Imports System.Runtime.InteropServices
     End Property
     Public Property Label() As GBasic.GBString
         Get
-            Dim GReturnValue As GBasic.GBString
-
-            GReturnValue = mvarLabel
-            Label = GReturnValue
+            Label = mvarLabel
         End Get
         Set(ByVal Value As GBasic.GBString)
             mvarLabel = Value
@@ -135,10 +129,7 @@ Imports System.Runtime.InteropServices
 
     Public Property Code() As GBasic.GBString
         Get
-            Dim GReturnValue As GBasic.GBString
-
-            GReturnValue = mvarCode
-            Code = GReturnValue
+            Code = mvarCode
         End Get
         Set(ByVal Value As GBasic.GBString)
             mvarCode = Value
