@@ -172,27 +172,19 @@ Public Class GAdvert
     End Function
 	
     Private Function ValidateDelete() As Boolean
-        Dim result As Boolean
-        result = True
-        ValidateDelete = result
+        ValidateDelete = True
     End Function
 	
     Private Function ValidateUpdate() As Boolean
-        Dim result As Boolean
-        result = Mandatory
-        ValidateUpdate = result
+        ValidateUpdate = Mandatory
     End Function
 	
     Private Function ValidateAddNew() As Boolean
-        Dim result As Boolean
-        result = Mandatory
-        ValidateAddNew = result
+        ValidateAddNew = Mandatory
     End Function
 	
     Private Function ValidateAddNewPeriod() As Boolean
-        Dim result As Boolean
-        result = True
-        ValidateAddNewPeriod = result
+        ValidateAddNewPeriod = True
     End Function
 	
     ''' <summary>

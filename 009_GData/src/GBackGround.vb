@@ -33,21 +33,15 @@ Public Class GBackground
     End Function
 
     Private Function ValidateUpdate() As Boolean
-        Dim result As Boolean
-        result = Mandatory()
-        ValidateUpdate = result
+        ValidateUpdate = Mandatory()
     End Function
 
     Private Function ValidateDelete() As Boolean
-        Dim result As Boolean
-        result = True
-        ValidateDelete = result
+        ValidateDelete = True
     End Function
 
     Private Function ValidateAddNew() As Boolean
-        Dim result As Boolean
-        result = Mandatory()
-        ValidateAddNew = result
+        ValidateAddNew = Mandatory()
     End Function
 
 

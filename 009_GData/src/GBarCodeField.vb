@@ -78,15 +78,11 @@ Public Class GBarCodeField
     End Function
 
     Private Function ValidateUpdate() As Boolean
-        Dim result As Boolean
-        result = Mandatory()
-        ValidateUpdate = result
+        ValidateUpdate = Mandatory()
     End Function
 
     Private Function ValidateDelete() As Boolean
-        Dim result As Boolean
-        result = True
-        ValidateDelete = result
+        ValidateDelete = True
     End Function
 
     ''' <summary>
@@ -96,9 +92,7 @@ Public Class GBarCodeField
     Private Function ValidateAddNew() As Boolean
         'UPGRADE_WARNING: Couldn't resolve default property of object GB.InternalRef(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
         InternalRef = GBasicGBGlobal_definst.GB.InternalRef()
-        Dim result As Boolean
-        result = Mandatory()
-        ValidateAddNew = result
+        ValidateAddNew = Mandatory()
     End Function
     Public Function Delete(ByRef GCommit As Boolean) As Boolean
 

@@ -294,9 +294,7 @@ Public Class GCalendar
     End Function
 	
     Private Function ValidateAddNew() As Boolean
-        Dim result As Boolean
-        result = Mandatory
-        ValidateAddNew = result
+        ValidateAddNew = Mandatory
     End Function
 	
     Public Sub New()

@@ -452,11 +452,7 @@ Public Class GCashDeskModel
     End Function
 
     Private Function ValidateLinkCompany(ByRef DCompany As GCompany) As Boolean
-        Dim iReturn As Boolean
-
-        iReturn = True
-
-        Return iReturn
+        Return True
     End Function
 
     Private Function ValidateLinkPriceGroup(ByRef PriceGroup As GPriceGroup) As Boolean
@@ -511,11 +507,7 @@ Public Class GCashDeskModel
     End Function
 
     Private Function ValidateDelete() As Boolean
-        Dim iReturn As Boolean
-
-        iReturn = True
-
-        Return iReturn
+        Return True
     End Function
 
     Private Function ValidateUpdate() As Boolean
@@ -540,11 +532,7 @@ Public Class GCashDeskModel
     End Function
 
     Private Function ValidateAddLinkPaper() As Boolean
-        Dim iReturn As Boolean
-
-        iReturn = Mandatory()
-
-        Return iReturn
+        Return Mandatory()
     End Function
 	
 	Private Sub Class_Initialize_Renamed()

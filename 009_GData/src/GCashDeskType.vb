@@ -122,20 +122,11 @@ Imports GData.GGlobal
 	End Function
 	
 	Private Function ValidateUpdate() As Boolean
-		Dim iReturn As Boolean
-		
-		
-		iReturn = Mandatory
-		
-		ValidateUpdate = iReturn
+		ValidateUpdate = Mandatory
 	End Function
 	
 	Private Function ValidateAddNew() As Boolean
-		Dim iReturn As Boolean
-		
-		iReturn = Mandatory
-		
-		ValidateAddNew = iReturn
+		ValidateAddNew = Mandatory
 	End Function
 	
 	Private Sub Class_Initialize_Renamed()

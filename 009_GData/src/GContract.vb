@@ -75,7 +75,6 @@ Partial Public Class GContract
         DeleteAllPG = GData.GGlobal.MContractCustomer.DeleteAllPG(Me, GCommit)
     End Function
     Public Overrides Function Update(ByRef GCommit As Boolean) As Boolean
-        Dim result As Boolean
         Dim OK As Boolean
 
         OK = ValidateUpdate()
@@ -83,9 +82,7 @@ Partial Public Class GContract
             OK = GData.GGlobal.MContractCustomer.UpdateContract(Me, GCommit)
         End If
 
-        result = OK
-
-        Update = result
+        Update = OK
     End Function
 
     ''' <summary>
@@ -154,10 +151,7 @@ Partial Public Class GContract
     ''' Always True. Deletion has no precondition at this level.
     ''' </summary>
     Private Function ValidateDelete() As Boolean
-        Dim OK As Boolean
-
-        OK = True
-        ValidateDelete = OK
+        ValidateDelete = True
     End Function
 
 
@@ -180,22 +174,14 @@ Partial Public Class GContract
     ''' No timestamp is set here. The constructor has already set both dates.
     ''' </summary>
     Private Function ValidateAddNew() As Boolean
-        Dim OK As Boolean
-
-        OK = Mandatory()
-
-        ValidateAddNew = OK
+        ValidateAddNew = Mandatory()
     End Function
 
     ''' <summary>
     ''' Always True. The price group argument is not inspected.
     ''' </summary>
     Private Function ValidateLinkPG(ByRef PriceGroup As GPriceGroup) As Boolean
-        Dim OK As Boolean
-
-        OK = True
-
-        ValidateLinkPG = OK
+        ValidateLinkPG = True
     End Function
 
     ''' <summary>

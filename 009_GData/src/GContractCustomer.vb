@@ -975,9 +975,7 @@ Imports GBasic
 
     End Function
     Private Function ValidateDelete() As Boolean
-        Dim valid As Boolean
-        valid = True
-        Return valid
+        Return True
     End Function
     ''' <summary>
     ''' UpdateDate is stamped here, before the store is written. If UpdateContractCustomer then

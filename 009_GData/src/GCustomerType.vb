@@ -279,10 +279,7 @@ Public Class GCustomerType
 
     Private Function ValidateDelete() As Boolean
 
-        Dim RCode As Boolean
-        RCode = True
-
-        ValidateDelete = RCode
+        ValidateDelete = True
     End Function
 
     ''' <summary>
@@ -305,10 +302,7 @@ Public Class GCustomerType
     ''' the object was constructed, not the time it was saved.
     ''' </summary>
     Private Function ValidateAddNew() As Boolean
-        Dim RCode As Boolean
-
-        RCode = Mandatory()
-        ValidateAddNew = RCode
+        ValidateAddNew = Mandatory()
     End Function
 
     ''' <summary>Default Constructor 

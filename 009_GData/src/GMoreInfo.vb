@@ -764,11 +764,7 @@ Partial Public Class GMoreInfo
     '----------------------------------------------------------------------------'
     Private Function ValidateAddNew() As Boolean
 
-        Dim GResult As Boolean
-
-        GResult = Mandatory()
-
-        ValidateAddNew = GResult
+        ValidateAddNew = Mandatory()
 
     End Function
 

@@ -223,11 +223,7 @@ Public Class GPaper
     ''' </summary>
     Private Function ValidateDelete() As Boolean
 
-        Dim ErrorFound As Boolean
-
-        ErrorFound = True
-
-        ValidateDelete = ErrorFound
+        ValidateDelete = True
 
     End Function
 
@@ -237,30 +233,18 @@ Public Class GPaper
     ''' </summary>
     Private Function ValidateDeleteLink() As Boolean
 
-        Dim ErrorFound As Boolean
-
-        ErrorFound = True
-
-        ValidateDeleteLink = ErrorFound
+        ValidateDeleteLink = True
 
     End Function
 
     Private Function ValidateUpdate() As Boolean
 
-        Dim ErrorFound As Boolean
-
-        ErrorFound = Mandatory()
-
-        ValidateUpdate = ErrorFound
+        ValidateUpdate = Mandatory()
     End Function
 
     Private Function ValidateAddNew() As Boolean
 
-        Dim ErrorFound As Boolean
-
-        ErrorFound = Mandatory
-
-        ValidateAddNew = ErrorFound
+        ValidateAddNew = Mandatory
     End Function
 
     ''' <summary>
@@ -268,10 +252,7 @@ Public Class GPaper
     ''' fields.
     ''' </summary>
     Private Function ValidateLink() As Boolean
-        Dim ErrorFound As Boolean
-
-        ErrorFound = Mandatory
-        ValidateLink = ErrorFound
+        ValidateLink = Mandatory
     End Function
 
     ''' <summary>

@@ -967,11 +967,7 @@ Public Class GParamTicket
 #Region " Validate for Create, Update, Delete or Add methods "
 
     Private Function ValidateAddNew() As Boolean
-        Dim bRes As Boolean
-
-        bRes = Mandatory()
-
-        ValidateAddNew = bRes
+        ValidateAddNew = Mandatory()
 
     End Function
     Private Function ValidateDelete() As Boolean
@@ -981,10 +977,7 @@ Public Class GParamTicket
     End Function
     Private Function ValidateUpdate() As Boolean
 
-        Dim bRes As Boolean
-
-        bRes = Mandatory()
-        ValidateUpdate = bRes
+        ValidateUpdate = Mandatory()
 
     End Function
 

@@ -177,18 +177,11 @@ Public Class GPaylaterLinearContract
     End Function
 
     Private Function ValidateAddNew() As Boolean
-        Dim Valid As Boolean
-
-        Valid = Mandatory()
-        ValidateAddNew = Valid
+        ValidateAddNew = Mandatory()
     End Function
 
     Private Function ValidateDelete() As Boolean
-        Dim Valid As Boolean
-
-        Valid = True
-
-        ValidateDelete = Valid
+        ValidateDelete = True
     End Function
 
     Private Function ValidateUpdate() As Boolean

@@ -103,11 +103,7 @@ Public Class GPaylaterNoLinearContract
         Mandatory = Valid
     End Function
     Private Function ValidateDelete() As Boolean
-        Dim Valid As Boolean
-
-        Valid = True
-
-        ValidateDelete = Valid
+        ValidateDelete = True
     End Function
 
     Private Function ValidateUpdate() As Boolean
@@ -123,10 +119,7 @@ Public Class GPaylaterNoLinearContract
     End Function
 
     Private Function ValidateAddNew() As Boolean
-        Dim Valid As Boolean
-
-        Valid = Mandatory()
-        ValidateAddNew = Valid
+        ValidateAddNew = Mandatory()
     End Function
 
     ' link a contract with its tickets

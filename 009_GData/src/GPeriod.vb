@@ -173,28 +173,19 @@ Option Explicit On
     End Function
 
     Private Function ValidateDelete() As Boolean
-        Dim Valid As Boolean
-
-        Valid = True
-        ValidateDelete = Valid
+        ValidateDelete = True
     End Function
 
     Private Function ValidateUpdate() As Boolean
-        Dim Valid As Boolean
-
         ' An update checks only the required fields. InternalRef is left as it was loaded.
-        Valid = Mandatory()
-        ValidateUpdate = Valid
+        ValidateUpdate = Mandatory()
     End Function
 
     Private Function ValidateAddNew() As Boolean
-        Dim Valid As Boolean
-
         ' InternalRef is assigned before validation, so it is set even when the add is then
         ' refused.
         mvarInternalRef = GBasicGBGlobal_definst.GB.InternalRef
-        Valid = Mandatory()
-        ValidateAddNew = Valid
+        ValidateAddNew = Mandatory()
     End Function
     Private Sub Class_Initialize_Renamed()
         mvarCompanyCode.Value = ""

@@ -231,10 +231,7 @@ Public Class GProductType
     End Function
 
     Private Function ValidateAddNew() As Boolean
-        Dim ok As Boolean
-
-        ok = Mandatory()
-        ValidateAddNew = ok
+        ValidateAddNew = Mandatory()
     End Function
 
 

@@ -65,11 +65,7 @@ Public Class GSupport
     End Enum
 
     Private Function ValidateAddNew() As Boolean
-        Dim GReturnValue As Boolean
-
-        GReturnValue = Mandatory()
-
-        ValidateAddNew = GReturnValue
+        ValidateAddNew = Mandatory()
     End Function
 
     Private Function ValidateUpdate() As Boolean
@@ -83,11 +79,7 @@ Public Class GSupport
     End Function
 
     Private Function ValidateDelete() As Boolean
-        Dim GReturnValue As Boolean
-
-        GReturnValue = True
-
-        ValidateDelete = GReturnValue
+        ValidateDelete = True
     End Function
 
     ''' <summary>

@@ -180,35 +180,19 @@ Imports System.Runtime.InteropServices
     End Function
 
     Private Function ValidateDelete() As Boolean
-        Dim GReturnValue As Boolean
-
-        GReturnValue = True
-
-        ValidateDelete = GReturnValue
+        ValidateDelete = True
     End Function
 
     Private Function ValidateUpdate() As Boolean
-        Dim GReturnValue As Boolean
-
-        GReturnValue = Mandatory()
-
-        ValidateUpdate = GReturnValue
+        ValidateUpdate = Mandatory()
     End Function
 
     Private Function ValidateAddNew() As Boolean
-        Dim GReturnValue As Boolean
-
-        GReturnValue = Mandatory()
-
-        ValidateAddNew = GReturnValue
+        ValidateAddNew = Mandatory()
     End Function
 
     Private Function ValidateAddNewPeriod() As Boolean
-        Dim GReturnValue As Boolean
-
-        GReturnValue = True
-
-        ValidateAddNewPeriod = GReturnValue
+        ValidateAddNewPeriod = True
     End Function
 
     Private Sub Class_Initialize_Renamed()

@@ -308,31 +308,19 @@ noCode:
     End Function
 
     Private Function ValidateAddNew() As Boolean
-        Dim GReturnValue As Boolean
-
         ' A new InternalRef is assigned before the mandatory checks, so a failed AddNew still
         ' changes it.
         InternalRef = GBasicGBGlobal_definst.GB.InternalRef()
 
-        GReturnValue = Mandatory()
-
-        ValidateAddNew = GReturnValue
+        ValidateAddNew = Mandatory()
     End Function
 
     Private Function ValidateDelete() As Boolean
-        Dim GReturnValue As Boolean
-
-        GReturnValue = True
-
-        ValidateDelete = GReturnValue
+        ValidateDelete = True
     End Function
 
     Private Function ValidateUpdate() As Boolean
-        Dim GReturnValue As Boolean
-
-        GReturnValue = Mandatory()
-
-        ValidateUpdate = GReturnValue
+        ValidateUpdate = Mandatory()
     End Function
 
     Private Sub Class_Initialize_Renamed()

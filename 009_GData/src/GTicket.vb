@@ -782,11 +782,7 @@ Option Explicit On
         ValidateAddNew = ResultOK
     End Function
     Private Function ValidateDelete() As Boolean
-        Dim ResultOK As Boolean
-
-        ResultOK = True
-
-        ValidateDelete = ResultOK
+        ValidateDelete = True
     End Function
     Private Function ValidateUpdate() As Boolean
         Dim ResultOK As Boolean

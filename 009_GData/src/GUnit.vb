@@ -263,11 +263,8 @@ Public Class GUnit
     End Function
 
     Private Function ValidateAddNew() As Boolean
-        Dim GResult As Boolean
-
         ' Adding does not stamp any date. Both dates come from the constructor unless set.
-        GResult = Mandatory()
-        ValidateAddNew = GResult
+        ValidateAddNew = Mandatory()
     End Function
 
     '******************************************************************************
