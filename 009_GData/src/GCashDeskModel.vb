@@ -112,11 +112,7 @@ Public Class GCashDeskModel
     End Function
 
     Public Function UnLinkPaper(ByRef GCommit As Boolean) As Boolean
-        Dim iReturn As Boolean
-
-        iReturn = MCashDesk.UnlinkCashDeskModelPaper(Me, GCommit)
-
-        Return iReturn
+        Return MCashDesk.UnlinkCashDeskModelPaper(Me, GCommit)
     End Function
 
     Public Shared Function FindByExternalRef(ByVal ExternalRef As GBasic.GBString) As GBasic.GGenericCollection(Of GCashDeskModel)
@@ -159,31 +155,19 @@ Public Class GCashDeskModel
     End Function
 
     Public Function CopyLink(ByRef CashDeskModel As GCashDeskModel, ByRef GCommit As Boolean) As Boolean
-        Dim iReturn As Boolean
-        iReturn = MCashDesk.CopyLink(Me, CashDeskModel, GCommit)
-        Return iReturn
+        Return MCashDesk.CopyLink(Me, CashDeskModel, GCommit)
     End Function
 
     Public Function DeleteAllLink(ByRef GCommit As Boolean) As Boolean
-        Dim iReturn As Boolean
-        iReturn = MCashDesk.DeleteAllLink(Me, GCommit)
-        Return iReturn
+        Return MCashDesk.DeleteAllLink(Me, GCommit)
     End Function
 
     Public Function UnLinkCompany(ByRef Company As GCompany, ByRef GCommit As Boolean) As Boolean
-        Dim iReturn As Boolean
-
-        iReturn = MCashDesk.UnLinkCompany(Me, Company, GCommit)
-
-        Return iReturn
+        Return MCashDesk.UnLinkCompany(Me, Company, GCommit)
     End Function
 
     Public Function FindLinkCompany(ByRef Company As GCompany) As Boolean
-        Dim iReturn As Boolean
-
-        iReturn = MCashDesk.FindLinkCompany(Me, Company)
-
-        Return iReturn
+        Return MCashDesk.FindLinkCompany(Me, Company)
     End Function
 
     Public Function LinkPriceGroup(ByRef PriceGroup As GPriceGroup, ByRef GCommit As Boolean) As Boolean
@@ -198,11 +182,7 @@ Public Class GCashDeskModel
     End Function
 
     Public Function UnLinkPriceGroup(ByRef PriceGroup As GPriceGroup, ByRef GCommit As Boolean) As Boolean
-        Dim iReturn As Boolean
-
-        iReturn = MCashDesk.UnLinkPriceGroup(Me, PriceGroup, GCommit)
-
-        Return iReturn
+        Return MCashDesk.UnLinkPriceGroup(Me, PriceGroup, GCommit)
     End Function
 
     Public Function LinkGroup(ByRef Group As GGroup, ByRef GCommit As Boolean) As Boolean
@@ -217,11 +197,7 @@ Public Class GCashDeskModel
     End Function
 
     Public Function UnLinkGroup(ByRef Group As GGroup, ByRef GCommit As Boolean) As Boolean
-        Dim iReturn As Boolean
-
-        iReturn = MCashDesk.UnLinkGroup(Me, Group, GCommit)
-
-        Return iReturn
+        Return MCashDesk.UnLinkGroup(Me, Group, GCommit)
     End Function
     Public Function LinkContractCustomer(ByRef ContractCustomer As GContractCustomer, ByRef GCommit As Boolean) As Boolean
         Dim iReturn As Boolean
@@ -235,11 +211,7 @@ Public Class GCashDeskModel
     End Function
 
     Public Function UnLinkContractCustomer(ByRef ContractCustomer As GContractCustomer, ByRef GCommit As Boolean) As Boolean
-        Dim iReturn As Boolean
-
-        iReturn = MCashDesk.UnLinkContractCustomer(Me, ContractCustomer, GCommit)
-
-        Return iReturn
+        Return MCashDesk.UnLinkContractCustomer(Me, ContractCustomer, GCommit)
     End Function
 
     Public Property SortOrder() As Long

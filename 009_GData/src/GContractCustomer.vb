@@ -286,11 +286,7 @@ Imports GBasic
     ''' at the time of the call.
     ''' </summary>
     Public Function DeleteAllInvoiceGroups(ByVal GCommit As Boolean) As Boolean
-        Dim returnValue As Boolean
-
-        returnValue = MContractCustomer.DeleteAllInvoiceGroups(Me, GCommit)
-
-        Return returnValue
+        Return MContractCustomer.DeleteAllInvoiceGroups(Me, GCommit)
     End Function
     ''' <summary>
     ''' The link is keyed on the current CompanyCode and Code, so both must be set, by Find or by

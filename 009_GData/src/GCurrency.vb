@@ -256,28 +256,19 @@ Public Class GCurrency
 	' GDeleteXchangeRateIn : 16/07/2003
 	' -------------------------------------------------------------------------------------------------
 	Function DeleteLinkExchangeRateIn(ByVal TCurrency As GCurrency, ByVal GCommit As Boolean) As Boolean
-		Dim Status As Boolean
-		
-		Status = GGlobal.MPayment.DeleteLinkExchangeRateIn(Me, TCurrency, GCommit)
-		DeleteLinkExchangeRateIn = Status
+		DeleteLinkExchangeRateIn = GGlobal.MPayment.DeleteLinkExchangeRateIn(Me, TCurrency, GCommit)
 	End Function
 	' -------------------------------------------------------------------------------------------------
 	' GAddXchangeRateIn : 27/01/1999
 	' -------------------------------------------------------------------------------------------------
 	Function AddLinkExchangeRateIn(ByVal TCurrency As GCurrency, ByVal Rate_Renamed As GBasic.GBDouble, ByVal GCommit As Boolean) As Boolean
-		Dim Status As Boolean
-		
-		Status = GGlobal.MPayment.AddLinkExchangeRateIn(Me, TCurrency, Rate_Renamed, GCommit)
-		AddLinkExchangeRateIn = Status
+		AddLinkExchangeRateIn = GGlobal.MPayment.AddLinkExchangeRateIn(Me, TCurrency, Rate_Renamed, GCommit)
 	End Function
 	' -------------------------------------------------------------------------------------------------
 	' GFindXchangeRateIn : 04/03/1999
 	' -------------------------------------------------------------------------------------------------
 	Function FindExchangeRateIn(ByVal TCurrency As GCurrency, ByRef Rate_Renamed As GBasic.GBDouble) As Boolean
-		Dim Status As Boolean
-		
-		Status = GGlobal.MPayment.FindExchangeRateIn(Me, TCurrency, Rate_Renamed)
-		FindExchangeRateIn = Status
+		FindExchangeRateIn = GGlobal.MPayment.FindExchangeRateIn(Me, TCurrency, Rate_Renamed)
 	End Function
 	' -------------------------------------------------------------------------------------------------
 	' GUpdate : 27/01/1999

@@ -706,42 +706,26 @@ Public Class GParamTicket
     ''' </summary>
     Public Function CopyLinkTickets(ByVal CopyParamTicket As GParamTicket, ByVal GCommit As Boolean) As Boolean
 
-        Dim bRes As Boolean
-
-        bRes = GGlobal.MTicket.CopyLinkTickets(Me, CopyParamTicket, GCommit)
-
-        CopyLinkTickets = bRes
+        CopyLinkTickets = GGlobal.MTicket.CopyLinkTickets(Me, CopyParamTicket, GCommit)
 
     End Function
 
 
     Public Function DeleteAllMoreInfos(ByVal GCommit As Boolean) As Boolean
 
-        Dim bRes As Boolean
-
-        bRes = GGlobal.MTicket.DeleteAllMoreInfos(Me, GCommit)
-
-        DeleteAllMoreInfos = bRes
+        DeleteAllMoreInfos = GGlobal.MTicket.DeleteAllMoreInfos(Me, GCommit)
 
     End Function
 
     Public Function DeleteAllLinkTickets(ByVal GCommit As Boolean) As Boolean
 
-        Dim bRes As Boolean
-
-        bRes = GGlobal.MTicket.DeleteAllLinkTickets(Me, GCommit)
-
-        DeleteAllLinkTickets = bRes
+        DeleteAllLinkTickets = GGlobal.MTicket.DeleteAllLinkTickets(Me, GCommit)
 
     End Function
 
     Public Function CopyMoreInfos(ByVal CopyParamTicket As GParamTicket, ByVal GCommit As Boolean) As Boolean
 
-        Dim bRes As Boolean
-
-        bRes = GGlobal.MTicket.CopyMoreInfos(Me, CopyParamTicket, GCommit)
-
-        CopyMoreInfos = bRes
+        CopyMoreInfos = GGlobal.MTicket.CopyMoreInfos(Me, CopyParamTicket, GCommit)
 
     End Function
 
@@ -798,11 +782,7 @@ Public Class GParamTicket
     ''' </summary>
     Public Function UnLinkTicket(ByVal ticketKey As GTicketCodeUsage, ByVal GCommit As Boolean) As Boolean
 
-        Dim bRes As Boolean
-
-        bRes = GGlobal.MTicket.UnLinkTicket(Me, ticketKey, GCommit)
-
-        UnLinkTicket = bRes
+        UnLinkTicket = GGlobal.MTicket.UnLinkTicket(Me, ticketKey, GCommit)
     End Function
 
     ''' <summary>

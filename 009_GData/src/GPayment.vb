@@ -395,10 +395,8 @@ Public Class GAccount
     End Function
 
     Public Function IsASingleKey() As Boolean
-        Dim Res As Boolean
         ' The result depends only on Num and Code as passed to MPayment.
-        Res = GGlobal.MPayment.IsASingleKey(mvarNum, mvarCode)
-        IsASingleKey = Res
+        IsASingleKey = GGlobal.MPayment.IsASingleKey(mvarNum, mvarCode)
     End Function
 
     Public Function GetCurrentCountryLabel() As String

@@ -89,9 +89,7 @@ Imports System.Runtime.InteropServices
     ''' Removes every period of this tax. Unlike the other writes, it runs no validation first.
     ''' </summary>
     Public Function DeleteAllPeriod(ByRef GCommit As Boolean) As Boolean
-        Dim GReturnValue As Boolean
-        GReturnValue = GGlobal.MPayment.DeleteAllPeriod(Me, GCommit)
-        DeleteAllPeriod = GReturnValue
+        DeleteAllPeriod = GGlobal.MPayment.DeleteAllPeriod(Me, GCommit)
     End Function
 
     Public Property FiscalId() As GBasic.GBString
