@@ -190,31 +190,31 @@ Public Class GPaper
     End Property
 
     ''' <summary>
-    ''' Returns True only when company code, code and label are all non-empty. The local ErrorFound
-    ''' holds True for valid input. Checks stop at the first empty field in the order company code,
-    ''' code, label, so only one error is raised per call.
+    ''' Returns True only when company code, code and label are all non-empty. Checks stop at the
+    ''' first empty field in the order company code, code, label, so only one error is raised per
+    ''' call.
     ''' </summary>
     Private Function Mandatory() As Boolean
-        Dim ErrorFound As Boolean
+        Dim Valid As Boolean
 
-        ErrorFound = True
+        Valid = True
 
         If mvarCompanyCode.Value = "" Then
             Call GGlobal.GDI.Error.Init(GGlobal.MMessage, 45, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPaper", "Mandatory", "", "", 0, "")
-            ErrorFound = False
+            Valid = False
         End If
 
-        If ErrorFound And mvarCode.Value = "" Then
+        If Valid And mvarCode.Value = "" Then
             Call GGlobal.GDI.Error.Init(GGlobal.MMessage, 45, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPaper", "Mandatory", "", "", 0, "")
-            ErrorFound = False
+            Valid = False
         End If
 
-        If ErrorFound And mvarLabel.Value = "" Then
+        If Valid And mvarLabel.Value = "" Then
             Call GGlobal.GDI.Error.Init(GGlobal.MMessage, 45, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GPaper", "Mandatory", "", "", 0, "")
-            ErrorFound = False
+            Valid = False
         End If
 
-        Mandatory = ErrorFound
+        Mandatory = Valid
     End Function
 
 
