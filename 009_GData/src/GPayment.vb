@@ -291,20 +291,15 @@ Public Class GAccount
     End Function
 
     Private Function ValidateDelete() As Boolean
-        Dim VarValidateDelete As Boolean = True
-        ValidateDelete = VarValidateDelete
+        ValidateDelete = True
     End Function
 
     Private Function ValidateUpdate() As Boolean
-        Dim VarValidateUpdate As Boolean = True
-        VarValidateUpdate = Mandatory()
-        ValidateUpdate = VarValidateUpdate
+        ValidateUpdate = Mandatory()
     End Function
 
     Private Function ValidateAddNew() As Boolean
-        Dim VarValidateAddNew As Boolean = True
-        VarValidateAddNew = Mandatory()
-        ValidateAddNew = VarValidateAddNew
+        ValidateAddNew = Mandatory()
     End Function
 
     Private Sub Class_Initialize_Renamed()

@@ -245,9 +245,7 @@ Public Class GUnit
     End Function
 
     Private Function ValidateDelete() As Boolean
-        Dim GResult As Boolean = True
-
-        ValidateDelete = GResult
+        ValidateDelete = True
     End Function
 
     Private Function ValidateUpdate() As Boolean
