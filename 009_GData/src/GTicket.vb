@@ -1772,7 +1772,7 @@ Option Explicit On
         ' The list's display flag follows Company.IsOtherConfigSuppliers, not the WithSuppliers
         ' argument.
         Dim il As New GBasic.GItemList(Company.IsOtherConfigSuppliers)
-        Dim MinealUnit As Integer
+        Dim LastListedUnit As Integer
         Dim ProductType As GProductType
         Dim Unit As GUnit
         Dim i As Short
@@ -1795,7 +1795,7 @@ Option Explicit On
         ProductType = New GProductType
 
         Unit = New GUnit
-        MinealUnit = 0
+        LastListedUnit = 0
         While Not RdoTicket.EOF
             Dim ProductTypeCompanyCode As New GBasic.GBString
             Dim ProductTypeCode As New GBasic.GBString
@@ -1811,21 +1811,21 @@ Option Explicit On
 
             ' The first row of a new product type, or of a new unit within the same type, takes
             ' the lookup branch. It lists its full range and then resets the coverage through
-            ' MinealUnit = MaxUnit.
+            ' LastListedUnit = MaxUnit.
             If (ProductType.Code.Value = ProductTypeCode.Value And ProductType.CompanyCode.Value = ProductTypeCompanyCode.Value) Then
                 If (Unit.Code.Value = UnitCode.Value And Unit.CompanyCode.Value = UnitCompanyCode.Value) Then
-                    ' Rows come sorted by product type, unit and MinUnit. MinealUnit holds the
+                    ' Rows come sorted by product type, unit and MinUnit. LastListedUnit holds the
                     ' highest unit already listed for the current product type and unit. A row
                     ' whose whole range is already covered adds nothing.
-                    If MaxUnit <= MinealUnit Then
+                    If MaxUnit <= LastListedUnit Then
                         GoTo nextRecord
                     End If
                     ' A range that starts inside what is already listed is clipped. For example,
                     ' after a row 1..3 has been listed, a row 2..5 adds only units 4 and 5, so
                     ' each unit appears once.
-                    If MinUnit <= MinealUnit Then MinUnit = MinealUnit + 1
+                    If MinUnit <= LastListedUnit Then MinUnit = LastListedUnit + 1
                 Else
-                    ' A unit that cannot be found skips the row. MinealUnit keeps its previous
+                    ' A unit that cannot be found skips the row. LastListedUnit keeps its previous
                     ' value.
                     If Not GGlobal.GDI.FindUnit(UnitCompanyCode, UnitCode, Unit) Then
                         GoTo nextRecord
@@ -1856,8 +1856,8 @@ Option Explicit On
                 il.Add(it)
             Next i
             ' Coverage is recorded only after a row has been listed. Rows skipped through
-            ' nextRecord leave MinealUnit as it was.
-            MinealUnit = MaxUnit
+            ' nextRecord leave LastListedUnit as it was.
+            LastListedUnit = MaxUnit
 nextRecord:
             RdoTicket.MoveNext()
         End While
@@ -1873,7 +1873,7 @@ nextRecord:
         Dim ResultOK As Boolean
         Dim RdoTicket As GBasic.GMDBResultSet
         Dim il As New GBasic.GItemList(Company.IsOtherConfigSuppliers)
-        Dim MinealUnit As Integer
+        Dim LastListedUnit As Integer
         Dim Unit As GUnit
         Dim i As Short
         Dim MinUnit As Short
@@ -1893,7 +1893,7 @@ nextRecord:
         If Not ResultOK Then Return il
 
         Unit = Nothing
-        MinealUnit = 0
+        LastListedUnit = 0
         While Not RdoTicket.EOF
             Dim UnitCompanyCode As New GBasic.GBString
             Dim UnitCode As New GBasic.GBString
@@ -1906,12 +1906,12 @@ nextRecord:
             ' Same coverage rule as in MakeItemListProductType, keyed on the unit alone. Unit
             ' starts as Nothing, so the first row always takes the lookup branch.
             If Unit IsNot Nothing AndAlso (Unit.Code.Value = UnitCode.Value AndAlso Unit.CompanyCode.Value = UnitCompanyCode.Value) Then
-                If MaxUnit <= MinealUnit Then
+                If MaxUnit <= LastListedUnit Then
                     GoTo nextRecord
                 End If
                 ' Clip the start so units already listed for this unit code are not repeated. For
                 ' example, rows 1..3 then 2..5 give 1, 2, 3, 4, 5.
-                If MinUnit <= MinealUnit Then MinUnit = MinealUnit + 1
+                If MinUnit <= LastListedUnit Then MinUnit = LastListedUnit + 1
             Else
                 ' A unit that cannot be found skips the row, and its range is not counted as
                 ' covered.
@@ -1938,7 +1938,7 @@ nextRecord:
 
                 il.Add(it)
             Next i
-            MinealUnit = MaxUnit
+            LastListedUnit = MaxUnit
 nextRecord:
             RdoTicket.MoveNext()
         End While
