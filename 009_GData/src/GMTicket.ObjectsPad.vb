@@ -257,12 +257,11 @@ Partial Friend Class GMTicket
         fromClause = New StringBuilder(" FROM " & tableName)
 
         ' Retreive information about the currently selected object
-        Dim qy As String
+        Dim objectQuery As String
         Dim newRst As GBasic.GMDBResultSet
-        newRst = CType(Nothing, GBasic.GMDBResultSet)
+        newRst = Nothing
         Dim criteriaUsage As Short
-        qy = "SELECT * FROM " & tableName & " WHERE " & tableName & ".Id " & New GBString(objectId).VBtoSQLEgal
-        Dim qyg As New StringBuilder(qy)
+        objectQuery = "SELECT * FROM " & tableName & " WHERE " & tableName & ".Id " & New GBString(objectId).VBtoSQLEgal
         Dim maxResultNumber As Integer
         Dim idxId As Integer
         Dim idxName As Integer
@@ -285,7 +284,7 @@ Partial Friend Class GMTicket
 
         ' The ticket must be found exactly once in the view. Otherwise the method returns -1 and
         ' no page is computed.
-        If GGlobal.MDB.ExecuteQueryWithResult(qyg.ToString, newRst, maxResultNumber) AndAlso maxResultNumber = 1 Then
+        If GGlobal.MDB.ExecuteQueryWithResult(objectQuery, newRst, maxResultNumber) AndAlso maxResultNumber = 1 Then
             idValue.SQLToVB(newRst.rdoColumns("Id"))
             nameValue.SQLToVB(newRst.rdoColumns("Name"))
             codeValue.SQLToVB(newRst.rdoColumns("MyCode"))
@@ -314,7 +313,7 @@ Partial Friend Class GMTicket
         End If
         minResultNumber.Append("Id" & New GBString(objectId).VBtoSQLEgal & ")=1")
 
-        Dim qx As New StringBuilder
+        Dim positionQuery As New StringBuilder
 
         Dim fileNameCriteriaInClauseClause As New StringBuilder
         Dim additionalOrderClause As New StringBuilder
@@ -383,7 +382,7 @@ Partial Friend Class GMTicket
             End If
         End If
 
-        qx.Append("SELECT " & tableName & ".Code " & fromClause.ToString & whereClause.ToString & minResultNumber.ToString)
+        positionQuery.Append("SELECT " & tableName & ".Code " & fromClause.ToString & whereClause.ToString & minResultNumber.ToString)
 
         Dim idx As Integer
         Dim rst As GBasic.GMDBResultSet
@@ -394,7 +393,7 @@ Partial Friend Class GMTicket
         maxRes = -1
         ' maxRes receives the number of rows returned, that is, how many filtered rows sort at or
         ' before the ticket. No rows maps to page 1, and a failed query returns -1.
-        If GGlobal.MDB.ExecuteQueryWithResult(qx.ToString, rst, maxRes) Then
+        If GGlobal.MDB.ExecuteQueryWithResult(positionQuery.ToString, rst, maxRes) Then
             If maxRes = 0 Then
                 Return 1
             End If
