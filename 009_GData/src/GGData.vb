@@ -887,15 +887,15 @@ Public Class GGData
     <Obsolete>
     Public Function FindTicketInPG(ByVal PriceGroupCode As GBString, ByVal CompanyCode As GBString, ByVal Code As GBString, ByVal MinUnit As Short, ByRef Ticket As GTicket) As Boolean
 
-        Dim b As Boolean
-        Dim f As Boolean
-        b = True
+        Dim found As Boolean
+        Dim foundInPriceGroup As Boolean
+        found = True
         ' The price group company here is the default CompanyCode, not the CompanyCode argument.
-        f = MTicket.FindTicket(Me.CompanyCode, PriceGroupCode, CompanyCode, Code, MinUnit, Ticket)
-        If Not f Then
-            b = MTicket.FindTicket(CompanyCode, ReservedPriceGroup, CompanyCode, Code, MinUnit, Ticket)
+        foundInPriceGroup = MTicket.FindTicket(Me.CompanyCode, PriceGroupCode, CompanyCode, Code, MinUnit, Ticket)
+        If Not foundInPriceGroup Then
+            found = MTicket.FindTicket(CompanyCode, ReservedPriceGroup, CompanyCode, Code, MinUnit, Ticket)
         End If
-        FindTicketInPG = b
+        FindTicketInPG = found
 
     End Function
 
@@ -913,14 +913,14 @@ Public Class GGData
     ''' </summary>
     Public Function FindTicketInPG(ByVal PriceGroup_CompanyCode As GBString, ByVal PriceGroupCode As GBString, ByVal CompanyCode As GBString, ByVal Code As GBString, ByVal MinUnit As Short, ByRef Ticket As GTicket) As Boolean
 
-        Dim b As Boolean
-        Dim f As Boolean
-        b = True
-        f = MTicket.FindTicket(PriceGroup_CompanyCode, PriceGroupCode, CompanyCode, Code, MinUnit, Ticket)
-        If Not f Then
-            b = MTicket.FindTicket(CompanyCode, ReservedPriceGroup, CompanyCode, Code, MinUnit, Ticket)
+        Dim found As Boolean
+        Dim foundInPriceGroup As Boolean
+        found = True
+        foundInPriceGroup = MTicket.FindTicket(PriceGroup_CompanyCode, PriceGroupCode, CompanyCode, Code, MinUnit, Ticket)
+        If Not foundInPriceGroup Then
+            found = MTicket.FindTicket(CompanyCode, ReservedPriceGroup, CompanyCode, Code, MinUnit, Ticket)
         End If
-        FindTicketInPG = b
+        FindTicketInPG = found
 
     End Function
     Public Function FindTicketWithoutKey(ByVal CompanyCode As GBString, ByVal Code As GBString, ByVal Usage As Short, ByRef Ticket As GTicket) As Boolean
@@ -936,14 +936,14 @@ Public Class GGData
 
     <Obsolete>
     Public Function FindTicketWithoutKeyInPG(ByVal PriceGroupCode As GBString, ByVal CompanyCode As GBString, ByVal Code As GBString, ByVal Usage As Short, ByRef Ticket As GTicket) As Boolean
-        Dim b As Boolean
-        Dim f As Boolean
-        b = True
-        f = MTicket.FindTicketWithoutKey(CompanyCode, PriceGroupCode, CompanyCode, Code, Usage, Ticket)
-        If Not f Then
-            b = MTicket.FindTicketWithoutKey(CompanyCode, GDI.ReservedPriceGroup, CompanyCode, Code, Usage, Ticket)
+        Dim found As Boolean
+        Dim foundInPriceGroup As Boolean
+        found = True
+        foundInPriceGroup = MTicket.FindTicketWithoutKey(CompanyCode, PriceGroupCode, CompanyCode, Code, Usage, Ticket)
+        If Not foundInPriceGroup Then
+            found = MTicket.FindTicketWithoutKey(CompanyCode, GDI.ReservedPriceGroup, CompanyCode, Code, Usage, Ticket)
         End If
-        FindTicketWithoutKeyInPG = b
+        FindTicketWithoutKeyInPG = found
     End Function
 
     ''' <summary>
