@@ -139,7 +139,7 @@ Friend Class mdiOrder
 
 #Region "Button Management"
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
-        If (Modify Or Create) AndAlso (CStr(mskOrderDate.Text) <> "" Or mskOrderDate.Text <> GUIGUIGlobal_definst.GU.NODATE) Then
+        If (Modify Or Create) AndAlso (mskOrderDate.Text <> "" Or mskOrderDate.Text <> GUIGUIGlobal_definst.GU.NODATE) Then
             ' Answering No keeps the form open with its edits.
             If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EConfirmationUndoChange) = MsgBoxResult.No Then Exit Sub
         End If
@@ -212,8 +212,8 @@ Friend Class mdiOrder
 
         ' A valid date is stored and NODATE clears the value. Any other text, such as a half-typed
         ' mask, leaves the order's previous date unchanged.
-        If GGlobal.GWGCI.StringIsDate(CStr(mskOrderDate.Text)) Then
-            DallaBexGGCGlobal_definst.GGC.Order.OrderDate.Value = CStr(mskOrderDate.Text)
+        If GGlobal.GWGCI.StringIsDate(mskOrderDate.Text) Then
+            DallaBexGGCGlobal_definst.GGC.Order.OrderDate.Value = mskOrderDate.Text
         ElseIf mskOrderDate.Text = GUIGUIGlobal_definst.GU.NODATE Then
             DallaBexGGCGlobal_definst.GGC.Order.OrderDate.SetDateNull()
         End If
@@ -230,8 +230,8 @@ Friend Class mdiOrder
         DallaBexGGCGlobal_definst.GGC.Order.Town.Value = mskCity.Text
         DallaBexGGCGlobal_definst.GGC.Order.Country_ListCode.Value = CStr(IIf(Trim(GcboCountry.BoundText) = "", "*", GcboCountry.BoundText))
 
-        If GGlobal.GWGCI.StringIsDate(CStr(mskSaleDate.Text)) Then
-            DallaBexGGCGlobal_definst.GGC.Order.ExpectedSaleDate.Value = CStr(mskSaleDate.Text)
+        If GGlobal.GWGCI.StringIsDate(mskSaleDate.Text) Then
+            DallaBexGGCGlobal_definst.GGC.Order.ExpectedSaleDate.Value = mskSaleDate.Text
         ElseIf mskSaleDate.Text = GUIGUIGlobal_definst.GU.NODATE Or mskSaleDate.Text = "" Then
             DallaBexGGCGlobal_definst.GGC.Order.ExpectedSaleDate.SetDateNull()
         End If
@@ -239,8 +239,8 @@ Friend Class mdiOrder
         ' The edition date is only kept for orders opened from the edit table. For every other
         ' table it is stored as null.
         If WorkTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTEdit Then
-            If GGlobal.GWGCI.StringIsDate(CStr(lblEditDateValue.Text)) Then
-                DallaBexGGCGlobal_definst.GGC.Order.EditionDate.Value = CStr(lblEditDateValue.Text)
+            If GGlobal.GWGCI.StringIsDate(lblEditDateValue.Text) Then
+                DallaBexGGCGlobal_definst.GGC.Order.EditionDate.Value = lblEditDateValue.Text
             ElseIf lblEditDateValue.Text = GUIGUIGlobal_definst.GU.NODATE Or lblEditDateValue.Text = "" Then
                 DallaBexGGCGlobal_definst.GGC.Order.EditionDate.SetDateTimeNull()
             End If
@@ -251,8 +251,8 @@ Friend Class mdiOrder
         ' The cancel date and reason are only saved for the cancel table. Otherwise the reason is
         ' forced to "*" and the date to null.
         If WorkTable = DallaBex.GDeclaration.EOrderWorkTable.EOWTCancel Then
-            If GGlobal.GWGCI.StringIsDate(CStr(mskCancelDate.Text)) Then
-                DallaBexGGCGlobal_definst.GGC.Order.CancelDate.Value = CStr(mskCancelDate.Text)
+            If GGlobal.GWGCI.StringIsDate(mskCancelDate.Text) Then
+                DallaBexGGCGlobal_definst.GGC.Order.CancelDate.Value = mskCancelDate.Text
             ElseIf mskCancelDate.Text = GUIGUIGlobal_definst.GU.NODATE Then
                 DallaBexGGCGlobal_definst.GGC.Order.CancelDate.SetDateNull()
             End If
@@ -1020,7 +1020,7 @@ Friend Class mdiOrder
         ' The start-date filter is applied only once a full date is entered. The operator comes
         ' from GEcboStartCrit and must parse as a Short.
         If Trim(mskStartDate.Text) <> "" And mskStartDate.Text <> GUIGUIGlobal_definst.GU.NODATE Then
-            LStartDate.Value = CStr(Trim(mskStartDate.Text))
+            LStartDate.Value = Trim(mskStartDate.Text)
             Res = Res & " AND StartValidityDate " & GGlobal.GWGCI.CriteriaChoiced(CShort(GEcboStartCrit.BoundText)) & LStartDate.DateVBtoSQL(DallaBexGGCGlobal_definst.GGC.BaseType)
         End If
 
