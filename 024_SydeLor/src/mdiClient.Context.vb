@@ -384,23 +384,23 @@ Partial Friend Class mdiClient
         GEcboAccCrit.Language = GB.Language
         GEcboAccCrit.DatabaseName = GGlobal.GWGCI.MDataBaseName
         GEcboAccCrit.Domain = CStr(ESydeLorDomain.EGWGCDCritereList)
-        GEcboAccCrit.BoundText = CStr(4)
+        GEcboAccCrit.BoundText = CStr(ECritereList.ECLEgal)
 
 
         GEcboOpeCrit.Language = GB.Language
         GEcboOpeCrit.DatabaseName = GGlobal.GWGCI.MDataBaseName
         GEcboOpeCrit.Domain = CStr(ESydeLorDomain.EGWGCDCritereList)
-        GEcboOpeCrit.BoundText = CStr(4)
+        GEcboOpeCrit.BoundText = CStr(ECritereList.ECLEgal)
 
         GEcboTaxCrit.Language = GB.Language
         GEcboTaxCrit.DatabaseName = GGlobal.GWGCI.MDataBaseName
         GEcboTaxCrit.Domain = CStr(ESydeLorDomain.EGWGCDCritereList)
-        GEcboTaxCrit.BoundText = CStr(4)
+        GEcboTaxCrit.BoundText = CStr(ECritereList.ECLEgal)
 
         GEcboMOpeCrit.Language = GB.Language
         GEcboMOpeCrit.DatabaseName = GGlobal.GWGCI.MDataBaseName
         GEcboMOpeCrit.Domain = CStr(ESydeLorDomain.EGWGCDCritereList)
-        GEcboMOpeCrit.BoundText = CStr(4)
+        GEcboMOpeCrit.BoundText = CStr(ECritereList.ECLEgal)
     End Sub
 
     Private Sub picClient_DragEnter(sender As Object, e As DragEventArgs) Handles picClient.DragEnter
