@@ -447,7 +447,7 @@ Friend Class frmPaymentOrderList
 
     Private Sub cmdClean_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClean.Click
 
-        GEcboPayCrit.BoundText = CStr(4)
+        GEcboPayCrit.BoundText = CStr(ECritereList.ECLEgal)
         mskPayDate.Text = GU.NODATE
         mskPayCode.Text = ""
         GcboCurrency.SelectItemByCode("")
@@ -1081,9 +1081,9 @@ Err_notactivrow:
 
         GEcboPayCrit.Language = GB.Language
         GEcboPayCrit.DatabaseName = GGlobal.GWGCI.MDataBaseName
-        GEcboPayCrit.Domain = CStr(1)
+        GEcboPayCrit.Domain = CStr(ESydeLorDomain.EGWGCDCriteriaList)
         ' 4 is the same default comparison that cmdClean_Click restores.
-        GEcboPayCrit.BoundText = CStr(4)
+        GEcboPayCrit.BoundText = CStr(ECritereList.ECLEgal)
 
         WReq = " SELECT Code,Label,CompanyCode"
         WReq = WReq & " FROM PaymentType "
