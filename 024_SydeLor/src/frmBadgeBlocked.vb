@@ -28,7 +28,7 @@ Partial Friend Class frmBadgeBlocked
     End Enum
     
     ''' <summary>
-    ''' Column indexes in the caller's grid Z, written for row after a successful block.
+    ''' Column indexes in the caller's grid BadgeRows, written for row after a successful block.
     ''' </summary>
     Private Const CEDATE As Short  = 5
     Private Const CVALID As Short  = 6
@@ -36,10 +36,10 @@ Partial Friend Class frmBadgeBlocked
     Private Const CCAUSE As Short  = 8
 	
     ''' <summary>
-    ''' The caller must set Z, row, InternalRef, NumBadge and CompanyCode before showing the form.
+    ''' The caller must set BadgeRows, row, InternalRef, NumBadge and CompanyCode before showing the form.
     ''' Load and the title depend on them.
     ''' </summary>
-    Public Z As GUI.GXArray
+    Public BadgeRows As GUI.GXArray
     Public row As Short
     Public InternalRef As New GBasic.GBString
 	Public CliCode As New GBasic.GBString
@@ -176,15 +176,15 @@ Partial Friend Class frmBadgeBlocked
 
         If BadgeIsBlocked Then
             'UPGRADE_WARNING: Couldn't resolve default property of object Z(). Click for more: 'ms-help://MS.VSCC.2003/commoner/redir/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            Z.Value(row, CVALID) = GGlobal.GWGCI.CardStatus(myBadgeHisto.NumBadge.Value)
-            Z.Value(row, CBDATE) = myBadgeHisto.CauseDate.DateFormatString
+            BadgeRows.Value(row, CVALID) = GGlobal.GWGCI.CardStatus(myBadgeHisto.NumBadge.Value)
+            BadgeRows.Value(row, CBDATE) = myBadgeHisto.CauseDate.DateFormatString
             ' BadgeIsBlocked is reused here as the result of the cause lookup. The blank ' ' cause
             ' finds no item, which leaves the cause column empty.
             BadgeIsBlocked = GDataGDGlobal_definst.GD.FindInfoListItem(myBadgeHisto.CompanyCode, DallaBexGGCGlobal_definst.GGC.CConfig.InfoListCause, myBadgeHisto.Cause_ListCode, HInfoListItem)
             If BadgeIsBlocked Then
-                Z.Value(row, CCAUSE) = HInfoListItem.Label.Value
+                BadgeRows.Value(row, CCAUSE) = HInfoListItem.Label.Value
             Else
-                Z.Value(row, CCAUSE) = ""
+                BadgeRows.Value(row, CCAUSE) = ""
             End If
         Else
             If Not (HistoUpdated) Then

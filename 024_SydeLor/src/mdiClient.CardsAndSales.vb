@@ -4,7 +4,7 @@ Partial Friend Class mdiClient
 	Inherits System.Windows.Forms.Form
 	
 	''' <summary>
-	''' Fills X with one row per badge history record of CliCode. Edit first copies the current
+	''' Fills BadgeRows with one row per badge history record of CliCode. Edit first copies the current
 	''' global client code into CliCode.
 	''' </summary>
 	Private Sub LoadHisto(Optional ByRef Edit As Boolean = False)
@@ -42,11 +42,11 @@ Partial Friend Class mdiClient
             nbrBadge = 0
         End If
 
-        X = New GUI.GXArray
-        ' X gets exactly nbrBadge rows with columns 0 to 11, and the loop below writes one row per
+        BadgeRows = New GUI.GXArray
+        ' BadgeRows gets exactly nbrBadge rows with columns 0 to 11, and the loop below writes one row per
         ' record that FindFirstBadgeHisto and FindNextBadgeHisto return, so this count must cover
         ' every record they return. A count of 0 gives an upper bound of -1 and an empty array.
-        X.Redim(0, nbrBadge - 1, 0, 11)
+        BadgeRows.Redim(0, nbrBadge - 1, 0, 11)
 
         i = 0
 
@@ -63,46 +63,46 @@ Partial Friend Class mdiClient
 
         While bRet
             If bRet Then
-                X.Value(i, 0) = BadgeHisto.InternalRef.Value
-                X.Value(i, 1) = BadgeHisto.Favourite.Value
-                X.Value(i, 2) = BadgeHisto.NumBadge.Value
-                X.Value(i, 3) = BadgeHisto.CreationDate.DateFormatString
+                BadgeRows.Value(i, 0) = BadgeHisto.InternalRef.Value
+                BadgeRows.Value(i, 1) = BadgeHisto.Favourite.Value
+                BadgeRows.Value(i, 2) = BadgeHisto.NumBadge.Value
+                BadgeRows.Value(i, 3) = BadgeHisto.CreationDate.DateFormatString
                 If BadgeHisto.DeliveryDate.Value <> endValidDate.Value Then
-                    X.Value(i, 4) = BadgeHisto.DeliveryDate.DateFormatString
+                    BadgeRows.Value(i, 4) = BadgeHisto.DeliveryDate.DateFormatString
                 Else
-                    X.Value(i, 4) = GUIGUIGlobal_definst.GU.NODATE
+                    BadgeRows.Value(i, 4) = GUIGUIGlobal_definst.GU.NODATE
                 End If
                 If BadgeHisto.EndValidityDate.Value <> endValidDate.Value Then
-                    X.Value(i, 5) = BadgeHisto.EndValidityDate.DateFormatString
+                    BadgeRows.Value(i, 5) = BadgeHisto.EndValidityDate.DateFormatString
                 Else
-                    X.Value(i, 5) = GUIGUIGlobal_definst.GU.NODATE
+                    BadgeRows.Value(i, 5) = GUIGUIGlobal_definst.GU.NODATE
                 End If
                 If BadgeHisto.Valid.Value Then
-                    X.Value(i, 6) = 0
+                    BadgeRows.Value(i, 6) = 0
                 Else
                     ' Column 6 is 0 for a valid card. Otherwise it holds the card status of that
                     ' number.
-                    X.Value(i, 6) = CInt(GWGCI.CardStatus(BadgeHisto.NumBadge.Value))
+                    BadgeRows.Value(i, 6) = CInt(GWGCI.CardStatus(BadgeHisto.NumBadge.Value))
                 End If
                 If BadgeHisto.CauseDate.Value <> endValidDate.Value Then
-                    X.Value(i, 7) = BadgeHisto.CauseDate.DateFormatString
+                    BadgeRows.Value(i, 7) = BadgeHisto.CauseDate.DateFormatString
                 Else
-                    X.Value(i, 7) = GUIGUIGlobal_definst.GU.NODATE
+                    BadgeRows.Value(i, 7) = GUIGUIGlobal_definst.GU.NODATE
                 End If
                 ' bRet is reused here, but FindNextBadgeHisto assigns it again before the While
                 ' test, so a failed cause lookup does not end the loop.
                 bRet = GDataGDGlobal_definst.GD.FindInfoListItem(BadgeHisto.CompanyCode, DallaBexGGCGlobal_definst.GGC.CConfig.InfoListCause, BadgeHisto.Cause_ListCode, B)
-                X.Value(i, 8) = B.Label.Value
+                BadgeRows.Value(i, 8) = B.Label.Value
 
-                X.Value(i, 9) = GetLabelCardSystem(BadgeHisto.CardSystemCode)
+                BadgeRows.Value(i, 9) = GetLabelCardSystem(BadgeHisto.CardSystemCode)
 
                 If BadgeHisto.CardType <> 0 Then
-                    X.Value(i, 10) = GCardGCGlobal_definst.GC.GetCardTypeLabel(BadgeHisto.CardType)
+                    BadgeRows.Value(i, 10) = GCardGCGlobal_definst.GC.GetCardTypeLabel(BadgeHisto.CardType)
                 Else
-                    X.Value(i, 10) = ""
+                    BadgeRows.Value(i, 10) = ""
                 End If
 
-                X.Value(i, 11) = BadgeHisto.ContractCode.Value
+                BadgeRows.Value(i, 11) = BadgeHisto.ContractCode.Value
 
                 ' For card type 22 with both owner codes filled, column 11 shows the owner's name
                 ' instead of the contract code written just above.
@@ -136,7 +136,7 @@ Partial Friend Class mdiClient
 
                         End If
 
-                        X.Value(i, 11) = sName
+                        BadgeRows.Value(i, 11) = sName
                     End If
 
                 End If
@@ -146,18 +146,18 @@ Partial Friend Class mdiClient
                     lastBadgeIndex = i
                 End If
             Else
-                X.Value(i, 0) = 0
-                X.Value(i, 1) = False
-                X.Value(i, 2) = ""
-                X.Value(i, 3) = GUIGUIGlobal_definst.GU.NODATE
-                X.Value(i, 4) = GUIGUIGlobal_definst.GU.NODATE
-                X.Value(i, 5) = GUIGUIGlobal_definst.GU.NODATE
-                X.Value(i, 6) = 0
-                X.Value(i, 7) = GUIGUIGlobal_definst.GU.NODATE
-                X.Value(i, 8) = ""
-                X.Value(i, 9) = ""
-                X.Value(i, 10) = ""
-                X.Value(i, 11) = ""
+                BadgeRows.Value(i, 0) = 0
+                BadgeRows.Value(i, 1) = False
+                BadgeRows.Value(i, 2) = ""
+                BadgeRows.Value(i, 3) = GUIGUIGlobal_definst.GU.NODATE
+                BadgeRows.Value(i, 4) = GUIGUIGlobal_definst.GU.NODATE
+                BadgeRows.Value(i, 5) = GUIGUIGlobal_definst.GU.NODATE
+                BadgeRows.Value(i, 6) = 0
+                BadgeRows.Value(i, 7) = GUIGUIGlobal_definst.GU.NODATE
+                BadgeRows.Value(i, 8) = ""
+                BadgeRows.Value(i, 9) = ""
+                BadgeRows.Value(i, 10) = ""
+                BadgeRows.Value(i, 11) = ""
             End If
 
             i = i + 1
@@ -169,7 +169,7 @@ Partial Friend Class mdiClient
             bRet = DallaBexGGCGlobal_definst.GGC.FindNextBadgeHisto(BadgeHisto)
         End While
 
-        X.BindToGrid(TDBGridHisto)
+        BadgeRows.BindToGrid(TDBGridHisto)
         TDBGridHisto.Visible = True
         TDBGridHisto.Refresh()
 

@@ -194,7 +194,7 @@ Partial Friend Class mdiClient
     End Sub
 
     ''' <summary>
-    ''' Returns True when nbrBadge is zero or when no row 0 to nbrBadge-1 of X holds a valid card
+    ''' Returns True when nbrBadge is zero or when no row 0 to nbrBadge-1 of BadgeRows holds a valid card
     ''' (column 6 is 0 for a valid card, the card's status otherwise).
     ''' </summary>
     Private Function NoneValid() As Boolean
@@ -204,7 +204,7 @@ Partial Friend Class mdiClient
         bNoneValid = True
         If nbrBadge > 0 Then
             For idx = 0 To nbrBadge - 1
-                If CInt(X.Value(idx, 6)) = 0 Then
+                If CInt(BadgeRows.Value(idx, 6)) = 0 Then
                     bNoneValid = False
                     Exit For
                 End If

@@ -105,7 +105,7 @@ Partial Friend Class mdiClient
 	Dim TABCONSO As Short = 4
 	Dim TABMILES As Short = 5
 
-	Private X As New GUI.GXArray
+	Private BadgeRows As New GUI.GXArray
 	''' <summary>
 	''' Both grids are created with the form, so neither starts out as Nothing.
 	''' </summary>

@@ -138,7 +138,7 @@ Partial Friend Class mdiClient
         Dim bOther As Boolean
 
         bRow = TDBGridHisto.VisibleRows > 0 And TDBGridHisto.Row >= 0 And TDBGridHisto.Row < nbrBadge
-        If bRow Then bValid = CInt(X.Value(TDBGridHisto.Row, CVALID)) = 0
+        If bRow Then bValid = CInt(BadgeRows.Value(TDBGridHisto.Row, CVALID)) = 0
         bOther = optMoreCard.Checked Or NoneValid()
 
         cmdCreate.Enabled = AllowUpdate And Not Create And bOther
@@ -264,7 +264,7 @@ Partial Friend Class mdiClient
         If Not FindCurrentBadgeHisto(BadgeHisto) Then Exit Sub
         If BlockMode = GDeclaration.EButtonMode.EBMBlocked Then
             Dim f As New frmBadgeBlocked
-            f.Z = X
+            f.BadgeRows = BadgeRows
             f.row = TDBGridHisto.Row
             f.InternalRef.Value = BadgeHisto.InternalRef.Value
             f.NumBadge.Value = BadgeHisto.NumBadge.Value
