@@ -63,46 +63,46 @@ Partial Friend Class mdiClient
 
         While bRet
             If bRet Then
-                BadgeRows.Value(i, 0) = BadgeHisto.InternalRef.Value
-                BadgeRows.Value(i, 1) = BadgeHisto.Favourite.Value
-                BadgeRows.Value(i, 2) = BadgeHisto.NumBadge.Value
-                BadgeRows.Value(i, 3) = BadgeHisto.CreationDate.DateFormatString
+                BadgeRows.Value(i, CREF) = BadgeHisto.InternalRef.Value
+                BadgeRows.Value(i, CFAVOURITE) = BadgeHisto.Favourite.Value
+                BadgeRows.Value(i, CNUM) = BadgeHisto.NumBadge.Value
+                BadgeRows.Value(i, CCDATE) = BadgeHisto.CreationDate.DateFormatString
                 If BadgeHisto.DeliveryDate.Value <> endValidDate.Value Then
-                    BadgeRows.Value(i, 4) = BadgeHisto.DeliveryDate.DateFormatString
+                    BadgeRows.Value(i, CDDATE) = BadgeHisto.DeliveryDate.DateFormatString
                 Else
-                    BadgeRows.Value(i, 4) = GUIGUIGlobal_definst.GU.NODATE
+                    BadgeRows.Value(i, CDDATE) = GUIGUIGlobal_definst.GU.NODATE
                 End If
                 If BadgeHisto.EndValidityDate.Value <> endValidDate.Value Then
-                    BadgeRows.Value(i, 5) = BadgeHisto.EndValidityDate.DateFormatString
+                    BadgeRows.Value(i, CEDATE) = BadgeHisto.EndValidityDate.DateFormatString
                 Else
-                    BadgeRows.Value(i, 5) = GUIGUIGlobal_definst.GU.NODATE
+                    BadgeRows.Value(i, CEDATE) = GUIGUIGlobal_definst.GU.NODATE
                 End If
                 If BadgeHisto.Valid.Value Then
-                    BadgeRows.Value(i, 6) = 0
+                    BadgeRows.Value(i, CVALID) = 0
                 Else
                     ' Column 6 is 0 for a valid card. Otherwise it holds the card status of that
                     ' number.
-                    BadgeRows.Value(i, 6) = CInt(GWGCI.CardStatus(BadgeHisto.NumBadge.Value))
+                    BadgeRows.Value(i, CVALID) = CInt(GWGCI.CardStatus(BadgeHisto.NumBadge.Value))
                 End If
                 If BadgeHisto.CauseDate.Value <> endValidDate.Value Then
-                    BadgeRows.Value(i, 7) = BadgeHisto.CauseDate.DateFormatString
+                    BadgeRows.Value(i, CBDATE) = BadgeHisto.CauseDate.DateFormatString
                 Else
-                    BadgeRows.Value(i, 7) = GUIGUIGlobal_definst.GU.NODATE
+                    BadgeRows.Value(i, CBDATE) = GUIGUIGlobal_definst.GU.NODATE
                 End If
                 ' bRet is reused here, but FindNextBadgeHisto assigns it again before the While
                 ' test, so a failed cause lookup does not end the loop.
                 bRet = GDataGDGlobal_definst.GD.FindInfoListItem(BadgeHisto.CompanyCode, DallaBexGGCGlobal_definst.GGC.CConfig.InfoListCause, BadgeHisto.Cause_ListCode, B)
-                BadgeRows.Value(i, 8) = B.Label.Value
+                BadgeRows.Value(i, CCAUSE) = B.Label.Value
 
-                BadgeRows.Value(i, 9) = GetLabelCardSystem(BadgeHisto.CardSystemCode)
+                BadgeRows.Value(i, CCARDSYSTEM) = GetLabelCardSystem(BadgeHisto.CardSystemCode)
 
                 If BadgeHisto.CardType <> 0 Then
-                    BadgeRows.Value(i, 10) = GCardGCGlobal_definst.GC.GetCardTypeLabel(BadgeHisto.CardType)
+                    BadgeRows.Value(i, CCARDTYPE) = GCardGCGlobal_definst.GC.GetCardTypeLabel(BadgeHisto.CardType)
                 Else
-                    BadgeRows.Value(i, 10) = ""
+                    BadgeRows.Value(i, CCARDTYPE) = ""
                 End If
 
-                BadgeRows.Value(i, 11) = BadgeHisto.ContractCode.Value
+                BadgeRows.Value(i, CCONTRACTLOYALTY) = BadgeHisto.ContractCode.Value
 
                 ' For card type 22 with both owner codes filled, column 11 shows the owner's name
                 ' instead of the contract code written just above.
@@ -136,7 +136,7 @@ Partial Friend Class mdiClient
 
                         End If
 
-                        BadgeRows.Value(i, 11) = sName
+                        BadgeRows.Value(i, CCONTRACTLOYALTY) = sName
                     End If
 
                 End If
@@ -146,18 +146,18 @@ Partial Friend Class mdiClient
                     lastBadgeIndex = i
                 End If
             Else
-                BadgeRows.Value(i, 0) = 0
-                BadgeRows.Value(i, 1) = False
-                BadgeRows.Value(i, 2) = ""
-                BadgeRows.Value(i, 3) = GUIGUIGlobal_definst.GU.NODATE
-                BadgeRows.Value(i, 4) = GUIGUIGlobal_definst.GU.NODATE
-                BadgeRows.Value(i, 5) = GUIGUIGlobal_definst.GU.NODATE
-                BadgeRows.Value(i, 6) = 0
-                BadgeRows.Value(i, 7) = GUIGUIGlobal_definst.GU.NODATE
-                BadgeRows.Value(i, 8) = ""
-                BadgeRows.Value(i, 9) = ""
-                BadgeRows.Value(i, 10) = ""
-                BadgeRows.Value(i, 11) = ""
+                BadgeRows.Value(i, CREF) = 0
+                BadgeRows.Value(i, CFAVOURITE) = False
+                BadgeRows.Value(i, CNUM) = ""
+                BadgeRows.Value(i, CCDATE) = GUIGUIGlobal_definst.GU.NODATE
+                BadgeRows.Value(i, CDDATE) = GUIGUIGlobal_definst.GU.NODATE
+                BadgeRows.Value(i, CEDATE) = GUIGUIGlobal_definst.GU.NODATE
+                BadgeRows.Value(i, CVALID) = 0
+                BadgeRows.Value(i, CBDATE) = GUIGUIGlobal_definst.GU.NODATE
+                BadgeRows.Value(i, CCAUSE) = ""
+                BadgeRows.Value(i, CCARDSYSTEM) = ""
+                BadgeRows.Value(i, CCARDTYPE) = ""
+                BadgeRows.Value(i, CCONTRACTLOYALTY) = ""
             End If
 
             i = i + 1

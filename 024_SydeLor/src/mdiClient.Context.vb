@@ -204,7 +204,7 @@ Partial Friend Class mdiClient
         bNoneValid = True
         If nbrBadge > 0 Then
             For idx = 0 To nbrBadge - 1
-                If CInt(BadgeRows.Value(idx, 6)) = 0 Then
+                If CInt(BadgeRows.Value(idx, CVALID)) = 0 Then
                     bNoneValid = False
                     Exit For
                 End If
