@@ -175,7 +175,7 @@ Friend Class frmBadgeUpdateMulti
 		Dim CSCode As GGCardSystem.GDeclaration.ECardSystem
 		Dim CTCode As GData.GDeclaration.ECardType
 		
-		Dim FormatEndDate_Renamed As Boolean
+		Dim EndDateRequired As Boolean
 		Dim CSComponent As GCardSystem
 		
 		Dim MaxDate As GBasic.GBDate
@@ -194,7 +194,7 @@ Friend Class frmBadgeUpdateMulti
 				Dim writeClientId As Boolean = CSComponent.WriteClientId.Value
 			End If
 			' Only ECSIntegraTM makes the end date mandatory in the checks below.
-			FormatEndDate_Renamed = (CSCode = GGCardSystem.GDeclaration.ECardSystem.ECSIntegraTM)
+			EndDateRequired = (CSCode = GGCardSystem.GDeclaration.ECardSystem.ECSIntegraTM)
 		End If
 		
 		' Définition du type de carte et contrat
@@ -238,7 +238,7 @@ Friend Class frmBadgeUpdateMulti
 			' Not binds before And, and And before Or. NODATE is accepted only when the card
 			' system is not ECSIntegraTM; for that system a real end date is required.
 			Valid = Valid And .IsFieldValid(.IsDateFieldValid(Me.mskEndDate.Text) Or _
-																				Not FormatEndDate_Renamed And Me.mskEndDate.Text = .NODATE, Me.lblEndDate)
+																				Not EndDateRequired And Me.mskEndDate.Text = .NODATE, Me.lblEndDate)
 			
 		End With
 		Me.cmdOK.Enabled = Valid

@@ -170,20 +170,20 @@ Friend Class frmLimitCriteria
 
 	
 	Private Sub UpdateFormatDate()
-		Dim Date_Renamed As Boolean
+		Dim IsDateCriteria As Boolean
 		
-        Date_Renamed = LimitCriteria.RefCriteria.DataType = 2
+        IsDateCriteria = LimitCriteria.RefCriteria.DataType = 2
 
         ' Format codes: 0 is the full date in GMaskVal, 1 year, 2 month, 3 day, 4 month and year,
         ' 5 day and month, 6 day and year. GetVal and SetVal use the same numbering, so all three
         ' must change together.
-        GMaskVal.Visible = Date_Renamed And GEFormatDate.BoundText = CStr(0) And GEFormatDate.BoundText <> CStr(1) And GEFormatDate.BoundText <> CStr(2) And GEFormatDate.BoundText <> CStr(3)
+        GMaskVal.Visible = IsDateCriteria And GEFormatDate.BoundText = CStr(0) And GEFormatDate.BoundText <> CStr(1) And GEFormatDate.BoundText <> CStr(2) And GEFormatDate.BoundText <> CStr(3)
 
-        GMaskYear.Visible = Date_Renamed And (GEFormatDate.BoundText = CStr(1) Or GEFormatDate.BoundText = CStr(6) Or GEFormatDate.BoundText = CStr(4)) And GEFormatDate.BoundText <> CStr(0) And GEFormatDate.BoundText <> CStr(2) And GEFormatDate.BoundText <> CStr(3)
+        GMaskYear.Visible = IsDateCriteria And (GEFormatDate.BoundText = CStr(1) Or GEFormatDate.BoundText = CStr(6) Or GEFormatDate.BoundText = CStr(4)) And GEFormatDate.BoundText <> CStr(0) And GEFormatDate.BoundText <> CStr(2) And GEFormatDate.BoundText <> CStr(3)
 
-        GMaskMonth.Visible = Date_Renamed And (GEFormatDate.BoundText = CStr(2) Or GEFormatDate.BoundText = CStr(5) Or GEFormatDate.BoundText = CStr(4)) And GEFormatDate.BoundText <> CStr(0) And GEFormatDate.BoundText <> CStr(1) And GEFormatDate.BoundText <> CStr(3)
+        GMaskMonth.Visible = IsDateCriteria And (GEFormatDate.BoundText = CStr(2) Or GEFormatDate.BoundText = CStr(5) Or GEFormatDate.BoundText = CStr(4)) And GEFormatDate.BoundText <> CStr(0) And GEFormatDate.BoundText <> CStr(1) And GEFormatDate.BoundText <> CStr(3)
 
-        GMaskDay.Visible = Date_Renamed And (GEFormatDate.BoundText = CStr(3) Or GEFormatDate.BoundText = CStr(5) Or GEFormatDate.BoundText = CStr(6)) And GEFormatDate.BoundText <> CStr(0) And GEFormatDate.BoundText <> CStr(1) And GEFormatDate.BoundText <> CStr(2)
+        GMaskDay.Visible = IsDateCriteria And (GEFormatDate.BoundText = CStr(3) Or GEFormatDate.BoundText = CStr(5) Or GEFormatDate.BoundText = CStr(6)) And GEFormatDate.BoundText <> CStr(0) And GEFormatDate.BoundText <> CStr(1) And GEFormatDate.BoundText <> CStr(2)
 
     End Sub
 	

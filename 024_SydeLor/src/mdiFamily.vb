@@ -214,10 +214,10 @@ Friend Class mdiFamily
         MakeReq = GGC.MakeQueryUnicode(req)
 
     End Function
-	Private Sub DisplayMembers(ByRef refresh_Renamed As Boolean)
+	Private Sub DisplayMembers(ByRef Reload As Boolean)
 
 		MyList.Req = MakeReq()
-		If refresh_Renamed = True Then
+		If Reload = True Then
 			RefreshList()
 			TL.MoveFirst()
 		End If
