@@ -419,12 +419,10 @@ Partial Friend Class mdiClient
     End Sub
 
     Private Function GetCode() As String
-        Dim sCode As String
 
         ' Reads LastClientCode without changing it, so two calls return the same code. Cash desk 3
         ' and last code 41 give "03" & "0000042" = "030000042".
-        sCode = VB6.Format(DallaBexGGCGlobal_definst.GGC.CashDeskCode.Value, "0#") & VB6.Format(DallaBexGGCGlobal_definst.GGC.LastClientCode + 1, "000000#")
-        GetCode = sCode
+        GetCode = VB6.Format(DallaBexGGCGlobal_definst.GGC.CashDeskCode.Value, "0#") & VB6.Format(DallaBexGGCGlobal_definst.GGC.LastClientCode + 1, "000000#")
     End Function
 
 	Private Sub LoadMessage()

@@ -131,10 +131,8 @@ Friend Class mdiOrder
 #End Region
 
     Private Function GetClientMess() As String
-        Dim Res As String
         ' The text reads "Name SurName (Code)" for the current client.
-        Res = DallaBexGGCGlobal_definst.GGC.Client.Name.Value & " " & DallaBexGGCGlobal_definst.GGC.Client.SurName.Value & " (" & DallaBexGGCGlobal_definst.GGC.Client.Code.Value & ")"
-        GetClientMess = Res
+        GetClientMess = DallaBexGGCGlobal_definst.GGC.Client.Name.Value & " " & DallaBexGGCGlobal_definst.GGC.Client.SurName.Value & " (" & DallaBexGGCGlobal_definst.GGC.Client.Code.Value & ")"
     End Function
 
 #Region "Button Management"
@@ -921,12 +919,10 @@ Friend Class mdiOrder
         End If
     End Sub
     Private Function GetCode() As String
-        Dim Res As String
         ' The cash desk code is padded to at least 2 digits and the next order number to 12. For
         ' example, desk 7 with LastOrderCode 41 gives "07" & "000000000042" = "07000000000042".
         ' The number only advances when SaveOrder creates the order.
-        Res = VB6.Format(DallaBexGGCGlobal_definst.GGC.CashDeskCode.Value, "0#") & VB6.Format(DallaBexGGCGlobal_definst.GGC.LastOrderCode + 1, "00000000000#")
-        GetCode = Res
+        GetCode = VB6.Format(DallaBexGGCGlobal_definst.GGC.CashDeskCode.Value, "0#") & VB6.Format(DallaBexGGCGlobal_definst.GGC.LastOrderCode + 1, "00000000000#")
     End Function
     Private Sub TList_HeadClick(ByVal eventSender As System.Object, ByVal eventArgs As C1.Win.C1TrueDBGrid.ColEventArgs) Handles TList.HeadClick
         ' Clicking the same sortable header again reverses the order. A new column starts
