@@ -124,7 +124,7 @@ Partial Friend Class frmBadgeBlocked
         Else
             ' Builds "dd/mm/yyyy hh:mm:ss" from the two masks. CDate parses it with the current
             ' culture.
-            myBadgeHisto.CauseDate.Value = CDate(CStr(mskBlockDate.Text) & " " & mskBlockHour.Text)
+            myBadgeHisto.CauseDate.Value = CDate(mskBlockDate.Text & " " & mskBlockHour.Text)
         End If
 
         myBadgeHisto.Cause_ListCode.Value = cboBlockLabel.BoundText

@@ -476,7 +476,7 @@ Friend Class mdiPaymentOrder
 	''' "03000000000042".
 	''' </summary>
 	Private Function GetCode() As String
-		GetCode = CStr(VB6.Format(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CashDeskCode.Value, "0#") & VB6.Format(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.LastPayOrderCode + 1, "00000000000#"))
+		GetCode = VB6.Format(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CashDeskCode.Value, "0#") & VB6.Format(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.LastPayOrderCode + 1, "00000000000#")
 	End Function
 	
 	''' <summary>
