@@ -8,7 +8,7 @@ Friend Class frmMember
 	Inherits System.Windows.Forms.Form
 	Public Create As Boolean ' -> True create a Member
 	Public AllowUpd As Boolean
-	Public Cal As Boolean ' call Cancel_click
+	Public CancelClicked As Boolean ' call Cancel_click
 	'local variable(s) to hold property value(s)
 	Private MyForm As New GUI.GForm
 	Private Member As New DallaBex.GMember
@@ -81,8 +81,8 @@ Friend Class frmMember
 	End Sub
 	
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
-		' Cal tells frmMember_Closing that the close came from Cancel.
-		Cal = True
+		' CancelClicked tells frmMember_Closing that the close came from Cancel.
+		CancelClicked = True
 		Me.Close()
 	End Sub
 	
@@ -247,18 +247,18 @@ Friend Class frmMember
 		' Filling the controls above fires TextChanged, CheckStateChanged and Change, which all
 		' set Modify. It is reset here so that opening the form alone does not count as a change.
 		Modify = False
-		Cal = False
+		CancelClicked = False
 		Call UpdateContext()
 	End Sub
 	
 	Private Sub frmMember_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.Closing
         ' A confirmation is asked only when Cancel was pressed on an existing member with changes.
-        ' Answering No also resets Cal, so a later close that does not come through Cancel is not
+        ' Answering No also resets CancelClicked, so a later close that does not come through Cancel is not
         ' asked again.
-        If Modify And Cal And Not Create Then
+        If Modify And CancelClicked And Not Create Then
             If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EConfirmationUndoChange) = MsgBoxResult.No Then
                 e.Cancel = True
-                Cal = False
+                CancelClicked = False
             End If
         End If
     End Sub

@@ -11,7 +11,7 @@ Partial Friend Class mdiClient
         ' The change handlers fired while the fields are filled leave the checks to the end.
         frmLoad = True
         ULFinish = False
-        Cal = False
+        CancelClicked = False
 
         AllowUpdate = Create Or GGC.AllowUpd
         AllowConfig = GGC.AllowUpdLoyalty

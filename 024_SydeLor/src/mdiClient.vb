@@ -86,7 +86,7 @@ Partial Friend Class mdiClient
     Private BlockMode As GDeclaration.EButtonMode
     Private Modify As Boolean
     Private ModifyPicture As Boolean
-    Private Cal As Boolean
+    Private CancelClicked As Boolean
     Private storePathFile As String
     Private AllowUpdate As Boolean
     Private AllowConfig As Boolean
