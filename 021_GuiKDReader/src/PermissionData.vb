@@ -101,15 +101,15 @@ Friend Class PermissionData
         If TypeOf level Is GACSki370.GPermissionSkiTime Then
             Dim kc As GACSki370.GPermissionSkiTime = DirectCast(level, GACSki370.GPermissionSkiTime)
             If kc.IsValid(Now) Then
-                If DirectCast(kc, GACSki370.GPermissionSkiKC).TimeType = 3 And DirectCast(kc, GACSki370.GPermissionSkiKC).TimeValue = 1 Then
+                If kc.TimeType = 3 And kc.TimeValue = 1 Then
                     ''Day ticket : if a usage is done, the ticket is totally consumed.
                     strValiditysDesc = GGlobal.MMessage.FindMessage(0, 13)
-                ElseIf DirectCast(kc, GACSki370.GPermissionSkiKC).TimeType = 2 Then
+                ElseIf kc.TimeType = 2 Then
                     ' The window runs from the issue time plus TimeValue hours. Issued at 09:30
                     ' with TimeValue 4, it shows 09:30 to 13:30. Only HH:mm is printed, so a
                     ' window crossing midnight shows the earlier clock time as its end.
                     Dim timeStart As DateTime = TimeSerial(kc.IssueTimeHour, kc.IssueTimeMinute, 0)
-                    Dim timeEnd As DateTime = DateAdd(DateInterval.Hour, DirectCast(kc, GACSki370.GPermissionSkiKC).TimeValue, timeStart)
+                    Dim timeEnd As DateTime = DateAdd(DateInterval.Hour, kc.TimeValue, timeStart)
                     strValiditysDesc = GGlobal.MMessage.FindMessage(0, 14) + " " + timeStart.ToString("HH:mm") + " " + GGlobal.MMessage.FindMessage(0, 15) + " " + timeEnd.ToString("HH:mm")
                 End If
             End If
