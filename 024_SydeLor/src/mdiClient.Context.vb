@@ -519,7 +519,7 @@ Partial Friend Class mdiClient
         ' When editing, the title shows message 23 and the client code. Tabs other than the first
         ' also add the customer's name and surname.
         If Not Create Then
-            Text = GGlobal.MMessage.FindMessage(23, 0) & " " & CliCode.Value
+            Text = GGlobal.MMessage.FindMessage(23, ELabel.ETitle) & " " & CliCode.Value
 
             If Me.SSTab.SelectedIndex <> 0 Then
                 Text = Text & " - " & GGC.Client.Name.Value & " " & GGC.Client.SurName.Value
