@@ -53,13 +53,13 @@ Partial Friend Class frmBadgeBlocked
 	
     Private Sub LoadMessage()
 
-        Text = GGlobal.MMessage.FindMessage(30, 0) & " " & NumBadge.Value
+        Text = GGlobal.MMessage.FindMessage(30, ELabel.ETitle) & " " & NumBadge.Value
 
-        lblBlockDate.Text = GGlobal.MMessage.FindMessage(30, 1)
-        lblBlockLabel.Text = GGlobal.MMessage.FindMessage(30, 2)
-        lblBlockCard.Text = GGlobal.MMessage.FindMessage(30, 3)
-        cmdOK.Text = GGlobal.MMessage.FindMessage(30, 4)
-        cmdCancel.Text = GGlobal.MMessage.FindMessage(30, 5)
+        lblBlockDate.Text = GGlobal.MMessage.FindMessage(30, ELabel.ElblBlockDate)
+        lblBlockLabel.Text = GGlobal.MMessage.FindMessage(30, ELabel.ElblBlockLabel)
+        lblBlockCard.Text = GGlobal.MMessage.FindMessage(30, ELabel.ElblBlockCard)
+        cmdOK.Text = GGlobal.MMessage.FindMessage(30, ELabel.EcmdOK)
+        cmdCancel.Text = GGlobal.MMessage.FindMessage(30, ELabel.EcmdCancel)
 		
 		
     End Sub

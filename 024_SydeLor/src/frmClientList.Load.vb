@@ -255,38 +255,38 @@ L0:
     Private Sub LoadMessage()
 
         ' The local-database suffix is added to the title only when IsLocalDB is true.
-        Text = GGlobal.MMessage.FindMessage(19, 0) & _
+        Text = GGlobal.MMessage.FindMessage(19, ELabel.ETitle) & _
                     IIf(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.IsLocalDB(), GGlobal.GetLocalDBTitle(), "")
 
-        framSelect.Text = GGlobal.MMessage.FindMessage(19, 19)
-        cmdFind.Text = GGlobal.MMessage.FindMessage(19, 13)
+        framSelect.Text = GGlobal.MMessage.FindMessage(19, ELabel.EframSelect)
+        cmdFind.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdSearch)
 
-        lblCode.Text = GGlobal.MMessage.FindMessage(19, 1)
-        lblName.Text = GGlobal.MMessage.FindMessage(19, 2)
-        lblSurname.Text = GGlobal.MMessage.FindMessage(19, 3)
-        lblPostCode.Text = GGlobal.MMessage.FindMessage(19, 4)
-        lblTown.Text = GGlobal.MMessage.FindMessage(19, 5)
-        lblCountry.Text = GGlobal.MMessage.FindMessage(19, 6)
-        lblCType.Text = GGlobal.MMessage.FindMessage(19, 22)
-        lblCCCode.Text = GGlobal.MMessage.FindMessage(19, 23)
-        lblCRef.Text = GGlobal.MMessage.FindMessage(19, 31)
-        lblFRef.Text = GGlobal.MMessage.FindMessage(19, 32)
+        lblCode.Text = GGlobal.MMessage.FindMessage(19, ELabel.ElblCode)
+        lblName.Text = GGlobal.MMessage.FindMessage(19, ELabel.ElblName)
+        lblSurname.Text = GGlobal.MMessage.FindMessage(19, ELabel.ElblSurname)
+        lblPostCode.Text = GGlobal.MMessage.FindMessage(19, ELabel.ElblPostCode)
+        lblTown.Text = GGlobal.MMessage.FindMessage(19, ELabel.ElblTown)
+        lblCountry.Text = GGlobal.MMessage.FindMessage(19, ELabel.ElblCountry)
+        lblCType.Text = GGlobal.MMessage.FindMessage(19, ELabel.ElblCType)
+        lblCCCode.Text = GGlobal.MMessage.FindMessage(19, ELabel.ElblCCCode)
+        lblCRef.Text = GGlobal.MMessage.FindMessage(19, ELabel.ElblCRef)
+        lblFRef.Text = GGlobal.MMessage.FindMessage(19, ELabel.ElblFRef)
 
-        lblNumCard.Text = GGlobal.MMessage.FindMessage(19, 43)
-        lblAdvanced.Text = GGlobal.MMessage.FindMessage(19, 44)
+        lblNumCard.Text = GGlobal.MMessage.FindMessage(19, ELabel.ElblNumCard)
+        lblAdvanced.Text = GGlobal.MMessage.FindMessage(19, ELabel.ElblAdvanced)
 
         ' Caption indices must follow the column order set in InitList.
-        TL.Columns(0).Caption = GGlobal.MMessage.FindMessage(19, 7)
-        TL.Columns(1).Caption = GGlobal.MMessage.FindMessage(19, 8)
-        TL.Columns(2).Caption = GGlobal.MMessage.FindMessage(19, 9)
-        TL.Columns(3).Caption = GGlobal.MMessage.FindMessage(19, 10)
-        TL.Columns(4).Caption = GGlobal.MMessage.FindMessage(19, 11)
-        TL.Columns(5).Caption = GGlobal.MMessage.FindMessage(19, 12)
-        TL.Columns(6).Caption = GGlobal.MMessage.FindMessage(19, 20)
-        TL.Columns(7).Caption = GGlobal.MMessage.FindMessage(19, 21)
-        TL.Columns(8).Caption = GGlobal.MMessage.FindMessage(19, 33)
-        TL.Columns(9).Caption = GGlobal.MMessage.FindMessage(19, 34)
-        TL.Columns(10).Caption = GGlobal.MMessage.FindMessage(19, 35)
+        TL.Columns(0).Caption = GGlobal.MMessage.FindMessage(19, ELabel.EColCode)
+        TL.Columns(1).Caption = GGlobal.MMessage.FindMessage(19, ELabel.EColName)
+        TL.Columns(2).Caption = GGlobal.MMessage.FindMessage(19, ELabel.EColSurName)
+        TL.Columns(3).Caption = GGlobal.MMessage.FindMessage(19, ELabel.EColPostCode)
+        TL.Columns(4).Caption = GGlobal.MMessage.FindMessage(19, ELabel.EColTown)
+        TL.Columns(5).Caption = GGlobal.MMessage.FindMessage(19, ELabel.EColCountry)
+        TL.Columns(6).Caption = GGlobal.MMessage.FindMessage(19, ELabel.EColCCust)
+        TL.Columns(7).Caption = GGlobal.MMessage.FindMessage(19, ELabel.EColCType)
+        TL.Columns(8).Caption = GGlobal.MMessage.FindMessage(19, ELabel.EColCRef)
+        TL.Columns(9).Caption = GGlobal.MMessage.FindMessage(19, ELabel.EColFRef)
+        TL.Columns(10).Caption = GGlobal.MMessage.FindMessage(19, ELabel.EColFCode)
 
         ' Modes outside these two branches leave Open's text unchanged; Load hides that button in
         ' the single-action modes.
@@ -294,81 +294,81 @@ L0:
             Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMModification) _
             Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSearch) _
             Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMProgram) Then
-            cmdOpen.Text = GGlobal.MMessage.FindMessage(19, 14)
+            cmdOpen.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdOpen)
         ElseIf (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSelect) Then
-            cmdOpen.Text = GGlobal.MMessage.FindMessage(19, 28) 'SelectCaption
+            cmdOpen.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdChoice) 'SelectCaption
         End If
 
-        cmdNew.Text = GGlobal.MMessage.FindMessage(19, 15)
-        cmdDelete.Text = GGlobal.MMessage.FindMessage(19, 16)
-        cmdPrint.Text = GGlobal.MMessage.FindMessage(19, 17)
-        cmdClose.Text = GGlobal.MMessage.FindMessage(19, 18)
-        cmdClean.Text = GGlobal.MMessage.FindMessage(19, 24)
+        cmdNew.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdNew)
+        cmdDelete.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdDelete)
+        cmdPrint.Text = GGlobal.MMessage.FindMessage(19, ELabel.ECmdPrint)
+        cmdClose.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdClose)
+        cmdClean.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdClean)
 
 
         If (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSale) _
             Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMModification) _
             Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMSearch) _
             Or (GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMProgram) Then
-            cmdOpenBadge.Text = GGlobal.MMessage.FindMessage(19, 25)
+            cmdOpenBadge.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdOpenBadge)
         Else
-            cmdOpenBadge.Text = GGlobal.MMessage.FindMessage(19, 29) 'SelectBadgeCaption
+            cmdOpenBadge.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdChoiceBadge) 'SelectBadgeCaption
         End If
 
 
         ' Pour pouvoir couper le client
         If GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMBadge Then
-            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 38) 'cutCaption
+            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdMailingTag) 'cutCaption
             ' Simple lets several rows be picked. GiftCard and LastRefund use None below, which
             ' limits them to one row.
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.Simple
         ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMPV Then
             'Gestion Pts Vol sans TP
-            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 45) 'SelectCaption
+            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdOrderArchive) 'SelectCaption
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.Simple
         ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMGiftCard Then
             'Gestion Pts Vol sans TP
-            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 46) 'SelectCaption
+            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdFollowup) 'SelectCaption
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.None
         ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMPartnerCard Then
             'Gestion Pts Vol sans TP
-            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 47) 'SelectCaption
+            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdMilesCredit) 'SelectCaption
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.Simple
 
             ' Ajout Gestion des Miles pour carte Partenaire
         ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMMilesCredit Then
-            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 51)      'Met à jour les miles
+            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdMilesDebit)      'Met à jour les miles
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.Simple
         ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMMilesDebit Then
-            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 55)      'Met à jour les miles
+            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdMilesReset)      'Met à jour les miles
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.Simple
         ElseIf GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMLastRefund Then
-            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, 28) 'SelectCaption
+            cmdOneClick.Text = GGlobal.MMessage.FindMessage(19, ELabel.EcmdChoice) 'SelectCaption
             TDBGrid1.MultiSelect = C1.Win.C1TrueDBGrid.MultiSelectEnum.None
         End If
 
 
-        StatusMessage = GGlobal.MMessage.FindMessage(19, 30)
-        DelMess = GGlobal.MMessage.FindMessage(19, 36)
-        DelTitle = GGlobal.MMessage.FindMessage(19, 37)
+        StatusMessage = GGlobal.MMessage.FindMessage(19, ELabel.EStatus)
+        DelMess = GGlobal.MMessage.FindMessage(19, ELabel.EDelMess)
+        DelTitle = GGlobal.MMessage.FindMessage(19, ELabel.EDelTitle)
 
         ' The mailing message ends with the export path under G7Path\WorkDb.
-        MailingMess = GGlobal.MMessage.FindMessage(19, 39) & " " & UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\WorkDb\MailingClient.csv"
-        MailingTitle = GGlobal.MMessage.FindMessage(19, 40)
-        SelectAtLeastOneCustomer = GGlobal.MMessage.FindMessage(19, 41)
-        NoMailingTitle = GGlobal.MMessage.FindMessage(19, 42)
+        MailingMess = GGlobal.MMessage.FindMessage(19, ELabel.EMailingMess) & " " & UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\WorkDb\MailingClient.csv"
+        MailingTitle = GGlobal.MMessage.FindMessage(19, ELabel.EMailingTitle)
+        SelectAtLeastOneCustomer = GGlobal.MMessage.FindMessage(19, ELabel.ESelectAtLeastOneCustomer)
+        NoMailingTitle = GGlobal.MMessage.FindMessage(19, ELabel.ENoMailingTitle)
 
         ' Ajout Gestion des Miles pour carte Partenaire
-        milesCreditTitle = GGlobal.MMessage.FindMessage(19, 48)
-        milesCreditTitleError = GGlobal.MMessage.FindMessage(19, 49)
-        milesCreditSuccessText = GGlobal.MMessage.FindMessage(19, 50)
-        milesDebitTitle = GGlobal.MMessage.FindMessage(19, 52)
-        milesDebitTitleError = GGlobal.MMessage.FindMessage(19, 53)
-        milesDebitSuccessText = GGlobal.MMessage.FindMessage(19, 54)
-        milesResetTitle = GGlobal.MMessage.FindMessage(19, 56)
-        milesResetTitleError = GGlobal.MMessage.FindMessage(19, 57)
-        milesResetSuccessText = GGlobal.MMessage.FindMessage(19, 58)
-        milesResetConfirm = GGlobal.MMessage.FindMessage(19, 59)
+        milesCreditTitle = GGlobal.MMessage.FindMessage(19, ELabel.EMilesCreditTitle)
+        milesCreditTitleError = GGlobal.MMessage.FindMessage(19, ELabel.EMilesCreditTitleError)
+        milesCreditSuccessText = GGlobal.MMessage.FindMessage(19, ELabel.EMilesCreditSuccessText)
+        milesDebitTitle = GGlobal.MMessage.FindMessage(19, ELabel.EMilesDebitTitle)
+        milesDebitTitleError = GGlobal.MMessage.FindMessage(19, ELabel.EMilesDebitTitleError)
+        milesDebitSuccessText = GGlobal.MMessage.FindMessage(19, ELabel.EMilesDebitSuccessText)
+        milesResetTitle = GGlobal.MMessage.FindMessage(19, ELabel.EMilesResetTitle)
+        milesResetTitleError = GGlobal.MMessage.FindMessage(19, ELabel.EMilesResetTitleError)
+        milesResetSuccessText = GGlobal.MMessage.FindMessage(19, ELabel.EMilesResetSuccessText)
+        milesResetConfirm = GGlobal.MMessage.FindMessage(19, ELabel.EMilesResetConfirmation)
     End Sub
 
     Private Sub frmClientList_Closing(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles Me.Closing

@@ -72,25 +72,25 @@ Friend Class mdiFamily
 
         
 		If Create Then
-			Me.Text = GGlobal.MMessage.FindMessage(17, 19)
+			Me.Text = GGlobal.MMessage.FindMessage(17, ELabel.ETitleNew)
 		Else
-			Me.Text = GGlobal.MMessage.FindMessage(17, 0) & FamilyCode.Value
+			Me.Text = GGlobal.MMessage.FindMessage(17, ELabel.ETitle) & FamilyCode.Value
 		End If
-		fraId.Text = GGlobal.MMessage.FindMessage(17, 1)
-		lblCode.Text = GGlobal.MMessage.FindMessage(17, 2)
-		lblFRef.Text = GGlobal.MMessage.FindMessage(17, 3)
-		lblLabel.Text = GGlobal.MMessage.FindMessage(17, 4)
-		lblFType.Text = GGlobal.MMessage.FindMessage(17, 5)
-		chkMailing.Text = GGlobal.MMessage.FindMessage(17, 6)
-        chkCommercialMailing.Text = GGlobal.MMessage.FindMessage(17, 27)
-        chkThirdPartMailing.Text = GGlobal.MMessage.FindMessage(17, 28)
-        grpMailing.Text = GGlobal.MMessage.FindMessage(17, 29)
-		fraMember.Text = GGlobal.MMessage.FindMessage(17, 7)
-		TL.Columns.Item(1).Caption = GGlobal.MMessage.FindMessage(17, 8)
-		TL.Columns.Item(2).Caption = GGlobal.MMessage.FindMessage(17, 9)
-		TL.Columns.Item(3).Caption = GGlobal.MMessage.FindMessage(17, 10)
-		TL.Columns.Item(4).Caption = GGlobal.MMessage.FindMessage(17, 11)
-		TL.Columns.Item(5).Caption = GGlobal.MMessage.FindMessage(17, 12)
+		fraId.Text = GGlobal.MMessage.FindMessage(17, ELabel.EfraId)
+		lblCode.Text = GGlobal.MMessage.FindMessage(17, ELabel.ElblCode)
+		lblFRef.Text = GGlobal.MMessage.FindMessage(17, ELabel.ElblFRef)
+		lblLabel.Text = GGlobal.MMessage.FindMessage(17, ELabel.ElblLabel)
+		lblFType.Text = GGlobal.MMessage.FindMessage(17, ELabel.ElblFType)
+		chkMailing.Text = GGlobal.MMessage.FindMessage(17, ELabel.EchkMailing)
+        chkCommercialMailing.Text = GGlobal.MMessage.FindMessage(17, ELabel.EchkCommercialMailing)
+        chkThirdPartMailing.Text = GGlobal.MMessage.FindMessage(17, ELabel.EchkThirdPartMailing)
+        grpMailing.Text = GGlobal.MMessage.FindMessage(17, ELabel.ElblMailing)
+		fraMember.Text = GGlobal.MMessage.FindMessage(17, ELabel.EfraMember)
+		TL.Columns.Item(1).Caption = GGlobal.MMessage.FindMessage(17, ELabel.EColMCode)
+		TL.Columns.Item(2).Caption = GGlobal.MMessage.FindMessage(17, ELabel.EColMRef)
+		TL.Columns.Item(3).Caption = GGlobal.MMessage.FindMessage(17, ELabel.EColMName)
+		TL.Columns.Item(4).Caption = GGlobal.MMessage.FindMessage(17, ELabel.EColMSurname)
+		TL.Columns.Item(5).Caption = GGlobal.MMessage.FindMessage(17, ELabel.EColMLink)
 		cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMEdit)
         cmdClient.Text = GGlobal.MMessage.FindMessage(17, CInt(ELabel.EcmdClient))
         cmdNewCli.Text = GGlobal.MMessage.FindMessage(17, CInt(ELabel.EcmdNew))
