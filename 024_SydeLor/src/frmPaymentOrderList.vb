@@ -296,9 +296,8 @@ Friend Class frmPaymentOrderList
             If myReportClientAccountView.Make(GGC.Client.Code) Then
                 myReportClientAccountView.Edit(GGC.Client.Code, S_)
             Else
-                ' 44 and 45 are the ELabel ordinals of EMBExclam and EMBExclam1.
-                Dim Header As String = GGlobal.MMessage.FindMessage(5, 44)
-                Dim MsgErr As String = GGlobal.MMessage.FindMessage(5, 45)
+                Dim Header As String = GGlobal.MMessage.FindMessage(5, ELabel.EMBExclam)
+                Dim MsgErr As String = GGlobal.MMessage.FindMessage(5, ELabel.EMBExclam1)
                 GUI.GMessageBox.Exclamation(Header, MsgErr)
             End If
         End If
