@@ -306,9 +306,9 @@ Friend Class frmPaymentOrderList
 
     Private Sub CmdDelete_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDelete.Click
         Dim myPayOrd As New DallaBex.GPaymentOrder
-        Dim mk As New GBasic.GBString
-        Dim Vk As Object
-        Dim Re As Boolean
+        Dim PayOrderCode As New GBasic.GBString
+        Dim Bookmark As Object
+        Dim Success As Boolean
         Dim NoDeleteConfirm As Boolean
 
         ' For encashed orders the button is captioned Cancel and goes through UpdateCancelReason.
@@ -318,7 +318,7 @@ Friend Class frmPaymentOrderList
             Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash
 
                 Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-                Re = UpdateCancelReason(NoDeleteConfirm)
+                Success = UpdateCancelReason(NoDeleteConfirm)
                 Me.Cursor = System.Windows.Forms.Cursors.Default
 
             Case DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent, _
@@ -328,12 +328,12 @@ Friend Class frmPaymentOrderList
                 NoDeleteConfirm = (GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ConfirmDelete) <> MsgBoxResult.Yes)
                 If NoDeleteConfirm = False Then
                     Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-                    For Each Vk In MyList.SelBookmarks
-                        mk.Value = TL.Columns(CPCODE).CellText(Vk)
-                        Re = myPayOrd.Find(PaymentTable, _
-                        GGC.CompanyCode, mk)
-                        If Re = True Then
-                            Re = myPayOrd.Delete(True)
+                    For Each Bookmark In MyList.SelBookmarks
+                        PayOrderCode.Value = TL.Columns(CPCODE).CellText(Bookmark)
+                        Success = myPayOrd.Find(PaymentTable, _
+                        GGC.CompanyCode, PayOrderCode)
+                        If Success = True Then
+                            Success = myPayOrd.Delete(True)
                         End If
                     Next
                     Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -348,7 +348,7 @@ Friend Class frmPaymentOrderList
         ' reporting.
         If NoDeleteConfirm = True Then Exit Sub
 
-        If Re = True Then
+        If Success = True Then
 
             ' Cancelled encashed orders are handed over in GGC.CancelPaymentOrderList, and the
             ' form closes with that list filled.
@@ -371,8 +371,8 @@ Friend Class frmPaymentOrderList
     'UPDATE BASE
     Private Function UpdateCancelReason(ByRef Canceled As Boolean) As Boolean
         Dim myPayOrd As New DallaBex.GPaymentOrder
-        Dim mk As New GBasic.GBString
-        Dim Vk As Object
+        Dim PayOrderCode As New GBasic.GBString
+        Dim Bookmark As Object
         Dim AReason As String = ""
         Dim WasCancel, StopLoop As Boolean
         ' This is a local variable. It shadows the public AllCancel field, which is left
@@ -391,7 +391,7 @@ Friend Class frmPaymentOrderList
         If WasCancel Then
             ' The reason dialog is shown for each selected order until the user confirms it for
             ' all (AllOK). The last reason entered is then reused for the remaining orders.
-            For Each Vk In MyList.SelBookmarks
+            For Each Bookmark In MyList.SelBookmarks
 
                 If StopLoop = False Then
 
@@ -413,10 +413,10 @@ Friend Class frmPaymentOrderList
 
                 myPayOrd = New DallaBex.GPaymentOrder
 
-                mk.Value = TL.Columns(CPCODE).CellText(Vk)
+                PayOrderCode.Value = TL.Columns(CPCODE).CellText(Bookmark)
 
                 WasCancel = myPayOrd.Find(PaymentTable, _
-                    GGC.CompanyCode, mk)
+                    GGC.CompanyCode, PayOrderCode)
 
                 If WasCancel = True Then
                     'update reason
@@ -429,7 +429,7 @@ Friend Class frmPaymentOrderList
                     End If
                 End If
 
-            Next Vk
+            Next Bookmark
         End If
 
         If PaymentTable <> DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash Then
@@ -483,15 +483,15 @@ Friend Class frmPaymentOrderList
     ''' <remarks></remarks>
     Private Sub cmdEncash_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdEncash.Click
         Dim myPayOrd As New DallaBex.GPaymentOrder
-        Dim mk As New GBasic.GBString
-        Dim Vk As Object
-        Dim Re As Boolean
+        Dim PayOrderCode As New GBasic.GBString
+        Dim Bookmark As Object
+        Dim Success As Boolean
         Dim rep As GUI.GDeclaration.EButtonOutput
         Dim StopLoop As Boolean
 
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
-        For Each Vk In MyList.SelBookmarks
+        For Each Bookmark In MyList.SelBookmarks
 
             ' Yes stops the prompting, so every remaining selected order is added without asking.
             ' No adds this order and asks again for the next one. Any other answer discards the
@@ -503,13 +503,13 @@ Friend Class frmPaymentOrderList
 
             If rep = GUI.GDeclaration.EButtonOutput.EBOutYes Or rep = GUI.GDeclaration.EButtonOutput.EBOutNo Then
 
-                mk.Value = TL.Columns(CPCODE).CellText(Vk)
+                PayOrderCode.Value = TL.Columns(CPCODE).CellText(Bookmark)
 
                 myPayOrd = New DallaBex.GPaymentOrder
-                Re = myPayOrd.Find(PaymentTable, _
-                GGC.CompanyCode, mk)
+                Success = myPayOrd.Find(PaymentTable, _
+                GGC.CompanyCode, PayOrderCode)
 
-                If Re = True Then
+                If Success = True Then
                     GGC.EncashPaymentOrderList.Add(myPayOrd, Nothing, Nothing, Nothing)
                 End If
 
@@ -517,7 +517,7 @@ Friend Class frmPaymentOrderList
                 GGC.EncashPaymentOrderList = New DallaBex.GCollectionGPaymentOrder
                 Exit For
             End If
-        Next Vk
+        Next Bookmark
 
         Me.Cursor = System.Windows.Forms.Cursors.Default
 
@@ -601,13 +601,13 @@ Friend Class frmPaymentOrderList
     End Sub
 
     Private Sub cmdOpen_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOpen.Click
-        Dim mk As String
+        Dim PayOrderCode As String
 
         If TL.VisibleRows > 0 Then
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
-            mk = TL.Columns(CPCODE).Text
-            OpenPayOrder(mk)
+            PayOrderCode = TL.Columns(CPCODE).Text
+            OpenPayOrder(PayOrderCode)
 
             ' Here the grid is refreshed only outside normal mode. Reactivating the form after the
             ' dialog also refreshes it through the Activated handler.
@@ -679,36 +679,36 @@ Err_EndMDI:
         Dim myPayOrdList As New GReportClient.GReportPaymentOrderList
         Dim S_ As GUI.GReportViewer.DestinationEnum
         Dim myFollowup As GBasic.GCollectionGMessage
-        Dim mk As GBasic.GBString
+        Dim PayOrderCode As GBasic.GBString
         Dim VTitle As String
         Dim Vk As String
-        Dim Re As Boolean
+        Dim Success As Boolean
 
         myFollowup = New GBasic.GCollectionGMessage
-        mk = New GBasic.GBString
+        PayOrderCode = New GBasic.GBString
         Vk = ""
         VTitle = ""
-        Re = False
+        Success = False
         ' The code of the first selected row is used for the detail report. An empty code is
         ' passed on as Nothing.
-        mk.Value = Trim(TL.Columns(CPCODE).CellText(MyList.SelBookmarks(1)))
-        If mk.Value = "" Then mk = Nothing
+        PayOrderCode.Value = Trim(TL.Columns(CPCODE).CellText(MyList.SelBookmarks(1)))
+        If PayOrderCode.Value = "" Then PayOrderCode = Nothing
         GGlobal.MMessage.GetList((ESydeLorDomain.EGWGCDprintPaymentOrderList), myFollowup)
         GU.ShowPrintList(myFollowup, S_, VTitle, True, "")
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-        Re = GRC.Init()
+        Success = GRC.Init()
         ' VTitle holds the report type picked in ShowPrintList. The list report reruns the screen
         ' query; the detail report uses only the selected order.
         Select Case VTitle
             Case CStr(GDeclaration.EReportType.LSTandFST)
-                Re = myPayOrdList.Make(MakeReq(PaymentTable))
+                Success = myPayOrdList.Make(MakeReq(PaymentTable))
             Case CStr(GDeclaration.EReportType.FST)
-                Re = myPayOrdList.MakeDetail(GGC.GetPaymentTableName(PaymentTable), mk)
+                Success = myPayOrdList.MakeDetail(GGC.GetPaymentTableName(PaymentTable), PayOrderCode)
             Case Else
-                Re = False
+                Success = False
         End Select
-        If Re = True Then
-            myPayOrdList.Edit(VTitle, Vk, GGlobal.GWGCI.PayStatusLabel(PaymentTable), mk, S_)
+        If Success = True Then
+            myPayOrdList.Edit(VTitle, Vk, GGlobal.GWGCI.PayStatusLabel(PaymentTable), PayOrderCode, S_)
         End If
         Me.Cursor = System.Windows.Forms.Cursors.Default
 
