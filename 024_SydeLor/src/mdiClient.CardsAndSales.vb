@@ -9,7 +9,7 @@ Partial Friend Class mdiClient
 	''' </summary>
 	Private Sub LoadHisto(Optional ByRef Edit As Boolean = False)
         Dim sSQL As String
-        Dim ColA As GBasic.GMDBResultSet = Nothing
+        Dim CountResult As GBasic.GMDBResultSet = Nothing
         Dim Index As Integer
         Dim i As Integer
         Dim endValidDate As GBasic.GBDate
@@ -33,10 +33,10 @@ Partial Friend Class mdiClient
         sSQL = sSQL & " WHERE CompanyCode" & DallaBexGGCGlobal_definst.GGC.CompanyCode.VBtoSQLEgal
         sSQL = sSQL & " AND Client_Code" & CliCode.VBtoSQLEgal
 
-        bRet = DallaBexGGCGlobal_definst.GGC.ExecuteQueryWithResult(sSQL, ColA, Index)
+        bRet = DallaBexGGCGlobal_definst.GGC.ExecuteQueryWithResult(sSQL, CountResult, Index)
 
         If bRet Then
-            nbrBadge = CInt(ColA.RDOColumns("Nbr").Value)
+            nbrBadge = CInt(CountResult.RDOColumns("Nbr").Value)
         Else
             'Là an affiche qu'il peux y avoir 0 badge pour un client crée par migration qui se sont desaffecté sans qu'il soit crée de badgehisto
             nbrBadge = 0
@@ -186,8 +186,8 @@ Partial Friend Class mdiClient
             cmdUpdate.Enabled = False
         End If
 
-        If Not ColA Is Nothing Then
-            ColA.Close()
+        If Not CountResult Is Nothing Then
+            CountResult.Close()
         End If
     End Sub
 	
@@ -270,7 +270,7 @@ Partial Friend Class mdiClient
     ''' </summary>
     Private Function CountReq() As Integer
         Dim sSql As String
-        Dim ColA As GBasic.GMDBResultSet = Nothing
+        Dim CountResult As GBasic.GMDBResultSet = Nothing
         Dim Index As Integer
         Dim bRet As Boolean
         Dim DateDeb As New GBasic.GBDate
@@ -278,16 +278,16 @@ Partial Friend Class mdiClient
         sSql = "SELECT COUNT(*) AS Nbr"
         sSql = sSql & WhereClause()
 
-        bRet = DallaBexGGCGlobal_definst.GGC.ExecuteQueryWithResult(sSql, ColA, Index)
+        bRet = DallaBexGGCGlobal_definst.GGC.ExecuteQueryWithResult(sSql, CountResult, Index)
 
         If bRet Then
-            CountReq = CInt(ColA.RDOColumns("Nbr").Value)
+            CountReq = CInt(CountResult.RDOColumns("Nbr").Value)
         Else
             CountReq = 0
         End If
 
-        If Not ColA Is Nothing Then
-            ColA.Close()
+        If Not CountResult Is Nothing Then
+            CountResult.Close()
         End If
     End Function
 

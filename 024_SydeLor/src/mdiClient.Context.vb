@@ -534,7 +534,7 @@ Partial Friend Class mdiClient
     ''' 120.00 and 20.00 show as 100.00 before tax, 20.00 tax and 120.00 in all.
     ''' </summary>
     Private Sub UpdateAmount()
-        Dim sho As New GBDouble
+        Dim total As New GBDouble
         Dim tax As New GBDouble
         Dim strSql As String
         Dim rsTmp As GMDBResultSet = Nothing
@@ -549,12 +549,12 @@ Partial Friend Class mdiClient
             ' If the query fails or returns no row, the labels show the values of freshly created
             ' GBDouble objects.
             If GGC.ExecuteQueryWithResult(strSql, rsTmp, lastRows) AndAlso lastRows <> 0 Then
-                sho.Value = rsTmp.rdoColumns("TotalAmount").Value
+                total.Value = rsTmp.rdoColumns("TotalAmount").Value
                 tax.Value = rsTmp.rdoColumns("TxAmount").Value
             End If
-            lblTHValue.Text = GD.MainCurrency.FormatCurrency(sho.Value - tax.Value, True)
+            lblTHValue.Text = GD.MainCurrency.FormatCurrency(total.Value - tax.Value, True)
             lblTVAValue.Text = GD.MainCurrency.FormatCurrency(tax.Value, True)
-            lblTTCValue.Text = GD.MainCurrency.FormatCurrency(sho.Value, True)
+            lblTTCValue.Text = GD.MainCurrency.FormatCurrency(total.Value, True)
 
         Else
             lblTHValue.Text = ""
