@@ -289,13 +289,13 @@ Public Class GMClient
     ''' Passes each list-code field through SetListCode before it is written, the same step applied
     ''' to list criteria when filtering.
     ''' </summary>
-    Private Sub SetAllListCodes(ByRef C As GClient)
+    Private Sub SetAllListCodes(ByRef Client As GClient)
 
-        Call SetListCode(C.Nationality_ListCode)
-        Call SetListCode(C.Country_ListCode)
-        Call SetListCode(C.Heading_ListCode)
-        Call SetListCode(C.Identity_ListCode)
-        Call SetListCode(C.ClientType)
+        Call SetListCode(Client.Nationality_ListCode)
+        Call SetListCode(Client.Country_ListCode)
+        Call SetListCode(Client.Heading_ListCode)
+        Call SetListCode(Client.Identity_ListCode)
+        Call SetListCode(Client.ClientType)
 
     End Sub
 
@@ -3496,24 +3496,24 @@ notDefined:
     ''' <summary>
     ''' A null numeric column leaves its field as it was.
     ''' </summary>
-    Private Sub InitMileHisto(ByVal res As GMDBResultSet, ByRef milhis As GMileHisto)
-        milhis.CashDeskCode.SQLToVB(res.rdoColumns("CashDeskCode").Value)
-        milhis.CashDeskCompanyCode.SQLToVB(res.rdoColumns("CashDeskCompanyCode").Value)
-        milhis.CashDeskModelCode.SQLToVB(res.rdoColumns("CashDeskModelCode").Value)
-        milhis.CashDeskModelCompanyCode.SQLToVB(res.rdoColumns("CashDeskModelCompanyCode").Value)
-        milhis.CashDeskRef.SQLToVB(res.rdoColumns("CashDeskRef").Value)
-        milhis.ClientCode.SQLToVB(res.rdoColumns("ClientCode").Value)
-        milhis.CompanyCode.SQLToVB(res.rdoColumns("CompanyCode").Value)
-        milhis.InsertDate.SQLToVB(res.rdoColumns("InsertDate").Value)
-        If Not IsDBNull(res.rdoColumns("InternalRef").Value) Then milhis.InternalRef = res.rdoColumns("InternalRef").Value
-        milhis.Label.SQLToVB(res.rdoColumns("Label").Value)
-        milhis.OperationDate.SQLToVB(res.rdoColumns("OperationDate").Value)
-        If Not IsDBNull(res.rdoColumns("OperationType").Value) Then milhis.OperationType = CType(res.rdoColumns("OperationType").Value, GDeclaration.EMileOperationType)
-        If Not IsDBNull(res.rdoColumns("Quantity").Value) Then milhis.Quantity = res.rdoColumns("Quantity").Value
-        If Not IsDBNull(res.rdoColumns("SaleRef").Value) Then milhis.SaleRef = res.rdoColumns("SaleRef").Value
-        If Not IsDBNull(res.rdoColumns("TransactionCode").Value) Then milhis.TransactionCode = res.rdoColumns("TransactionCode").Value
-        milhis.UserCode.SQLToVB(res.rdoColumns("UserCode").Value)
-        milhis.UserCompanyCode.SQLToVB(res.rdoColumns("UserCompanyCode").Value)
+    Private Sub InitMileHisto(ByVal res As GMDBResultSet, ByRef MileHisto As GMileHisto)
+        MileHisto.CashDeskCode.SQLToVB(res.rdoColumns("CashDeskCode").Value)
+        MileHisto.CashDeskCompanyCode.SQLToVB(res.rdoColumns("CashDeskCompanyCode").Value)
+        MileHisto.CashDeskModelCode.SQLToVB(res.rdoColumns("CashDeskModelCode").Value)
+        MileHisto.CashDeskModelCompanyCode.SQLToVB(res.rdoColumns("CashDeskModelCompanyCode").Value)
+        MileHisto.CashDeskRef.SQLToVB(res.rdoColumns("CashDeskRef").Value)
+        MileHisto.ClientCode.SQLToVB(res.rdoColumns("ClientCode").Value)
+        MileHisto.CompanyCode.SQLToVB(res.rdoColumns("CompanyCode").Value)
+        MileHisto.InsertDate.SQLToVB(res.rdoColumns("InsertDate").Value)
+        If Not IsDBNull(res.rdoColumns("InternalRef").Value) Then MileHisto.InternalRef = res.rdoColumns("InternalRef").Value
+        MileHisto.Label.SQLToVB(res.rdoColumns("Label").Value)
+        MileHisto.OperationDate.SQLToVB(res.rdoColumns("OperationDate").Value)
+        If Not IsDBNull(res.rdoColumns("OperationType").Value) Then MileHisto.OperationType = CType(res.rdoColumns("OperationType").Value, GDeclaration.EMileOperationType)
+        If Not IsDBNull(res.rdoColumns("Quantity").Value) Then MileHisto.Quantity = res.rdoColumns("Quantity").Value
+        If Not IsDBNull(res.rdoColumns("SaleRef").Value) Then MileHisto.SaleRef = res.rdoColumns("SaleRef").Value
+        If Not IsDBNull(res.rdoColumns("TransactionCode").Value) Then MileHisto.TransactionCode = res.rdoColumns("TransactionCode").Value
+        MileHisto.UserCode.SQLToVB(res.rdoColumns("UserCode").Value)
+        MileHisto.UserCompanyCode.SQLToVB(res.rdoColumns("UserCompanyCode").Value)
     End Sub
     ''' <summary>
     ''' Sum of Quantity for the client. It returns 0 both when there is no row and when the query

@@ -96,12 +96,12 @@ Imports GBasic.GDeclaration
     ''' Runs before the SQL is built, so the stored list code is the value SetListCode leaves in the
     ''' field.
     ''' </summary>
-    Private Sub SetAllFamilyListCodes(ByRef F As GFamily)
-        SetListCode(F.FamilyType_ListCode)
+    Private Sub SetAllFamilyListCodes(ByRef Family As GFamily)
+        SetListCode(Family.FamilyType_ListCode)
     End Sub
 
-    Private Sub SetAllMemberListCodes(ByRef M As GMember)
-        SetListCode(M.FamilyLink_ListCode)
+    Private Sub SetAllMemberListCodes(ByRef Member As GMember)
+        SetListCode(Member.FamilyLink_ListCode)
     End Sub
 
     '**********************************************************************
@@ -776,10 +776,10 @@ Imports GBasic.GDeclaration
         sSQl = sSQl & " AND Family_Code" & FamilyCode.VBtoSQLEgal
         sSQl = sSQl & " AND Client_Code" & ClientCode.VBtoSQLEgal
         sSQl = sSQl & " AND FamilyChef=" & TrueCriteria.VBtoSQL(GGCI.BaseType)
-        Dim xx As Boolean = GGCI.ExecuteQueryWithResult(sSQl, myResult, lNbr)
+        Dim queryExecuted As Boolean = GGCI.ExecuteQueryWithResult(sSQl, myResult, lNbr)
 
         ' True only for exactly one matching chef row. No error is set when the result is False.
-        If xx And lNbr = 1 Then
+        If queryExecuted And lNbr = 1 Then
             IsFamilyChef = True
         End If
 

@@ -782,12 +782,12 @@ Public Class GMOrder
         Return _ok
     End Function
 
-    Private Sub SetAllListCodes(ByRef O As GOrder)
-        GGlobal.SetListCode(O.OrderSource_ListCode)
-        GGlobal.SetListCode(O.Country_ListCode)
-        GGlobal.SetListCode(O.Status_ListCode)
-        GGlobal.SetListCode(O.CancelReason_ListCode)
-        GGlobal.SetListCode(O.SaleCashDeskModel)
+    Private Sub SetAllListCodes(ByRef Order As GOrder)
+        GGlobal.SetListCode(Order.OrderSource_ListCode)
+        GGlobal.SetListCode(Order.Country_ListCode)
+        GGlobal.SetListCode(Order.Status_ListCode)
+        GGlobal.SetListCode(Order.CancelReason_ListCode)
+        GGlobal.SetListCode(Order.SaleCashDeskModel)
     End Sub
 
     ''' <summary>

@@ -418,9 +418,9 @@ Public Class GMPaymentOrder
         Return Res
     End Function
 
-    Private Sub SetAllListCodes(ByRef P As GPaymentOrder)
+    Private Sub SetAllListCodes(ByRef PaymentOrder As GPaymentOrder)
         'Appeler cette méthode avant chaque Add/Update afin de controler et forcer le contenu des champs *_ListCode
         'Seul CancelReason_ListCode est un champ chaine dont le contenu nécessite un controle avant l'écriture en DB
-        SetListCode(P.CancelReason_ListCode)
+        SetListCode(PaymentOrder.CancelReason_ListCode)
     End Sub
 End Class
