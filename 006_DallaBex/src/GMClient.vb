@@ -2803,38 +2803,38 @@ notDefined:
         Dim identifierSelectSQL As System.Text.StringBuilder = New Text.StringBuilder("SELECT * FROM " & fromSQL & " WHERE " & fromSQL & ".Id " & New GBString(objectId).VBtoSQLEgal)
         Dim rs As GMDBResultSet = Nothing
         Dim rowsnumber As Integer = -1
-        Dim cid As New GBasic.GBString
-        Dim cc As New GBasic.GBString
-        Dim cn As New GBasic.GBString
-        Dim cs As New GBasic.GBString
-        Dim cp As New GBasic.GBString
-        Dim ct As New GBasic.GBString
-        Dim ccl As New GBasic.GBString
-        Dim ctl As New GBasic.GBString
-        Dim ccc As New GBasic.GBString
-        Dim cext As New GBasic.GBString
-        Dim bd As New GBasic.GBDate
+        Dim targetId As New GBasic.GBString
+        Dim targetCode As New GBasic.GBString
+        Dim targetName As New GBasic.GBString
+        Dim targetSurName As New GBasic.GBString
+        Dim targetPostCode As New GBasic.GBString
+        Dim targetTown As New GBasic.GBString
+        Dim targetCountryLabel As New GBasic.GBString
+        Dim targetClientTypeLabel As New GBasic.GBString
+        Dim targetContractCustomerLabel As New GBasic.GBString
+        Dim targetExternalRef As New GBasic.GBString
+        Dim targetBirthDate As New GBasic.GBDate
         ' The sort-key values of the target row are read here and become the bounds of the "rows
         ' before it" condition below. Exactly one view row must carry this Id.
         If GGCI.ExecuteQueryWithResult(identifierSelectSQL.ToString(), rs, rowsnumber) AndAlso rowsnumber = 1 Then
-            cid.SQLToVB(rs.rdoColumns("Id"))
-            cc.SQLToVB(rs.rdoColumns("Code"))
-            cn.SQLToVB(rs.rdoColumns("Name"))
-            cs.SQLToVB(rs.rdoColumns("SurName"))
-            cp.SQLToVB(rs.rdoColumns("PostCode"))
-            ct.SQLToVB(rs.rdoColumns("Town"))
-            ccl.SQLToVB(rs.rdoColumns("CountryLabel"))
+            targetId.SQLToVB(rs.rdoColumns("Id"))
+            targetCode.SQLToVB(rs.rdoColumns("Code"))
+            targetName.SQLToVB(rs.rdoColumns("Name"))
+            targetSurName.SQLToVB(rs.rdoColumns("SurName"))
+            targetPostCode.SQLToVB(rs.rdoColumns("PostCode"))
+            targetTown.SQLToVB(rs.rdoColumns("Town"))
+            targetCountryLabel.SQLToVB(rs.rdoColumns("CountryLabel"))
             ' Label values go through SetListCode, as the info-list criteria do in
             ' BuildObjectsPadRequest.
-            SetListCode(ccl)
-            ctl.SQLToVB(rs.rdoColumns("ClientTypeLabel"))
-            SetListCode(ctl)
-            ccc.SQLToVB(rs.rdoColumns("ContractCustomerLabel"))
-            cext.SQLToVB(rs.rdoColumns("CExternalRef"))
+            SetListCode(targetCountryLabel)
+            targetClientTypeLabel.SQLToVB(rs.rdoColumns("ClientTypeLabel"))
+            SetListCode(targetClientTypeLabel)
+            targetContractCustomerLabel.SQLToVB(rs.rdoColumns("ContractCustomerLabel"))
+            targetExternalRef.SQLToVB(rs.rdoColumns("CExternalRef"))
             If IsDBNull(rs.rdoColumns("BirthDate").Value) Then
-                bd.SetDateTimeNull()
+                targetBirthDate.SetDateTimeNull()
             Else
-                bd.Value = CType(rs.rdoColumns("BirthDate").Value, Date)
+                targetBirthDate.Value = CType(rs.rdoColumns("BirthDate").Value, Date)
             End If
         Else
             Return -1
@@ -2878,25 +2878,25 @@ notDefined:
                 Dim leftOrderByDate As GBasic.GBDate = Nothing
                 Select Case sort
                     Case "Code"
-                        leftOrderBySql = cc
+                        leftOrderBySql = targetCode
                     Case "Name"
-                        leftOrderBySql = cn
+                        leftOrderBySql = targetName
                     Case "SurName"
-                        leftOrderBySql = cs
+                        leftOrderBySql = targetSurName
                     Case "PostCode"
-                        leftOrderBySql = cp
+                        leftOrderBySql = targetPostCode
                     Case "Town"
-                        leftOrderBySql = ct
+                        leftOrderBySql = targetTown
                     Case "CountryLabel"
-                        leftOrderBySql = ccl
+                        leftOrderBySql = targetCountryLabel
                     Case "ClientTypeLabel"
-                        leftOrderBySql = ctl
+                        leftOrderBySql = targetClientTypeLabel
                     Case "ContractCustomerLabel"
-                        leftOrderBySql = ccc
+                        leftOrderBySql = targetContractCustomerLabel
                     Case "CExternalRef"
-                        leftOrderBySql = cext
+                        leftOrderBySql = targetExternalRef
                     Case "BirthDate"
-                        leftOrderByDate = bd
+                        leftOrderByDate = targetBirthDate
                 End Select
                 Dim leftOrderByCriteria As String = IIf(Not leftOrderBySql Is Nothing, leftOrderBySql.TranslateLikeCriteria(False), Nothing)
                 ' A one-character criterion is wrapped in quotes before it is used in the
@@ -2927,7 +2927,7 @@ notDefined:
             tempWhereSql.Append(" OR (" + tempOrderBySql.ToString())
             ' This Id expression must keep the same form as the Id column of CreateClientsView, so
             ' the comparison runs on identical strings.
-            tempWhereSql.Append(" '" & GBasic.GGBasic.FormatId(New GBString("' + RTRIM(" & fromSQL & ".CompanyCode) + '"), New GBString("' + RTRIM(" + fromSQL + ".Code)")) & " <= " & cid.TranslateLikeCriteria(False) & ")")
+            tempWhereSql.Append(" '" & GBasic.GGBasic.FormatId(New GBString("' + RTRIM(" & fromSQL & ".CompanyCode) + '"), New GBString("' + RTRIM(" + fromSQL + ".Code)")) & " <= " & targetId.TranslateLikeCriteria(False) & ")")
             If whereSQL.Length > 0 Then
                 whereSQL.Append(" AND (" + tempWhereSql.ToString() + ")")
             Else
