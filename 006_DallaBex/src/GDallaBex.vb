@@ -1964,14 +1964,14 @@ Public Class GDallaBex
     End Function
 
     Public Sub separeVal(ByRef Val_Renamed As String, ByRef val1 As String, ByRef val2 As String)
-        Dim P As Integer
+        Dim commaPosition As Integer
 
-        P = InStr(Val_Renamed, ",")
-        If P > 0 Then
-            val1 = Mid(Val_Renamed, 1, P - 1)
+        commaPosition = InStr(Val_Renamed, ",")
+        If commaPosition > 0 Then
+            val1 = Mid(Val_Renamed, 1, commaPosition - 1)
             ' Splits at the first comma, so "A,B,C" gives "A" and "B,C". Without a comma, both
             ' outputs keep the values they came in with.
-            val2 = Mid(Val_Renamed, P + 1, Len(Val_Renamed))
+            val2 = Mid(Val_Renamed, commaPosition + 1, Len(Val_Renamed))
         End If
     End Sub
 
@@ -2461,19 +2461,19 @@ Public Class GDallaBex
         Return True
     End Function
 
-    Private Function ChangeOriginalSoOrder(ByVal correc As GSOOrder, ByRef origSoOrds As System.Collections.Generic.List(Of GSOOrder)) As Boolean
+    Private Function ChangeOriginalSoOrder(ByVal correction As GSOOrder, ByRef origSoOrds As System.Collections.Generic.List(Of GSOOrder)) As Boolean
         For Each ord As GSOOrder In origSoOrds
-            If ord.Client_Code.Value = correc.Client_Code.Value AndAlso _
-                ord.TicketCode.Value = correc.TicketCode.Value AndAlso _
-                ord.TicketMinUnit = correc.TicketMinUnit AndAlso _
-                ord.PriceGroupCode.Value = correc.PriceGroupCode.Value Then
+            If ord.Client_Code.Value = correction.Client_Code.Value AndAlso _
+                ord.TicketCode.Value = correction.TicketCode.Value AndAlso _
+                ord.TicketMinUnit = correction.TicketMinUnit AndAlso _
+                ord.PriceGroupCode.Value = correction.PriceGroupCode.Value Then
 
                 ' A correction carries a negative quantity and is applied only when it leaves the
                 ' original line at zero or above. 5 and -2 give 3, while 5 and -6 return False.
                 ' Only the first line matching on client, ticket, minimum unit and price group is
                 ' tried.
-                If ord.Quantity >= Math.Abs(correc.Quantity) Then
-                    ord.Quantity += correc.Quantity
+                If ord.Quantity >= Math.Abs(correction.Quantity) Then
+                    ord.Quantity += correction.Quantity
                     Return True
                 Else
                     Return False
