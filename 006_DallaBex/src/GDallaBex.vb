@@ -992,16 +992,13 @@ Public Class GDallaBex
 	End Function
 
 	Public Function ClearEmptyFamilies(ByVal companyCode As GBasic.GBString) As Boolean
-		Dim result As Boolean = True
-
 		Dim query As String = "DELETE FROM Family WHERE CompanyCode" & companyCode.VBtoSQLEgal
 		' Only families whose code starts with this cash desk's code and that are flagged Empty
 		' are removed.
 		query &= " AND Code LIKE " & New GBasic.GBString(GGlobal.GGCI.CashDeskCode.Value & "*").TranslateLikeCriteria(False)
 		query &= " AND Empty=" & New GBasic.GBBoolean(True).VBtoSQL(GGlobal.GGCI.BaseType)
 
-		result = GGlobal.GGCI.ExecuteQuery(query)
-		Return result
+		Return GGlobal.GGCI.ExecuteQuery(query)
 	End Function
 
 	Private Function SearchItemList(ByVal Code As GBasic.GBString, ByVal CompanyCode As GBasic.GBString) As Boolean
@@ -2114,15 +2111,12 @@ Public Class GDallaBex
     End Property
 
     Public Function GetDSN(ByVal CompanyCode As String) As GBasic.GDsn Implements GBasic.IDatabaseConfigurator.GetDSN
-        Dim MyDsn As GBasic.GDsn
-
         ' InitBase reads the ini and, on a server setup, saves the DSN from the site profile, so
         ' the DSN returned is the one this class uses. CompanyCode is not used.
         If Not Me.InitBase Then
             Return Nothing
         End If
-        MyDsn = GBasic.GDsn.GetDSN(Me.DSN)
-        Return MyDsn
+        Return GBasic.GDsn.GetDSN(Me.DSN)
     End Function
 
     Public ReadOnly Property DataTransfertScriptName() As String Implements GBasic.IDatabaseConfigurator.DataTransfertScriptName
