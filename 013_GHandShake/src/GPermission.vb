@@ -507,8 +507,8 @@ Public Class GPermission
             Dim bChildResult As Boolean
             Dim XMLChild As GBasic.GBXMLNode
 
-            Dim bTSProperty As GHandShake.GTSProperty
-            Dim bTransaction As GHandShake.GTransaction
+            Dim TSProperty As GHandShake.GTSProperty
+            Dim Transaction As GHandShake.GTransaction
 
 
             bResult = Not (XMLPermission Is Nothing)
@@ -542,10 +542,10 @@ Public Class GPermission
                 While Not XMLChild Is Nothing
                     bChildResult = True
                     If XMLChild.Name = NodeNameTSProperty Then
-                        bTSProperty = New GHandShake.GTSProperty
-                        bChildResult = bTSProperty.ConvertFromXMLNode(XMLChild)
+                        TSProperty = New GHandShake.GTSProperty
+                        bChildResult = TSProperty.ConvertFromXMLNode(XMLChild)
                         If bChildResult = True Then
-                            AddTSProperty(bTSProperty)
+                            AddTSProperty(TSProperty)
                         End If
                     End If
                     If bChildResult Then
@@ -595,14 +595,14 @@ Public Class GPermission
                 XMLChild = XMLPermission.GetFirstChild()
                 While Not XMLChild Is Nothing
                     If XMLChild.Name = NodeNameTransaction Then
-                        bTransaction = New GHandShake.GTransaction
+                        Transaction = New GHandShake.GTransaction
                         ' A failed transaction ends the scan with False; transactions added before
                         ' it stay in the list.
-                        bResult = bTransaction.ConvertFromXMLNode(XMLChild)
+                        bResult = Transaction.ConvertFromXMLNode(XMLChild)
                         If bResult = False Then
                             Exit While
                         End If
-                        AddTransaction(bTransaction)
+                        AddTransaction(Transaction)
                     End If
                     XMLChild = XMLPermission.GetNextChild()
                 End While
