@@ -70,11 +70,11 @@ Public Class SQLException
     Enum SQLEType
         SQLE_UniquePriceMapKeyViolated = 1
     End Enum
-    Private mLetter As SQLEType
+    Private mSQLEType As SQLEType
     Private mArray() As Object
 
     Public Sub New(ByVal type As SQLEType, ParamArray arr() As Object)
-        mLetter = type
+        mSQLEType = type
         mArray = arr
     End Sub
 
@@ -98,7 +98,7 @@ Public Class SQLException
                     Case "PRE_PRODUCT_ATTRIBUTE"
                         ' For PRE_PRODUCT_ATTRIBUTE, a message is thrown only when this instance
                         ' was built as SQLE_UniquePriceMapKeyViolated.
-                        Select Case mLetter
+                        Select Case mSQLEType
                             Case SQLEType.SQLE_UniquePriceMapKeyViolated
                                 throwErrorMessageFromCode(3016, "Unique key violation.",
                                     IDBridge, sec, command, fmtLayout)
