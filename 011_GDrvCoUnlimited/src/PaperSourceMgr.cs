@@ -16,7 +16,7 @@ namespace GDrvCoUnlimited
 		// Members
 		//
 
-		private bool[] _iSStackerEmpty;
+		private bool[] _isStackerEmpty;
 		private GGDrvCoUnlimited _driver;
 		#endregion
 
@@ -35,7 +35,7 @@ namespace GDrvCoUnlimited
 
 		private void ResetStackerEmpty()
 		{
-			Array.Clear(_iSStackerEmpty, 0, _iSStackerEmpty.Length);
+			Array.Clear(_isStackerEmpty, 0, _isStackerEmpty.Length);
 		}
 
 		private bool _batchCut;
@@ -43,7 +43,7 @@ namespace GDrvCoUnlimited
 		/// <summary>
 		/// Maps stacker positions 7, 8 and 9 to flag indexes 0 to 2; any other position gives -1.
 		/// </summary>
-		private static int  GetStacker(Co460.TransportPosition pos)
+		private static int  GetStackerIndex(Co460.TransportPosition pos)
 		{
 			switch (pos)
 			{
@@ -60,15 +60,15 @@ namespace GDrvCoUnlimited
 		private bool IsStackerEmpty(Co460.TransportPosition tpos)
 		{
 
-			// Only stacker positions may be passed here; -1 from GetStacker would throw
+			// Only stacker positions may be passed here; -1 from GetStackerIndex would throw
 			// IndexOutOfRangeException.
-			return _iSStackerEmpty[GetStacker(tpos)];
+			return _isStackerEmpty[GetStackerIndex(tpos)];
 	
 		}
 
 		private void SetStackerEmpty(Co460.TransportPosition tpos, bool state)
 		{
-			_iSStackerEmpty[GetStacker(tpos)] = state;
+			_isStackerEmpty[GetStackerIndex(tpos)] = state;
 		}
 
 
@@ -76,7 +76,7 @@ namespace GDrvCoUnlimited
 		public PaperSourceMgr(GGDrvCoUnlimited driver, bool batchCut)
 		{
 			_driver = driver;
-			_iSStackerEmpty = new bool[3];
+			_isStackerEmpty = new bool[3];
 			_batchCut = batchCut;
 		}
 
