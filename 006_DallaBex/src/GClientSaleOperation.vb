@@ -467,19 +467,19 @@ Imports System.Runtime.InteropServices
         ' state reference, then operation date.
         Mandatory = True
         If mvarCompanyCode.Value = "" Then
-            GGCI.Error.Init(MMessage, 14, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GSaleOperation", "Mandatory", "", "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCClientSaleOperation, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GSaleOperation", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         If Mandatory And (mvarCashState_InternalRef.Value = "") Then
-            GGCI.Error.Init(MMessage, 14, Error_Renamed.EMandatoryCashStateInternalRef, GBasic.GDeclaration.EErrorLevel.ELError, "GSaleOperation", "Mandatory", "", "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCClientSaleOperation, Error_Renamed.EMandatoryCashStateInternalRef, GBasic.GDeclaration.EErrorLevel.ELError, "GSaleOperation", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         ' A freshly built object has a null OperationDate, so it fails here until a date is set,
         ' even when both codes are filled.
         If Mandatory And mvarOperationDate.DateTimeIsNull() Then
-            GGCI.Error.Init(MMessage, 14, Error_Renamed.EMandatoryOperationDate, GBasic.GDeclaration.EErrorLevel.ELError, "GSaleOperation", "Mandatory", "", "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCClientSaleOperation, Error_Renamed.EMandatoryOperationDate, GBasic.GDeclaration.EErrorLevel.ELError, "GSaleOperation", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
     End Function

@@ -103,12 +103,12 @@ Imports System.Runtime.InteropServices
         Mandatory = True
 
         If Mandatory And (mvarCompanyCode.Value = "") Then
-            GGCI.Error.Init(MMessage, 22, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GFamily", "Mandatory", "", "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGFamily, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GFamily", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         If Mandatory And (mvarCode.Value = "") Then
-            GGCI.Error.Init(MMessage, 22, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GFamily", "Mandatory", "", "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGFamily, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GFamily", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 

@@ -269,23 +269,23 @@ Public Class GLimit
     Private Function Mandatory() As Boolean
         Mandatory = True
         If mvarCompanyCode.Value = "" Then
-            GGCI.Error.Init(MMessage, 32, EError.EMandatoryCompanyCode, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGLimit, EError.EMandatoryCompanyCode, _
                             EErrorLevel.ELError, "GLimit", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
         If Mandatory And mvarCode.Value = "" Then
-            GGCI.Error.Init(MMessage, 32, EError.EMandatoryCode, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGLimit, EError.EMandatoryCode, _
                             EErrorLevel.ELError, "GLimit", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
         If Mandatory And mvarLabel.Value = "" Then
-            GGCI.Error.Init(MMessage, 32, EError.EMandatoryLabel, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGLimit, EError.EMandatoryLabel, _
                             EErrorLevel.ELError, "GLimit", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         If Mandatory And mvarCriteriaTypeCode = 0 Then
-            GGCI.Error.Init(MMessage, 32, EError.EMandatoryCriteriaTypeCode, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGLimit, EError.EMandatoryCriteriaTypeCode, _
                             EErrorLevel.ELError, "GLimit", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If

@@ -831,7 +831,7 @@ Public Class GMOrder
         EQuote
     End Enum
     Private Shared Function FindMessage(ByVal localizationNumber As LocalizationEnum) As String
-        Return GGlobal.MMessage.FindMessage(19, localizationNumber)
+        Return GGlobal.MMessage.FindMessage(EGGCDomain.EGGCGMOrder, localizationNumber)
     End Function
 
     ''' <summary>

@@ -740,7 +740,7 @@
         ' Both a failed query and an empty result post the EFindFirstMoreInfoAutorised message.
         If Not FindFirstMoreInfoAutorised Then
             GGlobal.GGCI.Error.Init(GGlobal.MMessage, _
-                                    21, _
+                                    EGGCDomain.EGGCGMSaleClient, _
                                     ELabel.EFindFirstMoreInfoAutorised, _
                                     CType(1, GBasic.GDeclaration.EErrorLevel), _
                                     "GMSaleClient", _
@@ -881,7 +881,7 @@
         If Not FindAllMorenfoNumBadge Or nbRecords = 0 Then
             FindAllMorenfoNumBadge = False
             GGlobal.GGCI.Error.Init(GGlobal.MMessage, _
-                                    21, _
+                                    EGGCDomain.EGGCGMSaleClient, _
                                     ELabel.EFindAllMorenfoNumBadge, _
                                     CType(1, GBasic.GDeclaration.EErrorLevel), _
                                     "GMSaleClient", _

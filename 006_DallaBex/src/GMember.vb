@@ -192,7 +192,7 @@ Option Explicit On
             ' code is reported as 0, 1 or 2. The level is Fatal and the origin is recorded as
             ' GMember / Mandatory.
             GGlobal.GGCI.Error.Init(GGlobal.MMessage, _
-                                24, _
+                                EGGCDomain.EGGCGMember, _
                                 Error_Renamed.EMandatoryCompanyCode, _
                                 GBasic.GDeclaration.EErrorLevel.Critical, _
                                 "GMember", _
@@ -209,7 +209,7 @@ Option Explicit On
         '----------------------------------------
         If GResult And mvarFamily_Code.Value = "" Then
             GGlobal.GGCI.Error.Init(GGlobal.MMessage, _
-                                24, _
+                                EGGCDomain.EGGCGMember, _
                                 Error_Renamed.EMandatoryFamily_Code, _
                                 GBasic.GDeclaration.EErrorLevel.Critical, _
                                 "GMember", _
@@ -226,7 +226,7 @@ Option Explicit On
         '----------------------------------------
         If GResult And mvarClient_Code.Value = "" Then
             GGlobal.GGCI.Error.Init(GGlobal.MMessage, _
-                                24, _
+                                EGGCDomain.EGGCGMember, _
                                 Error_Renamed.EMandatoryClient_Code, _
                                 GBasic.GDeclaration.EErrorLevel.Critical, _
                                 "GMember", _
