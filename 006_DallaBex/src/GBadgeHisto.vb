@@ -344,7 +344,7 @@
 
         If Not blnResult Then
             'Error:
-            GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGBadgeHisto, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GBadgeHisto", "ValidateDelete", "", "", 0, "")
+            GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGBadgeHisto, Error_Renamed.EMilesOwnerCardUsedCannotBeDeleted, GBasic.GDeclaration.EErrorLevel.ELError, "GBadgeHisto", "ValidateDelete", "", "", 0, "")
         End If
 
         Return (blnResult)

@@ -505,15 +505,15 @@ Imports GGCardSystem
 
         If MyBoolean And mvarCompanyCode.Value = "" Then
             ' 11 is this class's message group; 0 matches EMandatoryCompanyCode.
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGClient, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GClient", "Mandatory", "", "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGClient, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GClient", "Mandatory", "", "", 0, "")
             MyBoolean = False
         End If
         If MyBoolean And mvarCode.Value = "" Then
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGClient, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GClient", "Mandatory", "", "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGClient, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GClient", "Mandatory", "", "", 0, "")
             MyBoolean = False
         End If
         If MyBoolean And mvarName.Value = "" Then
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGClient, 2, GBasic.GDeclaration.EErrorLevel.ELError, "GClient", "Mandatory", "", "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGClient, Error_Renamed.EMandatoryName, GBasic.GDeclaration.EErrorLevel.ELError, "GClient", "Mandatory", "", "", 0, "")
             MyBoolean = False
         End If
         Mandatory = MyBoolean
@@ -529,7 +529,7 @@ Imports GGCardSystem
         MyBoolean = True
 
         MyBoolean = Not MClient.UniqueMilesCardOwnerDefinesContractOnLinkedMilesCards(CompanyCode, Code)
-        If Not MyBoolean Then GGCI.Error.Init(MMessage, EGGCDomain.EGGCGClient, 3, GBasic.GDeclaration.EErrorLevel.ELError, "GClient", "ValidateDelete", "", "", 0, "")
+        If Not MyBoolean Then GGCI.Error.Init(MMessage, EGGCDomain.EGGCGClient, Error_Renamed.EMilesOwnerCardUsedCannotBeDeleted, GBasic.GDeclaration.EErrorLevel.ELError, "GClient", "ValidateDelete", "", "", 0, "")
 
         ValidateDelete = MyBoolean
 

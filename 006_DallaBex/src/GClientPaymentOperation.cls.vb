@@ -301,17 +301,17 @@ Imports GGCardSystem
         MyBoolean = True
 
         If mvarCompanyCode.Value = "" Then
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCClientPaymentOperation, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GPaymentOperation", "Mandatory", "", "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCClientPaymentOperation, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPaymentOperation", "Mandatory", "", "", 0, "")
             MyBoolean = False
         End If
         If MyBoolean And mvarCashState_InternalRef.Value = "" Then
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCClientPaymentOperation, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GPaymentOperation", "Mandatory", "", "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCClientPaymentOperation, Error_Renamed.EMandatoryCashStateInternalRef, GBasic.GDeclaration.EErrorLevel.ELError, "GPaymentOperation", "Mandatory", "", "", 0, "")
             MyBoolean = False
         End If
         ' The constructor sets OperationDate to null, so a new operation fails here until a date
         ' is assigned.
         If MyBoolean And mvarOperationDate.DateTimeIsNull() Then
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCClientPaymentOperation, 2, GBasic.GDeclaration.EErrorLevel.ELError, "GPaymentOperation", "Mandatory", "", "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCClientPaymentOperation, Error_Renamed.EMandatoryOperationDate, GBasic.GDeclaration.EErrorLevel.ELError, "GPaymentOperation", "Mandatory", "", "", 0, "")
             MyBoolean = False
         End If
         Mandatory = MyBoolean

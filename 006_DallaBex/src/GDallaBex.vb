@@ -1575,7 +1575,7 @@ Public Class GDallaBex
                 End If
                 If Result Then
                     ' _serverName is Shared, so Name returns this message for every instance.
-                    _serverName = Me.MMessage.FindMessage(EGGCDomain.EGGCGDallaBex, 1)
+                    _serverName = Me.MMessage.FindMessage(EGGCDomain.EGGCGDallaBex, EGDallaBex.ERessourceName)
                 End If
             End If
 
@@ -1949,7 +1949,7 @@ Public Class GDallaBex
 		If CashDeskCode.Value <> "" Then
 			' Result here holds only the last ReadLong, so it alone decides this error and the
 			' return value. The error is raised only when a cash-desk code was found.
-			If Not Result Then GGlobal.GGCI.Error.Init(MMessage, EGGCDomain.EGGCGDallaBex, 0, GBasic.GDeclaration.EErrorLevel.Critical, "GDallaBex", "FindLastCode", "", "", 0, "")
+			If Not Result Then GGlobal.GGCI.Error.Init(MMessage, EGGCDomain.EGGCGDallaBex, EGDallaBex.EFindLastCode, GBasic.GDeclaration.EErrorLevel.Critical, "GDallaBex", "FindLastCode", "", "", 0, "")
 		End If
         If Not RS Is Nothing Then RS.Close()
 

@@ -122,13 +122,13 @@ Public Class GMClient
             If NumberRows = 1 Then
                 InitWithResult(res, Client, GGCI.BaseType)
             Else
-                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
+                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.ELError, _
                                 "GMClient", "FindClientFromRef", CompanyCode.Value & " " & Ref.Value)
 
                 ReturnValue = False
             End If
         Else
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindClientFromRef", CompanyCode.Value & " " & Ref.Value)
 
         End If
@@ -174,12 +174,12 @@ Public Class GMClient
             If NumberRows = 1 Then
                 InitWithResult(res, Client, MyMDB.BaseType)
             Else
-                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
+                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.ELError, _
                                 "GMClient", "FindClient", CompanyCode.Value & " " & Code.Value)
                 ReturnValue = False
             End If
         Else
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindClient", CompanyCode.Value & " " & Code.Value)
         End If
 
@@ -252,7 +252,7 @@ Public Class GMClient
         End If
 
         If Not ReturnValue Then
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindFirstClient")
         End If
 
@@ -1378,7 +1378,7 @@ Public Class GMClient
 
         If rep Then
             If numberRows = 0 Then
-                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
+                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.ELError, _
                                 "GMClient", "FindClient", CompanyCode.Value & " " & Name.Value)
                 rep = False
             Else
@@ -1392,7 +1392,7 @@ Public Class GMClient
                 stmt.Close()
             End If
         Else
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindClient", CompanyCode.Value & " " & Name.Value)
         End If
 
@@ -1437,7 +1437,7 @@ Public Class GMClient
                 res.Close()
             End If
         Else
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindAllClientPerModificationDate", _
                             CompanyCode & " " & lastModifDate.ToString)
             Return Nothing
@@ -1498,7 +1498,7 @@ Public Class GMClient
                 res.Close()
             End If
         Else
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 0, GBasic.GDeclaration.EErrorLevel.ELError, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindAllClientPerModificationDate", _
                             CompanyCode & " " & Name)
             Return Nothing
@@ -1804,7 +1804,7 @@ Public Class GMClient
 
         If rep Then
             If numberRows <> 1 Then
-                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 3, GBasic.GDeclaration.EErrorLevel.ELError, _
+                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindLastBadgeHistoBlocked, GBasic.GDeclaration.EErrorLevel.ELError, _
                                 "GMClient", "FindLastBadgeHistoBlocked", CompanyCode.Value)
 
                 rep = False
@@ -1812,7 +1812,7 @@ Public Class GMClient
                 InitBadgeHisto(res, BadgeHisto)
             End If
         Else
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 3, GBasic.GDeclaration.EErrorLevel.ELError, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindLastBadgeHistoBlocked, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindLastBadgeHistoBlocked", CompanyCode.Value)
         End If
 
@@ -1851,7 +1851,7 @@ Public Class GMClient
 
         If rep Then
             If numberRows <> 1 Then
-                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 1, GBasic.GDeclaration.EErrorLevel.ELError, _
+                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindBadgeHisto, GBasic.GDeclaration.EErrorLevel.ELError, _
                                 "GMClient", "FindBadgeHisto", CompanyCode.Value & " " & InternalRef.Value)
 
                 rep = False
@@ -1859,7 +1859,7 @@ Public Class GMClient
                 InitBadgeHisto(res, BadgeHisto)
             End If
         Else
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 1, GBasic.GDeclaration.EErrorLevel.ELError, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindBadgeHisto, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindBadgeHisto", CompanyCode.Value & " " & InternalRef.Value)
 
         End If
@@ -1902,13 +1902,13 @@ Public Class GMClient
         If FindFavouriteBadgeHisto Then
             If numberRows <> 1 And Not res Is Nothing Then
                 FindFavouriteBadgeHisto = False
-                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 14, GBasic.GDeclaration.EErrorLevel.ELError, _
+                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindFavouriteBadgeHisto, GBasic.GDeclaration.EErrorLevel.ELError, _
                                 "GMClient", "FindFavouriteBadgeHisto")
             Else
                 InitBadgeHisto(res, BadgeHisto)
             End If
         Else
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 14, GBasic.GDeclaration.EErrorLevel.ELError, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindFavouriteBadgeHisto, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindFavouriteBadgeHisto")
         End If
 
@@ -2050,7 +2050,7 @@ Public Class GMClient
         End If
 
         If Not ReturnValue Then
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 2, GBasic.GDeclaration.EErrorLevel.ELError, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindFirstBadgeHisto, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "FindFirstBadgeHisto")
         End If
 
@@ -3877,7 +3877,7 @@ notDefined:
 
         If Not ReturnValue Or NumberRows = 0 Then
             ReturnValue = False
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, 15, GBasic.GDeclaration.EErrorLevel.ELError, _
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindLinkedMilesBadge, GBasic.GDeclaration.EErrorLevel.ELError, _
                             "GMClient", "GetAllLinkedMilesCards")
         End If
 

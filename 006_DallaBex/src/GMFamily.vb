@@ -209,14 +209,14 @@ Imports GBasic.GDeclaration
             ' Exactly one row is required. Both no match and duplicate external references fail
             ' with message 23/0.
             If lNbr <> 1 Then
-                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, 0, EErrorLevel.ELError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value, "", 0, "")
+                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamily, EErrorLevel.ELError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value, "", 0, "")
                 FindFamilyFromRef = False
             Else
                 ' Unlike FindFamily, the Members and Clients collections are not loaded here.
                 InitFamilyWithResult(myResult, Family)
             End If
         Else
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, 0, EErrorLevel.ELError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamily, EErrorLevel.ELError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value, "", 0, "")
         End If
 
         'Close SQL result
@@ -294,7 +294,7 @@ Imports GBasic.GDeclaration
         'If one row
         If FindFamily Then
             If lNbr <> 1 Then
-                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, 0, EErrorLevel.ELError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value, "", 0, "")
+                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamily, EErrorLevel.ELError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value, "", 0, "")
                 FindFamily = False
             Else
                 InitFamilyWithResult(myResult, Family)
@@ -303,7 +303,7 @@ Imports GBasic.GDeclaration
                 FindFamily = initMemberAndClientCollection(Family)
             End If
         Else
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, 0, EErrorLevel.ELError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamily, EErrorLevel.ELError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value, "", 0, "")
         End If
 
         'Close SQL result
@@ -556,7 +556,7 @@ Imports GBasic.GDeclaration
             ' A member is identified by company, family and client, and exactly one row is
             ' required. Otherwise the call fails with message 23/1.
             If lNbr <> 1 Then
-                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, 1, EErrorLevel.ELError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value, "", 0, "")
+                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindMember, EErrorLevel.ELError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value, "", 0, "")
                 FindMember = False
             Else
                 Member.CompanyCode.SQLToVB(myResult.rdoColumns("CompanyCode"))
@@ -566,7 +566,7 @@ Imports GBasic.GDeclaration
                 Member.FamilyLink_ListCode.SQLToVB(myResult.rdoColumns("FamilyLink_ListCode"))
             End If
         Else
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, 1, EErrorLevel.ELError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindMember, EErrorLevel.ELError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value, "", 0, "")
         End If
 
         'Close SQL result
@@ -603,7 +603,7 @@ Imports GBasic.GDeclaration
         'Error if no member found 
         If FindFirstMember = False Then
             ' Failure, including an empty family, leaves message 23/3 in GGCI.Error.
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, 3, EErrorLevel.ELError, "GMMember", "FindFirstMember", "", "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFirstMember, EErrorLevel.ELError, "GMMember", "FindFirstMember", "", "", 0, "")
         End If
 
     End Function
@@ -671,7 +671,7 @@ Imports GBasic.GDeclaration
 
         'Error no recipient found
         If FindOneFamilyChef = False Then
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, 4, EErrorLevel.ELError, "GMFamily", "FindOneFamilyChef", Family_Code.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindOneFamilyChef, EErrorLevel.ELError, "GMFamily", "FindOneFamilyChef", Family_Code.Value, "", 0, "")
         End If
 
     End Function
@@ -694,7 +694,7 @@ Imports GBasic.GDeclaration
 
         ' One line is added to Codes for each member row of the family: message 23/2 followed by
         ' the client's name, surname and code.
-        Msg1 = MMessage.FindMessage(EGGCDomain.EGGCGMFamily, 2)
+        Msg1 = MMessage.FindMessage(EGGCDomain.EGGCGMFamily, Error_Renamed.ElblMember)
 
         'Select member row from family table
         sSQl = " SELECT CompanyCode,Client_Code"
@@ -747,7 +747,7 @@ Imports GBasic.GDeclaration
 
         ' get client result
         If FindFamilyChef = False Or lNbr <> 1 Then
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, 5, EErrorLevel.ELError, "GMFamily", "FindFamilyChef", FamilyCode.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamilyChef, EErrorLevel.ELError, "GMFamily", "FindFamilyChef", FamilyCode.Value, "", 0, "")
             FindFamilyChef = False
         Else
             InitMember(myResult, Member)
@@ -811,7 +811,7 @@ Imports GBasic.GDeclaration
             ' The client must be a member of exactly one family. Zero or several rows fail with
             ' 23/6.
             If lNbr <> 1 Then
-                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, 6, EErrorLevel.ELError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value, "", 0, "")
+                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamilyFromClient, EErrorLevel.ELError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value, "", 0, "")
                 FindFamilyFromClient = False
             Else
                 Family_Code.SQLToVB(myResult.rdoColumns("Family_Code").Value)
@@ -819,7 +819,7 @@ Imports GBasic.GDeclaration
                 FindFamilyFromClient = FindFamily(CompanyCode, Family_Code, Family)
             End If
         Else
-            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, 6, EErrorLevel.ELError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamilyFromClient, EErrorLevel.ELError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value, "", 0, "")
         End If
 
         'Close SQL result

@@ -43,7 +43,7 @@ Option Explicit On
 
             GGCI.Error.Info = Limit.Code.Value & "-" & Limit.Label.Value
 
-            GGCI.Error.message.Message = MMessage.FindMessage(EGGCDomain.EGGCGMLimit, 1)
+            GGCI.Error.message.Message = MMessage.FindMessage(EGGCDomain.EGGCGMLimit, EGMLimit.ELimitAddNew)
         End If
 
     End Function
@@ -129,7 +129,7 @@ Option Explicit On
 
             Call InitWithResult(Rs, Limit)
         Else
-            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMLimit, 0, 0, "GMLimit", "Find", Code.Value, "", 0, "")
+            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMLimit, EGMLimit.ELimitNotFound, 0, "GMLimit", "Find", Code.Value, "", 0, "")
         End If
 
         If Not Rs Is Nothing Then

@@ -68,24 +68,24 @@ Option Explicit On
         MandatoryRet = True
 
         If MandatoryRet And mvarCompanyCode.Value = "" Then
-            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMoreInfoAutorised, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
+            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMoreInfoAutorised, ELabel.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
             MandatoryRet = False
         End If
 
         If MandatoryRet And mvarCode.Value = "" Then
-            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMoreInfoAutorised, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
+            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMoreInfoAutorised, ELabel.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
             MandatoryRet = False
         End If
 
         If MandatoryRet And mvarLabel.Value = "" Then
-            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMoreInfoAutorised, 2, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
+            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMoreInfoAutorised, ELabel.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
             MandatoryRet = False
         End If
 
         ' EICNone counts as missing, so InfoClient must hold another value before an add or
         ' update.
         If MandatoryRet And mvarInfoClient = GDeclaration.EInfoClient.EICNone Then
-            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMoreInfoAutorised, 3, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
+            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMoreInfoAutorised, ELabel.EMandatoryInfoClient, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
             MandatoryRet = False
         End If
 
