@@ -164,7 +164,7 @@ Public Class GCConfig
             ' With TOP 1, a count other than 1 means no row came back. That case is reported at a
             ' different error level than a failed query.
             If rowCount <> 1 Then
-                GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, CType(1, GBasic.GDeclaration.EErrorLevel), "GCConfig", "FindConfig", "", "", 0, "")
+                GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "FindConfig", "", "", 0, "")
                 Find = False
             Else
                 mvarInfoListCountry.SQLToVB(rs.rdoColumns("infolistcountry"))
@@ -223,7 +223,7 @@ Public Class GCConfig
                 If Not (IsDBNull(rs.rdoColumns("QuoteValidityRefUnit").value)) Then mvarQuoteValidityRefUnit = DirectCast(rs.rdoColumns("QuoteValidityRefUnit").value, GData.GDeclaration.ERefUnit)
             End If
         Else
-            GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, CType(0, GBasic.GDeclaration.EErrorLevel), "GCConfig", "FindConfig", "", "", 0, "")
+            GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, GBasic.GDeclaration.EErrorLevel.EInfo, "GCConfig", "FindConfig", "", "", 0, "")
         End If
 
         ' rs stays Nothing when the query fails, hence the check before closing.
@@ -274,7 +274,7 @@ Public Class GCConfig
                     ' Find now carries the outcome of the insert, not of the select.
                     Find = GGlobal.GGCI.ExecuteQuery(SQLQuery)
                     ' This message is posted after the insert whether the insert succeeded or not.
-                    GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, CType(1, GBasic.GDeclaration.EErrorLevel), "GCConfig", "FindConfig", "", "", 0, "")
+                    GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "FindConfig", "", "", 0, "")
                 End If
                 ' Resets the in-memory fields so nothing from an earlier load survives when no row
                 ' was found.
@@ -328,10 +328,10 @@ Public Class GCConfig
             Else
                 ' Reached only for a count other than 0 or 1. The error is posted, but Find keeps
                 ' the select's result.
-                GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, CType(0, GBasic.GDeclaration.EErrorLevel), "GCConfig", "FindConfig", "", "", 0, "")
+                GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, GBasic.GDeclaration.EErrorLevel.EInfo, "GCConfig", "FindConfig", "", "", 0, "")
             End If
         Else
-            GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, CType(0, GBasic.GDeclaration.EErrorLevel), "GCConfig", "FindConfig", "", "", 0, "")
+            GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, GBasic.GDeclaration.EErrorLevel.EInfo, "GCConfig", "FindConfig", "", "", 0, "")
         End If
 
         ' Runs on every path, including failures. After a failed query, MandatoryFields therefore
@@ -875,7 +875,7 @@ Public Class GCConfig
         If FieldValue.Value = "" Then
             ' FieldNameCode doubles as a message code in group 16, which fills in the field name
             ' shown in the message.
-            GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFieldEmpty, CType(1, GBasic.GDeclaration.EErrorLevel), "GCConfig", "ValidateNotEmpty", GGlobal.MMessage.FindMessage(EGGCDomain.EGGCValidateGCConfig, FieldNameCode), "", 0, "")
+            GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFieldEmpty, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "ValidateNotEmpty", GGlobal.MMessage.FindMessage(EGGCDomain.EGGCValidateGCConfig, FieldNameCode), "", 0, "")
             Return False
         End If
 

@@ -129,7 +129,7 @@ Option Explicit On
 
             Call InitWithResult(Rs, Limit)
         Else
-            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMLimit, EGMLimit.ELimitNotFound, 0, "GMLimit", "Find", Code.Value, "", 0, "")
+            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMLimit, EGMLimit.ELimitNotFound, GBasic.GDeclaration.EErrorLevel.EInfo, "GMLimit", "Find", Code.Value, "", 0, "")
         End If
 
         If Not Rs Is Nothing Then

@@ -742,7 +742,7 @@
             GGlobal.GGCI.Error.Init(GGlobal.MMessage, _
                                     EGGCDomain.EGGCGMSaleClient, _
                                     ELabel.EFindFirstMoreInfoAutorised, _
-                                    CType(1, GBasic.GDeclaration.EErrorLevel), _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GMSaleClient", _
                                     "FindFirstMoreInfoAutorised", _
                                     "", _
@@ -883,7 +883,7 @@
             GGlobal.GGCI.Error.Init(GGlobal.MMessage, _
                                     EGGCDomain.EGGCGMSaleClient, _
                                     ELabel.EFindAllMorenfoNumBadge, _
-                                    CType(1, GBasic.GDeclaration.EErrorLevel), _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GMSaleClient", _
                                     "FindAllMorenfoNumBadge", _
                                     "", _
