@@ -99,37 +99,37 @@ Public Class GSocket
          GoTo CLEANUP_AND_EXIT_FALSE
       End Try
 
-      ' Header bytes can arrive split over several reads; InitialRec counts how many are in.
+      ' Header bytes can arrive split over several reads; headerBytesReceived counts how many are in.
       Dim header(12 - 1) As Byte
-      Dim InitialRec, NbExpectedBytes, PartialRec, LocalRec As Integer
-      Dim RecOK, MsgRecOK As Boolean
-      InitialRec = 0
-      PartialRec = 0
+      Dim headerBytesReceived, NbExpectedBytes, answerBytesReceived, bytesRead As Integer
+      Dim headerReceived As Boolean
+      headerBytesReceived = 0
+      answerBytesReceived = 0
       NbExpectedBytes = 0
-      LocalRec = 0
-      MsgRecOK = False
+      bytesRead = 0
+      headerReceived = False
       tAnswer = Nothing
       Dim startTime As Date = Now
 
       Do
-         If Not MsgRecOK Then
+         If Not headerReceived Then
             Try
                ' read in data in Buffer
-               LocalRec = netSD.Read(header, InitialRec, header.Length - InitialRec)
+               bytesRead = netSD.Read(header, headerBytesReceived, header.Length - headerBytesReceived)
             Catch ex As Exception
                ' Error in  netSD.Read buffer is not necessary
                GBErr = TreatSocketError(ex, MethodInfo.GetCurrentMethod().Name, "Socket read error (header)")
                GoTo CLEANUP_AND_EXIT_FALSE
             End Try
             ' A read of 0 bytes means the server closed the connection before the header was in.
-            If LocalRec = 0 Then
+            If bytesRead = 0 Then
                GBErr = TreatSocketError(Nothing, MethodInfo.GetCurrentMethod().Name, "Socket read error (connection closed)")
                GoTo CLEANUP_AND_EXIT_FALSE
             End If
-            ' add the number of the read data to InitialRec
-            InitialRec += LocalRec
+            ' add the number of the read data to headerBytesReceived
+            headerBytesReceived += bytesRead
 
-            If InitialRec = header.Length Then
+            If headerBytesReceived = header.Length Then
                ' data is staggered => get inside Header
                Dim magicWord As Int16 = GetInt16(header, 0)
                ' Only the magic word and length of the answer header are checked; its telegram id
@@ -146,16 +146,16 @@ Public Class GSocket
                End If
                ' the buffer grows with the data actually received
                ReDim tAnswer(Math.Min(NbExpectedBytes, client.ReceiveBufferSize) - 1)
-               MsgRecOK = True
+               headerReceived = True
             End If
          End If
 
          ' For a zero-length answer, one zero-byte read ends the loop with an empty array, which
          ' is decoded as an empty string.
-         If MsgRecOK Then
+         If headerReceived Then
             ' The buffer starts at min(length, 32768) and doubles when full, jumping straight to
             ' the full length once past half; for 100000 bytes it goes 32768, 65536, 100000.
-            If PartialRec >= tAnswer.Length AndAlso tAnswer.Length < NbExpectedBytes Then
+            If answerBytesReceived >= tAnswer.Length AndAlso tAnswer.Length < NbExpectedBytes Then
                Dim newLength As Integer
                If tAnswer.Length > NbExpectedBytes \ 2 Then
                   newLength = NbExpectedBytes
@@ -166,21 +166,21 @@ Public Class GSocket
             End If
             Try
                ' read in data in Buffer
-               LocalRec = netSD.Read(tAnswer, PartialRec, tAnswer.Length - PartialRec)
+               bytesRead = netSD.Read(tAnswer, answerBytesReceived, tAnswer.Length - answerBytesReceived)
             Catch ex As Exception
                ' Error in  netSD.Read buffer is not necessary
                GBErr = TreatSocketError(ex, MethodInfo.GetCurrentMethod().Name, "Socket read error (data)")
                GoTo CLEANUP_AND_EXIT_FALSE
             End Try
             ' 0 bytes where some were asked for: the server closed the connection before the end.
-            If LocalRec = 0 AndAlso PartialRec < tAnswer.Length Then
+            If bytesRead = 0 AndAlso answerBytesReceived < tAnswer.Length Then
                GBErr = TreatSocketError(Nothing, MethodInfo.GetCurrentMethod().Name, "Socket read error (connection closed)")
                GoTo CLEANUP_AND_EXIT_FALSE
             End If
-            ' add the number of the read data to PartialRec
-            PartialRec += LocalRec
+            ' add the number of the read data to answerBytesReceived
+            answerBytesReceived += bytesRead
          End If
-      Loop Until MsgRecOK And PartialRec >= NbExpectedBytes
+      Loop Until headerReceived And answerBytesReceived >= NbExpectedBytes
 
       client.Close()
 
