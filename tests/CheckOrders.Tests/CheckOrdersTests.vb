@@ -86,41 +86,41 @@ End Class
 Public Class CheckOrdersTests
     Implements IClassFixture(Of CheckOrdersFixture)
 
-    Private ReadOnly _f As CheckOrdersFixture
+    Private ReadOnly _fixture As CheckOrdersFixture
     Private ReadOnly _all() As Object = {CheckOrdersWorkstation.Unpaid(0), CheckOrdersWorkstation.Unpaid(1), CheckOrdersWorkstation.Paid}
 
     Public Sub New(ByVal fixture As CheckOrdersFixture)
-        _f = fixture
+        _fixture = fixture
     End Sub
 
     <Fact>
     Public Sub GetEmptyOrders_FindsTheOrdersWithoutSaleLine()
-        _f.UseEngine(False)
-        Dim found As List(Of String) = _f.Invoke("GetEmptyOrders")
+        _fixture.UseEngine(False)
+        Dim found As List(Of String) = _fixture.Invoke("GetEmptyOrders")
         found.Sort()
         Assert.Equal(CheckOrdersWorkstation.Unpaid, found.ToArray())
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
     Public Sub RestoreOrders_DeletesOrdersAndPayments_ClearsTheirAccountingDate(ByVal sqlServer As Boolean)
-        _f.UseEngine(sqlServer)
-        _f.Invoke("RestoreOrders", New List(Of String)(CheckOrdersWorkstation.Unpaid))
+        _fixture.UseEngine(sqlServer)
+        _fixture.Invoke("RestoreOrders", New List(Of String)(CheckOrdersWorkstation.Unpaid))
         Dim dsn As String = CheckOrdersFixture.Dsn
-        Assert.Equal({CheckOrdersWorkstation.Paid}, _f.Rows(dsn, "SELECT ExternalRef FROM CurrentOrder WHERE ExternalRef IN (@p0, @p1, @p2)", _all))
-        Assert.Equal({CheckOrdersWorkstation.Paid}, _f.Rows(dsn, "SELECT ExternalRef FROM EncashPaymentOrder WHERE ExternalRef IN (@p0, @p1, @p2)", _all))
-        Assert.Equal({CheckOrdersWorkstation.Paid}, _f.Rows(dsn & "Dta", "SELECT ConfirmationNumber FROM [Order] WHERE AccountingDate IS NOT NULL"))
-        Assert.Equal(CheckOrdersWorkstation.Unpaid, _f.Rows(dsn & "Dta", "SELECT ConfirmationNumber FROM [Order] WHERE AccountingDate IS NULL"))
+        Assert.Equal({CheckOrdersWorkstation.Paid}, _fixture.Rows(dsn, "SELECT ExternalRef FROM CurrentOrder WHERE ExternalRef IN (@p0, @p1, @p2)", _all))
+        Assert.Equal({CheckOrdersWorkstation.Paid}, _fixture.Rows(dsn, "SELECT ExternalRef FROM EncashPaymentOrder WHERE ExternalRef IN (@p0, @p1, @p2)", _all))
+        Assert.Equal({CheckOrdersWorkstation.Paid}, _fixture.Rows(dsn & "Dta", "SELECT ConfirmationNumber FROM [Order] WHERE AccountingDate IS NOT NULL"))
+        Assert.Equal(CheckOrdersWorkstation.Unpaid, _fixture.Rows(dsn & "Dta", "SELECT ConfirmationNumber FROM [Order] WHERE AccountingDate IS NULL"))
     End Sub
 
     <Fact>
     Public Sub DeleteCash_RemovesTheNewPositionsOfTheOrdersCashDeskOnly()
-        _f.UseEngine(False)
-        Dim patterns As Object = _f.Invoke("getCashDeskCode", New List(Of String)(CheckOrdersWorkstation.Unpaid))
-        Dim existing As Object = _f.Invoke("getCashStates")
-        CheckOrdersWorkstation.NewRun(_f.Root)
-        _f.Invoke("deleteCash", existing, patterns)
+        _fixture.UseEngine(False)
+        Dim patterns As Object = _fixture.Invoke("getCashDeskCode", New List(Of String)(CheckOrdersWorkstation.Unpaid))
+        Dim existing As Object = _fixture.Invoke("getCashStates")
+        CheckOrdersWorkstation.NewRun(_fixture.Root)
+        _fixture.Invoke("deleteCash", existing, patterns)
         Dim left As New List(Of String)
-        For Each file As String In Directory.GetFiles(CheckOrdersWorkstation.PositionFolder(_f.Root))
+        For Each file As String In Directory.GetFiles(CheckOrdersWorkstation.PositionFolder(_fixture.Root))
             left.Add(Path.GetFileName(file))
         Next
         left.Sort()

@@ -89,32 +89,32 @@ End Class
 Public Class DallaBexTests
     Implements IClassFixture(Of DallaBexFixture)
 
-    Private ReadOnly _f As DallaBexFixture
+    Private ReadOnly _fixture As DallaBexFixture
     Private ReadOnly _company As New GBString("1")
 
     Public Sub New(ByVal fixture As DallaBexFixture)
-        _f = fixture
-        _f.UseEngine(False)
+        _fixture = fixture
+        _fixture.UseEngine(False)
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
     Public Sub Customer_AddUpdateFindDelete_TakesItsCardsWithIt(ByVal sqlServer As Boolean)
-        _f.UseEngine(sqlServer)
-        Dim client As GClient = _f.AddClient("210000001", "Dupont", "2100")
+        _fixture.UseEngine(sqlServer)
+        Dim client As GClient = _fixture.AddClient("210000001", "Dupont", "2100")
         client.SurName.Value = "Jeanne"
         Assert.True(client.Update(True), GBGlobal.GB.Error.ToString())
         Dim found As New GClient
-        Assert.True(_f.GGC.FindClient(_company, client.Code, found))
+        Assert.True(_fixture.GGC.FindClient(_company, client.Code, found))
         Assert.Equal("Dupont Jeanne", found.Name.Value & " " & found.SurName.Value)
         Assert.True(found.Delete(True), GBGlobal.GB.Error.ToString())
-        Assert.False(_f.GGC.FindClient(_company, client.Code, New GClient))
-        Assert.False(_f.GGC.FindBadgeHistoFromSerialNumber(_company, New GBString("2100"), False, New GBadgeHisto))
+        Assert.False(_fixture.GGC.FindClient(_company, client.Code, New GClient))
+        Assert.False(_fixture.GGC.FindBadgeHistoFromSerialNumber(_company, New GBString("2100"), False, New GBadgeHisto))
     End Sub
 
     <Fact>
     Public Sub Family_HeadAndMembers()
-        Dim head As GClient = _f.AddClient("230000001", "Roux")
-        Dim child As GClient = _f.AddClient("230000002", "Roux")
+        Dim head As GClient = _fixture.AddClient("230000001", "Roux")
+        Dim child As GClient = _fixture.AddClient("230000002", "Roux")
         Dim family As New GFamily
         family.CompanyCode.Value = "1" : family.Code.Value = "230000001" : family.Label.Value = "Roux"
         Assert.True(family.AddNew(True), GBGlobal.GB.Error.ToString())
@@ -125,33 +125,33 @@ Public Class DallaBexTests
             Assert.True(member.AddNew(True), GBGlobal.GB.Error.ToString())
         Next
         Dim chef As New GClient
-        Assert.True(_f.GGC.FindOneFamilyChef(_company, family.Code, chef))
+        Assert.True(_fixture.GGC.FindOneFamilyChef(_company, family.Code, chef))
         Assert.Equal(head.Code.Value, chef.Code.Value)
-        Assert.False(_f.GGC.IsFamilyChef(_company, family.Code, child.Code))
+        Assert.False(_fixture.GGC.IsFamilyChef(_company, family.Code, child.Code))
         Dim found As New GFamily
-        Assert.True(_f.GGC.FindFamilyFromClient(_company, child.Code, found))
+        Assert.True(_fixture.GGC.FindFamilyFromClient(_company, child.Code, found))
         Assert.Equal(family.Code.Value, found.Code.Value)
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
     Public Sub BlockedCard_IsNoLongerValid_AndACloneIsKnown(ByVal sqlServer As Boolean)
-        _f.UseEngine(sqlServer)
-        Dim client As GClient = _f.AddClient(If(sqlServer, "240000002", "240000001"), "Blanc", If(sqlServer, "2402", "2401"))
-        _f.AddCard(client.Code.Value, If(sqlServer, "2412", "2411"), If(sqlServer, "2402", "2401"))
+        _fixture.UseEngine(sqlServer)
+        Dim client As GClient = _fixture.AddClient(If(sqlServer, "240000002", "240000001"), "Blanc", If(sqlServer, "2402", "2401"))
+        _fixture.AddCard(client.Code.Value, If(sqlServer, "2412", "2411"), If(sqlServer, "2402", "2401"))
         Dim serial As New GBString(If(sqlServer, "2402", "2401"))
-        Assert.True(_f.GGC.BadgeBlocked(_company, serial, New GBDate(Today), New GBString("LOST"), New GBBoolean(True), True), GBGlobal.GB.Error.ToString())
+        Assert.True(_fixture.GGC.BadgeBlocked(_company, serial, New GBDate(Today), New GBString("LOST"), New GBBoolean(True), True), GBGlobal.GB.Error.ToString())
         Dim blocked As New GBadgeHisto
-        Assert.True(_f.GGC.FindLastBadgeHistoBlocked(_company, client.Code, blocked))
+        Assert.True(_fixture.GGC.FindLastBadgeHistoBlocked(_company, client.Code, blocked))
         Assert.Equal("LOST", blocked.Cause_ListCode.Value)
-        Assert.False(_f.GGC.FindBadgeHistoFromSerialNumber(_company, serial, True, New GBadgeHisto))
-        Assert.True(_f.GGC.IsClone(_company, client.Code, serial))
-        Assert.False(_f.GGC.IsClone(_company, client.Code, New GBString("9999")))
+        Assert.False(_fixture.GGC.FindBadgeHistoFromSerialNumber(_company, serial, True, New GBadgeHisto))
+        Assert.True(_fixture.GGC.IsClone(_company, client.Code, serial))
+        Assert.False(_fixture.GGC.IsClone(_company, client.Code, New GBString("9999")))
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
     Public Sub Miles_AmountBeforeADate_LeavesOutLaterCredits(ByVal sqlServer As Boolean)
-        _f.UseEngine(sqlServer)
-        Dim client As GClient = _f.AddClient("250000001", "Petit")
+        _fixture.UseEngine(sqlServer)
+        Dim client As GClient = _fixture.AddClient("250000001", "Petit")
         Dim cashier As New GData.GCashier
         cashier.CompanyCode.Value = "1" : cashier.Code.Value = "ANNA"
         Dim old As New GMileHisto(client, cashier, "Old", 100)
@@ -164,8 +164,8 @@ Public Class DallaBexTests
 
     <Theory, InlineData(False), InlineData(True)>
     Public Sub Totals_OfOrdersAndPayments_AndTheSaleBalance(ByVal sqlServer As Boolean)
-        _f.UseEngine(sqlServer)
-        Dim client As GClient = _f.AddClient("260000001", "Moreau")
+        _fixture.UseEngine(sqlServer)
+        Dim client As GClient = _fixture.AddClient("260000001", "Moreau")
         Dim order As New GOrder
         order.CompanyCode.Value = "1" : order.Code.Value = "260000001" : order.Client_Code.Value = client.Code.Value : order.OrderDate.Value = Today
         Assert.True(order.AddNew(True), GBGlobal.GB.Error.ToString())
@@ -183,15 +183,15 @@ Public Class DallaBexTests
         payment.CompanyCode.Value = "1" : payment.Code.Value = "260000001" : payment.Client_Code.Value = client.Code.Value : payment.Amount.Value = 50
         Assert.True(payment.AddNew(True), GBGlobal.GB.Error.ToString())
         Dim orders As New GBDouble, payments As New GBDouble
-        Assert.True(_f.GGC.GetOrderTotal(client, False, orders) AndAlso _f.GGC.GetPaymentTotal(client, False, payments))
+        Assert.True(_fixture.GGC.GetOrderTotal(client, False, orders) AndAlso _fixture.GGC.GetPaymentTotal(client, False, payments))
         Assert.Equal("75 50", orders.Value & " " & payments.Value)
-        Assert.Equal(45.0, _f.GGC.CalculateSaleBalance(client, EOrderWorkTable.EOWTCurrent, New GBDate(Today.AddDays(7))).Value)
+        Assert.Equal(45.0, _fixture.GGC.CalculateSaleBalance(client, EOrderWorkTable.EOWTCurrent, New GBDate(Today.AddDays(7))).Value)
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
     Public Sub Archive_MovesAnEncashedPaymentPaidByTheArchiveDate(ByVal sqlServer As Boolean)
-        _f.UseEngine(sqlServer)
-        Dim client As GClient = _f.AddClient("320000001", "Garnier")
+        _fixture.UseEngine(sqlServer)
+        Dim client As GClient = _fixture.AddClient("320000001", "Garnier")
         Dim payment As New GPaymentOrder With {.WorkTable = EPaymentOrderWorkTable.EPOWTEncash}
         payment.CompanyCode.Value = "1" : payment.Code.Value = "320000001" : payment.Client_Code.Value = client.Code.Value
         payment.Amount.Value = 30 : payment.PaymentDate.Value = Today.AddDays(-1)
@@ -204,57 +204,57 @@ Public Class DallaBexTests
 
     <Theory, InlineData(False), InlineData(True)>
     Public Sub Limit_NameCriterion_BecomesTheWhereClause(ByVal sqlServer As Boolean)
-        _f.UseEngine(sqlServer)
-        _f.AddClient("270000001", "Marchand")
+        _fixture.UseEngine(sqlServer)
+        _fixture.AddClient("270000001", "Marchand")
         Dim limit As New GLimit
         limit.CompanyCode.Value = "1" : limit.Code.Value = "L" & sqlServer.GetHashCode() : limit.Label.Value = "Names" : limit.CriteriaTypeCode = ERefCriteriaType.ERCTClient
         Assert.True(limit.AddNew(True), GBGlobal.GB.Error.ToString())
         Dim criterion As New GLimitCriteria
         criterion.CompanyCode.Value = "1" : criterion.Limit_Code.Value = limit.Code.Value
         criterion.Criteria = ERefCriteriaAdvanced.ERCAClientName : criterion.Comparison = EComparison.ECEgal : criterion.Val.Value = "MARCH*"
-        Assert.True(_f.GGC.AddNewLimitCriteria(criterion, True), GBGlobal.GB.Error.ToString())
+        Assert.True(_fixture.GGC.AddNewLimitCriteria(criterion, True), GBGlobal.GB.Error.ToString())
         Dim loaded As New GLimit
         Assert.True(loaded.Find(_company, limit.Code, ERefCriteriaType.ERCTClient) AndAlso loaded.GetAllCriteria(), GBGlobal.GB.Error.ToString())
         Dim where As String = loaded.MakeQueryLimit(ERefCriteriaAdvanced.ERCAClientName, "Client.Name")
         Assert.Equal("AND (Client.Name LIKE 'MARCH%')", where.Trim())
         Dim rs As GMDBResultSet = Nothing, count As Integer
-        Assert.True(_f.GGC.ExecuteQueryWithResult("SELECT Code FROM Client WHERE CompanyCode='1'" & where, rs, count))
+        Assert.True(_fixture.GGC.ExecuteQueryWithResult("SELECT Code FROM Client WHERE CompanyCode='1'" & where, rs, count))
         Assert.Equal("270000001", rs.rdoColumns("Code").Value)
     End Sub
 
     <Fact>
     Public Sub LastClientCode_OfACashDesk_IsTheNumberAfterItsPrefix()
-        _f.AddClient("280000045", "A") : _f.AddClient("280000007", "B") : _f.AddClient("290000099", "C")
+        _fixture.AddClient("280000045", "A") : _fixture.AddClient("280000007", "B") : _fixture.AddClient("290000099", "C")
         Dim last As Integer
-        Assert.True(_f.GGC.FindLastClientCodeInDB(New GBString("28"), last))
+        Assert.True(_fixture.GGC.FindLastClientCodeInDB(New GBString("28"), last))
         Assert.Equal(45, last)
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
     Public Sub CommuteToLocal_ThenBack_KeepsACustomerCreatedOffline(ByVal sqlServer As Boolean)
-        _f.UseEngine(sqlServer)
+        _fixture.UseEngine(sqlServer)
         Dim code As New GBString(If(sqlServer, "300000002", "300000001"))
-        Assert.True(_f.GGC.CommuteToLocal(_company, Nothing))
-        Assert.True(_f.GGC.IsLocalDB())
-        _f.AddClient(code.Value, "Offline")
-        Assert.True(_f.GGC.CommuteFromLocal(_company, Nothing), GBGlobal.GB.Error.ToString())
-        Assert.False(_f.GGC.IsLocalDB())
+        Assert.True(_fixture.GGC.CommuteToLocal(_company, Nothing))
+        Assert.True(_fixture.GGC.IsLocalDB())
+        _fixture.AddClient(code.Value, "Offline")
+        Assert.True(_fixture.GGC.CommuteFromLocal(_company, Nothing), GBGlobal.GB.Error.ToString())
+        Assert.False(_fixture.GGC.IsLocalDB())
         Dim found As New GClient
-        Assert.True(_f.GGC.FindClient(_company, code, found))
+        Assert.True(_fixture.GGC.FindClient(_company, code, found))
         Assert.Equal("Offline", found.Name.Value)
     End Sub
 
     <Fact>
     Public Sub ByQuery_StoresTheDeleteInsteadOfRunningIt()
-        Dim client As GClient = _f.AddClient("310000001", "Kept")
+        Dim client As GClient = _fixture.AddClient("310000001", "Kept")
         Assert.True(New GGQuery.GGQGlobal().GGQ.Init(), GBGlobal.GB.Error.ToString())
-        _f.GGC.ByQuery = True
+        _fixture.GGC.ByQuery = True
         Try
             Assert.True(client.Delete(True), GBGlobal.GB.Error.ToString())
         Finally
-            _f.GGC.ByQuery = False
+            _fixture.GGC.ByQuery = False
         End Try
-        Assert.True(_f.GGC.FindClient(_company, client.Code, New GClient))
+        Assert.True(_fixture.GGC.FindClient(_company, client.Code, New GClient))
         Using store As New GMDB
             Dim rs As GMDBResultSet = Nothing, count As Integer
             Assert.True(store.Init("GGQuery") AndAlso store.ExecuteQueryWithResult("SELECT Query FROM Query WHERE DSN='" & DallaBexFixture.Dsn & "' AND Query LIKE 'DELETE FROM Client %'", rs, count))
@@ -265,8 +265,8 @@ Public Class DallaBexTests
 
     <Theory, InlineData(False), InlineData(True)>
     Public Sub DBInfo_Db_IsTheFileOrTheServerAndDatabase(ByVal sqlServer As Boolean)
-        _f.UseEngine(sqlServer)
-        Dim info As New GUIInfo.DBInfo(GData.GDeclaration.EDatabaseDescriptor.EDDDallaBex, _f.GGC)
-        Assert.Equal(If(sqlServer, "(local) (DallaBex)", Path.Combine(_f.Root, "DB", "DallaBex.MDB")), info.Db)
+        _fixture.UseEngine(sqlServer)
+        Dim info As New GUIInfo.DBInfo(GData.GDeclaration.EDatabaseDescriptor.EDDDallaBex, _fixture.GGC)
+        Assert.Equal(If(sqlServer, "(local) (DallaBex)", Path.Combine(_fixture.Root, "DB", "DallaBex.MDB")), info.Db)
     End Sub
 End Class

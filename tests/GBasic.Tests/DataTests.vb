@@ -40,10 +40,10 @@ End Class
 Public Class DataTests
     Implements IClassFixture(Of DataFixture)
 
-    Private ReadOnly _f As DataFixture
+    Private ReadOnly _fixture As DataFixture
 
     Public Sub New(ByVal fixture As DataFixture)
-        _f = fixture
+        _fixture = fixture
     End Sub
 
     Private Shared Sub Insert(ByVal db As GBasic.GMDB, ParamArray codes() As String)
@@ -54,7 +54,7 @@ Public Class DataTests
 
     <Theory, InlineData("Access"), InlineData("SQLServer")>
     Public Sub TopBracketsAndConcatenationRunOnBothEngines(ByVal engine As String)
-        Using db As GBasic.GMDB = _f.Open(engine)
+        Using db As GBasic.GMDB = _fixture.Open(engine)
             Insert(db, "A", "B", "C")
             Dim rs As GBasic.GMDBResultSet = Nothing, count As Integer
             Assert.True(db.ExecuteQueryWithResult("SELECT TOP 1 [Code]+'-'+[Code] AS Pair FROM (SELECT TOP 2 [Code] FROM [Order] ORDER BY [Code]) AS t ORDER BY [Code] DESC", rs, count), GBasic.GBGlobal.GB.Error.ToString())
@@ -65,7 +65,7 @@ Public Class DataTests
 
     <Theory, InlineData("Access"), InlineData("SQLServer")>
     Public Sub JetIsNullRunsOnBothEngines(ByVal engine As String)
-        Using db As GBasic.GMDB = _f.Open(engine)
+        Using db As GBasic.GMDB = _fixture.Open(engine)
             Assert.True(db.ExecuteQueryWithParameters("INSERT INTO [Order] ([Code], [Label]) VALUES (@p0, @p1)", "A", " Anna "))
             Insert(db, "B")
             ' As the family list names a member (Jet), with a CASE that both engines know in place of IIf.
@@ -80,7 +80,7 @@ Public Class DataTests
 
     <Theory, InlineData("Access"), InlineData("SQLServer")>
     Public Sub PlusBesideAStringFunctionJoinsTexts_BetweenNumbersAdds(ByVal engine As String)
-        Using db As GBasic.GMDB = _f.Open(engine)
+        Using db As GBasic.GMDB = _fixture.Open(engine)
             Assert.True(db.ExecuteQueryWithParameters("INSERT INTO [Order] ([Code], [Label]) VALUES (@p0, @p1)", "AB", "1"))
             ' As the sale history's Label column (SydeLor's mdiClient): code, usage as text, label.
             Dim rs As GBasic.GMDBResultSet = Nothing, count As Integer
@@ -93,7 +93,7 @@ Public Class DataTests
 
     <Theory, InlineData("Access"), InlineData("SQLServer")>
     Public Sub ComparisonWithNullIsATestOfNull_AssignmentStays(ByVal engine As String)
-        Using db As GBasic.GMDB = _f.Open(engine)
+        Using db As GBasic.GMDB = _fixture.Open(engine)
             Insert(db, "A", "B")
             Dim rs As GBasic.GMDBResultSet = Nothing, count As Integer
             Assert.True(db.ExecuteQuery("UPDATE [Order] SET [Label] = 'x', [Photo] = NULL WHERE [Code] = 'A' AND [Label] = NULL"), GBasic.GBGlobal.GB.Error.ToString())
@@ -105,7 +105,7 @@ Public Class DataTests
 
     <Fact>
     Public Sub SelectListAliasNamesItsExpressionOnMariaDB_ComparisonsStay()
-        Using db As GBasic.GMDB = _f.Open("SQLServer")
+        Using db As GBasic.GMDB = _fixture.Open("SQLServer")
             Insert(db, "A", "B", "C")
             Assert.True(db.ExecuteQuery("UPDATE [Order] SET Label = ' Anna ', Photo = NULL WHERE Code = 'A'"), GBasic.GBGlobal.GB.Error.ToString())
             ' As the family list names a member (SQL Server): Name = CASE ... END.
@@ -122,7 +122,7 @@ Public Class DataTests
 
     <Theory, InlineData("Access"), InlineData("SQLServer")>
     Public Sub PadViewIsRebuiltAndReadOnBothEngines(ByVal engine As String)
-        Using db As GBasic.GMDB = _f.Open(engine)
+        Using db As GBasic.GMDB = _fixture.Open(engine)
             Assert.True(db.ExecuteQueryWithParameters("INSERT INTO [Order] ([Code], [Label]) VALUES (@p0, @p1)", New GBasic.GBString("A"), New GBasic.GBString("")))
             Insert(db, "B")
             Dim drop As String = If(engine = "Access", "DROP TABLE ", "DROP VIEW ")
@@ -139,7 +139,7 @@ Public Class DataTests
 
     <Fact>
     Public Sub ResultSetCountsAndWalksToEOF()
-        Using db As GBasic.GMDB = _f.Open("Access")
+        Using db As GBasic.GMDB = _fixture.Open("Access")
             Insert(db, "B", "A", "C")
             Dim rs As GBasic.GMDBResultSet = Nothing, count As Integer, codes As String = ""
             Assert.True(db.ExecuteQueryWithResult("SELECT [Code], [Label] FROM [Order] ORDER BY [Code]", rs, count))
@@ -155,7 +155,7 @@ Public Class DataTests
 
     <Theory, InlineData("Access"), InlineData("SQLServer")>
     Public Sub TransactionEndedWithFalseLeavesNothing(ByVal engine As String)
-        Using db As GBasic.GMDB = _f.Open(engine)
+        Using db As GBasic.GMDB = _fixture.Open(engine)
             Assert.True(db.BeginTransaction())
             Insert(db, "T")
             Assert.True(db.EndTransaction(False))
@@ -167,10 +167,10 @@ Public Class DataTests
 
     <Theory, InlineData("Access"), InlineData("SQLServer")>
     Public Sub UpdateBlobWritesBytesThatReadBack(ByVal engine As String)
-        Dim photo As String = Path.Combine(_f.Folder, "photo.jpg")
+        Dim photo As String = Path.Combine(_fixture.Folder, "photo.jpg")
         Dim bytes() As Byte = {0, 1, 2, 255}
         File.WriteAllBytes(photo, bytes)
-        Using db As GBasic.GMDB = _f.Open(engine)
+        Using db As GBasic.GMDB = _fixture.Open(engine)
             Insert(db, "P")
             Assert.True(db.UpdateBlob("[Order]", "[Photo]", "WHERE [Code]='P'", photo))
             Dim rs As GBasic.GMDBResultSet = Nothing
@@ -181,9 +181,9 @@ Public Class DataTests
 
     <Fact>
     Public Sub SavedAccessDsnOpensByName()
-        Dim name As String = _f.Name & "Saved"
-        Dim file As String = Path.Combine(_f.Folder, "Saved.mdb")
-        Directory.CreateDirectory(_f.Folder)
+        Dim name As String = _fixture.Name & "Saved"
+        Dim file As String = Path.Combine(_fixture.Folder, "Saved.mdb")
+        Directory.CreateDirectory(_fixture.Folder)
         IO.File.WriteAllBytes(file, New Byte() {})
         Assert.True(GBasic.GDsn.MakeDsnAccess(name, file).Save(False))
         Dim dsn As New GBasic.GDsn, kind As GBasic.GDeclaration.EDBDriverType = GBasic.GDeclaration.EDBDriverType.EDBSQLServer
@@ -201,15 +201,15 @@ Public Class DataTests
     <Fact>
     Public Sub MissingDsnFailsWithGError()
         Using db As New GBasic.GMDB
-            Assert.False(db.Init(_f.Name & "Missing"))
+            Assert.False(db.Init(_fixture.Name & "Missing"))
         End Using
-        Assert.Contains(_f.Name & "Missing", GBasic.GBGlobal.GB.Error.ToString())
+        Assert.Contains(_fixture.Name & "Missing", GBasic.GBGlobal.GB.Error.ToString())
         Assert.Equal(10, GBasic.GBGlobal.GB.Error.ErrNumber)
     End Sub
 
     <Fact>
     Public Sub MessageFoundOrNamedByDomainAndNumber()
-        Dim file As String = Path.Combine(_f.Folder, "Message", "GMTest.mdb")
+        Dim file As String = Path.Combine(_fixture.Folder, "Message", "GMTest.mdb")
         Dim messages As New GBasic.GMMessage
         Assert.True(messages.Init(file))
         Dim dao As New GBasic.GMDBDAO
@@ -223,9 +223,9 @@ Public Class DataTests
 
     <Fact>
     Public Sub DaoRunsJetSqlAcrossTwoAccessFiles()
-        Directory.CreateDirectory(_f.Folder)
-        Dim source As String = Path.Combine(_f.Folder, "Source.mdb"), target As String = _f.Folder & "\Target.mdb"
-        For Each file As String In {source, Path.Combine(_f.Folder, "Target.mdb")}
+        Directory.CreateDirectory(_fixture.Folder)
+        Dim source As String = Path.Combine(_fixture.Folder, "Source.mdb"), target As String = _fixture.Folder & "\Target.mdb"
+        For Each file As String In {source, Path.Combine(_fixture.Folder, "Target.mdb")}
             Using db As New GBasic.GMDBDAO
                 IO.File.WriteAllBytes(file, New Byte() {})
                 Assert.True(db.Init(file))

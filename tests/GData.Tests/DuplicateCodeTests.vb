@@ -11,7 +11,7 @@ Partial Public Class GDataTests
         Assert.False(other.AddNew(True))
         Assert.Contains("UNIQUE constraint failed: Cashier.CompanyCode, Cashier.Code", GBGlobal.GB.Error.ToString())
         Dim bob As New GCashier
-        Assert.True(_f.GD.FindCashierAndAdministrator(_company, New GBString("BOB"), New GBString("snow"), bob))
+        Assert.True(_fixture.GD.FindCashierAndAdministrator(_company, New GBString("BOB"), New GBString("snow"), bob))
         Assert.Equal("BOB", bob.Name.Value)
 
         Dim currency As New GCurrency With {.CurrencyType = GDeclaration.ECurrencyType.ECTIn}
@@ -21,20 +21,20 @@ Partial Public Class GDataTests
         Assert.False(currency.AddNew(True))
         Assert.Contains("UNIQUE constraint failed: TCurrency.CompanyCode, TCurrency.Code", GBGlobal.GB.Error.ToString())
         Dim krona As New GCurrency
-        Assert.True(_f.GD.FindCurrency(_company, New GBString("752"), krona))
+        Assert.True(_fixture.GD.FindCurrency(_company, New GBString("752"), krona))
         Assert.Equal("Krona", krona.Label.Value)
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
     Public Sub SecondPriceGroupOfACode_IsRefused_AndTheFirstIsStillFound(ByVal sqlServer As Boolean)
-        _f.UseEngine(sqlServer)
+        _fixture.UseEngine(sqlServer)
         Dim other As New GPriceGroup With {.PGType = GDeclaration.EPriceGroupType.EPGDescribed, .Calendar_Type = GDeclaration.ECalendarType.ECATPrice}
         other.CompanyCode.Value = "1" : other.Code.Value = "WINTER" : other.Label.Value = "Other winter"
         other.Calendar_CompanyCode.Value = "1" : other.Calendar_Code.Value = "STAND"
         Assert.False(other.AddNew(True))
         Assert.Contains(If(sqlServer, "Duplicate entry '1-WINTER'", "UNIQUE constraint failed: PriceGroup.CompanyCode, PriceGroup.Code"), GBGlobal.GB.Error.ToString())
         Dim winter As New GPriceGroup
-        Assert.True(_f.GD.FindPriceGroup(_company, New GBString("WINTER"), winter), GBGlobal.GB.Error.ToString())
+        Assert.True(_fixture.GD.FindPriceGroup(_company, New GBString("WINTER"), winter), GBGlobal.GB.Error.ToString())
         Assert.Equal("Winter", winter.Label.Value)
     End Sub
 End Class

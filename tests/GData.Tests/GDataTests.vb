@@ -146,21 +146,21 @@ End Class
 Public Class GDataTests
     Implements IClassFixture(Of GDataFixture)
 
-    Private ReadOnly _f As GDataFixture
+    Private ReadOnly _fixture As GDataFixture
     Private ReadOnly _company As New GBString("1")
 
     Public Sub New(ByVal fixture As GDataFixture)
-        _f = fixture
-        _f.UseEngine(False)
+        _fixture = fixture
+        _fixture.UseEngine(False)
     End Sub
 
     <Fact>
     Public Sub Init_OnAnEmptyDataFolder_CreatesTheDatabaseFromTheSchema()
-        Assert.True(_f.InitResult)
+        Assert.True(_fixture.InitResult)
         ' Each table of the schema was made in the new GData.MDB (an SQLite file).
         Dim rs As GMDBResultSet = Nothing
-        Assert.True(_f.GD.ExecuteQueryWithResult("SELECT COUNT(*) AS N FROM sqlite_master WHERE type = 'table'", rs, 0))
-        Assert.True(File.Exists(Path.Combine(_f.Root, "DB", "GData.MDB")))
+        Assert.True(_fixture.GD.ExecuteQueryWithResult("SELECT COUNT(*) AS N FROM sqlite_master WHERE type = 'table'", rs, 0))
+        Assert.True(File.Exists(Path.Combine(_fixture.Root, "DB", "GData.MDB")))
         Assert.Equal(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DB", "GData.sql")).Split({"CREATE TABLE"}, StringSplitOptions.None).Length - 1, CInt(rs.rdoColumns("N").Value))
     End Sub
 
@@ -191,29 +191,29 @@ Public Class GDataTests
     <Fact>
     Public Sub CashierLogin_RightAndWrongPassword_AndActivityOutsideTheCalendar()
         Dim anna As New GCashier
-        Assert.True(_f.GD.FindCashierAndAdministrator(_company, New GBString("ANNA"), New GBString("snow"), anna))
+        Assert.True(_fixture.GD.FindCashierAndAdministrator(_company, New GBString("ANNA"), New GBString("snow"), anna))
         Assert.True(anna.ValidateDate() AndAlso anna.ValidatePassword(New GBString("snow")) AndAlso anna.ValidateActivity())
         Assert.False(anna.ValidatePassword(New GBString("rain")))
         Dim bob As New GCashier
-        Assert.True(_f.GD.FindCashierAndAdministrator(_company, New GBString("BOB"), New GBString("snow"), bob))
+        Assert.True(_fixture.GD.FindCashierAndAdministrator(_company, New GBString("BOB"), New GBString("snow"), bob))
         Assert.False(bob.ValidateActivity())
         ' GD.Connect refuses: without a lock key there is no cash desk type profile.
-        Assert.False(_f.GD.Connect(_company, New GBString("ANNA"), New GBString("snow"), False, New GCashier, New GCashDesk))
+        Assert.False(_fixture.GD.Connect(_company, New GBString("ANNA"), New GBString("snow"), False, New GCashier, New GCashDesk))
     End Sub
 
     <Fact>
     Public Sub Allow_AServiceTheProfileHas_AndOneItLacks()
         Dim anna As New GCashier
-        Assert.True(_f.GD.FindCashierAndAdministrator(_company, New GBString("ANNA"), New GBString("snow"), anna))
+        Assert.True(_fixture.GD.FindCashierAndAdministrator(_company, New GBString("ANNA"), New GBString("snow"), anna))
         Assert.True(anna.Allow("SSale"))
         Assert.False(anna.Allow("SGDTicket"))
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
     Public Sub PriceByDate_PicksThePeriodThatHoldsTheDate(ByVal sqlServer As Boolean)
-        _f.UseEngine(sqlServer)
+        _fixture.UseEngine(sqlServer)
         Dim winter As New GPriceGroup, ticket As New GTicket, amount As New GBDouble
-        Assert.True(_f.GD.FindPriceGroup(_company, New GBString("WINTER"), winter) AndAlso _f.GD.FindTicket(_company, New GBString("SAJ"), 1, ticket))
+        Assert.True(_fixture.GD.FindPriceGroup(_company, New GBString("WINTER"), winter) AndAlso _fixture.GD.FindTicket(_company, New GBString("SAJ"), 1, ticket))
         Assert.True(winter.FindPriceWithDate(ticket, 1, New GBString("752"), New GBDate(Today), amount, True))
         Assert.Equal(300.0, amount.Value)
         Assert.True(winter.FindPriceWithDate(ticket, 1, New GBString("752"), New GBDate(Today.AddDays(15)), amount, True))
@@ -222,24 +222,24 @@ Public Class GDataTests
 
     <Theory, InlineData(False), InlineData(True)>
     Public Sub Ticket_AddUpdateFindDelete(ByVal sqlServer As Boolean)
-        _f.UseEngine(sqlServer)
-        Dim ticket As GTicket = _f.AddTicket("TCW")
+        _fixture.UseEngine(sqlServer)
+        Dim ticket As GTicket = _fixture.AddTicket("TCW")
         ticket.Label.Value = "Week pass"
         Assert.True(ticket.Update(True))
         Dim found As New GTicket
-        Assert.True(_f.GD.FindTicket(_company, New GBString("TCW"), 1, found))
+        Assert.True(_fixture.GD.FindTicket(_company, New GBString("TCW"), 1, found))
         Assert.Equal("Week pass", found.Label.Value)
         Assert.True(found.Delete(True, True))
-        Assert.False(_f.GD.FindTicket(_company, New GBString("TCW"), 1, New GTicket))
+        Assert.False(_fixture.GD.FindTicket(_company, New GBString("TCW"), 1, New GTicket))
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
     Public Sub TicketPad_ListsThePageOfTheDeskView(ByVal sqlServer As Boolean)
-        _f.UseEngine(sqlServer)
+        _fixture.UseEngine(sqlServer)
         Dim page As DataTable = Nothing
         Dim count As Integer
-        Assert.True(_f.GD.ExtractAllTicket(_company, False))
-        Assert.True(_f.GD.UpdateTicketPadTable(_company, New GBString("00"), New Dictionary(Of String, GBString) From {{"Name", New GBString("Day*")}}, Nothing, Nothing, Nothing, New Dictionary(Of String, GBasic.GDeclaration.ESortDirection), 1, page, count, Nothing), GBGlobal.GB.Error.ToString())
+        Assert.True(_fixture.GD.ExtractAllTicket(_company, False))
+        Assert.True(_fixture.GD.UpdateTicketPadTable(_company, New GBString("00"), New Dictionary(Of String, GBString) From {{"Name", New GBString("Day*")}}, Nothing, Nothing, Nothing, New Dictionary(Of String, GBasic.GDeclaration.ESortDirection), 1, page, count, Nothing), GBGlobal.GB.Error.ToString())
         Assert.Equal(2, count)
         Assert.Equal({GGBasic.FormatId(New GBString("1"), New GBString("SAJ"), 1), GGBasic.FormatId(New GBString("1"), New GBString("SAJ"), 2)}, From row As DataRow In page.Rows Select CStr(row("Id")))
     End Sub
@@ -250,7 +250,7 @@ Public Class GDataTests
         Dim taken As New GPriceGroup With {.PGType = GDeclaration.EPriceGroupType.EPGDescribed, .Calendar_Type = GDeclaration.ECalendarType.ECATPrice}
         taken.CompanyCode.Value = "1" : taken.Code.Value = "00001" : taken.Label.Value = "Spring"
         taken.Calendar_CompanyCode.Value = "1" : taken.Calendar_Code.Value = "STAND"
-        Assert.True(taken.AddNew(True) AndAlso _f.GD.FindCompany(_company, company))
+        Assert.True(taken.AddNew(True) AndAlso _fixture.GD.FindCompany(_company, company))
         Dim first As String = "", second As String = ""
         Assert.True(GCodeGenerator.GetNextPriceGroupCode(company, first) AndAlso GCodeGenerator.GetNextPriceGroupCode(company, second))
         Assert.Equal("00000", first)

@@ -61,10 +61,10 @@ End Class
 Public Class GuiKDReaderTests
     Implements IClassFixture(Of KDReaderFixture)
 
-    Private ReadOnly _f As KDReaderFixture
+    Private ReadOnly _fixture As KDReaderFixture
 
     Public Sub New(ByVal fixture As KDReaderFixture)
-        _f = fixture
+        _fixture = fixture
     End Sub
 
     Private Function Permissions(ByVal card As RFDataCarrier) As List(Of PermissionData)
@@ -77,10 +77,10 @@ Public Class GuiKDReaderTests
 
     <Fact>
     Public Sub PermissionDataOfDayPointsAndSections()
-        _f.Execute("SD370", "INSERT INTO ACSkiValidity (SDInternalRef, SDLabel, SDDomainCode, SDLawControl) VALUES (9, 'Points', 1, 4)")
-        _f.Execute("SD370", "INSERT INTO ACSkiCredit (SDLawControl, SDInternalRef, SDRefUnit, SDNumberOfUnit) VALUES (4, 9, 0, 10)")
-        _f.Execute("SD370", "INSERT INTO ACSkiPermission (PermissionId, SDChid, SDSerialNumber, CompanyCode, TicketCode, TicketUsage, SDCustomerType, SDValidity, StartValidityDate, EndValidityDate, IsDeposit) VALUES ('12_5_3', 3, '555', '1', 'PTS', 0, 3, 9, @p0, @p0, 0)", Today)
-        Dim onCard As List(Of PermissionData) = Permissions(_f.Card)
+        _fixture.Execute("SD370", "INSERT INTO ACSkiValidity (SDInternalRef, SDLabel, SDDomainCode, SDLawControl) VALUES (9, 'Points', 1, 4)")
+        _fixture.Execute("SD370", "INSERT INTO ACSkiCredit (SDLawControl, SDInternalRef, SDRefUnit, SDNumberOfUnit) VALUES (4, 9, 0, 10)")
+        _fixture.Execute("SD370", "INSERT INTO ACSkiPermission (PermissionId, SDChid, SDSerialNumber, CompanyCode, TicketCode, TicketUsage, SDCustomerType, SDValidity, StartValidityDate, EndValidityDate, IsDeposit) VALUES ('12_5_3', 3, '555', '1', 'PTS', 0, 3, 9, @p0, @p0, 0)", Today)
+        Dim onCard As List(Of PermissionData) = Permissions(_fixture.Card)
         Dim day As PermissionData = onCard(0), sections As PermissionData = onCard(1)
         Dim points As PermissionData = Permissions(New RFDataCarrier(New DataCarrierDescriptor(3, 555UL)))(0)
         Assert.Equal({"Adult Day", "0.13"}, {day.strSkipass, day.strValidity})
@@ -92,24 +92,24 @@ Public Class GuiKDReaderTests
 
     <Fact>
     Public Sub EndOfValidityOfReservation()
-        Dim resa As Reservation = Read.GetReservations(_f.Card.Descriptor.ToStringWithLuhnNumber(), "0")(0)
+        Dim resa As Reservation = Read.GetReservations(_fixture.Card.Descriptor.ToStringWithLuhnNumber(), "0")(0)
         Assert.Equal({"Adult 3 days", KDReaderWorkstation.ReservationSerialNumber}, {resa.strSkipass, resa.PermissionSerialNumber})
         Assert.Equal(Today.AddDays(2), resa.ValidityEndDate)
     End Sub
 
     <Fact>
     Public Sub ProducedReservationIsNotShown()
-        Assert.Equal(3, Read.ReadPermissions(_f.Card).Count)
-        _f.Execute("SD370", "INSERT INTO WDL (ktja, kcnr, psnr, prdt) VALUES (1, 12345678, @p0, @p1)", KDReaderWorkstation.ReservationSerialNumber, Now)
-        Dim shown As List(Of PermissionData) = Read.ReadPermissions(_f.Card)
-        _f.Execute("SD370", "DELETE FROM WDL")
+        Assert.Equal(3, Read.ReadPermissions(_fixture.Card).Count)
+        _fixture.Execute("SD370", "INSERT INTO WDL (ktja, kcnr, psnr, prdt) VALUES (1, 12345678, @p0, @p1)", KDReaderWorkstation.ReservationSerialNumber, Now)
+        Dim shown As List(Of PermissionData) = Read.ReadPermissions(_fixture.Card)
+        _fixture.Execute("SD370", "DELETE FROM WDL")
         Assert.Equal({"Adult Day", "Adult Sections"}, shown.ConvertAll(Function(p) p.strSkipass).ToArray())
     End Sub
 
     <Fact>
     Public Sub ReaderLogIsQueuedWhileSalesDatabaseIsDown()
         Dim sale As GSale.GGSale = New GSale.GSLGlobal().GSL
-        Dim queue As String = Path.Combine(_f.Root, "GUIKDReader", "ReaderLog.xml")
+        Dim queue As String = Path.Combine(_fixture.Root, "GUIKDReader", "ReaderLog.xml")
         Assert.True(ReaderLogManager.Init())
         sale.DisconnectDB()
         ReaderLogManager.AddNew(New GSale.GReaderLog With {.CompanyCode = "1", .CashDeskCode = "999", .ReadDate = Now, .CardNumber = "3-12345678", .PermissionSerialNumber = "3-12-5-1"})
@@ -127,8 +127,8 @@ Public Class GuiKDReaderTests
     <Fact>
     Public Sub ReportFillsPlaceholders()
         Dim report As New ReportBuilder(Path.Combine("DesignReport", "GuiKDReader", "GuiKDReaderReport.txt"))
-        Dim text As String = report.MakeReport(_f.Card, Permissions(_f.Card).GetRange(0, 1))
-        Assert.Contains("Card " & _f.Card.Descriptor.ToStringWithLuhnNumber() & vbCrLf & "Adult Day" & vbCrLf & "Ski area" & vbCrLf & "0.13" & vbCrLf, text)
+        Dim text As String = report.MakeReport(_fixture.Card, Permissions(_fixture.Card).GetRange(0, 1))
+        Assert.Contains("Card " & _fixture.Card.Descriptor.ToStringWithLuhnNumber() & vbCrLf & "Adult Day" & vbCrLf & "Ski area" & vbCrLf & "0.13" & vbCrLf, text)
         Assert.DoesNotContain("{", text)
     End Sub
 End Class

@@ -15,13 +15,13 @@ Partial Public Class GuiKDReaderTests
         Dim before As New HashSet(Of String)(If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf"), {}))
         Dim report As New ReportBuilder(Path.Combine("DesignReport", "GuiKDReader", "GuiKDReaderReport.txt"))
         ' CUPS lays the printer's PPD, which Mono reads and keeps, in TMPDIR: here the site's folder, which the fixture removes.
-        Environment.SetEnvironmentVariable("TMPDIR", _f.Root)
+        Environment.SetEnvironmentVariable("TMPDIR", _fixture.Root)
         Try
-            GUI.GGUI.PrintText(report.MakeReport(_f.Card, Read.ReadPermissions(_f.Card)), New Font(FontFamily.GenericSansSerif, 10), Nothing, False)
+            GUI.GGUI.PrintText(report.MakeReport(_fixture.Card, Read.ReadPermissions(_fixture.Card)), New Font(FontFamily.GenericSansSerif, 10), Nothing, False)
         Finally
             Environment.SetEnvironmentVariable("TMPDIR", Nothing)
         End Try
-        Dim card As String = "Card " & _f.Card.Descriptor.ToStringWithLuhnNumber()
+        Dim card As String = "Card " & _fixture.Card.Descriptor.ToStringWithLuhnNumber()
         For i As Integer = 1 To 60
             For Each pdf As String In If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf"), {})
                 If before.Contains(pdf) Then Continue For

@@ -49,7 +49,7 @@ Partial Public Class SydeLorTests
                                         found = Script.Rows(f, "TDBGrid1", 0)
                                         Script.Click(f, "cmdClose")
                                     End Sub)
-        _f.GWGC.ShowLimitList(_f.GGC.CompanyCode, True, DallaBex.GDeclaration.ERefCriteriaType.ERCTClient)
+        _fixture.GWGC.ShowLimitList(_fixture.GGC.CompanyCode, True, DallaBex.GDeclaration.ERefCriteriaType.ERCTClient)
         ShowList()
         ' The 35 customer criteria; a name is compared as different (1) or equal (2), not as greater (4).
         Assert.Equal("35 27.1 27.2", offered)
@@ -96,12 +96,12 @@ Partial Public Class SydeLorTests
                                    Script.Click(f, "cmdOK")
                                End Sub) _
                .On("frmLimitList", Sub(f) Script.Click(f, "cmdClose"))
-        _f.GWGC.ShowLimitList(_f.GGC.CompanyCode, True, DallaBex.GDeclaration.ERefCriteriaType.ERCTClient)
+        _fixture.GWGC.ShowLimitList(_fixture.GGC.CompanyCode, True, DallaBex.GDeclaration.ERefCriteriaType.ERCTClient)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
         Assert.Equal("127.8", reference)
         Assert.Equal("False|True|True", afterADate)
         Assert.Equal({"FR", "73320", "15/06/1980"}, listed)
-        Assert.Equal({"3|15/06/1980|0", "4|73320|0", "5|FR|8"}, _f.Query(_f.GGC.DSN, "SELECT Criteria || '|' || Val || '|' || LCType FROM LimitCriteria WHERE Limit_Code='CTY' ORDER BY Criteria"))
+        Assert.Equal({"3|15/06/1980|0", "4|73320|0", "5|FR|8"}, _fixture.Query(_fixture.GGC.DSN, "SELECT Criteria || '|' || Val || '|' || LCType FROM LimitCriteria WHERE Limit_Code='CTY' ORDER BY Criteria"))
     End Sub
 
     <Fact>
@@ -132,8 +132,8 @@ Partial Public Class SydeLorTests
                                               Next
                                               Script.Click(f, "cmdClose")
                                           End Sub)
-        _f.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, New GBString, cashier, True, "", False)
-        _f.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, New GBString, cashier, True)
+        _fixture.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, New GBString, cashier, True, "", False)
+        _fixture.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, New GBString, cashier, True)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
         Assert.Equal({"1.4", "010000000001", "1.0", "", "3.1", "010000000001"}, orders)
         Assert.Equal({"1.4", "010000000001", "1.2", ""}, payments)

@@ -202,21 +202,21 @@ End Class
 Public Class SydeLorTests
     Implements IClassFixture(Of SydeLorFixture)
 
-    Private ReadOnly _f As SydeLorFixture
+    Private ReadOnly _fixture As SydeLorFixture
     Private ReadOnly _script As New Script
 
     Public Sub New(ByVal fixture As SydeLorFixture)
-        _f = fixture
+        _fixture = fixture
         Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
     End Sub
 
     Private Sub ShowList()
-        _f.GWGC.ShowClient(Nothing, _f.GGC.CompanyCode, True, True, True, True, True, True, New GBString, DallaBex.GDeclaration.ECallMode.ECMSearch)
+        _fixture.GWGC.ShowClient(Nothing, _fixture.GGC.CompanyCode, True, True, True, True, True, True, New GBString, DallaBex.GDeclaration.ECallMode.ECMSearch)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
     End Sub
 
     Private Sub ShowSheet(ByVal code As String)
-        _f.GWGC.ShowFormClient(_f.GGC.CompanyCode, True, True, True, True, True, New GBString(code))
+        _fixture.GWGC.ShowFormClient(_fixture.GGC.CompanyCode, True, True, True, True, True, New GBString(code))
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
     End Sub
 
@@ -275,7 +275,7 @@ Public Class SydeLorTests
                                     Script.Click(f, "cmdOK")
                                 End Sub)
         ShowSheet("010000001")
-        Assert.Equal({"Val d'Isere|1"}, _f.Query(_f.GGC.DSN, "SELECT Town || '|' || NPAI FROM Client WHERE Code='010000001'"))
+        Assert.Equal({"Val d'Isere|1"}, _fixture.Query(_fixture.GGC.DSN, "SELECT Town || '|' || NPAI FROM Client WHERE Code='010000001'"))
 
         _script.On("mdiClient", Sub(f)
                                     Script.Find(Of Control)(f, "mskSurname").Text = "Nobody"
@@ -283,15 +283,15 @@ Public Class SydeLorTests
                                     Script.Click(f, "cmdOK")
                                     Script.Click(f, "cmdCancel")
                                 End Sub)
-        _f.GWGC.ShowClient(Nothing, _f.GGC.CompanyCode, True, True, True, True, True, True, New GBString, DallaBex.GDeclaration.ECallMode.ECMSearch, Nothing, "", False)
+        _fixture.GWGC.ShowClient(Nothing, _fixture.GGC.CompanyCode, True, True, True, True, True, True, New GBString, DallaBex.GDeclaration.ECallMode.ECMSearch, Nothing, "", False)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
         Assert.False(okWithoutName)
-        Assert.Empty(_f.Query(_f.GGC.DSN, "SELECT Code FROM Client WHERE SurName='Nobody'"))
+        Assert.Empty(_fixture.Query(_fixture.GGC.DSN, "SELECT Code FROM Client WHERE SurName='Nobody'"))
     End Sub
 
     <Fact>
     Public Sub CmdCreate_MakesACard_AndCmdBlock_BlocksIt()
-        Dim folder As String = Path.Combine(_f.Root, "Spool", "CardPrinter")
+        Dim folder As String = Path.Combine(_fixture.Root, "Spool", "CardPrinter")
         Directory.CreateDirectory(folder)
         File.WriteAllText(Path.Combine(folder, "card.txt"), "3-4002000777")
         _script.On("mdiClient", Sub(f)
@@ -307,8 +307,8 @@ Public Class SydeLorTests
                .On("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes) _
                .On("mdiClient", Sub(f) Script.Click(f, "cmdCancel"))
         ShowSheet("010000002")
-        Assert.Equal({"010000002|0"}, _f.Query(_f.GGC.DSN, "SELECT Client_Code || '|' || Valid FROM BadgeHisto WHERE NumBadge='3-4002000777'"))
-        Assert.Equal({"4002000777"}, _f.Query("SD370", "SELECT SDSerialNumber FROM ACSkiBlockKeycard WHERE SDChid=3"))
+        Assert.Equal({"010000002|0"}, _fixture.Query(_fixture.GGC.DSN, "SELECT Client_Code || '|' || Valid FROM BadgeHisto WHERE NumBadge='3-4002000777'"))
+        Assert.Equal({"4002000777"}, _fixture.Query("SD370", "SELECT SDSerialNumber FROM ACSkiBlockKeycard WHERE SDChid=3"))
     End Sub
 
     <Fact>
@@ -319,9 +319,9 @@ Public Class SydeLorTests
                                 End Sub) _
                .On("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes) _
                .On("mdiClient", Sub(f) Script.Click(f, "cmdCancel"))
-        _f.AddClient("010000009", "Blanc", "Eve", "3-4002000999")
+        _fixture.AddClient("010000009", "Blanc", "Eve", "3-4002000999")
         ShowSheet("010000009")
-        Assert.Empty(_f.Query(_f.GGC.DSN, "SELECT NumBadge FROM BadgeHisto WHERE Client_Code='010000009'"))
+        Assert.Empty(_fixture.Query(_fixture.GGC.DSN, "SELECT NumBadge FROM BadgeHisto WHERE Client_Code='010000009'"))
     End Sub
 
     <Fact>
@@ -352,7 +352,7 @@ Public Class SydeLorTests
                                     Script.Click(f, "cmdCancel")
                                 End Sub)
         ShowSheet("010000001")
-        Dim page As String = File.ReadAllText(Path.Combine(_f.Root, "PRINT", "Consumption.htm"))
+        Dim page As String = File.ReadAllText(Path.Combine(_fixture.Root, "PRINT", "Consumption.htm"))
         Assert.Contains("<td>DAY</td>", page)
         Assert.DoesNotContain("WEEK", page)
     End Sub
@@ -376,8 +376,8 @@ Public Class SydeLorTests
                                           status = Script.Find(Of Label)(f, "lblInternalStatus").Text
                                           f.Close()
                                       End Sub)
-        _f.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, New GBString, cashier, True, "", False)
-        _f.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, New GBString, cashier, True)
+        _fixture.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, New GBString, cashier, True, "", False)
+        _fixture.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, New GBString, cashier, True)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
         Assert.Equal({"010000000001"}, orders)
         Assert.Equal({"010000000001"}, payments)
@@ -387,7 +387,7 @@ Public Class SydeLorTests
     ''' <summary>The cashier AA that company 1 was made with, allowed all its services.</summary>
     Private Function Cashier() As GData.GCashier
         Dim found As New GData.GCashier
-        Assert.True(New GData.GDGlobal().GD.FindCashier(_f.GGC.CompanyCode, New GBString("AA"), found), GBGlobal.GB.Error.ToString())
+        Assert.True(New GData.GDGlobal().GD.FindCashier(_fixture.GGC.CompanyCode, New GBString("AA"), found), GBGlobal.GB.Error.ToString())
         Return found
     End Function
 
@@ -399,9 +399,9 @@ Public Class SydeLorTests
                                    Script.Click(f, "cmdOK")
                                End Sub) _
                .On("frmOrderList", Sub(f) Script.Click(f, "cmdClose"))
-        _f.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSale, _f.GGC.CompanyCode, New GBString, Cashier(), True, "", False)
+        _fixture.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSale, _fixture.GGC.CompanyCode, New GBString, Cashier(), True, "", False)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
-        Assert.Equal({"At the hotel"}, _f.Query(_f.GGC.DSN, "SELECT Comment FROM CurrentOrder WHERE Code='010000000001'"))
+        Assert.Equal({"At the hotel"}, _fixture.Query(_fixture.GGC.DSN, "SELECT Comment FROM CurrentOrder WHERE Code='010000000001'"))
     End Sub
 
     <Fact>
@@ -420,7 +420,7 @@ Public Class SydeLorTests
                                    Script.Click(f, "cmdCancel")
                                End Sub) _
                .On("frmOrderList", Sub(f) Script.Click(f, "cmdClose"))
-        _f.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSale, _f.GGC.CompanyCode, New GBString, Cashier(), True, "", False)
+        _fixture.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSale, _fixture.GGC.CompanyCode, New GBString, Cashier(), True, "", False)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
         Assert.Empty(amiss)
         Assert.Equal(Today.ToString("d"), start)
@@ -428,8 +428,8 @@ Public Class SydeLorTests
 
     <Fact>
     Public Sub FamilyList_CmdNew_OpensTheFamilySheet_WhichSavesTheFamilyAndItsHead_TypedOrPickedInTheList()
-        _f.AddClient("010000006", "Morel", "Jean")
-        _f.AddClient("010000004", "Garnier", "Luc")
+        _fixture.AddClient("010000006", "Morel", "Jean")
+        _fixture.AddClient("010000004", "Garnier", "Luc")
         ' Morel's code typed in frmMember; Garnier picked in the customer list that its search opens (mode ECMFamily).
         For Each name As String In {"Morel", "Garnier"}
             Dim family As String = name
@@ -454,15 +454,15 @@ Public Class SydeLorTests
                                     End Sub) _
                    .On("mdiFamily", Sub(f) Script.Click(f, "cmdOK")) _
                    .On("frmFamilyList", Sub(f) Script.Click(f, "cmdClose"))
-            _f.GWGC.ShowFamily(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _f.GGC.CompanyCode, Cashier(), True)
+            _fixture.GWGC.ShowFamily(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, Cashier(), True)
             Assert.True(_script.Stuck Is Nothing, _script.Stuck)
         Next
-        Assert.Equal({"Garnier|1", "Morel|1"}, _f.Query(_f.GGC.DSN, "SELECT F.Label || '|' || M.FamilyChef FROM Family F, Member M WHERE M.Family_Code = F.Code AND M.Client_Code IN ('010000004', '010000006') ORDER BY F.Label"))
+        Assert.Equal({"Garnier|1", "Morel|1"}, _fixture.Query(_fixture.GGC.DSN, "SELECT F.Label || '|' || M.FamilyChef FROM Family F, Member M WHERE M.Family_Code = F.Code AND M.Client_Code IN ('010000004', '010000006') ORDER BY F.Label"))
     End Sub
 
     <Fact>
     Public Sub PaymentOrderList_CmdNew_MakesAnOrder_ForATypedCode_AndForACustomerPickedInTheList()
-        _f.AddClient("010000007", "Roux", "Lea")
+        _fixture.AddClient("010000007", "Roux", "Lea")
         For Each pick As String() In {New String() {"010000002", "55"}, New String() {"", "70"}}
             Dim code As String = pick(0), amount As String = pick(1)
             _script.On("frmPaymentOrderList", Sub(f)
@@ -480,9 +480,9 @@ Public Class SydeLorTests
                                           End Sub)
         Next
         _script.On("frmPaymentOrderList", Sub(f) Script.Click(f, "cmdClose"))
-        _f.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMModification, _f.GGC.CompanyCode, New GBString, Cashier(), True)
+        _fixture.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMModification, _fixture.GGC.CompanyCode, New GBString, Cashier(), True)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
-        Assert.Equal({"010000002|55", "010000007|70"}, _f.Query(_f.GGC.DSN, "SELECT Client_Code || '|' || CAST(Amount AS INTEGER) FROM CurrentPaymentOrder WHERE Amount IN (55, 70) ORDER BY Client_Code"))
+        Assert.Equal({"010000002|55", "010000007|70"}, _fixture.Query(_fixture.GGC.DSN, "SELECT Client_Code || '|' || CAST(Amount AS INTEGER) FROM CurrentPaymentOrder WHERE Amount IN (55, 70) ORDER BY Client_Code"))
     End Sub
 
     <Fact>
@@ -515,17 +515,17 @@ Public Class SydeLorTests
 
     <Fact>
     Public Sub CmdBlock_OnABlockedCard_UnblocksItInTheAccessControlToo()
-        _f.AddClient("010000008", "Lenoir", "Leo", "3-4002000888")
-        _f.Execute(_f.GGC.DSN, "UPDATE BadgeHisto SET Valid = 0 WHERE NumBadge = @p0", "3-4002000888")
-        _f.Execute("SD370", "INSERT INTO ACSkiBlockKeycard (SDChid, SDSerialNumber, StartDate, EndDate, Reason) VALUES (3, @p0, @p1, @p2, 'Lost')", "4002000888", Today.AddDays(-1), Today.AddYears(1))
+        _fixture.AddClient("010000008", "Lenoir", "Leo", "3-4002000888")
+        _fixture.Execute(_fixture.GGC.DSN, "UPDATE BadgeHisto SET Valid = 0 WHERE NumBadge = @p0", "3-4002000888")
+        _fixture.Execute("SD370", "INSERT INTO ACSkiBlockKeycard (SDChid, SDSerialNumber, StartDate, EndDate, Reason) VALUES (3, @p0, @p1, @p2, 'Lost')", "4002000888", Today.AddDays(-1), Today.AddYears(1))
         _script.On("mdiClient", Sub(f)
                                     Script.Find(Of TabControl)(f, "SSTab").SelectedIndex = 2
                                     Script.Click(f, "cmdBlock")
                                     Script.Click(f, "cmdCancel")
                                 End Sub)
         ShowSheet("010000008")
-        Assert.Equal({"010000008|1"}, _f.Query(_f.GGC.DSN, "SELECT Client_Code || '|' || Valid FROM BadgeHisto WHERE NumBadge='3-4002000888'"))
-        Assert.Empty(_f.Query("SD370", "SELECT SDSerialNumber FROM ACSkiBlockKeycard WHERE SDSerialNumber='4002000888'"))
+        Assert.Equal({"010000008|1"}, _fixture.Query(_fixture.GGC.DSN, "SELECT Client_Code || '|' || Valid FROM BadgeHisto WHERE NumBadge='3-4002000888'"))
+        Assert.Empty(_fixture.Query("SD370", "SELECT SDSerialNumber FROM ACSkiBlockKeycard WHERE SDSerialNumber='4002000888'"))
     End Sub
 
     <Fact>
@@ -538,9 +538,9 @@ Public Class SydeLorTests
         winter.Calendar_CompanyCode.Value = "1" : winter.Calendar_Code.Value = "STAND"
         winter.Group_CompanyCode.Value = "1" : winter.Group_Type.Value = "TARIF" : winter.Group_Code.Value = "W"
         Assert.True(winter.AddNew(True), GBGlobal.GB.Error.ToString())
-        _f.Execute(gd.DSN, "INSERT INTO GroupTicket (CompanyCode, Group_CompanyCode, Group_Type, Group_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit) VALUES ('1', '1', 'TARIF', 'W', '1', 'DAY', 1)")
-        _f.Execute(gd.DSN, "INSERT INTO TmpCDMTicket (CashDeskModel_CompanyCode, CashDeskModel_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Ticket_MaxUnit, Ticket_Label, Ticket_Usage) VALUES ('1', '01', '1', 'DAY', 1, 1, 'Day pass', 1)")
-        _f.Execute("GCard", "INSERT INTO ManagementModel (CompanyCode, Code, Label, CardType, PriceGroupCode) VALUES ('1', 'M1', 'Miles contract', 1, 'WINTER')")
+        _fixture.Execute(gd.DSN, "INSERT INTO GroupTicket (CompanyCode, Group_CompanyCode, Group_Type, Group_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit) VALUES ('1', '1', 'TARIF', 'W', '1', 'DAY', 1)")
+        _fixture.Execute(gd.DSN, "INSERT INTO TmpCDMTicket (CashDeskModel_CompanyCode, CashDeskModel_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Ticket_MaxUnit, Ticket_Label, Ticket_Usage) VALUES ('1', '01', '1', 'DAY', 1, 1, 'Day pass', 1)")
+        _fixture.Execute("GCard", "INSERT INTO ManagementModel (CompanyCode, Code, Label, CardType, PriceGroupCode) VALUES ('1', 'M1', 'Miles contract', 1, 'WINTER')")
         Dim lists As String = Nothing
         _script.On("frmBadgeUpdateMulti", Sub(f)
                                               Dim types As ComboBox = Script.Find(Of ComboBox)(f, "cboCardType")
@@ -555,8 +555,8 @@ Public Class SydeLorTests
         Dim model As New GData.GCashDeskModel
         model.CompanyCode.Value = "1" : model.Code.Value = "01"
         Dim inList As New Collection, outList As Collection = Nothing
-        inList.Add(_f.GGC.CompanyCode, "CompanyCode") : inList.Add(10, "WarningQuantity") : inList.Add(model, "CashDeskModel")
-        _f.GWGC.ShowCreateMultiCards(inList, outList)
+        inList.Add(_fixture.GGC.CompanyCode, "CompanyCode") : inList.Add(10, "WarningQuantity") : inList.Add(model, "CashDeskModel")
+        _fixture.GWGC.ShowCreateMultiCards(inList, outList)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
         Assert.Equal("IntegraTM:,Miles,Link", lists)
         Assert.Equal("cmdOK_Click 3 M1", outList("Action").Value & " " & outList("TicketQuantity").Value & " " & outList("BadgeHisto").ContractCode.Value)
