@@ -74,7 +74,7 @@ Public Class GSQLConverter
 
     ''' <summary>The date as text in an Access format (dd/mm/yyyy, hh:nn:ss...).</summary>
     Public Function GFormatDate(ByVal BaseType As GDeclaration.EDBDriverType, ByVal Expression As String, ByVal DateFormat As String) As String
-        Dim f As String = DateFormat.ToLowerInvariant().Replace("yyyy", "%Y").Replace("yy", "%y").Replace("dd", "%d").Replace("mm", "%m").Replace("hh", "%H").Replace("nn", IIf(IsServer(BaseType), "%i", "%M").ToString()).Replace("ss", IIf(IsServer(BaseType), "%s", "%S").ToString())
+        Dim f As String = DateFormat.ToLowerInvariant().Replace("yyyy", "%Y").Replace("yy", "%y").Replace("dd", "%d").Replace("mm", "%m").Replace("hh", "%H").Replace("nn", If(IsServer(BaseType), "%i", "%M")).Replace("ss", If(IsServer(BaseType), "%s", "%S"))
         If IsServer(BaseType) Then Return "DATE_FORMAT(" & Expression & ",'" & f & "')"
         Return "strftime('" & f & "'," & Expression & ")"
     End Function
