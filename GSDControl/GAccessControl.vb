@@ -103,7 +103,7 @@ Public Class GAccessControl
             Dim validity As New GACSkiValidity
             validity.Find(CInt(rs.rdoColumns("SDValidity").Value))
             ok = ok AndAlso mdb.ExecuteQueryWithParameters("INSERT INTO ACSkiPermission (PermissionId, SDChid, SDSerialNumber, CompanyCode, TicketCode, TicketUsage, SDCustomerType, SDValidity, StartValidityDate, EndValidityDate, IsDeposit) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, 0)",
-                id, CInt(carrier.ChipId), serial, Request.CompanyCode.Value, ticket.TicketCode, rs.rdoColumns("TicketUsage").Value, rs.rdoColumns("SDCustomerType").Value, validity.SDInternalRef, startDate, endDate)
+                id, carrier.ChipId, serial, Request.CompanyCode.Value, ticket.TicketCode, rs.rdoColumns("TicketUsage").Value, rs.rdoColumns("SDCustomerType").Value, validity.SDInternalRef, startDate, endDate)
             ticket.PermissionUPID = id
             ticket.PermissionSerialNumber = Control.MakePSNR(id, carrier.ToString())
             ticket.DomainNumber = validity.SDDomainCode
