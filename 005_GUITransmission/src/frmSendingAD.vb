@@ -83,7 +83,7 @@ Friend Class frmSendingAD
 
         'Mis à jour du titre du form
         If bSendDisk Then
-            Me.Text = Me.Text & " " & GGlobal.MMessage.FindMessage(CType(CType(GUI.GDeclaration.ETYpeMessage.EMEmission, Integer), GUI.GDeclaration.ETYpeMessage), CType(CType(frmSendingAD.ELabel.ETitleDisk, Integer), GUI.GDeclaration.EMEmission)) 
+            Me.Text = Me.Text & " " & GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EMEmission, CType(CType(frmSendingAD.ELabel.ETitleDisk, Integer), GUI.GDeclaration.EMEmission)) 
         Else
 
 
@@ -98,7 +98,7 @@ Friend Class frmSendingAD
                         Case GTransmission.GDeclaration.ECurrentTransmission.ENetworkPath, GTransmission.GDeclaration.ECurrentTransmission.EMessageExchange
                             Me.Text = Me.Text & " " & MasterCashDesk.Label.Value 
                         Case GTransmission.GDeclaration.ECurrentTransmission.CTModem
-                            Me.Text = Me.Text & " " & GGlobal.MMessage.FindMessage(CType(CType(GUI.GDeclaration.ETYpeMessage.EMEmission, Integer), GUI.GDeclaration.ETYpeMessage), CType(CType(frmSendingAD.ELabel.ETitleModem, Integer), GUI.GDeclaration.EMEmission)) 
+                            Me.Text = Me.Text & " " & GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EMEmission, CType(CType(frmSendingAD.ELabel.ETitleModem, Integer), GUI.GDeclaration.EMEmission)) 
                     End Select
 
                 Else
@@ -168,7 +168,7 @@ Friend Class frmSendingAD
 	Private Sub LoadMessage()
 		
 		'Titre de la form *********************************************************
-		Me.Text = GGlobal.MMessage.FindMessage(CType(CType(GUI.GDeclaration.ETYpeMessage.EMEmission, Integer), GUI.GDeclaration.ETYpeMessage), CType(CType(frmSendingAD.ELabel.ETitle, Integer), GUI.GDeclaration.EMEmission))
+		Me.Text = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EMEmission, CType(CType(frmSendingAD.ELabel.ETitle, Integer), GUI.GDeclaration.EMEmission))
 		
 		'Mois *********************************************************************
 		Dim Month As Short
@@ -189,25 +189,25 @@ Friend Class frmSendingAD
         fpCalendar1.LongDayName(CShort(7)) = GUIGUIGlobal_definst.GU.Translator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.Saturday)
 		
 		'Transmettre tous ceux relatifs aux POS correcpondants *********************
-        Me.chkAllSelect.Text = GGlobal.MMessage.FindMessage(CType(CType(GUI.GDeclaration.ETYpeMessage.EMEmission, Integer), GUI.GDeclaration.ETYpeMessage), CType(CType(frmSendingAD.ELabel.ELAllSelect, Integer), GUI.GDeclaration.EMEmission))
+        Me.chkAllSelect.Text = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EMEmission, CType(CType(frmSendingAD.ELabel.ELAllSelect, Integer), GUI.GDeclaration.EMEmission))
 		
 		'Datée
-        STransmission = GGlobal.MMessage.FindMessage(CType(CType(GUI.GDeclaration.ETYpeMessage.EMEmission, Integer), GUI.GDeclaration.ETYpeMessage), CType(CType(frmSendingAD.ELabel.ETransmission, Integer), GUI.GDeclaration.EMEmission))
+        STransmission = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EMEmission, CType(CType(frmSendingAD.ELabel.ETransmission, Integer), GUI.GDeclaration.EMEmission))
 		
 		'Partiellement datée
-        SHalfTransmission = GGlobal.MMessage.FindMessage(CType(CType(GUI.GDeclaration.ETYpeMessage.EMEmission, Integer), GUI.GDeclaration.ETYpeMessage), CType(CType(frmSendingAD.ELabel.EHalfTransmission, Integer), GUI.GDeclaration.EMEmission))
+        SHalfTransmission = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EMEmission, CType(CType(frmSendingAD.ELabel.EHalfTransmission, Integer), GUI.GDeclaration.EMEmission))
 		
 		'A transmettre
-        SToTransmission = GGlobal.MMessage.FindMessage(CType(CType(GUI.GDeclaration.ETYpeMessage.EMEmission, Integer), GUI.GDeclaration.ETYpeMessage), CType(CType(frmSendingAD.ELabel.EToTransmission, Integer), GUI.GDeclaration.EMEmission))
+        SToTransmission = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EMEmission, CType(CType(frmSendingAD.ELabel.EToTransmission, Integer), GUI.GDeclaration.EMEmission))
 		
 		'CmdTransmettre ***********************************************************
-        Me.cmdTransmit.Text = GGlobal.MMessage.FindMessage(CType(CType(GUI.GDeclaration.ETYpeMessage.EMEmission, Integer), GUI.GDeclaration.ETYpeMessage), CType(CType(frmSendingAD.ELabel.EcmdTransmit, Integer), GUI.GDeclaration.EMEmission))
+        Me.cmdTransmit.Text = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EMEmission, CType(CType(frmSendingAD.ELabel.EcmdTransmit, Integer), GUI.GDeclaration.EMEmission))
 		
         'Bouton Fermer
-        Me.cmdClose.Text = GGlobal.MMessage.FindMessage(CType(CType(GUI.GDeclaration.ETYpeMessage.EMEmission, Integer), GUI.GDeclaration.ETYpeMessage), CType(CType(frmSendingAD.ELabel.EcmdClose, Integer), GUI.GDeclaration.EMEmission))
+        Me.cmdClose.Text = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EMEmission, CType(CType(frmSendingAD.ELabel.EcmdClose, Integer), GUI.GDeclaration.EMEmission))
 		
         'Bouton Aide
-        Me.cmdHelp.Text = GGlobal.MMessage.FindMessage(CType(CType(GUI.GDeclaration.ETYpeMessage.EMEmission, Integer), GUI.GDeclaration.ETYpeMessage), CType(CType(frmSendingAD.ELabel.EcmdHelp, Integer), GUI.GDeclaration.EMEmission))
+        Me.cmdHelp.Text = GGlobal.MMessage.FindMessage(GUI.GDeclaration.ETYpeMessage.EMEmission, CType(CType(frmSendingAD.ELabel.EcmdHelp, Integer), GUI.GDeclaration.EMEmission))
 
     End Sub
 
