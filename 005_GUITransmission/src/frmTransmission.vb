@@ -1292,14 +1292,14 @@ Friend Class frmTransmission
                 ' already refused by the cash-desk flags stays refused.
                 If bRecv Then
                     ' Estime si le modele autorise les transmissions
-                    If CStr(Model.CodeAuthorizeRecv) <> "" Then bRecv = UI.Cashier.Allow(Model.CodeAuthorizeRecv) Else bRecv = UserModels
+                    If Model.CodeAuthorizeRecv <> "" Then bRecv = UI.Cashier.Allow(Model.CodeAuthorizeRecv) Else bRecv = UserModels
 
                 End If
 
                 ' Tester aussi pour envoi
                 If bSend Then
 
-                    If CStr(Model.CodeAuthorizeSend) <> "" Then bSend = UI.Cashier.Allow(Model.CodeAuthorizeSend) Else bSend = UserModels
+                    If Model.CodeAuthorizeSend <> "" Then bSend = UI.Cashier.Allow(Model.CodeAuthorizeSend) Else bSend = UserModels
 
                 End If
 
