@@ -1366,14 +1366,14 @@ Friend Class frmTransmission
     ''' works table by table through Client, BadgeHisto, ClientSaleOperation and ClientSaleMoreInfo,
     ''' then copies the photos. On an early exit it shows its own message and returns False, the
     ''' Boolean default. Otherwise it returns only the photo-copy result, because every step
-    ''' overwrites Ac.
+    ''' overwrites bOK.
     ''' </summary>
     Public Function Impcli2() As Boolean
         ' importer la base client dans la base courante par le DataControl
         Dim Req As String
-        Dim a, Path As String
+        Dim TargetDatabase, Path As String
         Dim Dsn As New GBasic.GDsn
-        Dim Ac As Boolean
+        Dim bOK As Boolean
         Dim mdao As GBasic.GMDBDAO
         Dim Driver As GBasic.GDeclaration.EDBDriverType
 
@@ -1392,9 +1392,9 @@ Friend Class frmTransmission
         mdao = New GBasic.GMDBDAO
         ' This first open only proves the file is a readable database. It is disposed right after,
         ' and all the work runs on the target database.
-        Ac = mdao.Init(Path)
+        bOK = mdao.Init(Path)
 
-        If Not Ac Then
+        If Not bOK Then
 
             MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ERInitBDD)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESCToDiskTitlePC)) & "...")
             Exit Function
@@ -1405,20 +1405,20 @@ Friend Class frmTransmission
         ' on verifie maintenant que la table GClient est bien au format du 
         ' premiere mdb et qu'elle contient bien des enregistrements 
 
-        Ac = Dsn.Find("dallabex", Driver)
+        bOK = Dsn.Find("dallabex", Driver)
         ' The target must be registered under the dallabex DSN with the DAO driver. Any other
         ' driver is reported as a database init error.
-        If Ac And (Driver = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess) Then
-            a = Dsn.AccessDBQ
+        If bOK And (Driver = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess) Then
+            TargetDatabase = Dsn.AccessDBQ
         Else
             MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ERInitBDD)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESCToDiskTitlePC)) & "...")
             Exit Function
         End If
 
         mdao = New GBasic.GMDBDAO
-        Ac = mdao.Init(a)
+        bOK = mdao.Init(TargetDatabase)
 
-        If Not Ac Then
+        If Not bOK Then
             MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ERInitBDD)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESCToDiskTitlePC)) & "...")
             Exit Function
         End If
@@ -1427,12 +1427,12 @@ Friend Class frmTransmission
         ' path are doubled so it stays a valid Jet string literal: a folder named it's becomes
         ' it''s.
         Req = "SELECT * INTO GClient from GClient in '" & Replace(Path, "'", "''") & "'"
-        Ac = mdao.ExecuteQuery(Req)
+        bOK = mdao.ExecuteQuery(Req)
 
 
         ' Existing rows are updated only if the staging copy succeeded, and new rows are inserted
         ' only if the update succeeded.
-        If Ac Then
+        If bOK Then
             Req = "UPDATE Client INNER JOIN GClient ON (Client.CompanyCode = GClient.CompanyCode)"
             Req = Req & " AND (Client.Code = GClient.Code) SET Client.Name = GClient.Name,"
             Req = Req & "Client.SurName = GClient.SurName,Client.Sex = GClient.Sex,"
@@ -1452,13 +1452,13 @@ Friend Class frmTransmission
             Req = Req & "Client.Valid = GClient.Valid,Client.InsertDate = GClient.InsertDate,"
             Req = Req & "Client.UpdateDate = GClient.UpdateDate,Client.ClientType = GClient.ClientType,"
             Req = Req & "Client.CExternalRef = GClient.CExternalRef,Client.Photo = GClient.Photo"
-            Ac = mdao.ExecuteQuery(Req)
+            bOK = mdao.ExecuteQuery(Req)
         End If
 
         ' New clients are chosen by Code alone, across all companies, while the update above
         ' matches CompanyCode and Code. A code already present under any company is never
         ' inserted.
-        If Ac Then
+        If bOK Then
             Req = "INSERT INTO Client (CompanyCode,Code,Name,SurName,Sex,BirthDate,Mailing,Address1,"
             Req = Req & "Address2,Address3,Address4,PostCode,Town,Country_ListCode,Nationality_ListCode,"
             Req = Req & "TelephonNumber,MobilNumber,FaxNumber,Mail,Identity_ListCode,IdentityNum,Comment,"
@@ -1472,19 +1472,19 @@ Friend Class frmTransmission
             Req = Req & "GC.Valid,"
             Req = Req & "GC.InsertDate,GC.UpdateDate,GC.ClientType,GC.CExternalRef,GC.Photo FROM GClient GC "
             Req = Req & "WHERE GC.Code NOT IN(SELECT Code FROM Client)"
-            Ac = mdao.ExecuteQuery(Req)
+            bOK = mdao.ExecuteQuery(Req)
         End If
 
         ' The staging table is dropped whatever happened above, so the next import's SELECT INTO
         ' does not meet an existing table. Doing so also overwrites the failure flag of the
         ' earlier steps.
         Req = "DROP TABLE GClient"
-        Ac = mdao.ExecuteQuery(Req)
+        bOK = mdao.ExecuteQuery(Req)
 
         Req = "SELECT * INTO GBadgeHisto from GBadgeHisto in '" & Replace(Path, "'", "''") & "'"
-        Ac = mdao.ExecuteQuery(Req)
+        bOK = mdao.ExecuteQuery(Req)
 
-        If Ac Then
+        If bOK Then
             Req = "UPDATE BadgeHisto INNER JOIN GBadgeHisto ON "
             Req = Req & "(BadgeHisto.CompanyCode = GBadgeHisto.CompanyCode)"
             Req = Req & " AND (BadgeHisto.InternalRef = GBadgeHisto.InternalRef) "
@@ -1502,28 +1502,28 @@ Friend Class frmTransmission
             Req = Req & "BadgeHisto.CardType = GBadgeHisto.CardType,"
             Req = Req & "BadgeHisto.ContractCode = GBadgeHisto.ContractCode,"
             Req = Req & "BadgeHisto.Main_NumBadge = GBadgeHisto.Main_NumBadge"
-            Ac = mdao.ExecuteQuery(Req)
+            bOK = mdao.ExecuteQuery(Req)
         End If
 
         ' New badge rows are chosen by InternalRef alone, while the update above also matches
         ' CompanyCode.
-        If Ac Then
+        If bOK Then
             Req = "INSERT INTO BadgeHisto (CompanyCode,InternalRef,Client_Code,NumBadge,CreationDate,"
             Req = Req & "DeliveryDate,EndValidityDate,Valid,CauseDate,Cause_ListCode,CashState_InternalRef,Manual,CardSystemCode,CardType,ContractCode,Main_NumBadge)"
             Req = Req & " SELECT GB.CompanyCode,GB.InternalRef,GB.Client_Code,GB.NumBadge,"
             Req = Req & "GB.CreationDate,GB.DeliveryDate,GB.EndValidityDate,GB.Valid,GB.CauseDate,GB.Cause_ListCode,"
             Req = Req & "GB.CashState_InternalRef,GB.Manual,GB.CardSystemCode,GB.CardType,GB.ContractCode,GB.Main_NumBadge FROM GBadgeHisto GB "
             Req = Req & "WHERE GB.InternalRef NOT IN(SELECT InternalRef FROM BadgeHisto)"
-            Ac = mdao.ExecuteQuery(Req)
+            bOK = mdao.ExecuteQuery(Req)
         End If
 
         Req = "DROP TABLE GBadgeHisto"
-        Ac = mdao.ExecuteQuery(Req)
+        bOK = mdao.ExecuteQuery(Req)
 
         Req = "SELECT * INTO GClientSaleOperation from GClientSaleOperation in '" & Replace(Path, "'", "''") & "'"
-        Ac = mdao.ExecuteQuery(Req)
+        bOK = mdao.ExecuteQuery(Req)
 
-        If Ac Then
+        If bOK Then
             Req = "UPDATE ClientSaleOperation INNER JOIN GClientSaleOperation ON "
             Req = Req & "(ClientSaleOperation.CompanyCode = GClientSaleOperation.CompanyCode)"
             Req = Req & " AND (ClientSaleOperation.CashState_InternalRef = GClientSaleOperation.CashState_InternalRef) "
@@ -1557,13 +1557,13 @@ Friend Class frmTransmission
             Req = Req & "ClientSaleOperation.TaxAmount = GClientSaleOperation.TaxAmount,"
             Req = Req & "ClientSaleOperation.OrderCompanyCode = GClientSaleOperation.OrderCompanyCode,"
             Req = Req & "ClientSaleOperation.OrderCode = GClientSaleOperation.OrderCode"
-            Ac = mdao.ExecuteQuery(Req)
+            bOK = mdao.ExecuteQuery(Req)
         End If
 
         ' NumControlTicket is copied for new rows only; the update above leaves it unchanged on
         ' existing rows. New rows are chosen on the full key CompanyCode, CashState_InternalRef
         ' and InternalRef, the same key as the update join.
-        If Ac Then
+        If bOK Then
             Req = "INSERT INTO ClientSaleOperation(CompanyCode,CashState_InternalRef,InternalRef,AccountingDate,"
             Req = Req & "OperationDate,OperationType,NumFirstTicket,StartValidityDate,EndValidityDate,Amount,"
             Req = Req & "RateTax,TicketCompanyCode,TicketCode,TicketMinUnit,TicketUsage,TicketLabel,TicketQuantity,"
@@ -1583,16 +1583,16 @@ Friend Class frmTransmission
             Req = Req & "ClientSaleOperation.CompanyCode = GS.CompanyCode"
             Req = Req & " AND ClientSaleOperation.CashState_InternalRef = GS.CashState_InternalRef"
             Req = Req & " AND ClientSaleOperation.InternalRef = GS.InternalRef)"
-            Ac = mdao.ExecuteQuery(Req)
+            bOK = mdao.ExecuteQuery(Req)
         End If
 
         Req = "DROP TABLE GClientSaleOperation"
-        Ac = mdao.ExecuteQuery(Req)
+        bOK = mdao.ExecuteQuery(Req)
 
         Req = "SELECT * INTO GClientSaleMoreInfo from GClientSaleMoreInfo in '" & Replace(Path, "'", "''") & "'"
-        Ac = mdao.ExecuteQuery(Req)
+        bOK = mdao.ExecuteQuery(Req)
 
-        If Ac Then
+        If bOK Then
             Req = "UPDATE ClientSaleMoreInfo INNER JOIN GClientSaleMoreInfo ON "
             Req = Req & "(ClientSaleMoreInfo.ClientSaleOperation_CompanyCode = GClientSaleMoreInfo.ClientSaleOperation_CompanyCode)"
             Req = Req & " AND (ClientSaleMoreInfo.ClientSaleOperation_CashStateRef = GClientSaleMoreInfo.ClientSaleOperation_CashStateRef) "
@@ -1603,11 +1603,11 @@ Friend Class frmTransmission
             Req = Req & "SET ClientSaleMoreInfo.Info = GClientSaleMoreInfo.Info,"
             Req = Req & "ClientSaleMoreInfo.Quantity = GClientSaleMoreInfo.Quantity,"
             Req = Req & "ClientSaleMoreInfo.NumOrder = GClientSaleMoreInfo.NumOrder"
-            Ac = mdao.ExecuteQuery(Req)
+            bOK = mdao.ExecuteQuery(Req)
         End If
 
         ' A row is inserted only when no row matches on all six key columns.
-        If Ac Then
+        If bOK Then
             Req = "INSERT INTO ClientSaleMoreInfo(ClientSaleOperation_CompanyCode,ClientSaleOperation_CashStateRef,"
             Req = Req & "ClientSaleOperation_InternalRef,InternalRef,MoreInfoCompanyCode,MoreInfoCode,"
             Req = Req & "Info,Quantity,NumOrder) SELECT GM.ClientSaleOperation_CompanyCode,"
@@ -1621,18 +1621,18 @@ Friend Class frmTransmission
             Req = Req & " AND ClientSaleMoreInfo.InternalRef = GM.InternalRef"
             Req = Req & " AND ClientSaleMoreInfo.MoreInfoCompanyCode = GM.MoreInfoCompanyCode"
             Req = Req & " AND ClientSaleMoreInfo.MoreInfoCode = GM.MoreInfoCode)"
-            Ac = mdao.ExecuteQuery(Req)
+            bOK = mdao.ExecuteQuery(Req)
         End If
 
         Req = "DROP TABLE GClientSaleMoreInfo"
-        Ac = mdao.ExecuteQuery(Req)
+        bOK = mdao.ExecuteQuery(Req)
 
         ' Path is reused here as the photo destination.
         Path = DallaBexGGCGlobal_definst.GGC.PathPhoto
 
         ' Copies every .jpg in the unzipped folder, and its result becomes the return value.
-        Ac = GBasicGBGlobal_definst.GB.CopyAllDirectory((GBasicGBGlobal_definst.GB.Temp & "\geski7\expcli"), Path, "*.jpg", True)
-        Impcli2 = Ac
+        bOK = GBasicGBGlobal_definst.GB.CopyAllDirectory((GBasicGBGlobal_definst.GB.Temp & "\geski7\expcli"), Path, "*.jpg", True)
+        Impcli2 = bOK
 
     End Function
 
