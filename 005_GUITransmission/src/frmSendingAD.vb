@@ -139,7 +139,7 @@ Friend Class frmSendingAD
         fpCalendar1.CurrentDate = Now
         fpCalendar1.Element = ElementConstants.DayArea
         ' The day area is indexed by day of month. For example, the 15th gives index 15, the same
-        ' as A in LoadCalendar.
+        ' as DayOfMonth in LoadCalendar.
         Index = CShort(VB6.Format(Now, "dd"))
 
         'Couleur de la date du jour
@@ -329,7 +329,7 @@ Friend Class frmSendingAD
         Dim CurrentMonth As Short
         Dim CurrentYear As Short
         Dim DaysInCurrentMonth As Integer
-        Dim A As Integer
+        Dim DayOfMonth As Integer
         Dim Transmission As StateTransmit
         Dim DateCashState As DateTime
         Dim nbCSPosTransmit As Integer
@@ -341,11 +341,11 @@ Friend Class frmSendingAD
         ' Gives the loop bound. For example, February 2024 gives 29.
         DaysInCurrentMonth = DateTime.DaysInMonth(CurrentYear, CurrentMonth)
 
-        For A = 1 To DaysInCurrentMonth
+        For DayOfMonth = 1 To DaysInCurrentMonth
 
             Transmission = StateTransmit.NothingToSend
 
-            DateCashState = New DateTime(CurrentYear, CurrentMonth, A)
+            DateCashState = New DateTime(CurrentYear, CurrentMonth, DayOfMonth)
 
             nbCSPosTransmit = 0
             NbCSToSend = 0
@@ -401,8 +401,8 @@ Friend Class frmSendingAD
 
             'Charge graphiquement dans le control calendrier, lesj ours
             fpCalendar1.Element = ElementConstants.DayArea
-            ' The day area index is the day of month A.
-            fpCalendar1.ElementIndex = A
+            ' The day area index is DayOfMonth.
+            fpCalendar1.ElementIndex = DayOfMonth
             fpCalendar1.ElementTextStyle = ElementTextStyleConstants.WordWrapTextStyle
             fpCalendar1.ElementTextWrap = True
 
@@ -426,7 +426,7 @@ Friend Class frmSendingAD
                 fpCalendar1.ElementText = vbNewLine & SToTransmission
             End If
 
-        Next A
+        Next DayOfMonth
     End Sub
 	
     '---------------------------------------------------------------
