@@ -190,7 +190,7 @@ Public Class GGIER512
         PrState = GetStatus()
         ' Only status value 4 lets printing start. Any other status is stored on the request and
         ' returned without sending anything.
-        e = (PrState = 4)
+        e = (PrState = GDevice.GDeclaration.ERequestStatus.Eready)
         If Not e Then
             Request.Status = PrState
             bResult = Request.UpdateInProcess()
@@ -230,8 +230,8 @@ Public Class GGIER512
 
             PrState = GetStatus()
             ' After a ticket is sent, status 8 is accepted the same as 4.
-            If PrState = 8 Then PrState = 4
-            If PrState <> 4 Then
+            If PrState = GDevice.GDeclaration.ERequestStatus.Eok Then PrState = GDevice.GDeclaration.ERequestStatus.Eready
+            If PrState <> GDevice.GDeclaration.ERequestStatus.Eready Then
                 Request.Status = PrState
                 ' The ticket just sent is counted as printed even when the status afterwards is
                 ' not 4, so a later call starts after it.
@@ -251,7 +251,7 @@ Public Class GGIER512
             ' them in StringToPrint.
             TmpStringToPrint = TmpStringToPrint & vbCrLf & StringToPrint
 
-            If PrState <> 4 Then Exit For
+            If PrState <> GDevice.GDeclaration.ERequestStatus.Eready Then Exit For
         Next p
         StringToPrint = TmpStringToPrint
         Return Request.Status
