@@ -179,7 +179,7 @@ Public Class GGIER512
     Public Overrides Function Edit(ByVal Request As GDevice.GRequest, ByRef StringToPrint As String) As GDevice.GDeclaration.ERequestStatus
         Dim b As Boolean
         Dim TmpStringToPrint As String
-        Dim e As Boolean
+        Dim bReady As Boolean
         Dim ReturnStatus As GDevice.GDeclaration.ERequestStatus
         Dim p As Short
         Dim bEndBatch As Boolean
@@ -190,8 +190,8 @@ Public Class GGIER512
         PrState = GetStatus()
         ' Only status value 4 lets printing start. Any other status is stored on the request and
         ' returned without sending anything.
-        e = (PrState = GDevice.GDeclaration.ERequestStatus.Eready)
-        If Not e Then
+        bReady = (PrState = GDevice.GDeclaration.ERequestStatus.Eready)
+        If Not bReady Then
             Request.Status = PrState
             bResult = Request.UpdateInProcess()
             Return Request.Status
@@ -199,7 +199,7 @@ Public Class GGIER512
         'Maj l'etat de la requete
         Request.Status = GDevice.GDeclaration.ERequestStatus.Eprinting
         bResult = Request.UpdateInProcess()
-        If Not e Then
+        If Not bReady Then
             Return Request.Status
         End If
         'Init de la chaine a envoyer
