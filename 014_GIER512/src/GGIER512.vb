@@ -270,17 +270,17 @@ Public Class GGIER512
             returnstr = "" : EditBackground = False
         End If
     End Function
-    Private Function EditBackgrounds(ByRef re As GDevice.GRequest, ByRef st As String) As Boolean
+    Private Function EditBackgrounds(ByRef Request As GDevice.GRequest, ByRef st As String) As Boolean
         Dim bg As GDevice.GRBackground
         Dim strBg As String
         Dim iB As Boolean
         bg = New GDevice.GRBackground
         strBg = ""
-        iB = re.FindFirstBackground(bg)
+        iB = Request.FindFirstBackground(bg)
         Do While iB
             iB = EditBackground(bg.BackgroundCode, strBg)
             If iB Then st = st & strBg
-            iB = re.FindNextBackground(bg)
+            iB = Request.FindNextBackground(bg)
         Loop
         ' The result is True whenever st is non-empty, including text the caller passed in.
         If st <> "" Then iB = True
