@@ -360,7 +360,6 @@ Public Class frmCheckOrder
 
 
     Private Function DelPayment(ByVal orderRef As List(Of String)) As Boolean
-        Dim result As Boolean
         Dim request As String
 
         request = "DELETE FROM EncashPaymentOrder"
@@ -375,12 +374,10 @@ Public Class frmCheckOrder
             request += GBString.VBtoSQL(ref)
         Next
         request += ")"
-        result = MyDallaBex.GGC.ExecuteQuery(request)
-        Return result
+        Return MyDallaBex.GGC.ExecuteQuery(request)
     End Function
 
     Private Function DelOrder(ByVal orderRef As List(Of String)) As Boolean
-        Dim result As Boolean
         Dim request As String
 
         request = "DELETE FROM CurrentOrder"
@@ -395,14 +392,12 @@ Public Class frmCheckOrder
             request += GBString.VBtoSQL(ref)
         Next
         request += ")"
-        result = Me.MyDallaBex.GGC.ExecuteQuery(request)
-        Return result
+        Return Me.MyDallaBex.GGC.ExecuteQuery(request)
     End Function
 
     Private Function UnflagOrder(ByVal orderRef As List(Of String)) As Boolean
         Dim nul As New GBDate
         Dim request As String
-        Dim result As Boolean
 
         ' A null date written in the SQL syntax of the GDta base, so AccountingDate is cleared.
         nul.SetDateNull()
@@ -420,8 +415,7 @@ Public Class frmCheckOrder
             request += GBString.VBtoSQL(ref)
         Next
         request += ")"
-        result = GGDta.ExecuteQuery(request)
-        Return result
+        Return GGDta.ExecuteQuery(request)
     End Function
 
     Private Sub DisplayOrders(ByVal orderReferences As List(Of String))
