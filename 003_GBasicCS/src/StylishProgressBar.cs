@@ -356,8 +356,7 @@ namespace GBasicCS
 			// Note: Case is significant
 			using (var s = asm.GetManifestResourceStream(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Namespace + '.' + name))
 			{
-				var bmp = new Bitmap(s);
-				return bmp;
+				return new Bitmap(s);
 			}
 		}
 

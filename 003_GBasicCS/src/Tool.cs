@@ -221,8 +221,7 @@ namespace GBasicCS
             {
                 // The bitmap is copied so that the result no longer reads from the MemoryStream,
                 // which is disposed on return.
-                Bitmap outBmp = new Bitmap(new Bitmap(inBmp));
-                return outBmp;
+                return new Bitmap(new Bitmap(inBmp));
             }
         }
 
