@@ -861,24 +861,24 @@ namespace GBasicCS
             bool[] final = new bool[] { true, false, false };
             int numberCount = data.Length / 2;
             // Each digit pair takes 10 elements, e.g. "1234" gives 4 + 3 + 20 = 27 elements.
-            bool[] c = new bool[initial.Length + final.Length + (10 * numberCount)];
-            initial.CopyTo(c, 0);
-            final.CopyTo(c, c.Length - final.Length);
+            bool[] elements = new bool[initial.Length + final.Length + (10 * numberCount)];
+            initial.CopyTo(elements, 0);
+            final.CopyTo(elements, elements.Length - final.Length);
             int i = 0;
             int k = 0;
             int j = initial.Length;
             while (i < numberCount)
             {
                 // Characters are taken as digits without checking; only '0'-'9' index the table.
-                int l = data[k++] - (int)'0';
-                int n = data[k++] - (int)'0';
+                int barDigit = data[k++] - (int)'0';
+                int spaceDigit = data[k++] - (int)'0';
 
                 for (int d = 0; d < 5; d++)
                 {
                     // The first digit of the pair fills the bars (even positions) and the second
                     // fills the spaces (odd positions).
-                    c[j++] = bars[l, d];
-                    c[j++] = bars[n, d];
+                    elements[j++] = bars[barDigit, d];
+                    elements[j++] = bars[spaceDigit, d];
                 }
                 ++i;
             }
@@ -892,9 +892,9 @@ namespace GBasicCS
             g.Clear(Color.White);
 
             int pos = 0;
-            for (int m = 0; m < c.Length; m++)
+            for (int m = 0; m < elements.Length; m++)
             {
-                int w = c[m] ? widePixels : narrowPixels;
+                int w = elements[m] ? widePixels : narrowPixels;
                 // Even-index elements are bars and are drawn black. Odd-index elements are spaces
                 // left on the white background.
                 if ((m % 2) == 0)
