@@ -136,7 +136,7 @@ Friend Class GGUITransmission
   ''' mode, the splash is unloaded on both outcomes.
   ''' </summary>
   Public Function Init() As Boolean
-    Dim Dummy As Short
+    Dim ReturnListValue As Short
 		
     If Not GUIGUIGlobal_definst.GU.Init() Then
       Return False
@@ -169,10 +169,10 @@ Friend Class GGUITransmission
 
             If MMessage.Init(MDataBaseName) Then
                 ' Lecture de la valeur du temps d'attente fin de liste
-                Config.ReadInteger("Parameters", "ReturnList", 1, Dummy)
+                Config.ReadInteger("Parameters", "ReturnList", 1, ReturnListValue)
                 ' Any value other than 1 turns ReturnList off, and a missing key gives the default
                 ' of 1.
-                ReturnList = (Dummy = 1)
+                ReturnList = (ReturnListValue = 1)
 
                 ' Lecture du nom du fichier bitmap pour le print
                 If Not Config.ReadString("Parameters", "Picture", "", PictureName, False) Then
