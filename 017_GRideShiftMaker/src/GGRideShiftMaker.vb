@@ -469,24 +469,24 @@ Public Class GGRideShiftMaker
     Private Function getValPriceGroups(ByVal b2b As GContractCustomer, ByVal contract As GDCRide.GContract) As GData.GCollectionGPriceGroup
         Dim result As New GCollectionGPriceGroup
         Dim res As Boolean
-        Dim c As GBasic.GCollectionGCodeAndCompany
-        Dim cc As GBasic.GCodeAndCompany
+        Dim salePriceGroups As GBasic.GCollectionGCodeAndCompany
+        Dim salePriceGroup As GBasic.GCodeAndCompany
         Dim valPG As GCodeAndCompany
         Dim pg As GPriceGroup = Nothing
         Dim saleRec As GDCRide.GContractSalePriceGroup
 
-        c = New GBasic.GCollectionGCodeAndCompany
-        res = contract.GetSalePriceGroupeList(c)
-        For Each cc In c
+        salePriceGroups = New GBasic.GCollectionGCodeAndCompany
+        res = contract.GetSalePriceGroupeList(salePriceGroups)
+        For Each salePriceGroup In salePriceGroups
             ' The result is keyed "CompanyCode|Code" of the sale price group, the same format
             ' AddSales looks up. Sale price groups with no valorisation group, or whose group is
             ' not found, are left out. A ride using such a group then makes AddSales fail.
-            valPG = contract.ValorisationPriceGroup(New GBString(cc.CompanyCode), New GBString(cc.Code))
+            valPG = contract.ValorisationPriceGroup(New GBString(salePriceGroup.CompanyCode), New GBString(salePriceGroup.Code))
             If Not IsNothing(valPG) Then
                 pg = New GData.GPriceGroup
                 res = (GGlobal.MyGData.GD.FindPriceGroup(New GBString(valPG.CompanyCode), New GBString(valPG.Code), pg))
                 If res Then
-                    result.Add(pg, cc.CompanyCode & "|" & cc.Code)
+                    result.Add(pg, salePriceGroup.CompanyCode & "|" & salePriceGroup.Code)
                 End If
             End If
         Next
