@@ -688,7 +688,7 @@ Public Class GGRideShiftMaker
     ''' </summary>
     Private Function AddSales(ByVal b2b As GContractCustomer, ByVal rideViews As GCollectionGRideView, ByVal valPG As GCollectionGPriceGroup, ByRef saleAmount As Decimal) As Boolean
         Dim sale As New GSOperation
-        Dim paymentAmounLabel As String = String.Empty
+        Dim paymentAmountLabel As String = String.Empty
         Dim res As Boolean
         Dim pg As GPriceGroup
         Dim ticket As GTicket
@@ -799,8 +799,8 @@ Public Class GGRideShiftMaker
             sale.Voucher.Value = rideView.Voucher
 
             sale.ContractCustomerCode.Value = b2b.Code.Value
-            paymentAmounLabel = GGlobal.MyGData.GD.MainCurrency.FormatCurr(sale.Amount.Value)
-            sale.Amountlabel.Value = paymentAmounLabel
+            paymentAmountLabel = GGlobal.MyGData.GD.MainCurrency.FormatCurr(sale.Amount.Value)
+            sale.Amountlabel.Value = paymentAmountLabel
             res = GGlobal.MyGSale.GSL.AddNewUpdateSOperation(sale)
             If Not res Then
                 GGlobal.Log.Log(Me.GetMessage(ELabel.ERRSaleInsert), True, True)
