@@ -55,7 +55,7 @@ Public Class GBatchTrans
 		With NotifyIcon1
 			.Icon = GGPLApplication_definst.GetApplicationIcon(GPLApplication.ApplicationEnum.APPLICATION_EXECUTE)
 			.Visible = True
-			.Text = GGlobal.MMessage.FindMessage(25, ELabel.ELTitle)
+			.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDBatch, ELabel.ELTitle)
 		End With
 	End Sub
 End Class

@@ -45,7 +45,7 @@ Friend Class GMRecvPartAccount
 
     ' Each pass of the loop calls the import once. Deleting a rejected file starts another pass.
     ' Only ENoError leaves the loop and reaches the success message.
-    GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgImporting) & "...")
+    GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgImporting) & "...")
     Do
       Select Case GTransmissionGTGlobal_definst.GT.ImportBaseInAccounting(p_mode, _
                                     GGlobal.UI.Company.Code, _
@@ -59,18 +59,18 @@ Friend Class GMRecvPartAccount
           ' The detailed error is shown and logged before the deletion message and prompt.
           GGlobal.UI.DisplayErrorAndLog()
 
-          XtdMBMsg = GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgSuppressFile) & vbNewLine & _
+          XtdMBMsg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgSuppressFile) & vbNewLine & _
                      vbTab & "(" & sFileName & ")"
           GGlobal.UI.DisplayMsgBoxAndLog(XtdMBMsg, MsgBoxStyle.Exclamation, _
-                                    GGlobal.MMessage.FindMessage(35, ELabel.EMRPALblTitle))
+                                    GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPALblTitle))
 
           ' Deletion is offered only when a file was named and a user is present. In batch mode
           ' the file is kept and the function exits.
           If sFileName <> "" Then
             If Not bBatchMode Then
-              If MsgBox(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgSuppressNow), _
+              If MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgSuppressNow), _
                      MsgBoxStyle.Question + MsgBoxStyle.YesNo, _
-                     GGlobal.MMessage.FindMessage(35, ELabel.EMRPALblTitle)) = MsgBoxResult.Yes Then
+                     GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPALblTitle)) = MsgBoxResult.Yes Then
                 ' A failed delete is ignored, and the import is retried even if the file is still
                 ' there.
                 On Error Resume Next
@@ -78,7 +78,7 @@ Friend Class GMRecvPartAccount
                 On Error GoTo 0
                 Continue Do
               Else
-                GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgUserCancel))
+                GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgUserCancel))
               End If
             End If
           End If
@@ -87,41 +87,41 @@ Friend Class GMRecvPartAccount
           Exit Function
 
         Case EFunctionReturn.EUserCancel
-          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgUserCancel))
+          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgUserCancel))
 
           ' retour immediat après clic sur OK.
           Exit Function
 
         Case EFunctionReturn.ENoFile
-          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgNoFiles))
-          GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgNoFiles), _
+          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgNoFiles))
+          GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgNoFiles), _
                                     MsgBoxStyle.Information + MsgBoxStyle.OkOnly, _
-                                    GGlobal.MMessage.FindMessage(35, ELabel.EMRPALblTitle))
+                                    GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPALblTitle))
 
           ' retour immediat après clic sur OK.
           Exit Function
 
         ' Unlike the error case, this deletion prompt does not test sFileName for empty.
         Case EFunctionReturn.EWrongCompagnyCode
-          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgErrorCompanyCode))
-          XtdMBMsg = GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgErrorCompanyCode) & " " & _
-                     GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgSuppressFile) & vbNewLine & _
+          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgErrorCompanyCode))
+          XtdMBMsg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgErrorCompanyCode) & " " & _
+                     GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgSuppressFile) & vbNewLine & _
                      vbTab & "(" & sFileName & ")"
           GGlobal.UI.DisplayMsgBoxAndLog(XtdMBMsg, MsgBoxStyle.Exclamation, _
-                                    GGlobal.MMessage.FindMessage(35, ELabel.EMRPALblTitle))
+                                    GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPALblTitle))
 
           ' In batch mode the file is kept, and the message exists only in the log because
           ' DisplayMsgBoxAndLog shows nothing.
           If Not bBatchMode Then
-            If MsgBox(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgSuppressNow), _
+            If MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgSuppressNow), _
                    MsgBoxStyle.Question + MsgBoxStyle.YesNo, _
-                   GGlobal.MMessage.FindMessage(35, ELabel.EMRPALblTitle)) = MsgBoxResult.Yes Then
+                   GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPALblTitle)) = MsgBoxResult.Yes Then
               On Error Resume Next
               Kill(sFileName)
               On Error GoTo 0
               Continue Do
             Else
-              GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgUserCancel))
+              GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgUserCancel))
             End If
           End If
 
@@ -129,23 +129,23 @@ Friend Class GMRecvPartAccount
           Exit Function
 
         Case EFunctionReturn.EWrongSeasonCode
-          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgErrorSeasonCode))
-          XtdMBMsg = GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgErrorSeasonCode) & " " & _
-                     GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgSuppressFile) & vbNewLine & _
+          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgErrorSeasonCode))
+          XtdMBMsg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgErrorSeasonCode) & " " & _
+                     GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgSuppressFile) & vbNewLine & _
                      vbTab & "(" & sFileName & ")"
           GGlobal.UI.DisplayMsgBoxAndLog(XtdMBMsg, MsgBoxStyle.Exclamation, _
-                                    GGlobal.MMessage.FindMessage(35, ELabel.EMRPALblTitle))
+                                    GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPALblTitle))
 
           If Not bBatchMode Then
-            If MsgBox(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgSuppressNow), _
+            If MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgSuppressNow), _
                    MsgBoxStyle.Question + MsgBoxStyle.YesNo, _
-                   GGlobal.MMessage.FindMessage(35, ELabel.EMRPALblTitle)) = MsgBoxResult.Yes Then
+                   GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPALblTitle)) = MsgBoxResult.Yes Then
               On Error Resume Next
               Kill(sFileName)
               On Error GoTo 0
               Continue Do
             Else
-              GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgUserCancel))
+              GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgUserCancel))
             End If
           End If
 
@@ -154,23 +154,23 @@ Friend Class GMRecvPartAccount
 
 
         Case EFunctionReturn.EWrongG7VersionNumber
-          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgErrorG7Version))
-          XtdMBMsg = GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgErrorG7Version) & " " & _
-                     GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgSuppressFile) & vbNewLine & _
+          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgErrorG7Version))
+          XtdMBMsg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgErrorG7Version) & " " & _
+                     GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgSuppressFile) & vbNewLine & _
                      vbTab & "(" & sFileName & ")"
           GGlobal.UI.DisplayMsgBoxAndLog(XtdMBMsg, MsgBoxStyle.Exclamation, _
-                                    GGlobal.MMessage.FindMessage(35, ELabel.EMRPALblTitle))
+                                    GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPALblTitle))
 
           If Not bBatchMode Then
-            If MsgBox(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgSuppressNow), _
+            If MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgSuppressNow), _
                    MsgBoxStyle.Question + MsgBoxStyle.YesNo, _
-                   GGlobal.MMessage.FindMessage(35, ELabel.EMRPALblTitle)) = MsgBoxResult.Yes Then
+                   GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPALblTitle)) = MsgBoxResult.Yes Then
               On Error Resume Next
               Kill(sFileName)
               On Error GoTo 0
               Continue Do
             Else
-              GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgUserCancel))
+              GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgUserCancel))
             End If
           End If
 
@@ -184,10 +184,10 @@ Friend Class GMRecvPartAccount
     Loop
 
     ' Reached only through ENoError. In batch mode the success message goes to the log only.
-    GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgAllImportOK))
-    GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(35, ELabel.EMRPAmsgAllImportOK), _
+    GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgAllImportOK))
+    GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPAmsgAllImportOK), _
                               MsgBoxStyle.Information + MsgBoxStyle.OkOnly, _
-                              GGlobal.MMessage.FindMessage(35, ELabel.EMRPALblTitle))
+                              GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPA, ELabel.EMRPALblTitle))
 
   End Function
 

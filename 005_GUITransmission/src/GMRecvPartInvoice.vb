@@ -45,7 +45,7 @@ Friend Class GMRecvPartInvoice
 
     ' Each pass of the loop calls the import once. Deleting a rejected file starts another pass.
     ' Only ENoError leaves the loop and reaches the success message.
-    GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgImporting) & "...")
+    GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgImporting) & "...")
     Do
       Select Case GTransmissionGTGlobal_definst.GT.ImportBaseInInvoicing(p_mode, _
                                     GGlobal.UI.Company.Code, _
@@ -59,18 +59,18 @@ Friend Class GMRecvPartInvoice
           ' The detailed error is shown and logged before the deletion message and prompt.
           GGlobal.UI.DisplayErrorAndLog()
 
-          XtdMBMsg = GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgSuppressFile) & vbNewLine & _
+          XtdMBMsg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgSuppressFile) & vbNewLine & _
                      vbTab & "(" & sFileName & ")"
           GGlobal.UI.DisplayMsgBoxAndLog(XtdMBMsg, MsgBoxStyle.Exclamation, _
-                                    GGlobal.MMessage.FindMessage(36, ELabel.EMRPILblTitle))
+                                    GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPILblTitle))
 
           ' Deletion is offered only when a file was named and a user is present. In batch mode
           ' the file is kept and the function exits.
           If sFileName <> "" Then
             If Not bBatchMode Then
-              If MsgBox(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgSuppressNow), _
+              If MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgSuppressNow), _
                      MsgBoxStyle.Question + MsgBoxStyle.YesNo, _
-                     GGlobal.MMessage.FindMessage(36, ELabel.EMRPILblTitle)) = MsgBoxResult.Yes Then
+                     GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPILblTitle)) = MsgBoxResult.Yes Then
                 ' A failed delete is ignored, and the import is retried even if the file is still
                 ' there.
                 On Error Resume Next
@@ -78,7 +78,7 @@ Friend Class GMRecvPartInvoice
                 On Error GoTo 0
                 Continue Do
               Else
-                GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgUserCancel))
+                GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgUserCancel))
               End If
             End If
           End If
@@ -87,41 +87,41 @@ Friend Class GMRecvPartInvoice
           Exit Function
 
         Case EFunctionReturn.EUserCancel
-          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgUserCancel))
+          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgUserCancel))
 
           ' retour immediat après clic sur OK.
           Exit Function
 
         Case EFunctionReturn.ENoFile
-          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgNoFiles))
-          GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgNoFiles), _
+          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgNoFiles))
+          GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgNoFiles), _
                                     MsgBoxStyle.Information + MsgBoxStyle.OkOnly, _
-                                    GGlobal.MMessage.FindMessage(36, ELabel.EMRPILblTitle))
+                                    GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPILblTitle))
 
           ' retour immediat après clic sur OK.
           Exit Function
 
         ' Unlike the error case, this deletion prompt does not test sFileName for empty.
         Case EFunctionReturn.EWrongCompagnyCode
-          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgErrorCompanyCode))
-          XtdMBMsg = GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgErrorCompanyCode) & " " & _
-                     GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgSuppressFile) & vbNewLine & _
+          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgErrorCompanyCode))
+          XtdMBMsg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgErrorCompanyCode) & " " & _
+                     GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgSuppressFile) & vbNewLine & _
                      vbTab & "(" & sFileName & ")"
           GGlobal.UI.DisplayMsgBoxAndLog(XtdMBMsg, MsgBoxStyle.Exclamation, _
-                                    GGlobal.MMessage.FindMessage(36, ELabel.EMRPILblTitle))
+                                    GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPILblTitle))
 
           ' In batch mode the file is kept, and the message exists only in the log because
           ' DisplayMsgBoxAndLog shows nothing.
           If Not bBatchMode Then
-            If MsgBox(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgSuppressNow), _
+            If MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgSuppressNow), _
                    MsgBoxStyle.Question + MsgBoxStyle.YesNo, _
-                   GGlobal.MMessage.FindMessage(36, ELabel.EMRPILblTitle)) = MsgBoxResult.Yes Then
+                   GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPILblTitle)) = MsgBoxResult.Yes Then
               On Error Resume Next
               Kill(sFileName)
               On Error GoTo 0
               Continue Do
             Else
-              GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgUserCancel))
+              GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgUserCancel))
             End If
           End If
 
@@ -129,23 +129,23 @@ Friend Class GMRecvPartInvoice
           Exit Function
 
         Case EFunctionReturn.EWrongSeasonCode
-          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgErrorSeasonCode))
-          XtdMBMsg = GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgErrorSeasonCode) & " " & _
-                     GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgSuppressFile) & vbNewLine & _
+          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgErrorSeasonCode))
+          XtdMBMsg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgErrorSeasonCode) & " " & _
+                     GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgSuppressFile) & vbNewLine & _
                      vbTab & "(" & sFileName & ")"
           GGlobal.UI.DisplayMsgBoxAndLog(XtdMBMsg, MsgBoxStyle.Exclamation, _
-                                    GGlobal.MMessage.FindMessage(36, ELabel.EMRPILblTitle))
+                                    GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPILblTitle))
 
           If Not bBatchMode Then
-            If MsgBox(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgSuppressNow), _
+            If MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgSuppressNow), _
                    MsgBoxStyle.Question + MsgBoxStyle.YesNo, _
-                   GGlobal.MMessage.FindMessage(36, ELabel.EMRPILblTitle)) = MsgBoxResult.Yes Then
+                   GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPILblTitle)) = MsgBoxResult.Yes Then
               On Error Resume Next
               Kill(sFileName)
               On Error GoTo 0
               Continue Do
             Else
-              GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgUserCancel))
+              GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgUserCancel))
             End If
           End If
 
@@ -153,23 +153,23 @@ Friend Class GMRecvPartInvoice
           Exit Function
 
         Case EFunctionReturn.EWrongG7VersionNumber
-          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgErrorG7Version))
-          XtdMBMsg = GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgErrorG7Version) & " " & _
-                     GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgSuppressFile) & vbNewLine & _
+          GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgErrorG7Version))
+          XtdMBMsg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgErrorG7Version) & " " & _
+                     GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgSuppressFile) & vbNewLine & _
                      vbTab & "(" & sFileName & ")"
           GGlobal.UI.DisplayMsgBoxAndLog(XtdMBMsg, MsgBoxStyle.Exclamation, _
-                                    GGlobal.MMessage.FindMessage(36, ELabel.EMRPILblTitle))
+                                    GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPILblTitle))
 
           If Not bBatchMode Then
-            If MsgBox(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgSuppressNow), _
+            If MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgSuppressNow), _
                    MsgBoxStyle.Question + MsgBoxStyle.YesNo, _
-                   GGlobal.MMessage.FindMessage(36, ELabel.EMRPILblTitle)) = MsgBoxResult.Yes Then
+                   GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPILblTitle)) = MsgBoxResult.Yes Then
               On Error Resume Next
               Kill(sFileName)
               On Error GoTo 0
               Continue Do
             Else
-              GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgUserCancel))
+              GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgUserCancel))
             End If
           End If
 
@@ -185,10 +185,10 @@ Friend Class GMRecvPartInvoice
     Loop
 
     ' Reached only through ENoError. In batch mode the success message goes to the log only.
-    GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgAllImportOK))
-    GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(36, ELabel.EMRPImsgAllImportOK), _
+    GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgAllImportOK))
+    GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPImsgAllImportOK), _
                               MsgBoxStyle.Information + MsgBoxStyle.OkOnly, _
-                              GGlobal.MMessage.FindMessage(36, ELabel.EMRPILblTitle))
+                              GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMRecvPI, ELabel.EMRPILblTitle))
 
   End Function
 

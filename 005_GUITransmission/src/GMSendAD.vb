@@ -90,7 +90,7 @@ Friend Class GMSendAD
                 If CSTs1.Count = 0 Then
                     Exit Sub
                 End If
-                GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(6, 3) & "...")
+                GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingAD, 3) & "...")
                 If Not GTransmissionGTGlobal_definst.GT.CopyCashState(destinationSites, CSTs1, GGlobal.UI.CashDesk.Code, GGlobal.bBatchMode) Then
                     GoTo LabelError
                 End If
@@ -103,8 +103,8 @@ Friend Class GMSendAD
                         FICHIERS = FICHIERS & vbCrLf & vbTab & CS2.GetFileNameWithOutPath
                     Next
 
-                    GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(6, 2) &
-                                FICHIERS, MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(6, 1))
+                    GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingAD, 2) &
+                                FICHIERS, MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingAD, 1))
 
                 End If
 

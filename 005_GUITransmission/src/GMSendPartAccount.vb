@@ -14,7 +14,7 @@ Friend Class GMSendPartAccount
                                          ByRef p_partialTransDate As GTransmission.GPartialTransDate) As Boolean
 
         Dim b_proceed As Boolean = True
-        Dim s_msg As String = GGlobal.MMessage.FindMessage(34, _
+        Dim s_msg As String = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPA, _
                                                             CInt(GMSendPartAccount.ELabel.EMSPAmsgCopying))
         GGlobal.GTrans.DisplayInStatusBar(s_msg & "...")
         Dim result As GTransmission.GDeclaration.EFunctionReturn
@@ -25,7 +25,7 @@ Friend Class GMSendPartAccount
         ' shows the date range.
         Select Case result
             Case GTransmission.GDeclaration.EFunctionReturn.eExceptionReturn
-                Dim sWarningMsg As String = GGlobal.MMessage.FindMessage(34, _
+                Dim sWarningMsg As String = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPA, _
                                                      GMSendPartAccount.ELabel.EMSPAmsgNoResult)
                 ' In batch mode the range goes on the same line after a tab. Interactively it
                 ' appears two lines below the message.
@@ -37,7 +37,7 @@ Friend Class GMSendPartAccount
                 sWarningMsg = sWarningMsg & pd_startDate.DateFormatString() & " -> " & pd_endDate.DateFormatString()
                 GGlobal.UI.DisplayMsgBoxAndLog(sWarningMsg, _
                                MsgBoxStyle.Exclamation, _
-                               GGlobal.MMessage.FindMessage(34, _
+                               GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPA, _
                                                     GMSendPartAccount.ELabel.EMSPALblTitle))
                 Return False
             Case GTransmission.GDeclaration.EFunctionReturn.eOK
@@ -92,19 +92,19 @@ Friend Class GMSendPartAccount
                 ' message.
                 b_proceed = GGlobal.GTrans.ShowAndSaveRemovableDiskDrive()
                 If Not b_proceed Then Return False
-                GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(34, _
+                GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPA, _
                                                                                GMSendPartAccount.ELabel.EMSPAmsgCopy) & "...")
                 If Not (GTransmissionGTGlobal_definst.GT.BasicZipImportExport(GBasicGBGlobal_definst.GB.G7Path, GBasicGBGlobal_definst.GB.Drive & sFileName, True)) Then GoTo ErrorExit
                 GGlobal.GTrans.DisplayInStatusBar("")
             Case Else
                 Return False
         End Select
-        GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(34, _
+        GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPA, _
                                                                 GMSendPartAccount.ELabel.EMSPAmsgAllOK))
-        GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(34, _
+        GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPA, _
                                                         GMSendPartAccount.ELabel.EMSPAmsgAllOK), _
                                        MsgBoxStyle.Information, _
-                                       GGlobal.MMessage.FindMessage(34, _
+                                       GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPA, _
                                                         GMSendPartAccount.ELabel.EMSPALblTitle))
         Return True
 

@@ -13,7 +13,7 @@ Friend Class GMSendPartInvoice
         ' Returns True only when creation, sending and marking all succeed. When invoices are
         ' missing, an interactive user may choose to rebuild and go on.
         Dim b_proceed As Boolean = True
-        Dim s_msg As String = GGlobal.MMessage.FindMessage(33, _
+        Dim s_msg As String = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPI, _
                                                             CInt(GMSendPartInvoice.ELabel.EMSPImsgCopying))
         GGlobal.GTrans.DisplayInStatusBar(s_msg & "...")
         Dim result As GTransmission.GDeclaration.EFunctionReturn
@@ -28,20 +28,20 @@ checkResult:
             Case GTransmission.GDeclaration.EFunctionReturn.eOK
                 GoTo KeepOn
             Case GTransmission.GDeclaration.EFunctionReturn.eExceptionInvoicingMissing
-                GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(33,
+                GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPI,
                                                         CInt(GMSendPartInvoice.ELabel.EMSPImsgInvoicesLacks)),
                                                MsgBoxStyle.Exclamation,
-                                               GGlobal.MMessage.FindMessage(33,
+                                               GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPI,
                                                         CInt(GMSendPartInvoice.ELabel.EMSPILblTitle)))
                 ' Batch mode stops here, because no question can be asked.
                 If GGlobal.bBatchMode = True Then
                     Return False
                 Else
                     Dim user_choice As Short
-                    user_choice = MsgBox(GGlobal.MMessage.FindMessage(33,
+                    user_choice = MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPI,
                                                     CInt(GMSendPartInvoice.ELabel.EMSPImsgClickToGoOn)),
                                      MsgBoxStyle.Question Or MsgBoxStyle.YesNo,
-                                            GGlobal.MMessage.FindMessage(33, _
+                                            GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPI, _
                                                                 CInt(GMSendPartInvoice.ELabel.EMSPILblTitle)))
 
                     ' Both user_choice and MsgBoxResult.Yes are numeric, so they can be compared
@@ -52,7 +52,7 @@ checkResult:
                                                           pd_endDate, False)
                         GoTo checkResult
                     Else
-                        GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(33, _
+                        GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPI, _
                                                             CInt(GMSendPartInvoice.ELabel.EMSPImsgUserCancel)))
                         Return False
                     End If
@@ -60,7 +60,7 @@ checkResult:
             ' A user cancel during creation is reported like an empty range: a warning with the
             ' dates, and nothing is sent.
             Case GTransmission.GDeclaration.EFunctionReturn.eUserCancel
-                Dim sWarningMsg As String = GGlobal.MMessage.FindMessage(33, _
+                Dim sWarningMsg As String = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPI, _
                                                 CInt(GMSendPartInvoice.ELabel.EMSPImsgNoResult))
                 If GGlobal.bBatchMode Then
                     sWarningMsg = sWarningMsg & vbTab
@@ -70,7 +70,7 @@ checkResult:
                 sWarningMsg = sWarningMsg & pd_startDate.DateFormatString() & " -> " & pd_endDate.DateFormatString()
                 GGlobal.UI.DisplayMsgBoxAndLog(sWarningMsg, _
                                                MsgBoxStyle.Exclamation, _
-                                               GGlobal.MMessage.FindMessage(33, _
+                                               GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPI, _
                                                         GMSendPartInvoice.ELabel.EMSPILblTitle))
                 Return False
             Case Else
@@ -131,7 +131,7 @@ ErrorExit:
                 ' message.
                 b_proceed = GGlobal.GTrans.ShowAndSaveRemovableDiskDrive()
                 If Not b_proceed Then Return False
-                GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(33, _
+                GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPI, _
                                                                                GMSendPartInvoice.ELabel.EMSPImsgCopy) & "...")
                 If Not (GTransmissionGTGlobal_definst.GT.BasicZipImportExport(GBasicGBGlobal_definst.GB.G7Path, GBasicGBGlobal_definst.GB.Drive & sFileName, True)) Then GoTo ErrorExit
                 GGlobal.GTrans.DisplayInStatusBar("")
@@ -139,12 +139,12 @@ ErrorExit:
                 Return False
 
         End Select
-        GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(33, _
+        GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPI, _
                                                             GMSendPartInvoice.ELabel.EMSPImsgAllOK))
-        GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(33, _
+        GGlobal.UI.DisplayMsgBoxAndLog(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPI, _
                                                 GMSendPartInvoice.ELabel.EMSPImsgAllOK), _
                            MsgBoxStyle.Information, _
-                           GGlobal.MMessage.FindMessage(33, _
+                           GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPI, _
                                                 GMSendPartInvoice.ELabel.EMSPILblTitle))
         Return True
 

@@ -65,7 +65,7 @@ Friend Class GTransGlobal
     Private Const STATUS_IS_TRANS As Short = 4
 
     Private Shared Function FindMsg(ByVal num As ETransLabel) As String
-        FindMsg = GGlobal.MMessage.FindMessage(22, num)
+        FindMsg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDTrans, num)
     End Function
 
     Public Sub DisplayInStatusBar(ByVal msg As String)
@@ -148,7 +148,7 @@ Friend Class GTransGlobal
                 ' The message lookup runs only for a non-negative label number. An empty message
                 ' keeps the label from the .ini file.
                 If LModel >= 0 Then
-                    strLabel = GGlobal.MMessage.FindMessage(37, LModel)
+                    strLabel = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDModels, LModel)
                     If strLabel <> "" Then ' Label for AD Trans
                         M.Label = strLabel
                     End If
@@ -224,7 +224,7 @@ Friend Class GTransGlobal
         Dim PseudoModel As New GTransmission.GTransmissionModel
         With PseudoModel
             .Code = Code
-            .Label = GGlobal.MMessage.FindMessage(37, NumLabel)
+            .Label = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDModels, NumLabel)
             .Hide = True
         End With
         TransmissionModels.Add(PseudoModel, PseudoModel.Code, Nothing, Nothing)
@@ -584,7 +584,7 @@ next_cd:
         Dim strLocal As String, strRemote As String
         Dim TF As GTransFile
         With M
-            .Label = GGlobal.MMessage.FindMessage(37, NumModel)
+            .Label = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDModels, NumModel)
         End With
         ' BuildMsgLog reads these as the direction and mode for the log header. CurrentModel
         ' becomes a model that has only a label, and it stays so until the next
