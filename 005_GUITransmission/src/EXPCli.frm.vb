@@ -46,10 +46,10 @@ Friend Class FrmPartialDate
 	''' </summary>
     Private Sub LoadMessage()
         With Me
-            .Text = GGlobal.MMessage.FindMessage(27, ELabel.ELFrmPartialDate)
+            .Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELFrmPartialDate)
             .CmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDClose)
             .CmdSend.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDSend)
-            .FrameDate.Text = GGlobal.MMessage.FindMessage(27, ELabel.ELFrameDate)
+            .FrameDate.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELFrameDate)
             .LblStartDate.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDStartDateLabel)
             .LblEndDate.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDEndDateLabel)
         End With
@@ -65,7 +65,7 @@ Friend Class FrmPartialDate
         ' CDate on the masked text relies on UpdateContext having enabled Send only for a valid
         ' period.
         If SD.IsSupTo(ED) Then
-            MsgBox(MMessage.FindMessage(27, ELabel.EBadDate), MsgBoxStyle.OkOnly, MMessage.FindMessage(27, ELabel.ELFrmPartialDate) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.EBadDate), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELFrmPartialDate) & "...")
         Else
             EXPcli()
             Close()
@@ -131,7 +131,7 @@ Friend Class FrmPartialDate
         End If
 
         'Create direktory if not exist
-        LblClient.Text = MMessage.FindMessage(27, ELabel.ELblPrepare)
+        LblClient.Text = MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELblPrepare)
         Refresh()
         CliPhotoPath = UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\expcli"
         If Not System.IO.Directory.Exists(CliPhotoPath) Then
@@ -157,18 +157,18 @@ Friend Class FrmPartialDate
             ' the export file.
             CliPhotoPath = Dsn.AccessDBQ
         Else
-            MsgBox(MMessage.FindMessage(27, ELabel.EErrSales), MsgBoxStyle.OkOnly, MMessage.FindMessage(27, ELabel.ELFrmPartialDate) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.EErrSales), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELFrmPartialDate) & "...")
             Return
         End If
         Datab = New GBasic.GMDBDAO
         IsData = Datab.Init(CliPhotoPath)
         If Not IsData Then
-            MsgBox(MMessage.FindMessage(27, ELabel.EErrClients), MsgBoxStyle.OkOnly, MMessage.FindMessage(27, ELabel.ELFrmPartialDate) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.EErrClients), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELFrmPartialDate) & "...")
             Return
         End If
 
         'Copy from DataBase
-        LblClient.Text = MMessage.FindMessage(27, ELabel.ELblSelection)
+        LblClient.Text = MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELblSelection)
         Refresh()
 
         '*** the Table client
@@ -186,7 +186,7 @@ Friend Class FrmPartialDate
         StrQry = StrQry & ")"
         IsData = Datab.ExecuteQuery(StrQry)
         If Not IsData Then
-            MsgBox(MMessage.FindMessage(27, ELabel.EErrClients), MsgBoxStyle.OkOnly, MMessage.FindMessage(27, ELabel.ELFrmPartialDate) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.EErrClients), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELFrmPartialDate) & "...")
             Return
         End If
 
@@ -203,7 +203,7 @@ Friend Class FrmPartialDate
         StrQry = StrQry & ")"
         IsData = Datab.ExecuteQuery(StrQry)
         If Not IsData Then
-            MsgBox(MMessage.FindMessage(27, ELabel.EErrBadges), MsgBoxStyle.OkOnly, MMessage.FindMessage(27, ELabel.ELFrmPartialDate) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.EErrBadges), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELFrmPartialDate) & "...")
             Return
         End If
 
@@ -216,7 +216,7 @@ Friend Class FrmPartialDate
         StrQry = StrQry & " AND AccountingDate <" & ED.DateTimeVBtoSQL(GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess)
         IsData = Datab.ExecuteQuery(StrQry)
         If Not IsData Then
-            MsgBox(MMessage.FindMessage(27, ELabel.EErrSales), MsgBoxStyle.OkOnly, MMessage.FindMessage(27, ELabel.ELFrmPartialDate) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.EErrSales), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELFrmPartialDate) & "...")
             Return
         End If
 
@@ -231,12 +231,12 @@ Friend Class FrmPartialDate
         StrQry = StrQry & " AND ClientSaleOperation.AccountingDate <" & ED.DateTimeVBtoSQL(GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess)
         IsData = Datab.ExecuteQuery(StrQry)
         If Not IsData Then
-            MsgBox(MMessage.FindMessage(27, ELabel.EErrSales), MsgBoxStyle.OkOnly, MMessage.FindMessage(27, ELabel.ELFrmPartialDate) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.EErrSales), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELFrmPartialDate) & "...")
             Return
         End If
 
         'Copy photo
-        LblClient.Text = MMessage.FindMessage(27, ELabel.ELblSelPhoto)
+        LblClient.Text = MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELblSelPhoto)
         Refresh()
 
         ' This must stay the same filter as GClient, so that the photos match the exported
@@ -262,13 +262,13 @@ Friend Class FrmPartialDate
                 RecordSet.MoveNext()
             End While
         Else
-            MsgBox(MMessage.FindMessage(27, ELabel.EErrPhoto), MsgBoxStyle.OkOnly, MMessage.FindMessage(27, ELabel.ELFrmPartialDate) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.EErrPhoto), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELFrmPartialDate) & "...")
             Return
         End If
 
         Datab.Dispose()
 
-        LblClient.Text = MMessage.FindMessage(27, ELabel.ELblZipFiles)
+        LblClient.Text = MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELblZipFiles)
         Refresh()
         'zip Files
         Select Case MediaType
@@ -288,7 +288,7 @@ Friend Class FrmPartialDate
                     ' date in Load. An export ending 31/01 stores 01/02 00:00.
                     PartialTransDate.TransmissionDate.Value = ED.Value
                     PartialTransDate.Update(True)
-                    MsgBox(MMessage.FindMessage(27, ELabel.ETransDKOK), MsgBoxStyle.OkOnly, MMessage.FindMessage(27, ELabel.ELFrmPartialDate) & "...")
+                    MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ETransDKOK), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELFrmPartialDate) & "...")
                     Return
                 End If
             Case GDeclaration.ETypeWindow.ETWModem, GDeclaration.ETypeWindow.ETWNetwork
@@ -312,7 +312,7 @@ Friend Class FrmPartialDate
                             .ShowDialog()
                         End With
                     Else
-                        MsgBox(MMessage.FindMessage(27, ELabel.EGDNoConfig), MsgBoxStyle.Exclamation, MMessage.FindMessage(27, ELabel.ELFrmPartialDate) & "...")
+                        MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.EGDNoConfig), MsgBoxStyle.Exclamation, MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELFrmPartialDate) & "...")
                         Return
                     End If
                 End If
@@ -322,7 +322,7 @@ Friend Class FrmPartialDate
         ' This is reached only after a zip failure, or after the skipped drive choice with IsData
         ' True. Every success path above has returned or shown the send dialog.
         If Not IsData Then
-            MsgBox(MMessage.FindMessage(27, ELabel.EZipErr), MsgBoxStyle.OkOnly, MMessage.FindMessage(27, ELabel.ELFrmPartialDate) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.EZipErr), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDPartDate, ELabel.ELFrmPartialDate) & "...")
         Else
         End If
 

@@ -29,18 +29,18 @@ Friend Class frmAccountingExport
 	
 	
 	Private Sub LoadMessage()
-        Text = MMessage.FindMessage(29, 0)
+        Text = MMessage.FindMessage(EUIDataDomain.EUIDDAccountingExport, 0)
 		' Any other mode keeps only the base title.
 		Select Case transmissionMode
 			Case GTransmission.GDeclaration.ETransMode.ETransModeDisk
-				Text = Text & " " & MMessage.FindMessage(29, 1)
+				Text = Text & " " & MMessage.FindMessage(EUIDataDomain.EUIDDAccountingExport, 1)
 			Case GTransmission.GDeclaration.ETransMode.ETransModeNetwork
-				Text = Text & " " & MMessage.FindMessage(29, 2)
+				Text = Text & " " & MMessage.FindMessage(EUIDataDomain.EUIDDAccountingExport, 2)
 		End Select
         CmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDClose)
         CmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDHelp)
 		cmdSend.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDSend)
-		FrameDate.Text = MMessage.FindMessage(29, ELabel.EAELFrameDate)
+		FrameDate.Text = MMessage.FindMessage(EUIDataDomain.EUIDDAccountingExport, ELabel.EAELFrameDate)
         lblStartDate.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDStartDateLabel)
         lblEndDate.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDEndDateLabel)
 		MDIMainWindow.MyStatusBar.State(1, "")

@@ -101,22 +101,22 @@ Friend Class frmConfig
 
             myValueItem = New C1.Win.C1TrueDBGrid.ValueItem
             myValueItem.Value = GTransmission.GDeclaration.ECurrentTransmission.CTNone
-            myValueItem.DisplayValue = MMessage.FindMessage(3, 0)
+            myValueItem.DisplayValue = MMessage.FindMessage(EUIDataDomain.EUIDDECurrentConfig, 0)
             .Values.Add(myValueItem)
 
             myValueItem = New C1.Win.C1TrueDBGrid.ValueItem
             myValueItem.Value = GTransmission.GDeclaration.ECurrentTransmission.CTModem
-            myValueItem.DisplayValue = MMessage.FindMessage(3, 1)
+            myValueItem.DisplayValue = MMessage.FindMessage(EUIDataDomain.EUIDDECurrentConfig, 1)
             .Values.Add(myValueItem)
 
             myValueItem = New C1.Win.C1TrueDBGrid.ValueItem
             myValueItem.Value = GTransmission.GDeclaration.ECurrentTransmission.ENetworkPath
-            myValueItem.DisplayValue = MMessage.FindMessage(3, 2)
+            myValueItem.DisplayValue = MMessage.FindMessage(EUIDataDomain.EUIDDECurrentConfig, 2)
             .Values.Add(myValueItem)
 
             myValueItem = New C1.Win.C1TrueDBGrid.ValueItem
             myValueItem.Value = GTransmission.GDeclaration.ECurrentTransmission.EMessageExchange
-            myValueItem.DisplayValue = MMessage.FindMessage(3, 3)
+            myValueItem.DisplayValue = MMessage.FindMessage(EUIDataDomain.EUIDDECurrentConfig, 3)
             .Values.Add(myValueItem)
 
             ' With Translate on, the grid shows DisplayValue in place of the stored value.
@@ -390,25 +390,25 @@ Friend Class frmConfig
 
             ' The title names this program's own cash desk, even though the list leaves that desk
             ' out.
-            .ReportTitle = MMessage.FindMessage(17, EReportConfig.EReportTitle) _
+            .ReportTitle = MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.EReportTitle) _
                            & " - " & UI.CashDesk.Label.Value & " (" & UI.CashDesk.Code.Value & ")"
             .WindowTitle = .ReportTitle
             .ParameterFields(0) = "PCompanyCode;" & UI.Company.Code.Value & ";TRUE"
 
-            .Formulas(0) = "FRHNow='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(17, EReportConfig.EFRHNow)) & " " & Now & "'"
+            .Formulas(0) = "FRHNow='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.EFRHNow)) & " " & Now & "'"
             .Formulas(1) = "FRHEditComp='" & UI.Company.Name.VBtoCR & " (" & UI.Company.Code.VBtoCR & ")'"
-            .Formulas(2) = "FGHCashDesk='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(17, EReportConfig.EFGHCashDesk)) & "'"
-            .Formulas(3) = "FGHNetworkPath='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(17, EReportConfig.EFGHNetworkPath)) & "'"
-            .Formulas(4) = "FGHModemNum='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(17, EReportConfig.EFGHModemNum)) & "'"
-            .Formulas(5) = "FGHUserModem='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(17, EReportConfig.EFGHUserModem)) & "'"
-            .Formulas(6) = "FModem='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(17, EReportConfig.EModem)) & "'"
-            .Formulas(7) = "FNetwork='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(17, EReportConfig.ENetwork)) & "'"
-            .Formulas(8) = "FGHDirect='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(17, EReportConfig.EFGHDirect)) & "'"
-            .Formulas(9) = "FYes='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(17, EReportConfig.EFYes)) & "'"
-            .Formulas(10) = "FNo='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(17, EReportConfig.EFNo)) & "'"
-            .Formulas(11) = "FGHCurrent='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(17, EReportConfig.EFGHCurrent)) & "'"
-            .Formulas(12) = "FGHFtp='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(17, EReportConfig.EFGHFtp)) & "'"
-            .Formulas(13) = "FMail='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(17, EReportConfig.EMail)) & "'"
+            .Formulas(2) = "FGHCashDesk='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.EFGHCashDesk)) & "'"
+            .Formulas(3) = "FGHNetworkPath='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.EFGHNetworkPath)) & "'"
+            .Formulas(4) = "FGHModemNum='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.EFGHModemNum)) & "'"
+            .Formulas(5) = "FGHUserModem='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.EFGHUserModem)) & "'"
+            .Formulas(6) = "FModem='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.EModem)) & "'"
+            .Formulas(7) = "FNetwork='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.ENetwork)) & "'"
+            .Formulas(8) = "FGHDirect='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.EFGHDirect)) & "'"
+            .Formulas(9) = "FYes='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.EFYes)) & "'"
+            .Formulas(10) = "FNo='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.EFNo)) & "'"
+            .Formulas(11) = "FGHCurrent='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.EFGHCurrent)) & "'"
+            .Formulas(12) = "FGHFtp='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.EFGHFtp)) & "'"
+            .Formulas(13) = "FMail='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportConfig, EReportConfig.EMail)) & "'"
 
             ' The report path comes from the config file, or defaults to
             ' DesignReport\TransConfig.rpt. It is read relative to G7Path.
@@ -501,40 +501,40 @@ Friend Class frmConfig
     ''' </summary>
     Private Sub LoadMessage()
 
-        Me.Text = MMessage.FindMessage(4, ELabel.ETitle)
-        cmdOK.Text = MMessage.FindMessage(4, ELabel.ELOK)
-        cmdCancel.Text = MMessage.FindMessage(4, ELabel.ELCancel)
-        cmdHelp.Text = MMessage.FindMessage(4, ELabel.ELHelp)
+        Me.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ETitle)
+        cmdOK.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ELOK)
+        cmdCancel.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ELCancel)
+        cmdHelp.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ELHelp)
 
-        cmdOpen.Text = MMessage.FindMessage(4, ELabel.EcmdOpen)
-        cmdPrint.Text = MMessage.FindMessage(4, ELabel.Ecmdprint)
+        cmdOpen.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.EcmdOpen)
+        cmdPrint.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.Ecmdprint)
 
-        tabCashDesks.Text = MMessage.FindMessage(4, ELabel.ETabCashDesks)
-        tabConfigUI.Text = MMessage.FindMessage(4, ELabel.ETabConfigUI)
-        tabConfigMail.Text = MMessage.FindMessage(4, ELabel.ETabConfigMail)
+        tabCashDesks.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ETabCashDesks)
+        tabConfigUI.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ETabConfigUI)
+        tabConfigMail.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ETabConfigMail)
 
         List.Columns(CCASHDESK).Caption = ""
-        List.Columns(CLABEL).Caption = MMessage.FindMessage(4, ELabel.ELColCashDesk)
-        List.Columns(CPATH).Caption = MMessage.FindMessage(4, ELabel.ELColNetwork)
-        List.Columns(CUSER).Caption = MMessage.FindMessage(4, ELabel.ELColUser)
-        List.Columns(CPASSWORD).Caption = MMessage.FindMessage(4, ELabel.ELColPassword)
-        List.Columns(CCURRENT).Caption = MMessage.FindMessage(4, ELabel.ELColCurrent)
-        List.Columns(CFTP).Caption = MMessage.FindMessage(4, ELabel.ELColFtp)
+        List.Columns(CLABEL).Caption = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ELColCashDesk)
+        List.Columns(CPATH).Caption = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ELColNetwork)
+        List.Columns(CUSER).Caption = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ELColUser)
+        List.Columns(CPASSWORD).Caption = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ELColPassword)
+        List.Columns(CCURRENT).Caption = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ELColCurrent)
+        List.Columns(CFTP).Caption = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ELColFtp)
 
-        lblPathPict.Text = MMessage.FindMessage(4, ELabel.EPathPict)
+        lblPathPict.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.EPathPict)
         ' The image and floppy disk browse buttons share one message.
-        cmdSearch.Text = MMessage.FindMessage(4, ELabel.EcmdSearch) & " ..."
-        dt = MMessage.FindMessage(4, ELabel.Edt) & " ..."
+        cmdSearch.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.EcmdSearch) & " ..."
+        dt = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.Edt) & " ..."
 
-        lblFloppyDisk.Text = MMessage.FindMessage(4, ELabel.EPathFloppyDisk)
-        cmdSearchFloppyDisk.Text = MMessage.FindMessage(4, ELabel.EcmdSearch) & " ..."
+        lblFloppyDisk.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.EPathFloppyDisk)
+        cmdSearchFloppyDisk.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.EcmdSearch) & " ..."
 
-        lblMailSender.Text = MMessage.FindMessage(4, ELabel.ElblMailSender)
-        lblSmtpServer.Text = MMessage.FindMessage(4, ELabel.ElblSmtpServer)
-        lblSmtpPort.Text = MMessage.FindMessage(4, ELabel.ElblSmtpPort)
-        lblSmtpLogin.Text = MMessage.FindMessage(4, ELabel.ElblSmtpLogin)
-        lblSmtpPassword.Text = MMessage.FindMessage(4, ELabel.ElblSmtpPassword)
-        chkSSL.Text = MMessage.FindMessage(4, ELabel.chkSSL)
+        lblMailSender.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ElblMailSender)
+        lblSmtpServer.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ElblSmtpServer)
+        lblSmtpPort.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ElblSmtpPort)
+        lblSmtpLogin.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ElblSmtpLogin)
+        lblSmtpPassword.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.ElblSmtpPassword)
+        chkSSL.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConfig, ELabel.chkSSL)
 
     End Sub
 

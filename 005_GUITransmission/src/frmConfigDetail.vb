@@ -32,17 +32,17 @@ Friend Class frmConfigDetail
     Private ForceNetworkPath As String
 
     Private Sub LoadMessage()
-        Text = GGlobal.MMessage.FindMessage(5, 0) & " " & _
+        Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 0) & " " & _
                 TC.CashDeskCode.Value
-        cmdSearch.Text = GGlobal.MMessage.FindMessage(5, 2) & "..."
-        chkFtp.Text = GGlobal.MMessage.FindMessage(5, 13)
-        optNetwork.Text = GGlobal.MMessage.FindMessage(5, 4)
-        optMail.Text = GGlobal.MMessage.FindMessage(5, 18)
-        lblUserModem.Text = GGlobal.MMessage.FindMessage(5, 7)
-        lblPassword.Text = GGlobal.MMessage.FindMessage(5, 8)
-        fraCurrent.Text = GGlobal.MMessage.FindMessage(5, 11)
-        cmdTestFtp.Text = GGlobal.MMessage.FindMessage(5, 15)
-        fraLogin.Text = GGlobal.MMessage.FindMessage(5, 17)
+        cmdSearch.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 2) & "..."
+        chkFtp.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 13)
+        optNetwork.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 4)
+        optMail.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 18)
+        lblUserModem.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 7)
+        lblPassword.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 8)
+        fraCurrent.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 11)
+        cmdTestFtp.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 15)
+        fraLogin.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 17)
         cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMOK)
         cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GCancel)
     End Sub
@@ -91,7 +91,7 @@ Friend Class frmConfigDetail
 
     Private Sub cmdSearch_Click(ByVal eventSender As System.Object, _
         ByVal eventArgs As System.EventArgs) Handles cmdSearch.Click
-        Dim sResult As String = GUI.GGUI.ShowFolders(GGlobal.MMessage.FindMessage(4, 13), Nothing)
+        Dim sResult As String = GUI.GGUI.ShowFolders(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfig, 13), Nothing)
         If sResult <> "" Then
             ' Only one trailing backslash is removed here; GetData trims the rest.
             If Microsoft.VisualBasic.Right(sResult, 1) = "\" Then
@@ -112,7 +112,7 @@ Friend Class frmConfigDetail
             ' The session is closed only after a successful test.
             UpgradeSupport.GTransmissionGTGlobal_definst.GT.TransNet.CloseSession()
             Me.Cursor = Windows.Forms.Cursors.Default
-            MsgBox(GGlobal.MMessage.FindMessage(5, 16), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(5, 0))
+            MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 16), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 0))
         Else
             Me.Cursor = Windows.Forms.Cursors.Default
             GUI.GErrorMessage.Display(UpgradeSupport.GTransmissionGTGlobal_definst.GT.Error, True, "")
@@ -212,7 +212,7 @@ Friend Class frmConfigDetail
         Else
             iLabel = EfrmConfigDetail.ElblNetworkPath
         End If
-        lblNetworkPath.Text = GGlobal.MMessage.FindMessage(5, CInt(iLabel))
+        lblNetworkPath.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, CInt(iLabel))
 
         Dim bEnabled As Boolean = UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(Not String.IsNullOrWhiteSpace(txtNetworkPath.Text), lblNetworkPath)
         If bFtpChecked Then

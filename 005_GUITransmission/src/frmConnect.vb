@@ -99,12 +99,12 @@ Friend Class frmConnect
         On Error GoTo 0
     End Sub
     Private Sub LoadMessage()
-        cmdOK.Text = MMessage.FindMessage(2, ELabel.ELOK)
-        cmdCancel.Text = MMessage.FindMessage(2, ELabel.ELCancel)
-        lblPassword.Text = MMessage.FindMessage(2, ELabel.ELlblPassword)
-        lblUserCode.Text = MMessage.FindMessage(2, ELabel.ELlblUserCode)
-        lblCompanyCode.Text = MMessage.FindMessage(2, ELabel.ELlblCompanyCode)
-        fraUser.Text = MMessage.FindMessage(2, ELabel.ELFraUser)
+        cmdOK.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConnect, ELabel.ELOK)
+        cmdCancel.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConnect, ELabel.ELCancel)
+        lblPassword.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConnect, ELabel.ELlblPassword)
+        lblUserCode.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConnect, ELabel.ELlblUserCode)
+        lblCompanyCode.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConnect, ELabel.ELlblCompanyCode)
+        fraUser.Text = MMessage.FindMessage(EUIDataDomain.EUIDDConnect, ELabel.ELFraUser)
     End Sub
     Private Sub LoadCombo()
         Dim WFill As String

@@ -97,12 +97,12 @@ Friend Class frmExport
 						myAnswer = GTrans.ZipExport(GBasicGBGlobal_definst.GB.Drive & "GImportExport.zip", True, SelectedExportComment)
 						'Affichage message
 						If myAnswer = False Then
-							MsgBoxMessTitle = MMessage.FindMessage(18, 3)
-							MsgBoxMess = MMessage.FindMessage(18, 5)
+							MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 3)
+							MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 5)
 							MsgBox(MsgBoxMess, MsgBoxStyle.Exclamation, MsgBoxMessTitle)
 						Else
-							MsgBoxMessTitle = MMessage.FindMessage(18, 3)
-							MsgBoxMess = MMessage.FindMessage(18, 4)
+							MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 3)
+							MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 4)
 							MsgBox(MsgBoxMess, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, MsgBoxMessTitle)
 						End If
 					End If
@@ -119,7 +119,7 @@ Friend Class frmExport
 							.ShowDialog()
 						End With
 					Else
-						MsgBox(MMessage.FindMessage(1, 33), MsgBoxStyle.Exclamation, MMessage.FindMessage(1, 34) & "...")
+						MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, 33), MsgBoxStyle.Exclamation, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, 34) & "...")
 					End If
 				Case GDeclaration.ETypeWindow.ETWNetwork
 					Dim F As frmSendingExport
@@ -132,7 +132,7 @@ Friend Class frmExport
 							.ShowDialog()
 						End With
 					Else
-						MsgBox(MMessage.FindMessage(1, 33), MsgBoxStyle.Exclamation, MMessage.FindMessage(1, 34) & "...")
+						MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, 33), MsgBoxStyle.Exclamation, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, 34) & "...")
 					End If
 			End Select
 		End If
@@ -249,8 +249,8 @@ Friend Class frmExport
                             If ligne <> "" Then
                                 myAnswer = TreatMacros(ligne)
                                 If Not myAnswer Then
-                                    MsgBoxMessTitle = MMessage.FindMessage(18, 6)
-                                    MsgBoxMess = MMessage.FindMessage(18, 11) & " " & MyTmpPath
+                                    MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 6)
+                                    MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 11) & " " & MyTmpPath
                                     MsgBox(MsgBoxMess, MsgBoxStyle.OkCancel, MsgBoxMessTitle)
                                 End If
                                 ' Lines are joined with no separator, so a command split across
@@ -295,14 +295,14 @@ Friend Class frmExport
                 FileLog.Close()
 
                 If myAnswer = False Then
-                    MsgBoxMessTitle = MMessage.FindMessage(18, 6)
-                    MsgBoxMess = MMessage.FindMessage(18, 7) & " : " & tableft(j)
+                    MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 6)
+                    MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 7) & " : " & tableft(j)
                     MsgBox(MsgBoxMess, MsgBoxStyle.OkOnly, MsgBoxMessTitle)
                 Else
                 End If
             Else
-                MsgBoxMessTitle = MMessage.FindMessage(18, 6)
-                MsgBoxMess = MMessage.FindMessage(18, 8) & " : " & tableft(j) & " (" & MyTmpPath & ")"
+                MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 6)
+                MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 8) & " : " & tableft(j) & " (" & MyTmpPath & ")"
                 MsgBox(MsgBoxMess, MsgBoxStyle.OkOnly, MsgBoxMessTitle)
             End If
 
@@ -499,19 +499,19 @@ False1:
     End Sub
 
     Private Sub LoadMessage()
-        Me.Text = MMessage.FindMessage(18, Label.EfrmExport)
+        Me.Text = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.EfrmExport)
         Select Case TransmisionType
             Case GDeclaration.ETypeWindow.ETWDisk
-                Me.Text = Me.Text & " - " & MMessage.FindMessage(18, Label.ElblTWDisk)
+                Me.Text = Me.Text & " - " & MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.ElblTWDisk)
             Case GDeclaration.ETypeWindow.ETWNetwork
-                Me.Text = Me.Text & " - " & MMessage.FindMessage(18, Label.ElblTWNetwork)
+                Me.Text = Me.Text & " - " & MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.ElblTWNetwork)
             Case GDeclaration.ETypeWindow.ETWModem
-                Me.Text = Me.Text & " - " & MMessage.FindMessage(18, Label.ElblTWModem)
+                Me.Text = Me.Text & " - " & MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.ElblTWModem)
         End Select
-        lblExport.Text = MMessage.FindMessage(18, Label.ElblExport)
-        lblExportSelect.Text = MMessage.FindMessage(18, Label.ElblExportSelect)
-        cmdAdd.Text = MMessage.FindMessage(18, Label.EcmdAdd)
-        cmdDelete.Text = MMessage.FindMessage(18, Label.ECmdDelete)
+        lblExport.Text = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.ElblExport)
+        lblExportSelect.Text = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.ElblExportSelect)
+        cmdAdd.Text = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.EcmdAdd)
+        cmdDelete.Text = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.ECmdDelete)
         cmdSend.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDSend)
         cmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDClose)
         cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDHelp)

@@ -25,20 +25,20 @@ Friend Class frmInvoicingExport
 
     End Enum
     Private Sub LoadMessage()
-        Text = GGlobal.MMessage.FindMessage(31, ELabel.EIELblTitle)
+        Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDInvoicingExport, ELabel.EIELblTitle)
         ' Any other mode keeps only the base title.
         Select Case transmissionMode
             Case ETransMode.ETransModeDisk
-                Text = Text & " " & GGlobal.MMessage.FindMessage(29, 1)
+                Text = Text & " " & GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccountingExport, 1)
             Case ETransMode.ETransModeNetwork
-                Text = Text & " " & GGlobal.MMessage.FindMessage(29, 2)
+                Text = Text & " " & GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccountingExport, 2)
         End Select
 
         CmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDClose)
         CmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDHelp)
         CmdSend.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDSend)
 
-        FrameDate.Text = GGlobal.MMessage.FindMessage(31, ELabel.EIELFrameDate)
+        FrameDate.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDInvoicingExport, ELabel.EIELFrameDate)
 
         LblStartDate.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDStartDateLabel)
         LblEndDate.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIDEndDateLabel)

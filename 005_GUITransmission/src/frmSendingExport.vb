@@ -61,7 +61,7 @@ Friend Class frmSendingExport
             Me.Cursor = System.Windows.Forms.Cursors.Default
             Exit Sub
         End If
-        MDIMainWindow.MyStatusBar.State(1, MMessage.FindMessage(20, 6) & "...")
+        MDIMainWindow.MyStatusBar.State(1, MMessage.FindMessage(EUIDataDomain.EUIDDSendingExport, 6) & "...")
 
         DestFile = "GImportExport.zip"
         DestDir = GBasicGBGlobal_definst.GB.FSystem.GetTempDir
@@ -117,14 +117,14 @@ Friend Class frmSendingExport
 	
 	Private Sub LoadMessage()
 		If TWType = GDeclaration.ETypeWindow.ETWNetwork Then
-            Me.Text = MMessage.FindMessage(20, ELabel.ELTitleNetwork)
+            Me.Text = MMessage.FindMessage(EUIDataDomain.EUIDDSendingExport, ELabel.ELTitleNetwork)
 		Else
-            Me.Text = MMessage.FindMessage(20, ELabel.ELTitleModem)
+            Me.Text = MMessage.FindMessage(EUIDataDomain.EUIDDSendingExport, ELabel.ELTitleModem)
 		End If
-        cmdSending.Text = MMessage.FindMessage(20, ELabel.ELSending)
-        cmdClose.Text = MMessage.FindMessage(20, ELabel.ELClose)
-        cmdHelp.Text = MMessage.FindMessage(20, ELabel.ELHelp)
-        lblDestination.Text = MMessage.FindMessage(20, ELabel.ELDestination)
+        cmdSending.Text = MMessage.FindMessage(EUIDataDomain.EUIDDSendingExport, ELabel.ELSending)
+        cmdClose.Text = MMessage.FindMessage(EUIDataDomain.EUIDDSendingExport, ELabel.ELClose)
+        cmdHelp.Text = MMessage.FindMessage(EUIDataDomain.EUIDDSendingExport, ELabel.ELHelp)
+        lblDestination.Text = MMessage.FindMessage(EUIDataDomain.EUIDDSendingExport, ELabel.ELDestination)
 	End Sub
 	
 	

@@ -159,17 +159,17 @@ Friend Class frmSendingMulti
 
         ' The ELabel values are message numbers in group 21. Inserting a member shifts every later
         ' number and mislabels the controls.
-        cmdSending.Text = GGlobal.MMessage.FindMessage(21, ELabel.ELcmdSending)
-        cmdClose.Text = GGlobal.MMessage.FindMessage(21, ELabel.ELcmdClose)
-        cmdHelp.Text = GGlobal.MMessage.FindMessage(21, ELabel.ELcmdHelp)
-        cmdPlanning.Text = GGlobal.MMessage.FindMessage(21, ELabel.ELcmdPlanning)
-        lblDestination.Text = GGlobal.MMessage.FindMessage(21, ELabel.ELDestination)
-        chkSelectNetwork.Text = GGlobal.MMessage.FindMessage(21, ELabel.ELSelectNetwork)
-        chkSelectModem.Text = GGlobal.MMessage.FindMessage(21, ELabel.ELSelectModem)
-        chkSelectMail.Text = GGlobal.MMessage.FindMessage(21, ELabel.ELSelectMail)
+        cmdSending.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingMulti, ELabel.ELcmdSending)
+        cmdClose.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingMulti, ELabel.ELcmdClose)
+        cmdHelp.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingMulti, ELabel.ELcmdHelp)
+        cmdPlanning.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingMulti, ELabel.ELcmdPlanning)
+        lblDestination.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingMulti, ELabel.ELDestination)
+        chkSelectNetwork.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingMulti, ELabel.ELSelectNetwork)
+        chkSelectModem.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingMulti, ELabel.ELSelectModem)
+        chkSelectMail.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingMulti, ELabel.ELSelectMail)
 
         ' Construction du titre
-        Me.Text = GGlobal.MMessage.FindMessage(21, ELabel.ELSending) & " <" & TransmissionModel.Label & "> : " & GGlobal.MMessage.FindMessage(21, ELabel.ELModeNetworkModem)
+        Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingMulti, ELabel.ELSending) & " <" & TransmissionModel.Label & "> : " & GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingMulti, ELabel.ELModeNetworkModem)
 
     End Sub
 

@@ -91,7 +91,7 @@ Friend Class frmSendingSC
         Next i
         If GTrans.ShowAndSaveRemovableDiskDrive Then
             Res = GBasicGBGlobal_definst.GB.ZIPFiles(GBasicGBGlobal_definst.GB.GLocalPath, FilesCol, GBasicGBGlobal_definst.GB.Drive & "Sale.zip")
-            MsgBox(MMessage.FindMessage(10, ELabel.ELMessageSendingOk), MsgBoxStyle.OkOnly, MMessage.FindMessage(10, ELabel.ELMessageTitleSending))
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ELMessageSendingOk), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ELMessageTitleSending))
         End If
     End Sub
     Private Sub SendNetwork()
@@ -210,20 +210,20 @@ Friend Class frmSendingSC
 	Private Sub LoadMessage()
 		Select Case TWType
 			Case ETypeWindow.ETWDisk
-				Text = MMessage.FindMessage(10, ELabel.ELTitleDisk)
+				Text = MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ELTitleDisk)
 			Case ETypeWindow.ETWNetwork
-				Text = MMessage.FindMessage(10, ELabel.ELTitleNetwork)
+				Text = MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ELTitleNetwork)
 			Case ETypeWindow.ETWModem
-				Text = MMessage.FindMessage(10, ELabel.ELTitleModem)
+				Text = MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ELTitleModem)
 		End Select
-		cmdSending.Text = MMessage.FindMessage(10, ELabel.ELSending)
-		cmdClose.Text = MMessage.FindMessage(10, ELabel.ELClose)
-		cmdHelp.Text = MMessage.FindMessage(10, ELabel.ELHelp)
-		lblDestination.Text = MMessage.FindMessage(10, ELabel.ELDestination)
-		List.Columns.Item(0).Caption = MMessage.FindMessage(10, ELabel.ECCASE)
-        List.Columns.Item(1).Caption = MMessage.FindMessage(10, ELabel.ECLABEL)
-		STransmission = MMessage.FindMessage(10, ELabel.ETransmission)
-		SNoTransmission = MMessage.FindMessage(10, ELabel.ENoTransmission)
+		cmdSending.Text = MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ELSending)
+		cmdClose.Text = MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ELClose)
+		cmdHelp.Text = MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ELHelp)
+		lblDestination.Text = MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ELDestination)
+		List.Columns.Item(0).Caption = MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ECCASE)
+        List.Columns.Item(1).Caption = MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ECLABEL)
+		STransmission = MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ETransmission)
+		SNoTransmission = MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ENoTransmission)
 	End Sub
 
     Private Sub LoadCashDesk()
@@ -288,7 +288,7 @@ Friend Class frmSendingSC
             X.BindToGrid(List)
             List.Refresh()
         Else
-            MsgBox(MMessage.FindMessage(10, ELabel.ELMessage), MsgBoxStyle.OkOnly, MMessage.FindMessage(10, ELabel.ELMessageTitle) & "...")
+            MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ELMessage), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ELMessageTitle) & "...")
         End If
     End Sub
     Private Function FindSaleConfig(ByRef CompanyCode As GBasic.GBString) As Boolean
@@ -305,7 +305,7 @@ Friend Class frmSendingSC
             If fileName <> "" Then
                 SaleConfig = New GSaleConfig
                 SaleConfig.Path = dirNameGUISale
-                SaleConfig.Label = "... " & MMessage.FindMessage(10, ELabel.ECashDesk)
+                SaleConfig.Label = "... " & MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ECashDesk)
                 SaleConfig.Filename = fileName
                 SaleConfigs.Add(SaleConfig, UI.Company.Code.Value & SaleConfig.Filename & EPathConfi.EPCSale)
             End If
@@ -317,14 +317,14 @@ Friend Class frmSendingSC
                 If fileName <> "" Then
                     SaleConfig = New GSaleConfig
                     SaleConfig.Path = dirNameCashDeskModel
-                    SaleConfig.Label = "... " & MMessage.FindMessage(10, ELabel.ECashDeskModel) & " " & fileName
+                    SaleConfig.Label = "... " & MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ECashDeskModel) & " " & fileName
                     SaleConfig.Filename = fileName
                     SaleConfigs.Add(SaleConfig, UI.Company.Code.Value & SaleConfig.Filename & EPathConfi.EPCCashDeskModel)
                     fileName = Dir()
                     Do While fileName <> ""
                         SaleConfig = New GSaleConfig
                         SaleConfig.Path = dirNameCashDeskModel
-                        SaleConfig.Label = "... " & MMessage.FindMessage(10, ELabel.ECashDeskModel) & " " & fileName
+                        SaleConfig.Label = "... " & MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.ECashDeskModel) & " " & fileName
                         SaleConfig.Filename = fileName
                         SaleConfigs.Add(SaleConfig, UI.Company.Code.Value & SaleConfig.Filename & EPathConfi.EPCCashDeskModel)
                         fileName = Dir()
@@ -337,14 +337,14 @@ Friend Class frmSendingSC
                 If fileName <> "" Then
                     SaleConfig = New GSaleConfig
                     SaleConfig.Path = DirNameUser
-                    SaleConfig.Label = "... " & MMessage.FindMessage(10, ELabel.EUser) & " " & fileName
+                    SaleConfig.Label = "... " & MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.EUser) & " " & fileName
                     SaleConfig.Filename = fileName
                     SaleConfigs.Add(SaleConfig, UI.Company.Code.Value & SaleConfig.Filename & EPathConfi.EPCUser)
                     fileName = Dir()
                     Do While fileName <> ""
                         SaleConfig = New GSaleConfig
                         SaleConfig.Path = DirNameUser
-                        SaleConfig.Label = "... " & MMessage.FindMessage(10, ELabel.EUser) & " " & fileName
+                        SaleConfig.Label = "... " & MMessage.FindMessage(EUIDataDomain.EUIDDSendingSaleConfig, ELabel.EUser) & " " & fileName
                         SaleConfig.Filename = fileName
                         SaleConfigs.Add(SaleConfig, UI.Company.Code.Value & SaleConfig.Filename & EPathConfi.EPCUser)
                         fileName = Dir()
