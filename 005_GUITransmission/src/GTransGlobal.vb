@@ -89,10 +89,10 @@ Friend Class GTransGlobal
     ''' branch counts that destination as failed, with the error set below.
     ''' </summary>
     Public Function ConnectModem(ByVal strDest As String, ByVal TC As GTransmission.GTransmissionConfig) As Boolean
-        Dim e As String
-        e = "Les connections par Modem (RAS) ne sont plus supportés depuis la V17"
-        MsgBox(e, vbCritical)
-        GTransmissionGTGlobal_definst.GT.Error.InitWithString(e, GBasic.GDeclaration.EErrorLevel.ELError, "GTransGlobal", "ConnectModem", "", "", 0, "")
+        Dim message As String
+        message = "Les connections par Modem (RAS) ne sont plus supportés depuis la V17"
+        MsgBox(message, vbCritical)
+        GTransmissionGTGlobal_definst.GT.Error.InitWithString(message, GBasic.GDeclaration.EErrorLevel.ELError, "GTransGlobal", "ConnectModem", "", "", 0, "")
     End Function
 
     Public Sub DisconnectModem()
