@@ -6,7 +6,7 @@ Friend Class frmAccountingExport
 	Inherits System.Windows.Forms.Form
 	
 	''' <summary>
-	''' These values index message group 29; EAELFrameDate = 3 gives FindMessage(29, 3).
+	''' These values index message group 29 (EUIDDAccountingExport); EAELFrameDate = 3 gives FindMessage(EUIDataDomain.EUIDDAccountingExport, 3).
 	''' </summary>
 	Enum ELabel
 		EAELblTitle = 0

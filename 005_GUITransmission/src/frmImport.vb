@@ -32,7 +32,7 @@ Friend Class frmImport
     Dim bComponentsLoaded As Boolean
 
     ''' <summary>
-    ''' The values match the second argument passed to FindMessage(19, ...) in this form.
+    ''' The values match the second argument passed to FindMessage(EUIDataDomain.EUIDDImport, ...) in this form.
     ''' </summary>
     Private Enum Label
         EfrmImport = 0
