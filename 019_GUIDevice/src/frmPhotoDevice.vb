@@ -138,10 +138,10 @@ Friend Class frmPhotoDevice
     End Sub
 
     Private Sub LoadMessage()
-        Me.Text = GGlobal.MMessage.FindMessage(15, CInt(ELabel.ETitle))
+        Me.Text = GGlobal.MMessage.FindMessage(MyDomain, CInt(ELabel.ETitle))
         cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMOK)
         cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GCancel)
-        chkCamera.Text = GGlobal.MMessage.FindMessage(15, CInt(ELabel.ELCamera))
+        chkCamera.Text = GGlobal.MMessage.FindMessage(MyDomain, CInt(ELabel.ELCamera))
         cmdConfig.Text = "Test"
         cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDHelp)
     End Sub
