@@ -72,12 +72,12 @@ End Sub
 
 Public Function PrepareToEdit(ByVal Printer As GDevice.GPrinter, _
                Source As String, Dest As String) As Boolean
-Dim ss As String
+Dim DestinationFile As String
 
     ' With connection \\srv\p1 and Dest 123 this gives \\srv\p1\PRINT\PHOTO\123.jpg.
-    ss = Printer.Connection & "\PRINT\PHOTO\" & Dest & ".jpg"
+    DestinationFile = Printer.Connection & "\PRINT\PHOTO\" & Dest & ".jpg"
     PrepareToEdit = _
-         GBasicGBGlobal_definst.GB.CopyFile(Source, ss, True)
+         GBasicGBGlobal_definst.GB.CopyFile(Source, DestinationFile, True)
 End Function
 End Class
 
