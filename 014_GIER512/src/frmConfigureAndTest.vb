@@ -10,35 +10,35 @@ Friend Class frmConfigureAndTest
 		Me.Hide()
 	End Sub
 	Private Sub cmdSendBinary_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSendBinary.Click
-		Dim Fn As New OpenFileDialog
-		If Fn.ShowDialog = DialogResult.OK Then
+		Dim dlgOpen As New OpenFileDialog
+		If dlgOpen.ShowDialog = DialogResult.OK Then
 			Try
 				' The file is decoded as UTF-16 text, not sent as raw bytes.
-				Dim BF As New System.IO.StreamReader(Fn.FileName, System.Text.Encoding.Unicode)
-                Dim SB As String = BF.ReadToEnd
-                BF.Close()
-                ObjPr.Send(SB)
+				Dim reader As New System.IO.StreamReader(dlgOpen.FileName, System.Text.Encoding.Unicode)
+                Dim fileText As String = reader.ReadToEnd
+                reader.Close()
+                ObjPr.Send(fileText)
             Catch ex As Exception
 
             End Try
         End If
     End Sub
     Private Sub cmdTest_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdTest.Click
-        Dim ss As String
+        Dim testCommand As String
         ' No selection gives -1, which becomes 0 here and falls to Case Else, so nothing is sent.
         Select Case lstTest.SelectedIndex + 1
 
             Case 1, 2, 3, 4, 5, 6, 7, 8, 9
                 ' Stored tests are framed by STX and ETX; list position 3 gives "^?03^,". Only
                 ' positions 1 to 9 fit this single-digit pattern.
-                ss = Chr(2) & "^?0" & CStr(lstTest.SelectedIndex + 1) & "^," & Chr(3)
+                testCommand = Chr(2) & "^?0" & CStr(lstTest.SelectedIndex + 1) & "^," & Chr(3)
             Case 10
-                ss = Chr(2) & "^J04^T036^E0404TEST^J14^T002^E0000aa^J14^T004^E0000pv^R^J12^T032^E01012911^R^J14^T006^E000010.00^J14^T010^E0000FF^J14^T016^E0101    166^J12^T002^E0101n0 j 01^J12^T010^E0101test palomare 0^J16^T032^E0101^J08^T032^E010129 NOV^J16^T040^E0101^J08^T002^E0000^J04^T002^E0000^J18^T004^E010115:51:29^," & Chr(3)
+                testCommand = Chr(2) & "^J04^T036^E0404TEST^J14^T002^E0000aa^J14^T004^E0000pv^R^J12^T032^E01012911^R^J14^T006^E000010.00^J14^T010^E0000FF^J14^T016^E0101    166^J12^T002^E0101n0 j 01^J12^T010^E0101test palomare 0^J16^T032^E0101^J08^T032^E010129 NOV^J16^T040^E0101^J08^T002^E0000^J04^T002^E0000^J18^T004^E010115:51:29^," & Chr(3)
             Case Else
-                ss = ""
+                testCommand = ""
         End Select
-        If ss <> "" Then
-            ObjPr.Send(ss)
+        If testCommand <> "" Then
+            ObjPr.Send(testCommand)
         End If
     End Sub
     Private Sub frmConfigureAndTest_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
