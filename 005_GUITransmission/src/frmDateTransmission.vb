@@ -90,7 +90,7 @@ Friend Class frmDateTransmission
     Public Cal As AxCalObjXLib.AxfpCalendar
 #End Region
 #Region "GBDate"
-	Public da As New GBasic.GBDate
+	Public AccountingDate As New GBasic.GBDate
 #End Region
 #Region "Boolean"
     Public bAllowSendAgain As Boolean
@@ -128,7 +128,7 @@ Friend Class frmDateTransmission
         End If
     End Sub
 	''' <summary>
-	''' The caller must set da, bAllSelect and bAllowSendAgain before showing the form, because Load
+	''' The caller must set AccountingDate, bAllSelect and bAllowSendAgain before showing the form, because Load
 	''' reads them.
 	''' </summary>
 	Private Sub frmDateTransmission_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
@@ -137,7 +137,7 @@ Friend Class frmDateTransmission
 		' column.
 		LoadMessage()
         LoadList()
-		Me.Text = VB6.Format(da.Value, "dddd d mmmm yyyy")
+		Me.Text = VB6.Format(AccountingDate.Value, "dddd d mmmm yyyy")
     End Sub
 	Private Sub LoadMessage()
         List.Columns(CCASHIER).Caption = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDDateTransmission, CInt(Label.ECCASHIER))
@@ -167,7 +167,7 @@ Friend Class frmDateTransmission
         If Not GGlobal.MSendAD.SCSs Is Nothing Then
             SCSOneDates = New GSale.GCollectionGSCashState
             For Each SCS As GSale.GSCashState In GGlobal.MSendAD.SCSs
-                If SCS.AccountingDate.Value = da.Value Then
+                If SCS.AccountingDate.Value = AccountingDate.Value Then
                     SCSOneDates.Add(SCS, SCS.InternalRef.Value, Nothing, Nothing)
                 End If
             Next
@@ -179,7 +179,7 @@ Friend Class frmDateTransmission
         If Not GGlobal.MSendAD.SCSTransmits Is Nothing Then
             SCSTOneDates = New GSale.GCollectionGSCashState
             For Each SCST As GSale.GSCashState In GGlobal.MSendAD.SCSTransmits
-                If SCST.AccountingDate.Value = da.Value Then
+                If SCST.AccountingDate.Value = AccountingDate.Value Then
                     SCSTOneDates.Add(SCST, SCST.InternalRef.Value, Nothing, Nothing)
                 End If
             Next

@@ -242,7 +242,7 @@ Friend Class frmSendingAD
         Dim Currentstate As String
 
         Dim p_intFColor As Integer
-        Dim da As New GBDate
+        Dim ClickedDate As New GBDate
         Dim bAllowSendAgain As Boolean
 
         'Recherche si transmission sur disque ou si on accepte de retransmettre via le modem
@@ -253,10 +253,10 @@ Friend Class frmSendingAD
         ' unless resending is allowed. The match depends on the exact vbNewLine & STransmission
         ' text written by LoadCalendar and below.
         If fpCalendar1.ElementText <> vbNewLine & STransmission Or bAllowSendAgain Then
-            da.Value = DateSerial(CInt(eventArgs.currentYear), CInt(eventArgs.currentMonth), CInt(eventArgs.currentDay))
+            ClickedDate.Value = DateSerial(CInt(eventArgs.currentYear), CInt(eventArgs.currentMonth), CInt(eventArgs.currentDay))
             Dim FdateSendingAD As New frmDateTransmission
             With FdateSendingAD
-                .da = da
+                .AccountingDate = ClickedDate
                 .bAllSelect = Me.chkAllSelect.Checked
                 .bAllowSendAgain = bAllowSendAgain
                 .ShowDialog()

@@ -108,7 +108,7 @@ Public Class AccountingDataCalendarTests
                         window.Close()
                     End Sub,
                     Sub(list)
-                        listed = list.da.Value
+                        listed = list.AccountingDate.Value
                         list.List.CurrentCell = list.List.Rows(0).Cells(0)
                         list.List.Rows(0).Cells(0).Value = True
                         list.cmdClose.PerformClick()
