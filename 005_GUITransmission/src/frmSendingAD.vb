@@ -269,25 +269,24 @@ Friend Class frmSendingAD
                 fpCalendar1.ElementTextStyle = ElementTextStyleConstants.WordWrapTextStyle
                 fpCalendar1.ElementTextWrap = True
 
-                ' State values 3, 2, 1 and 0 match StateTransmit ToSent, AlreadySent,
-                ' PartiallySent and NothingToSend. The colours and texts must stay the same as in
+                ' State holds a StateTransmit value. The colours and texts must stay the same as in
                 ' LoadCalendar, or the check on the double-clicked text stops matching.
-                If .State = 3 Then
+                If .State = StateTransmit.ToSent Then
                     fpCalendar1.ElementForeColor = System.Drawing.Color.Magenta
                     fpCalendar1.ElementText = vbNewLine & SToTransmission
                 End If
 
-                If .State = 2 Then
+                If .State = StateTransmit.AlreadySent Then
                     fpCalendar1.ElementForeColor = System.Drawing.Color.Blue
                     fpCalendar1.ElementText = vbNewLine & STransmission
                 End If
 
-                If .State = 1 Then
+                If .State = StateTransmit.PartiallySent Then
                     fpCalendar1.ElementForeColor = System.Drawing.Color.Red
                     fpCalendar1.ElementText = vbNewLine & SHalfTransmission
                 End If
 
-                If .State = 0 Then
+                If .State = StateTransmit.NothingToSend Then
                     fpCalendar1.ElementForeColor = System.Drawing.Color.Black
                     fpCalendar1.ElementText = ""
                 End If
