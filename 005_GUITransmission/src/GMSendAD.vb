@@ -39,8 +39,8 @@ Friend Class GMSendAD
     Public Sub SendAD(ByVal nMode As GTransmission.GDeclaration.ETransMode)
         Dim empError As New GUI.GErrorMessage
         Dim sMessage As New GBasic.GBString
-        Dim CSTs1 As New GSale.GCollectionGSCashState
-        Dim CSTs2 As New GSale.GCollectionGSCashState
+        Dim CashStatesToSend As New GSale.GCollectionGSCashState
+        Dim CashStatesAlreadySent As New GSale.GCollectionGSCashState
         Dim CS2 As GSale.GSCashState
         Dim CS As New GSale.GSCashState
         Dim FICHIERS As String = vbNullString
@@ -72,34 +72,34 @@ Friend Class GMSendAD
                 For Each CS In AllCashStates
                     If CS.Nick.Value Then
                         ' For this destination kind, every ticked statement is copied, including
-                        ' ones already transmitted. Otherwise already transmitted ones go to CSTs2
+                        ' ones already transmitted. Otherwise already transmitted ones go to CashStatesAlreadySent
                         ' and are only listed to the user.
                         If destinationSites.Current = GTransmission.GDeclaration.ECurrentTransmission.EMessageExchange Then
-                            CSTs1.Add(CS, Nothing, Nothing, Nothing)
+                            CashStatesToSend.Add(CS, Nothing, Nothing, Nothing)
                         Else
                             If ((CS.Status And GSale.GDeclaration.EStatus.eStatusSCashStateTransmit)) = GSale.GDeclaration.EStatus.eStatusSCashStateTransmit Then
-                                CSTs2.Add(CS, Nothing, Nothing, Nothing)
+                                CashStatesAlreadySent.Add(CS, Nothing, Nothing, Nothing)
                             Else
-                                CSTs1.Add(CS, Nothing, Nothing, Nothing)
+                                CashStatesToSend.Add(CS, Nothing, Nothing, Nothing)
                             End If
                         End If
                     End If
                 Next
                 ' If only already transmitted statements are ticked, or none at all, this returns
                 ' here with no result message.
-                If CSTs1.Count = 0 Then
+                If CashStatesToSend.Count = 0 Then
                     Exit Sub
                 End If
                 GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingAD, 3) & "...")
-                If Not GTransmissionGTGlobal_definst.GT.CopyCashState(destinationSites, CSTs1, GGlobal.UI.CashDesk.Code, GGlobal.bBatchMode) Then
+                If Not GTransmissionGTGlobal_definst.GT.CopyCashState(destinationSites, CashStatesToSend, GGlobal.UI.CashDesk.Code, GGlobal.bBatchMode) Then
                     GoTo LabelError
                 End If
                 GGlobal.GTrans.DisplayInStatusBar("")
                 ' The skipped statements were not sent again, so their file names are shown, each
                 ' on its own tab-indented line.
-                If Not CSTs2.Count = 0 Then
+                If Not CashStatesAlreadySent.Count = 0 Then
 
-                    For Each CS2 In CSTs2
+                    For Each CS2 In CashStatesAlreadySent
                         FICHIERS = FICHIERS & vbCrLf & vbTab & CS2.GetFileNameWithOutPath
                     Next
 
@@ -120,13 +120,13 @@ Friend Class GMSendAD
                 ' Removable disk mode ignores the transmit status and copies every ticked
                 ' statement. Nothing is passed as the destination.
                 For Each CS In AllCashStates
-                    If CS.Nick.Value Then CSTs1.Add(CS, Nothing, Nothing, Nothing)
+                    If CS.Nick.Value Then CashStatesToSend.Add(CS, Nothing, Nothing, Nothing)
                 Next
-                If CSTs1.Count = 0 Then
+                If CashStatesToSend.Count = 0 Then
                     Exit Sub
                 End If
 
-                If Not GTransmissionGTGlobal_definst.GT.CopyCashState(Nothing, CSTs1, GGlobal.UI.CashDesk.Code, GGlobal.bBatchMode) Then
+                If Not GTransmissionGTGlobal_definst.GT.CopyCashState(Nothing, CashStatesToSend, GGlobal.UI.CashDesk.Code, GGlobal.bBatchMode) Then
                     GoTo LabelError
                 End If
 
