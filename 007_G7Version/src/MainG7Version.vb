@@ -113,12 +113,12 @@ Module MainG7Version
     End Sub
 
     Private Sub SetRegistryFullControl()
-        Dim key1 = Microsoft.Win32.Registry.Users.OpenSubKey(RegKeyIxnorelMain, True)
-        Dim key2 = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\ODBC", True)
+        Dim ixnorelKey = Microsoft.Win32.Registry.Users.OpenSubKey(RegKeyIxnorelMain, True)
+        Dim odbcKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\ODBC", True)
 
         Try
-            GBasicCS.SecurityHelper.SetRegistryFullControl(key1)
-            GBasicCS.SecurityHelper.SetRegistryFullControl(key2)
+            GBasicCS.SecurityHelper.SetRegistryFullControl(ixnorelKey)
+            GBasicCS.SecurityHelper.SetRegistryFullControl(odbcKey)
         Catch ex As Exception
             WriteLog("Error SetRegistryFullControl: " & ex.ToString)
             MsgBox("Warning: cannot set registry full control to IXNOREL & ODBC. Setup will continue anyway." & vbCrLf & ex.Message)
