@@ -122,13 +122,13 @@ namespace GUICheckUpdate
                 return;
             }
 
-            string list2=FindMsg(EMsg.ConfirmDownloadUpdate);
+            string confirmMessage=FindMsg(EMsg.ConfirmDownloadUpdate);
             foreach (FlexUpdate upd in list)
             {
-                list2 += "\n\tV" + upd.Version;
+                confirmMessage += "\n\tV" + upd.Version;
             }
 
-            if (MessageBox.Show(list2, Text,
+            if (MessageBox.Show(confirmMessage, Text,
                 MessageBoxButtons.YesNo, MessageBoxIcon.Question)!=DialogResult.Yes)
             {
                 return;
