@@ -226,19 +226,19 @@ Public Class GGAdmin
 		Dim Ok As Boolean
 		Dim counter As Short, sectionLatCount As Short
 		Dim value As New GBasic.GBString
-		Dim si() As String = Nothing, dct() As String = Nothing
+		Dim dsnNames() As String = Nothing, databaseFiles() As String = Nothing
 		Dim myDsn As GDsn
 		myDsn = New GDsn()
 		'Titre
 		LogFile.LogSection("Change shared target: Start")
 		'SharedDB 
-		Ok = config.ReadSection("SharedDB", sectionLatCount, si, dct)
+		Ok = config.ReadSection("SharedDB", sectionLatCount, dsnNames, databaseFiles)
 		'be sure all dsn are accessible
 		counter = 0
 		' Every file listed as a value in [SharedDB] must exist under dest\DB before anything
 		' changes. The first missing file stops the check.
 		Do While Ok And counter < sectionLatCount
-			Ok = GBasicGBGlobal_definst.GB.FileIsAccessible(dest & "\DB\" & dct(counter))
+			Ok = GBasicGBGlobal_definst.GB.FileIsAccessible(dest & "\DB\" & databaseFiles(counter))
 			counter += 1S
 		Loop
 		If Ok Then
