@@ -261,7 +261,7 @@ Friend Class frmTransmission
     Public Sub mnuRcvPartCustDK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Dim szTemp As String = String.Empty
         Dim FSDrive As New GBasic.GDrive
-        Dim b As Boolean
+        Dim bOK As Boolean
 
         ' Receive a part of customer from transmission diskette to customer server
         '***************************************************************
@@ -278,11 +278,11 @@ Friend Class frmTransmission
             MyStatusBar.State(1, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EstbReceiving)) & "...")
             ' Extracts into the folder where Impcli2 looks for cli.mdb. The unzip result is not
             ' checked, because Impcli2 tests for the file itself.
-            b = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.Drive + "client.zip", GBasicGBGlobal_definst.GB.Temp + "\geski7\expcli", "*.*", True, szTemp, False)
+            bOK = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.Drive + "client.zip", GBasicGBGlobal_definst.GB.Temp + "\geski7\expcli", "*.*", True, szTemp, False)
             MyStatusBar.State(1, "")
 
-            b = Impcli2()
-            If b Then
+            bOK = Impcli2()
+            If bOK Then
                 MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EReceptionPartCustDK)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESCToDiskTitlePC)) & "...")
             Else
                 Call GUI.GErrorMessage.Display(GTransmissionGTGlobal_definst.GT.Error, True, "")
@@ -299,17 +299,17 @@ Friend Class frmTransmission
     Public Sub mnuRcvPartCustLoc_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Dim szTemp As String = String.Empty
         Dim FSDrive As New GBasic.GDrive
-        Dim b As Boolean
+        Dim bOK As Boolean
 
         ' Receive a part of customer from G7 folder to customer server
         '***************************************************************
 
         MyStatusBar.State(1, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EstbReceiving)) & "...")
-        b = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.G7Path + "\worktrans\client.zip", GBasicGBGlobal_definst.GB.Temp, "*.*", True, szTemp, False)
+        bOK = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.G7Path + "\worktrans\client.zip", GBasicGBGlobal_definst.GB.Temp, "*.*", True, szTemp, False)
         MyStatusBar.State(1, "")
 
-        b = Impcli2()
-        If b Then
+        bOK = Impcli2()
+        If bOK Then
             MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EReceptionPartCustDK)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESCToDiskTitlePC)) & "...")
         Else
             Call GUI.GErrorMessage.Display(GTransmissionGTGlobal_definst.GT.Error, True, "")
@@ -640,7 +640,7 @@ Friend Class frmTransmission
     Public Sub mnuReceptionDeviceConfig_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuReceptionDeviceConfig.Click
         Dim szTemp As String = String.Empty
         Dim FSDrive As New GBasic.GDrive
-        Dim b As Boolean
+        Dim bOK As Boolean
 
         If Not GTrans.ShowAndSaveRemovableDiskDrive Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
@@ -654,10 +654,10 @@ Friend Class frmTransmission
 
             MyStatusBar.State(1, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EstbReceiving)) & "...")
             ' Extracts Device.zip from the drive root into GLocalPath.
-            b = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.Drive + "Device.zip", GBasicGBGlobal_definst.GB.GLocalPath, "*.*", True, szTemp, False)
+            bOK = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.Drive + "Device.zip", GBasicGBGlobal_definst.GB.GLocalPath, "*.*", True, szTemp, False)
             MyStatusBar.State(1, "")
 
-            If b Then
+            If bOK Then
                 MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EReceptionToDCOk)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EDCToDiskTitleDC)) & "...")
             Else
                 Call GUI.GErrorMessage.Display(GTransmissionGTGlobal_definst.GT.Error, True, "")
@@ -673,7 +673,7 @@ Friend Class frmTransmission
 
         Dim szTemp As String = String.Empty
         Dim FSDrive As New GBasic.GDrive
-        Dim b As Boolean
+        Dim bOK As Boolean
 
         If Not GTrans.ShowAndSaveRemovableDiskDrive Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
@@ -687,10 +687,10 @@ Friend Class frmTransmission
 
             MyStatusBar.State(1, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EstbReceiving)) & "...")
             ' Extracts Sale.zip from the drive root into GLocalPath.
-            b = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.Drive + "Sale.zip", GBasicGBGlobal_definst.GB.GLocalPath, "*.*", True, szTemp, False)
+            bOK = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.Drive + "Sale.zip", GBasicGBGlobal_definst.GB.GLocalPath, "*.*", True, szTemp, False)
             MyStatusBar.State(1, "")
 
-            If b Then
+            If bOK Then
                 MsgBox(MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EReceptionToSCOk)), MsgBoxStyle.OkOnly, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.ESCToDiskTitleSC)) & "...")
             Else
                 Call GUI.GErrorMessage.Display(GTransmissionGTGlobal_definst.GT.Error, True, "")
