@@ -91,8 +91,8 @@ Friend Class frmConfig
 
         Dim Visible As Boolean = True
 
-        List.Splits(0).DisplayColumns(1).Style.BackColor = UpgradeSupport.GUIGUIGlobal_definst.GU.GGrey
-        List.Splits(0).DisplayColumns(0).Style.BackColor = UpgradeSupport.GUIGUIGlobal_definst.GU.GGrey
+        List.Splits(0).DisplayColumns(CLABEL).Style.BackColor = UpgradeSupport.GUIGUIGlobal_definst.GU.GGrey
+        List.Splits(0).DisplayColumns(CCASHDESK).Style.BackColor = UpgradeSupport.GUIGUIGlobal_definst.GU.GGrey
         ' Stored ECurrent values are mapped to message texts so the grid shows a name, not the
         ' number. FillRow stores CInt(Current) so the cell value matches these ValueItem values.
         With List.Columns(CCURRENT).ValueItems
@@ -203,7 +203,7 @@ Friend Class frmConfig
     ''' the default style.
     ''' </summary>
     Private Sub List_FetchCellStyle(ByVal eventSender As System.Object, ByVal eventArgs As C1.Win.C1TrueDBGrid.FetchCellStyleEventArgs) Handles List.FetchCellStyle
-        Dim CashDeskCode As String = X.Value(eventArgs.Row, 0)
+        Dim CashDeskCode As String = X.Value(eventArgs.Row, CCASHDESK)
         Dim Color As Color
         If CashDeskCode = CodeMasterCashDeskAD Then
             Color = Color.Red
