@@ -202,31 +202,31 @@ Friend Class frmDateTransmission
         ' The collections are read from index 1, so J starts at 1 for row 0.
         J = 1
         For I = 0 To NbT - 1
-            X.Value(I, 6) = SCSTOneDates.Item(J).InternalRef.Value
-            X.Value(I, 2) = SCSTOneDates.Item(J).UserCode.Value
-            X.Value(I, 4) = SCSTOneDates.Item(J).CashDeskCode.Value
-            X.Value(I, 3) = SCSTOneDates.Item(J).CashDeskModelCode.Value
-            X.Value(I, 5) = SCSTOneDates.Item(J).PositionNumber
-            X.Value(I, 1) = STransmission
-            X.Value(I, 0) = SCSTOneDates.Item(J).Nick.Value
+            X.Value(I, CREF) = SCSTOneDates.Item(J).InternalRef.Value
+            X.Value(I, CCASHIER) = SCSTOneDates.Item(J).UserCode.Value
+            X.Value(I, CCASHDESK) = SCSTOneDates.Item(J).CashDeskCode.Value
+            X.Value(I, CCASHDESKMODEL) = SCSTOneDates.Item(J).CashDeskModelCode.Value
+            X.Value(I, CPOSITION) = SCSTOneDates.Item(J).PositionNumber
+            X.Value(I, CSTATUS) = STransmission
+            X.Value(I, CCASE) = SCSTOneDates.Item(J).Nick.Value
             J = J + 1
         Next
 
         For I = NbT To Nb + NbT - 1
             ' I + 1 - NbT maps the first pending row to item 1. With NbT = 2, row 2 reads item 1.
-            X.Value(I, 6) = SCSOneDates.Item(I + 1 - NbT).InternalRef.Value
-            X.Value(I, 2) = SCSOneDates.Item(I + 1 - NbT).UserCode.Value
-            X.Value(I, 4) = SCSOneDates.Item(I + 1 - NbT).CashDeskCode.Value
-            X.Value(I, 3) = SCSOneDates.Item(I + 1 - NbT).CashDeskModelCode.Value
-            X.Value(I, 5) = SCSOneDates.Item(I + 1 - NbT).PositionNumber
-            X.Value(I, 1) = SNoTransmission
+            X.Value(I, CREF) = SCSOneDates.Item(I + 1 - NbT).InternalRef.Value
+            X.Value(I, CCASHIER) = SCSOneDates.Item(I + 1 - NbT).UserCode.Value
+            X.Value(I, CCASHDESK) = SCSOneDates.Item(I + 1 - NbT).CashDeskCode.Value
+            X.Value(I, CCASHDESKMODEL) = SCSOneDates.Item(I + 1 - NbT).CashDeskModelCode.Value
+            X.Value(I, CPOSITION) = SCSOneDates.Item(I + 1 - NbT).PositionNumber
+            X.Value(I, CSTATUS) = SNoTransmission
             ' This also sets Nick on the pending cash state itself, so every pending closing
             ' counts as chosen even if the user edits nothing.
             If bAllSelect Then
-                X.Value(I, 0) = True
+                X.Value(I, CCASE) = True
                 SCSOneDates.Item(I + 1 - NbT).Nick.Value = True
             Else
-                X.Value(I, 0) = SCSOneDates.Item(I + 1 - NbT).Nick.Value
+                X.Value(I, CCASE) = SCSOneDates.Item(I + 1 - NbT).Nick.Value
             End If
         Next
 
