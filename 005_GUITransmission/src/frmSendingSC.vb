@@ -113,8 +113,8 @@ Friend Class frmSendingSC
         If caisses.Count = 0 Then Exit Sub
         For i = 0 To SaleConfigs.Count - 1
             ' Columns 0 and 2 are the CCASE and CREF columns.
-            If X.Value(i, 0) Then
-                ConfigKey = X.Value(i, 2)
+            If X.Value(i, CCASE) Then
+                ConfigKey = X.Value(i, CREF)
                 SaleConfig = SaleConfigs.Item(ConfigKey)
                 transFile = New GTransFile
                 With transFile
