@@ -283,10 +283,10 @@ Friend Class GTransGlobal
                 DatesPTD = New GTransmission.GPartialTransDate
                 ' The number passed here must be the same one passed to GetDatesFromPTD below, so
                 ' the dates belong to the same partial-transfer record.
-                GTransmissionGTGlobal_definst.GT.FindPartialTransDate(UI.Company.Code, 4, DatesPTD)
+                GTransmissionGTGlobal_definst.GT.FindPartialTransDate(UI.Company.Code, GTransmission.GDeclaration.ETypeOfTransmission.ETAccountingExport, DatesPTD)
                 BeginDate = New GBasic.GBDate
                 EndDate = New GBasic.GBDate
-                GTransmissionGTGlobal_definst.GT.GetDatesFromPTD(UI.Company.Code, 4, BeginDate, EndDate)
+                GTransmissionGTGlobal_definst.GT.GetDatesFromPTD(UI.Company.Code, GTransmission.GDeclaration.ETypeOfTransmission.ETAccountingExport, BeginDate, EndDate)
                 bOK = GGlobal.MSendPA.ExportPartialAccount(nMode, BeginDate, EndDate, DatesPTD)
                 Exit Sub
             End If
@@ -297,10 +297,10 @@ Friend Class GTransGlobal
                 Exit Sub
             ElseIf nDir = GTransmission.GDeclaration.ETransDir.ETransDirSend Then
                 DatesPTD = New GTransmission.GPartialTransDate
-                GTransmissionGTGlobal_definst.GT.FindPartialTransDate(UI.Company.Code, 5, DatesPTD)
+                GTransmissionGTGlobal_definst.GT.FindPartialTransDate(UI.Company.Code, GTransmission.GDeclaration.ETypeOfTransmission.INVOICE_DETAIL, DatesPTD)
                 BeginDate = New GBasic.GBDate
                 EndDate = New GBasic.GBDate
-                GTransmissionGTGlobal_definst.GT.GetDatesFromPTD(UI.Company.Code, 5, BeginDate, EndDate)
+                GTransmissionGTGlobal_definst.GT.GetDatesFromPTD(UI.Company.Code, GTransmission.GDeclaration.ETypeOfTransmission.INVOICE_DETAIL, BeginDate, EndDate)
                 bOK = GGlobal.MSendPI.ExportPartialInvoice(nMode, BeginDate, EndDate, DatesPTD)
                 Exit Sub
             End If
