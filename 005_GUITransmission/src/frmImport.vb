@@ -133,8 +133,8 @@ Friend Class frmImport
                             ' A failed macro still lets the lines be collected. The command is
                             ' then skipped when the "==" line is reached.
                             If [Continue] = False Then   'Mauvais parametre.
-                                MsgBoxMessTitle = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 12)
-                                MsgBoxMess = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 18) + " " + FicCmd
+                                MsgBoxMessTitle = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EmsgBadImportTitle)
+                                MsgBoxMess = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EmsgBadParam) + " " + FicCmd
                                 MsgBox(MsgBoxMess, MsgBoxStyle.OkOnly, MsgBoxMessTitle)
                             End If
                             StrCmd = StrCmd & ligne
@@ -171,17 +171,17 @@ Friend Class frmImport
                 FileClose(NumFile)
                 FileClose(numLogFile)
                 If [Continue] = False Then
-                    MsgBoxMessTitle = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 12)
-                    MsgBoxMess = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 13) + " : " + tableft(IndRing)
+                    MsgBoxMessTitle = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EmsgBadImportTitle)
+                    MsgBoxMess = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EmsgBadImport) + " : " + tableft(IndRing)
                     [Continue] = MsgBox(MsgBoxMess, MsgBoxStyle.OkOnly, MsgBoxMessTitle)
                 Else
-                    MsgBoxMessTitle = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 10)
-                    MsgBoxMess = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 11) + " : " + tableft(IndRing)
+                    MsgBoxMessTitle = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EmsgImportTitle)
+                    MsgBoxMess = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EmsgImport1) + " : " + tableft(IndRing)
                     [Continue] = MsgBox(MsgBoxMess, MsgBoxStyle.Information, MsgBoxMessTitle)
                 End If
             Else
-                MsgBoxMessTitle = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 12)
-                MsgBoxMess = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 14) + " : " + tableft(IndRing) + " (" + FicCmd + ")"
+                MsgBoxMessTitle = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EmsgBadImportTitle)
+                MsgBoxMess = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EmsgBadFileImport1) + " : " + tableft(IndRing) + " (" + FicCmd + ")"
                 [Continue] = MsgBox(MsgBoxMess, MsgBoxStyle.OkOnly, MsgBoxMessTitle)
             End If
         Next Indice
@@ -455,10 +455,10 @@ Error_Handler:
         ' With no volume label found on the drive, the user is asked to insert a disk. Answer is 0
         ' when no prompt is shown, which is not Cancel, so unpacking goes ahead.
         If Dir(UpgradeSupport.GBasicGBGlobal_definst.GB.Drive, FileAttribute.Volume) = "" Then
-            Answer = MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 5), MsgBoxStyle.OkCancel, GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 6) + "...")
+            Answer = MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EInsert), MsgBoxStyle.OkCancel, GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EInsertTitle) + "...")
         End If
         If Answer <> MsgBoxResult.Cancel Then
-            GGlobal.MDIMainWindow.MyStatusBar.State(GDeclaration.EGDDDFGD.EGD, GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 9) + "...")
+            GGlobal.MDIMainWindow.MyStatusBar.State(GDeclaration.EGDDDFGD.EGD, GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EstbReceiving) + "...")
             returncode = GGlobal.GTrans.UnzipImport(UpgradeSupport.GBasicGBGlobal_definst.GB.Drive + "GImportExport.zip", AvailableImports)
             GGlobal.MDIMainWindow.MyStatusBar.State(GDeclaration.EGDDDFGD.EGD, "")
             If returncode = True Then
@@ -467,7 +467,7 @@ Error_Handler:
                 [Continue] = False
             End If
         Else
-            MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 7), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 8) + "...")
+            MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.ECancel), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.ECancelTitle) + "...")
             [Continue] = False
         End If
     End Sub
@@ -484,7 +484,7 @@ Error_Handler:
             Me.Cursor = System.Windows.Forms.Cursors.Default
         End If
         If returncode = True Then
-            MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 4), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 3) + "...")
+            MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EReceptionToGDOk), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EGDToDiskTitleGD) + "...")
         Else
             GUI.GErrorMessage.Display(UpgradeSupport.GTransmissionGTGlobal_definst.GT.Error, True, "")
 
@@ -494,14 +494,14 @@ Error_Handler:
 
 
     Private Sub LoadMessage()
-        Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 0)
-        Me.CmdAdd.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 21)
-        Me.CmdDelete.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 22)
+        Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EfrmImport)
+        Me.CmdAdd.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.EcmdAdd)
+        Me.CmdDelete.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.ECmdDelete)
         Me.cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GCancel)
         Me.cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDHelp)
-        Me.cmdImport.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 25)
-        Me.lblImport.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 20)
-        Me.lblImportselected.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, 26)
+        Me.cmdImport.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.ECmdImport)
+        Me.lblImport.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.ElblImport)
+        Me.lblImportselected.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDImport, Label.ElblImportselected)
 
     End Sub
 
