@@ -32,17 +32,17 @@ Friend Class frmConfigDetail
     Private ForceNetworkPath As String
 
     Private Sub LoadMessage()
-        Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 0) & " " & _
+        Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, EfrmConfigDetail.ETitle) & " " & _
                 TC.CashDeskCode.Value
-        cmdSearch.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 2) & "..."
-        chkFtp.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 13)
-        optNetwork.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 4)
-        optMail.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 18)
-        lblUserModem.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 7)
-        lblPassword.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 8)
-        fraCurrent.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 11)
-        cmdTestFtp.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 15)
-        fraLogin.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 17)
+        cmdSearch.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, EfrmConfigDetail.EcmdSearch) & "..."
+        chkFtp.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, EfrmConfigDetail.EchkFtp)
+        optNetwork.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, EfrmConfigDetail.EoptNetwork)
+        optMail.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, EfrmConfigDetail.EoptMail)
+        lblUserModem.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, EfrmConfigDetail.ElblUser)
+        lblPassword.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, EfrmConfigDetail.ElblPassword)
+        fraCurrent.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, EfrmConfigDetail.EfraCurrent)
+        cmdTestFtp.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, EfrmConfigDetail.EcmdTestFtp)
+        fraLogin.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, EfrmConfigDetail.EFraLogin)
         cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDMOK)
         cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GCancel)
     End Sub
@@ -112,7 +112,7 @@ Friend Class frmConfigDetail
             ' The session is closed only after a successful test.
             UpgradeSupport.GTransmissionGTGlobal_definst.GT.TransNet.CloseSession()
             Me.Cursor = Windows.Forms.Cursors.Default
-            MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 16), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, 0))
+            MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, EfrmConfigDetail.ETestFtpOK), MsgBoxStyle.OkOnly, GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDConfigDetail, EfrmConfigDetail.ETitle))
         Else
             Me.Cursor = Windows.Forms.Cursors.Default
             GUI.GErrorMessage.Display(UpgradeSupport.GTransmissionGTGlobal_definst.GT.Error, True, "")
