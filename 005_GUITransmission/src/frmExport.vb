@@ -97,12 +97,12 @@ Friend Class frmExport
 						myAnswer = GTrans.ZipExport(GBasicGBGlobal_definst.GB.Drive & "GImportExport.zip", True, SelectedExportComment)
 						'Affichage message
 						If myAnswer = False Then
-							MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 3)
-							MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 5)
+							MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.EmsgExportTitle)
+							MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.EmsgExport2)
 							MsgBox(MsgBoxMess, MsgBoxStyle.Exclamation, MsgBoxMessTitle)
 						Else
-							MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 3)
-							MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 4)
+							MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.EmsgExportTitle)
+							MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.EmsgExport1)
 							MsgBox(MsgBoxMess, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, MsgBoxMessTitle)
 						End If
 					End If
@@ -249,8 +249,8 @@ Friend Class frmExport
                             If ligne <> "" Then
                                 myAnswer = TreatMacros(ligne)
                                 If Not myAnswer Then
-                                    MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 6)
-                                    MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 11) & " " & MyTmpPath
+                                    MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.EmsgBadExportTitle)
+                                    MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.EmsgBadParam) & " " & MyTmpPath
                                     MsgBox(MsgBoxMess, MsgBoxStyle.OkCancel, MsgBoxMessTitle)
                                 End If
                                 ' Lines are joined with no separator, so a command split across
@@ -295,14 +295,14 @@ Friend Class frmExport
                 FileLog.Close()
 
                 If myAnswer = False Then
-                    MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 6)
-                    MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 7) & " : " & tableft(j)
+                    MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.EmsgBadExportTitle)
+                    MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.EmsgBadExport) & " : " & tableft(j)
                     MsgBox(MsgBoxMess, MsgBoxStyle.OkOnly, MsgBoxMessTitle)
                 Else
                 End If
             Else
-                MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 6)
-                MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, 8) & " : " & tableft(j) & " (" & MyTmpPath & ")"
+                MsgBoxMessTitle = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.EmsgBadExportTitle)
+                MsgBoxMess = MMessage.FindMessage(EUIDataDomain.EUIDDExport, Label.EmsgBadFileExport1) & " : " & tableft(j) & " (" & MyTmpPath & ")"
                 MsgBox(MsgBoxMess, MsgBoxStyle.OkOnly, MsgBoxMessTitle)
             End If
 
