@@ -124,16 +124,16 @@ Friend Class FrmSendPartCust
 		
 		' Any medium other than network gets the modem title.
 		If SubMediaType = GDeclaration.ETypeWindow.ETWNetwork Then
-			Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPartCust, 0)
+			Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPartCust, ELabel.ELTitleNetwork)
 		Else
-			Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPartCust, 2)
+			Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPartCust, ELabel.ELTitleModem)
 		End If
 		
 		cmdSending.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDSend)
 		CmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.Abort)
 		CmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDHelp)
 		
-		lblDestination.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPartCust, 1)
+		lblDestination.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDMSendPartCust, ELabel.ELDestination)
 		
 	End Sub
 	

@@ -29,13 +29,13 @@ Friend Class frmAccountingExport
 	
 	
 	Private Sub LoadMessage()
-        Text = MMessage.FindMessage(EUIDataDomain.EUIDDAccountingExport, 0)
+        Text = MMessage.FindMessage(EUIDataDomain.EUIDDAccountingExport, ELabel.EAELblTitle)
 		' Any other mode keeps only the base title.
 		Select Case transmissionMode
 			Case GTransmission.GDeclaration.ETransMode.ETransModeDisk
-				Text = Text & " " & MMessage.FindMessage(EUIDataDomain.EUIDDAccountingExport, 1)
+				Text = Text & " " & MMessage.FindMessage(EUIDataDomain.EUIDDAccountingExport, ELabel.EAEByDisk)
 			Case GTransmission.GDeclaration.ETransMode.ETransModeNetwork
-				Text = Text & " " & MMessage.FindMessage(EUIDataDomain.EUIDDAccountingExport, 2)
+				Text = Text & " " & MMessage.FindMessage(EUIDataDomain.EUIDDAccountingExport, ELabel.EAEByNetworkModem)
 		End Select
         CmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDClose)
         CmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDHelp)

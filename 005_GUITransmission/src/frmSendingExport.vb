@@ -61,7 +61,7 @@ Friend Class frmSendingExport
             Me.Cursor = System.Windows.Forms.Cursors.Default
             Exit Sub
         End If
-        MDIMainWindow.MyStatusBar.State(1, MMessage.FindMessage(EUIDataDomain.EUIDDSendingExport, 6) & "...")
+        MDIMainWindow.MyStatusBar.State(1, MMessage.FindMessage(EUIDataDomain.EUIDDSendingExport, ELabel.ELCompressing) & "...")
 
         DestFile = "GImportExport.zip"
         DestDir = GBasicGBGlobal_definst.GB.FSystem.GetTempDir
