@@ -453,6 +453,7 @@ Public Class GReportDoc
         End Set
     End Property
     Public Sub Reset()
+        If doc IsNot Nothing Then doc.Dispose()
         doc = New ReportDocument
         Parameters = New Dictionary(Of Short, String)
         CurrentConnexion = New ReportConnector
@@ -534,10 +535,10 @@ Public Class GReportDoc
                         tmp = datestring
                     End If
                 End If
-                i = tmp.IndexOf(Chr(123) & "ts '")
+                i = tmp.IndexOf(Chr(123) & "ts '", i + 1)
             End While
         End If
-        i = source.IndexOf(Chr(123) & "d '")
+        i = tmp.IndexOf(Chr(123) & "d '")
         If i > 0 Then
             While i > 0
                 Dim datestring As String = tmp.Substring(i, tmp.IndexOf(Chr(125), i + 1) - i)
@@ -553,7 +554,7 @@ Public Class GReportDoc
                         tmp = datestring
                     End If
                 End If
-                i = tmp.IndexOf(Chr(123) & "d '")
+                i = tmp.IndexOf(Chr(123) & "d '", i + 1)
             End While
         End If
 
@@ -624,7 +625,7 @@ Public Class GReportDoc
 
             Formula = Nothing
             If ReportName = String.Empty Then
-                If tmp.Length = Value.Length Then
+                If tmp.Length = 0 Then
                     ' pas de nom de formule
                     Formula = New Formula(MAINREPORT, CInt(index), key)
                 Else

@@ -45,6 +45,12 @@ Public Class GUITests
         Assert.Contains("Sort: {Client.Name} DescendingOrder" & vbLf, text)
     End Sub
 
+    <Fact>
+    Public Sub SelectionRewritesADateThatFollowsATimestamp()
+        Dim text As String = RunReport(Sub(doc) doc.SelectionFormula = "{Client.Created} < {ts '2026-12-15 08:30:00'} and {Client.BirthDate} >= {d '2000-01-31'}")
+        Assert.Contains("Selection: {Client.Created} < ""2026-12-15 08:30:00"" and {Client.BirthDate} >= ""2000-01-31 00:00:00""", text)
+    End Sub
+
     <Theory>
     <InlineData("Access", "")>
     <InlineData("Server", "Accounting")>
