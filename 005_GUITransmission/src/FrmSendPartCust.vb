@@ -114,9 +114,21 @@ Friend Class FrmSendPartCust
 		Select Case SubMediaType
 			Case GDeclaration.ETypeWindow.ETWModem
 				' Only the modem case swaps the icon; the network case keeps the designer image.
-				picSendingExport.Image = System.Drawing.Image.FromFile(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\Picture\" & "telecom.ico")
+				Using Img As System.Drawing.Image = System.Drawing.Image.FromFile(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\Picture\" & "telecom.ico")
+					picSendingExport.Image = New System.Drawing.Bitmap(Img)
+				End Using
 			Case GDeclaration.ETypeWindow.ETWNetwork
 		End Select
+		
+	End Sub
+	
+	Private Sub FrmSendPartCust_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+		
+		If SubMediaType = GDeclaration.ETypeWindow.ETWModem AndAlso picSendingExport.Image IsNot Nothing Then
+			Dim Img As System.Drawing.Image = picSendingExport.Image
+			picSendingExport.Image = Nothing
+			Img.Dispose()
+		End If
 		
 	End Sub
 	
