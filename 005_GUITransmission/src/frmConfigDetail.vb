@@ -228,7 +228,7 @@ Friend Class frmConfigDetail
         End If
         cmdOK.Enabled = bEnabled
         ' Testing is offered only when FTP is chosen and the fields are valid.
-        cmdTestFtp.Enabled = bEnabled And cmdTestFtp.Visible
+        cmdTestFtp.Enabled = bEnabled And bFtpChecked
     End Sub
 
     Private Sub txtNetworkPath_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtNetworkPath.TextChanged
