@@ -184,7 +184,7 @@ Partial Class frmInvoicingExport
 		'
 		'frmInvoicingExport
 		'
-		Me.AcceptButton = Me.CmdClose
+		Me.AcceptButton = Me.CmdSend
 		Me.BackColor = System.Drawing.SystemColors.Control
 		Me.CancelButton = Me.CmdClose
 		Me.ClientSize = New System.Drawing.Size(588, 153)
