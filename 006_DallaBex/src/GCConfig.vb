@@ -279,6 +279,9 @@ Public Class GCConfig
                 ' Resets the in-memory fields so nothing from an earlier load survives when no row
                 ' was found.
                 Class_Initialize_Renamed()
+                mvarSaleHisto.Value = True
+                mvarMandatoryFields = 1
+                mvarOrderInvoiceCopyQuantity = 1
             ElseIf rowCount = 1 Then
                 mvarInfoListCountry.SQLToVB(rs.rdoColumns("infolistcountry"))
                 mvarILCountry_CompanyCode.SQLToVB(rs.rdoColumns("ILCountry_CompanyCode"))
@@ -751,9 +754,8 @@ Public Class GCConfig
 
 
     ''' <summary>
-    ''' Sets the default in-memory values. It does not touch mvarMandatoryFields,
-    ''' mvarQuoteInvoiceTitle or _mandatoryFields, so those keep their earlier values after a reset
-    ''' from Find(CompanyCode).
+    ''' Sets the default in-memory values. It does not touch mvarMandatoryFields or
+    ''' _mandatoryFields; Find(CompanyCode) sets those itself after a reset.
     ''' </summary>
     Public Sub Class_Initialize_Renamed()
         mvarInfoListCountry.Value = ""
@@ -796,6 +798,7 @@ Public Class GCConfig
         mvarFamilyType_CompanyCode.Value = ""
         mvarFamilyLinkList.Value = ""
         mvarFamilyLink_CompanyCode.Value = ""
+        mvarQuoteInvoiceTitle.Value = String.Empty
         mvarQuoteBodyText.Value = String.Empty
         mvarQuoteValidityNumberOfRU = 0
         ' Nothing assigned to an enum gives its zero value.

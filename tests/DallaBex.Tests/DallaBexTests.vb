@@ -223,6 +223,18 @@ Public Class DallaBexTests
     End Sub
 
     <Fact>
+    Public Sub Config_OfANewCompany_HoldsTheDefaultRowItInserts()
+        _fixture.UseEngine(True)
+        Dim config As New GCConfig
+        config.MandatoryFields = New GMandatoryFields(129) : config.QuoteInvoiceTitle.Value = "Earlier company"
+        Assert.True(config.Find(New GBString("8")), GBGlobal.GB.Error.ToString())
+        Dim stored As New GCConfig
+        Assert.True(stored.Find(New GBString("8")), GBGlobal.GB.Error.ToString())
+        Assert.Equal(String.Join(" ", stored.MandatoryFields.ToInteger(), stored.OrderInvoiceCopyQuantity, stored.SaleHisto.Value, stored.QuoteInvoiceTitle.Value),
+                     String.Join(" ", config.MandatoryFields.ToInteger(), config.OrderInvoiceCopyQuantity, config.SaleHisto.Value, config.QuoteInvoiceTitle.Value))
+    End Sub
+
+    <Fact>
     Public Sub LastClientCode_OfACashDesk_IsTheNumberAfterItsPrefix()
         _fixture.AddClient("280000045", "A") : _fixture.AddClient("280000007", "B") : _fixture.AddClient("290000099", "C")
         Dim last As Integer
