@@ -543,7 +543,7 @@ Public Class GDallaBex
         ' company.
         SQLStr = SQLStr & " WHERE LEFT(Code,2)" & CashDeskCode.VBtoSQLEgal
         Result = ExecuteQueryWithResult(SQLStr, RS1, NBR)
-        If Result And NBR > 0 Then
+        If Result And NBR > 0 AndAlso Not IsDBNull(RS1.rdoColumns("MCode").Value) Then
             ' Takes the numeric tail of the highest code with this cash-desk prefix. "120000045"
             ' gives 45, so the first renumbered client gets 46.
             ItemNumeric = Right(Trim(RS1.rdoColumns("MCode").Value), 7)
@@ -735,7 +735,7 @@ Public Class GDallaBex
 
         ' Rows are read through GData's connection and written into this database's tmpUnitValues.
         ' The loop stops at the first failed insert.
-        While Not RS.EOF And Result
+        While Result AndAlso Not RS.EOF
 
             BStr.SQLToVB(RS.rdoColumns("CompanyCode").Value)
             Code.SQLToVB(RS.rdoColumns("Code").Value)
@@ -754,7 +754,7 @@ Public Class GDallaBex
 
             RS.MoveNext()
         End While
-        RS.Close() : RS = Nothing
+        If Not RS Is Nothing Then RS.Close() : RS = Nothing
 
         CopyUnitValues = Result
 
@@ -1049,6 +1049,7 @@ Public Class GDallaBex
 				Result = ExecuteQuery(SQLStr)
 
 			End If
+			If Not RS1 Is Nothing Then RS1.Close() : RS1 = Nothing
 			RS.MoveNext()
 		End While
 		If Not RS Is Nothing Then RS.Close() : RS = Nothing
@@ -1148,9 +1149,11 @@ Public Class GDallaBex
         If ExecuteQueryWithResult(Sql, RS, nbr) Then
             If nbr > 0 Then
                 HeadingLabel.SQLToVB(RS.rdoColumns("Label").Value)
+                RS.Close()
                 Return HeadingLabel.Value
             End If
         End If
+        If Not RS Is Nothing Then RS.Close()
 
         Return ""
     End Function
@@ -1175,9 +1178,11 @@ Public Class GDallaBex
         If ExecuteQueryWithResult(Sql, RS, nbr) Then
             If nbr > 0 Then
                 NationalityLabel.SQLToVB(RS.rdoColumns("Label").Value)
+                RS.Close()
                 Return NationalityLabel.Value
             End If
         End If
+        If Not RS Is Nothing Then RS.Close()
 
         Return ""
     End Function
@@ -1202,9 +1207,11 @@ Public Class GDallaBex
         If ExecuteQueryWithResult(Sql, RS, nbr) Then
             If nbr > 0 Then
                 CountryLabel.SQLToVB(RS.rdoColumns("Label").Value)
+                RS.Close()
                 Return CountryLabel.Value
             End If
         End If
+        If Not RS Is Nothing Then RS.Close()
 
         Return ""
 
@@ -1512,10 +1519,9 @@ Public Class GDallaBex
 
         If Not UpgradeSupport.GBasicGBGlobal_definst.GB.InitFromWebService() Then Return False
 
-        ' Inside this function DSN names the parameter, not the DSN property. This lookup uses the
-        ' value as passed even when _DSN fell back to "DallaBex", while ConnectDB reads the
-        ' property.
-        Found = MyDsn.Find(DSN, GBasic.GDeclaration.EDBDriverType.EDBSQLServer)
+        ' Inside this function DSN names the parameter, not the DSN property. This lookup uses
+        ' _DSN, the same name ConnectDB reads through the property.
+        Found = MyDsn.Find(_DSN, GBasic.GDeclaration.EDBDriverType.EDBSQLServer)
         ' Only an SQL Server DSN that names a server counts as found.
         If String.IsNullOrEmpty(MyDsn.SQLServer) Then Found = False
 
@@ -2030,8 +2036,9 @@ Public Class GDallaBex
 	End Function
 
 	Public Function ConnectDB() As Boolean Implements GBasic.IServerManager.ConnectDB
-		' A new GMDB is made on every call, and the previous one is not disposed here. Reconnect
+		' A new GMDB is made on every call, and any previous one is disposed here. Reconnect
 		' disposes it first through DisconnectDB.
+		If Not MDB Is Nothing Then MDB.Dispose()
 		MDB = New GBasic.GMDB()
 
 		' Sets the connection status from the result, raising ServerStatusChanged when it changes.
@@ -2337,6 +2344,7 @@ Public Class GDallaBex
 
         ' Any failure of this SELECT, not only a missing table, leads to the CREATE below.
         result = ExecuteQueryWithResultNoNbr("SELECT * FROM tmpCodeLabel", RS)
+        If Not RS Is Nothing Then RS.Close() : RS = Nothing
 
         If result Then
             Test_tmpCodeLabel = True
@@ -2661,6 +2669,7 @@ Public Class GDallaBex
                 ' Restore the original MDB
                 GGlobal.GGCI.MDB = originalMDB
             End If
+            MyMDB.Dispose()
 
             Return Result
 

@@ -235,6 +235,22 @@ Public Class DallaBexTests
     End Sub
 
     <Fact>
+    Public Sub Renumbering_BeforeAnyCodeOfTheCashDesk_StartsAtOne()
+        _fixture.UseEngine(True)
+        Dim client As New GClient
+        client.CompanyCode.Value = "7" : client.Code.Value = "5" : client.Name.Value = "Renumbered"
+        Assert.True(client.AddNew(True), GBGlobal.GB.Error.ToString())
+        Dim company As String = _fixture.GGC.CompanyCode.Value, cashDesk As String = _fixture.GGC.CashDeskCode.Value
+        _fixture.GGC.CompanyCode.Value = "7" : _fixture.GGC.CashDeskCode.Value = "97"
+        Try
+            Assert.True(_fixture.GGC.RenumClient(New Collection), GBGlobal.GB.Error.ToString())
+        Finally
+            _fixture.GGC.CompanyCode.Value = company : _fixture.GGC.CashDeskCode.Value = cashDesk
+        End Try
+        Assert.True(_fixture.GGC.FindClient(New GBString("7"), New GBString("970000001"), New GClient))
+    End Sub
+
+    <Fact>
     Public Sub LastClientCode_OfACashDesk_IsTheNumberAfterItsPrefix()
         _fixture.AddClient("280000045", "A") : _fixture.AddClient("280000007", "B") : _fixture.AddClient("290000099", "C")
         Dim last As Integer
