@@ -157,14 +157,14 @@ Imports GBasic.GDeclaration
         ' Member rows are removed before the family row they belong to.
         sSQl = sSQl & " WHERE CompanyCode" & Family.CompanyCode.VBtoSQLEgal
         sSQl = sSQl & " AND Family_Code" & Family.Code.VBtoSQLEgal
-        DeleteFamily = GGCI.ExecuteQuery((sSQl))
+        If DeleteFamily Then DeleteFamily = GGCI.ExecuteQuery((sSQl))
 
         ' Delete clients
         If All Then
             ' With All set, Family.Clients must be filled, as FindFamily does through
             ' initMemberAndClientCollection. Each client delete receives GCommit.
             For Each Client In Family.Clients
-                DeleteFamily = Client.Delete(GCommit)
+                If DeleteFamily Then DeleteFamily = Client.Delete(GCommit)
             Next
         End If
 
@@ -357,6 +357,7 @@ Imports GBasic.GDeclaration
         sSQL = sSQL & " WHERE CompanyCode" & Family.CompanyCode.VBtoSQLEgal
         sSQL = sSQL & " AND Family_Code" & Family.Code.VBtoSQLEgal
         bClientExist = GGCI.ExecuteQueryWithResult(sSQL, mySQlResult, lResult)
+        If Not bClientExist Then initMemberAndClientCollection = False
         If bClientExist And lResult > 0 Then
             ClientCode = New GBasic.GBString
             Do While Not mySQlResult.EOF
@@ -1137,6 +1138,9 @@ Imports GBasic.GDeclaration
             clientName.SQLToVB(rs.rdoColumns("FamilyHeadName"))
             clientCode.SQLToVB(rs.rdoColumns("FamilyHeadCode"))
         Else
+            If rs IsNot Nothing Then
+                rs.Close()
+            End If
             Return -1
         End If
         If rs IsNot Nothing Then
@@ -1247,6 +1251,9 @@ Imports GBasic.GDeclaration
         Dim numRows As Integer = -1
         If GGCI.ExecuteQueryWithResult(request, _
         reader, numRows) Then
+            If reader IsNot Nothing Then
+                reader.Close()
+            End If
             ' Return information.
             If numRows = 0 Then
                 ' numRows is the number of rows at or before the object. For example, 75 rows give
