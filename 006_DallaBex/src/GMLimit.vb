@@ -222,7 +222,7 @@ Option Explicit On
             End If
         Else
 
-            MakeQuerySystem = Val_Renamed
+            MakeQuerySystem = String.Join(",", Array.ConvertAll(Of String, String)(Val_Renamed.Split(","c), AddressOf NumericSQLValue))
         End If
 
     End Function
@@ -257,6 +257,7 @@ Option Explicit On
                     'Add a new criteria in the query if involved
                     Cpt = Cpt + 1
                     FieldD = Field
+                    sepVal2 = ""
 
                     Val_Renamed.Value = MakeQuerySystem(Limit.CriteriaList.Item(Ind).Val.Value, BaseType)
 
@@ -567,7 +568,7 @@ Option Explicit On
             For Ind = 1 To Limit.CriteriaList.Count
 
                 If Limit.CriteriaList.Item(Ind).Criteria = Criteria Then
-                    Val_Renamed.Value = CBool(Limit.CriteriaList.Item(Ind).Val.Value) And Limit.CriteriaList.Item(Ind).Comparison = EComparison.ECEgal
+                    Val_Renamed.Value = CBool(Limit.CriteriaList.Item(Ind).Val.Value) Xor (Limit.CriteriaList.Item(Ind).Comparison <> EComparison.ECEgal)
                     CriteriaSt = " AND " & Field & "=" & Val_Renamed.VBtoSQL(GGCI.BaseType)
 
 

@@ -223,6 +223,15 @@ Public Class DallaBexTests
     End Sub
 
     <Fact>
+    Public Sub Limit_BooleanDifferentFromFalse_AsksForTrue()
+        Dim limit As New GLimit
+        Dim criterion As New GLimitCriteria
+        criterion.Criteria = ERefCriteriaAdvanced.ERCANPAI : criterion.Comparison = EComparison.ECDiff : criterion.Val.Value = "False"
+        limit.CriteriaList.Add(criterion)
+        Assert.Equal("AND Client.NPAI=" & New GBBoolean(True).VBtoSQL(_fixture.GGC.BaseType), limit.MakeQueryLimitBoolean(ERefCriteriaAdvanced.ERCANPAI, "Client.NPAI").Trim())
+    End Sub
+
+    <Fact>
     Public Sub Config_OfANewCompany_HoldsTheDefaultRowItInserts()
         _fixture.UseEngine(True)
         Dim config As New GCConfig
