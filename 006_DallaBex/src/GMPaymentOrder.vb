@@ -350,10 +350,9 @@ Public Class GMPaymentOrder
 
         ' A failed read leaves Payments as Nothing, and nothing is moved.
         Dim Payments = GetPaymentsFromClient(Client, PaymentSourceTable, ArchiveDate)
-        If Not Payments Is Nothing Then
+        If Res AndAlso Not Payments Is Nothing Then
             For Each Payment As GPaymentOrder In Payments
-                Payment.InternalStatus += PaymentDestinationTable
-                Payment.Transfer(PaymentDestinationTable, GCommit)
+                If Res Then Res = Payment.Transfer(PaymentDestinationTable, GCommit)
             Next
         End If
 
@@ -371,6 +370,7 @@ Public Class GMPaymentOrder
         S &= " FROM " & IIf(Encashed, GGCI.GetPaymentTableName(EPaymentOrderWorkTable.EPOWTEncash),
                             GGCI.GetPaymentTableName(EPaymentOrderWorkTable.EPOWTCurrent))
         S &= " WHERE [Client_Code]" & Client.Code.VBtoSQLEgal
+        S &= " AND [CompanyCode]" & Client.CompanyCode.VBtoSQLEgal
         Dim dt As New DataTable
         ' The return value only reports whether the query ran. Amount stays 0 when it did not.
         GetPaymentTotal = GGCI.ExecuteQueryWithResultNoNbr(S, dt)

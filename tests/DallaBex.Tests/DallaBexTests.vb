@@ -182,6 +182,10 @@ Public Class DallaBexTests
         Dim payment As New GPaymentOrder
         payment.CompanyCode.Value = "1" : payment.Code.Value = "260000001" : payment.Client_Code.Value = client.Code.Value : payment.Amount.Value = 50
         Assert.True(payment.AddNew(True), GBGlobal.GB.Error.ToString())
+        ' A payment of another company's customer with the same code is not counted.
+        Dim otherPayment As New GPaymentOrder
+        otherPayment.CompanyCode.Value = "2" : otherPayment.Code.Value = "260000002" : otherPayment.Client_Code.Value = client.Code.Value : otherPayment.Amount.Value = 20
+        Assert.True(otherPayment.AddNew(True), GBGlobal.GB.Error.ToString())
         Dim orders As New GBDouble, payments As New GBDouble
         Assert.True(_fixture.GGC.GetOrderTotal(client, False, orders) AndAlso _fixture.GGC.GetPaymentTotal(client, False, payments))
         Assert.Equal("75 50", orders.Value & " " & payments.Value)
@@ -198,8 +202,11 @@ Public Class DallaBexTests
         Assert.True(payment.AddNew(True), GBGlobal.GB.Error.ToString())
         ' As ShowArchiveOrder's OK does (frmArchiveOrder).
         Assert.True(client.TransferSaleAndPayment(New GBDate(Today), EOrderWorkTable.EOWTEdit, EOrderWorkTable.EOWTArchive, EPaymentOrderWorkTable.EPOWTEncash, EPaymentOrderWorkTable.EPOWTArchive, True), GBGlobal.GB.Error.ToString())
-        Assert.True(New GPaymentOrder().Find(EPaymentOrderWorkTable.EPOWTArchive, _company, payment.Code))
+        Dim archived As New GPaymentOrder
+        Assert.True(archived.Find(EPaymentOrderWorkTable.EPOWTArchive, _company, payment.Code))
         Assert.False(New GPaymentOrder().Find(EPaymentOrderWorkTable.EPOWTEncash, _company, payment.Code))
+        ' The status bits: encashed, then archived, each once.
+        Assert.Equal(EPaymentOrderWorkTable.EPOWTEncash Or EPaymentOrderWorkTable.EPOWTArchive, CType(archived.InternalStatus, EPaymentOrderWorkTable))
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
