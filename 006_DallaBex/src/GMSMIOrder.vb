@@ -228,7 +228,7 @@ Public Class GMSMIOrder
         For Each Order In Orders
             ' False makes each delete join the caller's transaction. Each order's own WorkTable
             ' selects the table it is deleted from.
-            DeleteAllFromClientRet = DeleteAllFromOrder(Order, False)
+            If DeleteAllFromClientRet Then DeleteAllFromClientRet = DeleteAllFromOrder(Order, False)
         Next Order
 
         DeleteAllFromClient = DeleteAllFromClientRet
@@ -307,7 +307,7 @@ Public Class GMSMIOrder
 
         For Each Order In Orders
             ' Each transfer joins the outer transaction through the False argument.
-            TransferAllFromClientRet = TransferAllFromOrder(Order, NewWorkTable, False)
+            If TransferAllFromClientRet Then TransferAllFromClientRet = TransferAllFromOrder(Order, NewWorkTable, False)
         Next Order
 
         ' The delete uses each order's WorkTable, so those values decide which table is cleared.
