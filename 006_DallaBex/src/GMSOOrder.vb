@@ -518,7 +518,7 @@ Public Class GMSOOrder
         Send = True
         If GCommit Then Send = GGCI.BeginTransaction()
         ' The MSMIOrder lines of this line are deleted before the line itself.
-        Send = MSMIOrder.DeleteAllFromSOOrder(SOOrder, False)
+        If Send Then Send = MSMIOrder.DeleteAllFromSOOrder(SOOrder, False)
         If Send Then Send = Delete(SOOrder, False)
         If GCommit Then GGCI.EndTransaction(Send)
         DeleteSOOrder = Send
