@@ -561,8 +561,8 @@
         ' FindNextLinkClientSaleMoreInfo can continue from this row.
         FindFirstLinkClientSaleMoreInfo = GGlobal.GGCI.ExecuteQueryWithResult(sQuery, LinkClientSaleMoreInfoResult, nbRecords)
         ' With no rows, the cursor is closed here, and FindNext must not be called.
-        If (nbRecords = 0) And (Not LinkClientSaleMoreInfoResult Is Nothing) Then
-            LinkClientSaleMoreInfoResult.Close()
+        If (Not FindFirstLinkClientSaleMoreInfo) Or (nbRecords = 0) Or (LinkClientSaleMoreInfoResult Is Nothing) Then
+            If Not LinkClientSaleMoreInfoResult Is Nothing Then LinkClientSaleMoreInfoResult.Close()
             FindFirstLinkClientSaleMoreInfo = False
         Else
             InitLinkMoreInfo(MoreInfoCompanyCode, MoreInfoCode, Info, Quantity)
@@ -1124,8 +1124,10 @@
         sQuery = sQuery & " AND FCode" & Code.VBtoSQLEgal
         If MyMdb.ExecuteQueryWithResult(sQuery, res, nbRecords) And nbRecords = 1 Then
             InitFlex2DTATranslation(res, DTATranslation)
+            res.Close()
             Return True
         Else
+            If Not res Is Nothing Then res.Close()
             Return False
         End If
     End Function
@@ -1151,6 +1153,7 @@
                 DTATranslations.Add(DTATranslation)
                 res.MoveNext()
             Loop
+            res.Close()
             Return True
         Else
             Return False
@@ -1290,8 +1293,10 @@
         sQuery = sQuery & " AND DCode" & Code.VBtoSQLEgal
         If MyMdb.ExecuteQueryWithResult(sQuery, res, nbRecords) And nbRecords = 1 Then
             InitDTA2FlexTranslation(res, FlexTranslation)
+            res.Close()
             Return True
         Else
+            If Not res Is Nothing Then res.Close()
             Return False
         End If
     End Function
@@ -1315,6 +1320,7 @@
                 FlexTranslations.Add(FlexTranslation)
                 res.MoveNext()
             Loop
+            res.Close()
             Return True
         Else
             Return False
