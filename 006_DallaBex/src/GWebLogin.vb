@@ -109,6 +109,7 @@ Public Class GWebLogin
             Return True
         End If
 
+        If vbResult = True AndAlso MyRS IsNot Nothing Then MyRS.Close()
         Return False
     End Function
 
