@@ -122,6 +122,9 @@ Module MainG7Version
         Catch ex As Exception
             WriteLog("Error SetRegistryFullControl: " & ex.ToString)
             MsgBox("Warning: cannot set registry full control to IXNOREL & ODBC. Setup will continue anyway." & vbCrLf & ex.Message)
+        Finally
+            If ixnorelKey IsNot Nothing Then ixnorelKey.Close()
+            If odbcKey IsNot Nothing Then odbcKey.Close()
         End Try
     End Sub
 
@@ -351,7 +354,10 @@ Module MainG7Version
     Private Sub UpdateSeasonDate()
         Dim GVMDBDAO As New GVMDBDAO
 
-        If Not GVMDBDAO.Init(IO.Path.Combine(GCurrentPath, "Admin\GAdmin.mdb")) Then Exit Sub
+        If Not GVMDBDAO.Init(IO.Path.Combine(GCurrentPath, "Admin\GAdmin.mdb")) Then
+            GVMDBDAO.Dispose()
+            Exit Sub
+        End If
 
         Dim GBStartDate As New GBasic.GBDate(DateTime.Today)
         Dim GBEndDate As New GBasic.GBDate(DateTime.Today.AddYears(1))
@@ -360,6 +366,7 @@ Module MainG7Version
         QueryStr = QueryStr & ", EndDate=" & GBEndDate.DateTimeVBtoSQL(GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess)
 
         GVMDBDAO.ExecuteQuery(QueryStr)
+        GVMDBDAO.Dispose()
 
     End Sub
 
@@ -425,6 +432,7 @@ Module MainG7Version
         Try
             FileCopy(source, dest)
         Catch ex As Exception
+            WriteLog("CopyModelAdminLocal Error: " & ex.ToString)
         End Try
     End Sub
 
