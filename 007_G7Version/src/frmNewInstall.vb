@@ -14,9 +14,10 @@ Public Class frmNewInstall
     Public Shared Function GetGPath() As String
         ' Blocks until the dialog closes, then returns the trimmed text, e.g. "  D:\Data " gives
         ' "D:\Data".
-        Dim frm As New frmNewInstall()
-        frm.ShowDialog()
-        Return frm.InstallPath
+        Using frm As New frmNewInstall()
+            frm.ShowDialog()
+            Return frm.InstallPath
+        End Using
     End Function
 
     Private ReadOnly Property InstallPath() As String
@@ -79,6 +80,7 @@ Public Class frmNewInstall
         Dim driveType As IO.DriveType = GBasicCS.Tool.GetDriveType(InstallPath)
         If driveType = DRIVE_REMOVABLE Then
             ShowErrorInvalidPath("Lecteur amovible")
+            Return False
         End If
 
         ' A random GUID name means no existing file is overwritten by the probe.
