@@ -53,7 +53,7 @@ Public Class GGAdmin
 				If Not Init Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMCannotInitFromIniFile) & " GAdmin.mdb", Me.GetType.Name, Reflection.MethodInfo.GetCurrentMethod.Name, "")
 			End If
 			If Init Then Init = MADMConfig.FindConfig(ADMConfig)
-			InitOK = True
+			InitOK = Init
 		End If
 	End Function
 
@@ -428,7 +428,7 @@ Module GGlobal
 			' A fresh copy of the model database is filled in Temp. Only the six tables below are
 			' carried over from the source, and every other table stays as it is in the model.
 			newDB = GBasicGBGlobal_definst.GB.Temp + "\GInvoicing.mdb"
-			CopyFile(GBasicGBGlobal_definst.GB.G7Path + "\ModelDB\GInvoicing.mdb", newDB)
+			CleanInvoicing = CopyFile(GBasicGBGlobal_definst.GB.G7Path + "\ModelDB\GInvoicing.mdb", newDB)
 		End If
 		If CleanInvoicing Then CleanInvoicing = gcMdb.Init(newDB)
 		If CleanInvoicing Then
@@ -461,11 +461,11 @@ Module GGlobal
 			CleanInvoicing = gcMdb.ExecuteQuery(command)
 			LogFile.LogStatus(GBasicCS.TraceLevel.Info, "Restore LetterConfig", CleanInvoicing)
 		End If
+		' The temporary database is closed before it overwrites the original. If any step
+		' failed, the file at path is left untouched.
+		gcMdb.Dispose()
 		If CleanInvoicing Then
-			' The temporary database is closed before it overwrites the original. If any step
-			' failed, the file at path is left untouched.
-			gcMdb.Dispose()
-			CopyFile(newDB, path)
+			CleanInvoicing = CopyFile(newDB, path)
 		End If
 	End Function
 
@@ -478,9 +478,9 @@ Module GGlobal
 			command = "DELETE FROM AccountState"
 			CleanTransmission = gcMdb.ExecuteQuery(command)
 			command = "DELETE FROM SCTransmissionState"
-			CleanTransmission = gcMdb.ExecuteQuery(command)
+			CleanTransmission = CleanTransmission And gcMdb.ExecuteQuery(command)
 			command = "DELETE FROM TransmissionState"
-			CleanTransmission = gcMdb.ExecuteQuery(command)
+			CleanTransmission = CleanTransmission And gcMdb.ExecuteQuery(command)
 		End If
 		gcMdb.Dispose()
 	End Function
@@ -511,6 +511,7 @@ Module GGlobal
 			command = "DELETE FROM LastTicketNumber"
 			CleanLastTicketNumberInGDeviceMDB = gcMdb.ExecuteQuery(command)
 		End If
+		gcMdb.Dispose()
 		LogFile.LogStatus(GBasicCS.TraceLevel.Error, "Delete last ticket number", CleanLastTicketNumberInGDeviceMDB)
 	End Function
 
@@ -551,6 +552,7 @@ Module GGlobal
 
 			gcMdb.EndTransaction(TranslateAllPeriods)
 		End If
+		gcMdb.Dispose()
 
 	End Function
 
