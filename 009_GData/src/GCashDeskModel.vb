@@ -50,7 +50,7 @@ Public Class GCashDeskModel
 	End Function
 
     Public Shared Function MakeItemListWithoutCode(ByVal Company As GCompany, ByVal WithSuppliers As Boolean) As GBasic.GItemList
-        MakeItemListWithoutCode = GGData.MakeDefaultItemListWithoutCode("CashDeskModel", Company, False)
+        MakeItemListWithoutCode = GGData.MakeDefaultItemListWithoutCode("CashDeskModel", Company, WithSuppliers)
 	End Function
 	
 	Public Function GetLimitations(ByRef contractCustomers As GCollectionGContractCustomer, ByRef priceGroups As GCollectionGPriceGroup, ByRef tickets As GCollectionGTicket) As Boolean
