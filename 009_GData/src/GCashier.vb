@@ -368,8 +368,10 @@ Public Class GCashier
             If GCommit Then
                 Update = GGlobal.MDB.BeginTransaction
             End If
-            Update = GGlobal.MCashier.UpdateCashier(Me, False)
-            If GCommit Then GGlobal.MDB.EndTransaction(Update)
+            If Update Then
+                Update = GGlobal.MCashier.UpdateCashier(Me, False)
+                If GCommit Then GGlobal.MDB.EndTransaction(Update)
+            End If
         End If
     End Function
 
