@@ -58,6 +58,11 @@ Public Class GCodeGenerator
     ''' &amp; CalendarType.
     ''' </summary>
     Private Shared ptHashtables As New Hashtable()
+    ''' <summary>
+    ''' One cached table per group type, because group codes only have to be unique within their
+    ''' own type.
+    ''' </summary>
+    Private Shared grHashtables As New Hashtable()
 
     ''' <summary>
     ''' Maps a product, consumer and validity combination key to the ticket code already given for
@@ -104,9 +109,10 @@ Public Class GCodeGenerator
     ''' </summary>
     ''' <remarks></remarks>
     Public Shared Function GetNextGroupCode(ByVal Company As GCompany, ByVal GroupType As GDeclaration.EGroupTypeCode, ByRef code As String) As Boolean
-        If GCodeGenerator.htGroup Is Nothing Then
-            GCodeGenerator.htGroup = GetHashTable(GGroup.MakeItemList(Company, GroupType))
+        If Not GCodeGenerator.grHashtables.ContainsKey(GroupType) Then
+            GCodeGenerator.grHashtables.Add(GroupType, GetHashTable(GGroup.MakeItemList(Company, GroupType)))
         End If
+        GCodeGenerator.htGroup = DirectCast(GCodeGenerator.grHashtables(GroupType), Hashtable)
 
         If GetNextCodeFiveDigits(Company, GCodeGenerator.htGroup, code) Then
             Return True
@@ -659,10 +665,11 @@ Public Class GCodeGenerator
         GCodeGenerator.htGroup = Nothing
         GCodeGenerator.htCashDeskModel = Nothing
 
-        ' These two tables are replaced with empty ones rather than set to Nothing, because their
+        ' These tables are replaced with empty ones rather than set to Nothing, because their
         ' Get methods call ContainsKey without a null check.
         GCodeGenerator.iliHashtables = New Hashtable()
         GCodeGenerator.ptHashtables = New Hashtable()
+        GCodeGenerator.grHashtables = New Hashtable()
 
         GCodeGenerator.htTickets = Nothing
         GCodeGenerator.htSupportType = Nothing
