@@ -1043,10 +1043,15 @@ Public Class GCompany
             Mandatory = False
         Else
             ' Rewrites Code in place to its integer form before any other check, so "007" is
-            ' stored and compared as "7". A code that is not a whole number, or that exceeds
-            ' Int32, makes CInt throw instead of returning False. A fractional string is rounded,
+            ' stored and compared as "7". A code that is not a number, or that exceeds
+            ' Int32, records the code error and returns False. A fractional string is rounded,
             ' for example "2.5" becomes "2".
-            mvarCode.Value = CStr(CInt(mvarCode.Value))
+            Try
+                mvarCode.Value = CStr(CInt(mvarCode.Value))
+            Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, 13, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "Mandatory", "", "", 0, "")
+                Mandatory = False
+            End Try
         End If
         ' Name is checked only after the code passed, so at most one error is recorded per call.
         If Mandatory Then
@@ -1143,6 +1148,7 @@ Public Class GCompany
         If Not ValidateTax Then
             ' The tax created here starts today at rate 0.
             AddNewTaxAndTaxPeriod(mvarCode.Value, GGlobal.MMessage.FindMessage(MyDomainDefaultDataLabel, EDefaultDataLabel.EDDLTaxCodeEXO), GGlobal.MMessage.FindMessage(MyDomainDefaultDataLabel, EDefaultDataLabel.EDDLTaxLabelEXO), System.DateTime.Today(), 0)
+            ValidateTax = GGlobal.GDI.FindTax(mvarCode, New GBString("EXO"), lTax)
         End If
 
     End Function

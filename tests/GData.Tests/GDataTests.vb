@@ -245,6 +245,13 @@ Public Class GDataTests
     End Sub
 
     <Fact>
+    Public Sub Company_WithACodeThatIsNoNumber_IsRefused()
+        Dim company As New GCompany
+        company.Code.Value = "A1" : company.Name.Value = "Lodge"
+        Assert.False(company.AddNew(True))
+    End Sub
+
+    <Fact>
     Public Sub CodeGenerator_GivesTheNextFreeCode()
         Dim company As New GCompany
         Dim taken As New GPriceGroup With {.PGType = GDeclaration.EPriceGroupType.EPGDescribed, .Calendar_Type = GDeclaration.ECalendarType.ECATPrice}
