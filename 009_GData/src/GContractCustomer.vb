@@ -131,14 +131,14 @@ Imports GBasic
     ''' WithSuppliers widens the company filter through ConfigCodeToSQLEgal.
     ''' </summary>
     Public Shared Function MakeItemList_(ByVal Company As GCompany, ByVal WithSuppliers As Boolean, ByVal displayCode As Boolean) As GBasic.GItemList
-        Dim sort As String = String.Empty
+        Dim sort As String = "Name"
         Dim asc As Boolean = GetOrderBy(Company.Code, sort)
         ' CompanyCode is added after the chosen sort, so rows with the same code and name in
         ' different companies always come out in a fixed order.
         Return GBasic.GItemList.MakeListCodeAndCompany(MDB, asc, Company.IsOtherConfigSuppliers(), "SELECT Code, CompanyCode, Name FROM ContractCustomer WHERE CompanyCode" + Company.ConfigCodeToSQLEgal(WithSuppliers) + " ORDER BY " + sort + ", CompanyCode", "Code", "CompanyCode", "Name", displayCode, 5)
     End Function
     Public Shared Function MakeItemListAllCompanies() As GBasic.GItemList
-        Dim sort As String = String.Empty
+        Dim sort As String = "Name"
         Dim asc As Boolean = GetOrderBy(GDI.CompanyCode, sort)
         ' No company filter is applied here. The sort comes from the presentation of the current
         ' company held by GDI, not of each row's company, and the company column is passed as
@@ -146,7 +146,7 @@ Imports GBasic
         Return GBasic.GItemList.MakeListCodeAndCompany(MDB, asc, GDI.NumberOfCompany > 1, "SELECT Code, CompanyCode, Name FROM ContractCustomer ORDER BY " + sort + ", CompanyCode", "Code", "CompanyCode", "Name", True, 5)
     End Function
     Public Shared Function MakeItemListWithMail(ByVal Company As GCompany, ByVal WithSuppliers As Boolean, ByVal displayCode As Boolean, ByVal e_mailable As Boolean) As GBasic.GItemList
-        Dim sort As String = String.Empty
+        Dim sort As String = "Name"
         Dim asc As Boolean = GetOrderBy(Company.Code, sort)
         Dim query As String = "SELECT Code, CompanyCode, Name FROM ContractCustomer WHERE CompanyCode" + Company.ConfigCodeToSQLEgal(WithSuppliers)
 
@@ -173,7 +173,7 @@ Imports GBasic
     Public Shared Function MakeItemListFromCustomerType(ByVal Company As GCompany, ByVal WithSuppliers As Boolean,
                                                         ByVal displayCode As Boolean,
                                                         ByVal contractCustomerTypeCompanyCode As GBString, ByVal contractCustomerTypeCode As GBString) As GBasic.GItemList
-        Dim sort As String = String.Empty
+        Dim sort As String = "Name"
         Dim asc As Boolean = GetOrderBy(Company.Code, sort)
         Dim query As String = "SELECT Code, CompanyCode, Name FROM ContractCustomer WHERE CompanyCode" + Company.ConfigCodeToSQLEgal(WithSuppliers)
         ' The type filter applies only when both the type company code and the type code are
