@@ -216,9 +216,10 @@ Public Class GCurrency
 				
 				' Second Step: Converts Euro to Dest
 				Status = GGlobal.GDI.EuroCurrency.FindExchangeRateIn(DestinCurrency, TDestinMainRate)
-				' The combined rate is destination over source: euro rates of 2 for this currency
-				' and 3 for the destination give 1.5.
-				Rate_Renamed.Value = TDestinMainRate.Value / Rate_Renamed.Value
+				' The combined rate is source over destination, the factor the amount is divided
+				' by: euro rates of 2 for this currency and 3 for the destination give 2/3. A zero
+				' destination rate leaves 0.
+				If Not (TDestinMainRate.Value = 0) Then Rate_Renamed.Value = Rate_Renamed.Value / TDestinMainRate.Value Else Rate_Renamed.Value = 0
 			End If
 			
 			' Converts With Only One Parity

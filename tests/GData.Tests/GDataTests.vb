@@ -251,6 +251,24 @@ Public Class GDataTests
         Assert.False(company.AddNew(True))
     End Sub
 
+    ''' <summary>Two in-currencies of company 1 at 2 and 3 to the euro (kept by company 9): an amount is divided by 2/3.</summary>
+    <Fact>
+    Public Sub ConvertRate_BetweenTwoInCurrencies_GoesThroughTheEuro()
+        Dim euro As New GCurrency, krona As New GCurrency With {.CurrencyType = GDeclaration.ECurrencyType.ECTIn}, krone As New GCurrency With {.CurrencyType = GDeclaration.ECurrencyType.ECTIn}
+        euro.CompanyCode.Value = "9" : euro.Code.Value = "978"
+        krona.CompanyCode.Value = "1" : krona.Code.Value = "752"
+        krone.CompanyCode.Value = "1" : krone.Code.Value = "208"
+        Assert.True(euro.AddLinkExchangeRateIn(krona, New GBDouble(2), True) AndAlso euro.AddLinkExchangeRateIn(krone, New GBDouble(3), True))
+        Dim kept As GCurrency = _fixture.GD.EuroCurrency, rate As New GBDouble
+        _fixture.GD.EuroCurrency = euro
+        Try
+            Assert.True(krona.FindConvertRateIn(krone, rate))
+        Finally
+            _fixture.GD.EuroCurrency = kept
+        End Try
+        Assert.Equal(2 / 3, rate.Value, 9)
+    End Sub
+
     <Fact>
     Public Sub CodeGenerator_GivesTheNextFreeCode()
         Dim company As New GCompany
