@@ -495,8 +495,8 @@ Public Class GCustomerType
             End Select
         End If
         ' With no presentation configured, or any other representation value, this returns
-        ' Object.ToString. That is the type name, not the label.
-        Return MyBase.ToString
+        ' the label.
+        Return Me.mvarLabel.Value
     End Function
 
 End Class
