@@ -71,6 +71,7 @@ Public Class GDataPresentation
         RCode = Validate()
         ' Persistence runs only when CompanyCode is set.
         If RCode Then RCode = GGLOBAL.MDataPresentation.AddNew(Me, commit)
+        If RCode Then GDataProxy.ResetDataPresentation()
 
         Return RCode
     End Function
