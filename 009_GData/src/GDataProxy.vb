@@ -611,6 +611,7 @@ Public NotInheritable Class GDataProxy
         _infoLists = New Dictionary(Of String, GInfoList)
         _infoListItems = New Dictionary(Of String, List(Of GInfoListItem))
         _infoItems = New Dictionary(Of String, GInfoListItem)
+        _actionPads = New Dictionary(Of String, GActionPad)
         _dataPresentation = New Dictionary(Of String, GDataPresentation)
         _taxes = New Dictionary(Of String, GTax)
         _cashDesks = New Dictionary(Of String, GCashDesk)
