@@ -49,7 +49,7 @@ Public Class GGroup
 
         Query = "SELECT CompanyCode,Code,Label"
         Query = Query & " FROM TGroup"
-        Query = Query & " WHERE CompanyCode" & Company.ConfigCompanys.VBToSQLEgal
+        Query = Query & " WHERE CompanyCode" & Company.ConfigCodeToSQLEgal(WithSuppliers)
         Query = Query & " AND GroupType_Code" & GGlobal.GDI.GetGroupTypeCode(GroupType).VBtoSQLEgal
         Query = Query & " ORDER BY CompanyCode,Code"
 
