@@ -523,13 +523,14 @@ Friend Class GMCashDesk
 
       MySt = " SELECT * FROM CashDesk"
       MySt = MySt & " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
+      If Not MyCashDesks Is Nothing Then MyCashDesks.Close() : MyCashDesks = Nothing
       MyReturnValue = MDB.ExecuteQueryWithResult(MySt, MyCashDesks, MyNbrRecord)
 
       If MyReturnValue = True And Not MyCashDesks Is Nothing And MyNbrRecord > 0 Then
          InitCashDesk(MyCashDesks, CashDesk)
       Else
          GDI.Error.Init(MMessage, 11, Error_Renamed.EFindFirstCashDesk, GBasic.GDeclaration.EErrorLevel.EInfo, "GMCashDesk", "FindFirstCashDesk", CompanyCode.Value)
-         MyCashDesks = Nothing
+         If Not MyCashDesks Is Nothing Then MyCashDesks.Close() : MyCashDesks = Nothing
          MyReturnValue = False
       End If
 
@@ -551,6 +552,8 @@ Friend Class GMCashDesk
             If MyCashDesks.EOF = False Then
                InitCashDesk(MyCashDesks, CashDesk)
                MyReturnValue = True
+            Else
+               MyCashDesks.Close() : MyCashDesks = Nothing
             End If
          End If
       End If
@@ -808,13 +811,20 @@ Friend Class GMCashDesk
       Dim i As Long = 1
       Dim companyCode As New GBasic.GBString
 
-      ' ResetCashDeskModelSortOrder sets SortOrder to 0 on every model of every company, not just
-      ' the one in the list. With GCommit True it ends its own transaction before the renumbering
-      ' below opens another.
-      If ResetCashDeskModelSortOrder(GCommit) = True Then
+      ' SortOrder is first set to 0 on every model of the companies in the list, in the same
+      ' transaction as the renumbering below.
+      If MyReturnValue = True Then
          If GCommit = True Then
             MyReturnValue = MDB.BeginTransaction
          End If
+         For Each cdm As GCashDeskModel In CashDeskModels
+            MySt = "UPDATE CashDeskModel SET"
+            MySt = MySt & " SortOrder=0"
+            MySt = MySt & " WHERE CompanyCode" & cdm.CompanyCode.VBtoSQLEgal
+            If MyReturnValue = True Then
+               MyReturnValue = MDB.ExecuteQuery(MySt)
+            End If
+         Next
          ' Models get 1, 2, 3… in list order. Example: a list of three models gives them 1, 2 and
          ' 3. The follow-up update then gives the value 4 to every other model of that company
          ' still at 0.
@@ -1004,13 +1014,14 @@ Friend Class GMCashDesk
       ' Row order is whatever GDI.OrderByClause returns for EDTSaleProfile in this company.
       ' FindAllCashDeskModel uses the same clause, so both list models in the same order.
       MySt = MySt & GDI.OrderByClause(CompanyCode, GDeclaration.EDataType.EDTSaleProfile)
+      If Not MyCashDeskModels Is Nothing Then MyCashDeskModels.Close() : MyCashDeskModels = Nothing
       MyReturnValue = MDB.ExecuteQueryWithResult(MySt, MyCashDeskModels, MyNbrRecord)
 
       If MyReturnValue = True And Not MyCashDeskModels Is Nothing And MyNbrRecord > 0 Then
          InitCashDeskModel(MyCashDeskModels, CashDeskModel)
       Else
          GDI.Error.Init(MMessage, 11, Error_Renamed.EFindFirstCashDeskModel, GBasic.GDeclaration.EErrorLevel.EInfo, "GMCashDesk", "FindFirstCashDeskModel", CompanyCode.Value)
-         MyCashDeskModels = Nothing
+         If Not MyCashDeskModels Is Nothing Then MyCashDeskModels.Close() : MyCashDeskModels = Nothing
          MyReturnValue = False
       End If
 
@@ -1030,6 +1041,8 @@ Friend Class GMCashDesk
             If MyCashDeskModels.EOF = False Then
                InitCashDeskModel(MyCashDeskModels, CashDeskModel)
                MyReturnValue = True
+            Else
+               MyCashDeskModels.Close() : MyCashDeskModels = Nothing
             End If
          End If
       End If
@@ -1717,6 +1730,7 @@ Friend Class GMCashDesk
       End If
 
       If MyReturnValue = True Then
+         If Not MyDBResult Is Nothing Then MyDBResult.Close() : MyDBResult = Nothing
          MySt = "SELECT Group_CompanyCode,Group_Type,Group_Code"
          MySt = MySt & " FROM CashDeskModelGroup"
          MySt = MySt & " WHERE CashDeskModel_CompanyCode" & CopyCashDeskModel.CompanyCode.VBtoSQLEgal
@@ -1742,6 +1756,7 @@ Friend Class GMCashDesk
       End If
 
       If MyReturnValue = True Then
+         If Not MyDBResult Is Nothing Then MyDBResult.Close() : MyDBResult = Nothing
          MySt = "SELECT PriceGroup_CompanyCode,PriceGroup_Code"
          MySt = MySt & " FROM CashDeskModelPriceGroup"
          MySt = MySt & " WHERE CashDeskModel_CompanyCode" & CopyCashDeskModel.CompanyCode.VBtoSQLEgal
@@ -1765,6 +1780,7 @@ Friend Class GMCashDesk
       End If
 
       If MyReturnValue = True Then
+         If Not MyDBResult Is Nothing Then MyDBResult.Close() : MyDBResult = Nothing
          MySt = "SELECT ContractCustomer_CompanyCode,ContractCustomer_Code"
          MySt = MySt & " FROM CashDeskModelContractCustomer"
          MySt = MySt & " WHERE CashDeskModel_CompanyCode" & CopyCashDeskModel.CompanyCode.VBtoSQLEgal
@@ -1957,6 +1973,7 @@ Friend Class GMCashDesk
          MyReturnValue = MDB.ExecuteQueryWithResult(MySt, MyDBResult, MyNbr)
          If MyReturnValue = True And MyNbr = 0 Then
             ' No price groups defined: load all price group for all the companies
+            MyDBResult.Close()
             For C = 0 To MyNbrRecord - 1
                MySt = "SELECT CompanyCode,Code,Label,Sale,Loyalty,Group_CompanyCode,Group_Code,Group_Type,SortOrder"
                MySt = MySt & " FROM PriceGroup"
@@ -1971,6 +1988,7 @@ Friend Class GMCashDesk
                   ' the model's groups. MyNbrGroup tells it whether that check applies.
                   MyReturnValue = LoadPriceGroup(CashDeskModel, PriceGroups, MyNbr, MyDBResult, MyNbrGroup)
                End If
+               If MyReturnValue = False Then Exit For
             Next C
          ElseIf MyReturnValue = True Then
             MyReturnValue = LoadPriceGroup(CashDeskModel, PriceGroups, MyNbr, MyDBResult, MyNbrGroup)
@@ -1992,6 +2010,7 @@ Friend Class GMCashDesk
          If MyReturnValue = True And MyNb = 0 Then
             ' No contract customer defined, get all the contract customer from the companies
             ' of that cahsdeskmodel
+            MyDBResult.Close()
             For C = 0 To MyNbrRecord - 1
                ' The fallback applies only to companies whose link has SaleContractCustomer set.
                ' Other companies contribute no contract customer.
@@ -2014,7 +2033,7 @@ Friend Class GMCashDesk
          End If
       End If
 
-      If MyNbrRecord >= 1 Then
+      If MyReturnValue = True And MyNbrRecord >= 1 Then
          ' One company at least then selfservice Mode
          ' all the company must have price group and products
          For C = 1 To MyNbrRecord
@@ -2517,6 +2536,7 @@ Friend Class GMCashDesk
       MySt = MySt & " AND TFunction=" & GDeclaration.ETransmissionDirection.ETDPlanning
       MyReturnValue = MDB.ExecuteQueryWithResult(MySt, MyDBResult, MyNbrRecord)
       If MyReturnValue = True And MyNbrRecord <> 0 Then GetAuthorization = GetAuthorization Or 4
+      If Not MyDBResult Is Nothing Then MyDBResult.Close() : MyDBResult = Nothing
 
       MySt = "SELECT Master_Code FROM Transmission"
       MySt = MySt & " WHERE CompanyCode" & CashDesk.CompanyCode.VBtoSQLEgal
@@ -2524,6 +2544,7 @@ Friend Class GMCashDesk
       MySt = MySt & " AND TFunction=" & GDeclaration.ETransmissionDirection.ETDexport
       MyReturnValue = MDB.ExecuteQueryWithResult(MySt, MyDBResult, MyNbrRecord)
       If MyReturnValue = True And MyNbrRecord <> 0 Then GetAuthorization = GetAuthorization Or 2
+      If Not MyDBResult Is Nothing Then MyDBResult.Close() : MyDBResult = Nothing
 
       ' This query is not limited to any company or desk. Bit 1 is set here only when the whole
       ' table has no planning row.
@@ -2531,6 +2552,7 @@ Friend Class GMCashDesk
       MySt = MySt & " WHERE TFunction=" & GDeclaration.ETransmissionDirection.ETDPlanning
       MyReturnValue = MDB.ExecuteQueryWithResult(MySt, MyDBResult, MyNbrRecord)
       If MyReturnValue = True And MyNbrRecord = 0 Then GetAuthorization = GetAuthorization Or 1
+      If Not MyDBResult Is Nothing Then MyDBResult.Close() : MyDBResult = Nothing
 
       MySt = "SELECT Code FROM Transmission"
       MySt = MySt & " WHERE Master_CompanyCode" & CashDesk.CompanyCode.VBtoSQLEgal
@@ -2538,6 +2560,7 @@ Friend Class GMCashDesk
       MySt = MySt & " AND TFunction=" & GDeclaration.ETransmissionDirection.ETDPlanning
       MyReturnValue = MDB.ExecuteQueryWithResult(MySt, MyDBResult, MyNbrRecord)
       If MyReturnValue = True And MyNbrRecord <> 0 Then GetAuthorization = GetAuthorization Or 1
+      If Not MyDBResult Is Nothing Then MyDBResult.Close() : MyDBResult = Nothing
 
       MySt = "SELECT Code FROM Transmission"
       MySt = MySt & " WHERE Master_CompanyCode" & CashDesk.CompanyCode.VBtoSQLEgal
@@ -2630,12 +2653,12 @@ Friend Class GMCashDesk
       'Select from transmission table  master from the current company code and current cashdesk code
       MySt = "SELECT Code FROM Transmission"
       ' Here CashDesk plays the master. The row sought has CashdeskCode as the exporting desk
-      ' under CashDesk's company, with Master_Code equal to CashDesk.Code under the given
-      ' CompanyCode.
-      MySt = MySt & " WHERE CompanyCode" & CashDesk.CompanyCode.VBtoSQLEgal
+      ' under the given CompanyCode, with Master_Code equal to CashDesk.Code under CashDesk's
+      ' company.
+      MySt = MySt & " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
       MySt = MySt & " AND Code" & CashdeskCode.VBtoSQLEgal
       MySt = MySt & " AND TFunction=" & GDeclaration.ETransmissionDirection.ETDexport
-      MySt = MySt & " AND Master_CompanyCode" & CompanyCode.VBtoSQLEgal
+      MySt = MySt & " AND Master_CompanyCode" & CashDesk.CompanyCode.VBtoSQLEgal
       MySt = MySt & " AND Master_Code" & CashDesk.Code.VBtoSQLEgal
       ' A failed query also returns False, so False does not tell a missing link from an error.
       MyReturnValue = MDB.ExecuteQueryWithResult(MySt, MyDBResult, MyNbrRecord)
@@ -3376,6 +3399,7 @@ No_Exit:
          End If
       End If
 
+      If Not MyDBResult Is Nothing Then MyDBResult.Close() : MyDBResult = Nothing
       GetCashdeskCode = MyReturnValue
 
    End Function
@@ -3421,6 +3445,7 @@ No_Exit:
          End While
       End If
 
+      If Not MyDBResult Is Nothing Then MyDBResult.Close() : MyDBResult = Nothing
       Return SaleProfiles
    End Function
    ''' <summary>
