@@ -139,7 +139,10 @@ Friend Class GMCashier
             While Not MyResult.EOF
                 Cashier = New GData.GCashier
                 InitCashier(MyResult, Cashier)
-                GSafeGSGlobal_definst.GSA.FindProfile(Cashier.Profile_CompanyCode, Cashier.Profile_Code, Cashier.Profile)
+                If Not GSafeGSGlobal_definst.GSA.FindProfile(Cashier.Profile_CompanyCode, Cashier.Profile_Code, Cashier.Profile) Then
+                    FindCashierByExternalRef = Nothing
+                    Exit While
+                End If
                 FindCashierByExternalRef.Add(Cashier)
                 MyResult.MoveNext()
             End While
