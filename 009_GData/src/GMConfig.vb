@@ -75,8 +75,8 @@ Friend Module GMConfig
             gQuery &= "," & Config.CashPayment_Code.VBtoSQL
             gQuery &= "," & Config.UseControlTicketNumber.VBtoSQL(GGlobal.MDB.BaseType)
             gQuery &= "," & Config.NewFontsCodingUnit.VBtoSQL(GGlobal.MDB.BaseType)
-            gQuery &= "," & Config.StartDate.DateTimeVBtoSQL(GGlobal.MDB.BaseType)
-            gQuery &= "," & Config.EndDate.DateVBtoSQL(GGlobal.MDB.BaseType)
+            gQuery &= "," & Config.StartDate.DateVBtoSQL(GGlobal.MDB.BaseType)
+            gQuery &= "," & Config.EndDate.DateTimeVBtoSQL(GGlobal.MDB.BaseType)
             gQuery &= "," & Config.BlockingReason_CompanyCode.VBtoSQL
             gQuery &= "," & Config.BlockingReason_Code.VBtoSQL
             gQuery &= "," & Config.SaleProfileWithInventory.VBtoSQL(GGlobal.MDB.BaseType)
