@@ -78,6 +78,7 @@ Friend Class GMContractCustomer
             End While
         End If
 
+        If ResultSet IsNot Nothing Then ResultSet.Close()
 
         'Return Result Value
         FindContractCustomerListWithLabel = NoError
@@ -169,7 +170,7 @@ Friend Class GMContractCustomer
 
         'If no result then close result
         If NbRecord = 0 Then
-            ContractCustomerResultSet.Close()
+            If ContractCustomerResultSet IsNot Nothing Then ContractCustomerResultSet.Close()
             NoError = False
         End If
 
@@ -636,7 +637,8 @@ Friend Class GMContractCustomer
 
         ' The reset runs and, with GCommit, commits in its own transaction before the numbering
         ' transaction begins.
-        If Not ResetContractCustomerSortOrder(GCommit) Then
+        If ContractCustomers.Count > 0 Then companyCode.Value = ContractCustomers(ContractCustomers.Count - 1).CompanyCode.Value
+        If Not ResetCompanyContractCustomerSortOrder(companyCode, GCommit) Then
             Return False
         End If
 
@@ -757,6 +759,21 @@ Friend Class GMContractCustomer
             GGlobal.GDI.Error.Class = "GMContractCustomer"
             GGlobal.GDI.Error.Method = "ResetContractCustomerSortOrder"
             GGlobal.GDI.Error.Info = String.Empty
+        End If
+        Return result
+    End Function
+
+    ' Sets SortOrder to 0 on the rows of the given company only.
+    Private Function ResetCompanyContractCustomerSortOrder(ByVal companyCode As GBasic.GBString, ByVal GCommit As Boolean) As Boolean
+        Dim result As Boolean = True
+        Dim command As String = "UPDATE ContractCustomer SET SortOrder=0 WHERE CompanyCode" & companyCode.VBtoSQLEgal
+        If GCommit Then result = GGlobal.MDB.BeginTransaction()
+        If result Then result = GGlobal.MDB.ExecuteQuery(command)
+        If GCommit Then GGlobal.MDB.EndTransaction(result)
+        If Not result Then
+            GGlobal.GDI.Error.Class = "GMContractCustomer"
+            GGlobal.GDI.Error.Method = "ResetContractCustomerSortOrder"
+            GGlobal.GDI.Error.Info = companyCode.Value
         End If
         Return result
     End Function
@@ -1510,6 +1527,7 @@ Friend Class GMContractCustomer
             objectType.SQLToVB(resultSet2.rdoColumns("ContractCustomerTypeLabel"))
             objectExternalRef.SQLToVB(resultSet2.rdoColumns("ExternalRef"))
         Else
+            If resultSet2 IsNot Nothing Then resultSet2.Close()
             Return -1
         End If
         If resultSet2 IsNot Nothing Then resultSet2.Close()
@@ -1583,16 +1601,17 @@ Friend Class GMContractCustomer
             tempLimitSubQuery.Append(" AND")
         End If
         If tempAccomplishSubQuery.Length > 0 Then
-            tempAccomplishSubQuery.Append(" OR (" & tempLimitSubQuery.ToString())
-            ' The final tie-breaker compares Ids with "<=", so the object counts itself and a
-            ' count of 120 means it is row 120. The Id expression must stay built exactly as the
-            ' view's Id column is built.
-            tempAccomplishSubQuery.Append(" '" & GBasic.GGBasic.FormatId(New GBasic.GBString("' & RTRIM(" & viewName & ".MyCompanyCode) & '"), New GBasic.GBString("' & RTRIM(" & viewName & ".MyCode)")) & " <= " & objectViewId.TranslateLikeCriteria(False) & ")")
-            If whereClause.Length > 0 Then
-                whereClause.Append(" AND (" & tempAccomplishSubQuery.ToString() & ")")
-            Else
-                whereClause.Append(tempAccomplishSubQuery.ToString())
-            End If
+            tempAccomplishSubQuery.Append(" OR ")
+        End If
+        tempAccomplishSubQuery.Append("(" & tempLimitSubQuery.ToString())
+        ' The final tie-breaker compares Ids with "<=", so the object counts itself and a
+        ' count of 120 means it is row 120. The Id expression must stay built exactly as the
+        ' view's Id column is built.
+        tempAccomplishSubQuery.Append(" '" & GBasic.GGBasic.FormatId(New GBasic.GBString("' & RTRIM(" & viewName & ".MyCompanyCode) & '"), New GBasic.GBString("' & RTRIM(" & viewName & ".MyCode)")) & " <= " & objectViewId.TranslateLikeCriteria(False) & ")")
+        If whereClause.Length > 0 Then
+            whereClause.Append(" AND (" & tempAccomplishSubQuery.ToString() & ")")
+        Else
+            whereClause.Append(tempAccomplishSubQuery.ToString())
         End If
 
         ' The page comes from the number of rows this query returns, not from a COUNT(*).
@@ -1602,6 +1621,7 @@ Friend Class GMContractCustomer
         resultSet = Nothing
         countObjectsBeforeNumber = -1
         If GGlobal.MDB.ExecuteQueryWithResult(countQuery.ToString(), resultSet, countObjectsBeforeNumber) Then
+            If resultSet IsNot Nothing Then resultSet.Close()
             If countObjectsBeforeNumber = 0 Then
                 Return 1
             End If
