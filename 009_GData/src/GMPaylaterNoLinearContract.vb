@@ -49,8 +49,9 @@ Friend Class GMPaylaterNoLinearContract
     ReturnCode = True
     UpdateDate = New GBasic.GBDate(DateTime.Now)
 
-    ' Only Label is written. The key columns select the row and are never changed here.
+    ' Only Label and UpdateDate are written. The key columns select the row and are never changed here.
     Request = "UPDATE PaylaterNoLinear SET" & " Label=" & Contract.Label.VBtoSQL
+    Request = Request & ",UpdateDate=" & UpdateDate.DateTimeVBtoSQL(MDB.BaseType)
     Request = Request & " WHERE CompanyCode" & Contract.CompanyCode.VBtoSQLEgal
     Request = Request & " AND Code" & Contract.Code.VBtoSQLEgal
 
