@@ -385,11 +385,11 @@ Friend Class GMPayment
         ' When the deleted currency is the session's second currency, the session reference is
         ' dropped and companies are unlinked from it. False is passed so the unlink joins this
         ' transaction rather than opening its own.
-        If GGlobal.GDI.SecondCurrency IsNot Nothing Then
+        If Commit AndAlso GGlobal.GDI.SecondCurrency IsNot Nothing Then
             If GGlobal.GDI.SecondCurrency.Code.Value = TCurrency.Code.Value And
                GGlobal.GDI.SecondCurrency.CompanyCode.Value = TCurrency.CompanyCode.Value Then
-                GGlobal.GDI.SecondCurrency = Nothing
                 Commit = GGlobal.MCompany.UnlinkAllFromCurrency(TCurrency, False)
+                If Commit Then GGlobal.GDI.SecondCurrency = Nothing
             End If
         End If
 
@@ -479,7 +479,7 @@ Friend Class GMPayment
 
         FindExchangeRateInOK = True
         Query = " SELECT Rate1In2 FROM ExchangeRate WHERE TCurrency_Code1" & BaseCurrency.Code.VBtoSQLEgal
-        Query = Query & " AND TCurrency_CompanyCode1" & TCurrency.CompanyCode.VBtoSQLEgal
+        Query = Query & " AND TCurrency_CompanyCode1" & BaseCurrency.CompanyCode.VBtoSQLEgal
         Query = Query & " AND TCurrency_CompanyCode2" & TCurrency.CompanyCode.VBtoSQLEgal
         Query = Query & " AND TCurrency_Code2" & TCurrency.Code.VBtoSQLEgal
 
@@ -1072,12 +1072,14 @@ Friend Class GMPayment
         Dim SortOrder As Long = 1
         Dim companyCode As New GBasic.GBString()
 
-        ' The reset sets SortOrder to 0 for every row of every company. With GCommit True it is
-        ' committed before the numbering transaction begins, so a later failure leaves sort orders
-        ' at 0.
-        If Not ResetPaymentTypeSortOrder(GCommit) Then Return False
-
+        ' The reset sets SortOrder to 0 for every row of the listed companies, inside the same
+        ' transaction as the numbering.
         If GCommit Then Commit = GGlobal.MDB.BeginTransaction()
+        For Each resetPaymentType As GData.GPaymentType In PaymentTypes
+            Query = "UPDATE PaymentType SET SortOrder=0"
+            Query = Query & " WHERE CompanyCode" & resetPaymentType.CompanyCode.VBtoSQLEgal
+            If Commit Then Commit = GGlobal.MDB.ExecuteQuery(Query)
+        Next
         For Each currentPaymentType As GData.GPaymentType In PaymentTypes
             Query = "UPDATE PaymentType SET"
             Query = Query & " SortOrder=" & SortOrder
@@ -1241,6 +1243,7 @@ Friend Class GMPayment
                 myResult.MoveNext()
             End While
         End If
+        If Not myResult Is Nothing Then myResult.Close()
 
         Return FindPaymentType
     End Function
@@ -1523,6 +1526,7 @@ Friend Class GMPayment
         FindTapeOK = True
         Query = " SELECT * FROM PaymentType "
         Query = Query & " WHERE Tape=" & Tape
+        Query = Query & " AND CompanyCode" & CompanyCode.VBtoSQLEgal
         Query = Query & " AND Code" & Code.VBtoSQLDiff
         FindTapeOK = GGlobal.MDB.ExecuteQueryWithResult(Query, myResult, NbrRow)
 
@@ -1674,6 +1678,10 @@ Friend Class GMPayment
         Dim Query As String
 
         'lecture dans base
+        If Not TaxPeriodResult Is Nothing Then
+            TaxPeriodResult.Close()
+            TaxPeriodResult = Nothing
+        End If
         Query = "SELECT StartDate,Rate"
         Query = Query & " FROM TaxPeriod"
         Query = Query & " WHERE CompanyCode" & TaxCompanyCode.VBtoSQLEgal
@@ -1683,7 +1691,10 @@ Friend Class GMPayment
 
         ' On an empty result the cursor is closed here, so FindNextTaxPeriod must not follow.
         If NbrRow = 0 Then
-            TaxPeriodResult.Close()
+            If Not TaxPeriodResult Is Nothing Then
+                TaxPeriodResult.Close()
+                TaxPeriodResult = Nothing
+            End If
             Commit = False
         Else
             StartDate.SQLToVB(TaxPeriodResult.rdoColumns("StartDate").Value)
@@ -1706,6 +1717,7 @@ Friend Class GMPayment
 
         If TaxPeriodResult.EOF Then
             TaxPeriodResult.Close()
+            TaxPeriodResult = Nothing
             Commit = False
         Else
             StartDate.SQLToVB(TaxPeriodResult.rdoColumns("StartDate").Value)
@@ -1757,9 +1769,10 @@ Friend Class GMPayment
         Query = "DELETE FROM PaymentTypeMoreInfo"
         Query = Query & " WHERE PaymentType_Code" & PaymentType.Code.VBtoSQLEgal
         Query = Query & " AND PaymentType_CompanyCode" & PaymentType.CompanyCode.VBtoSQLEgal
-        Commit = GGlobal.MDB.ExecuteQuery(Query)
+        Commit = True
 
         If GCommit Then Commit = GGlobal.MDB.BeginTransaction
+        If Commit Then Commit = GGlobal.MDB.ExecuteQuery(Query)
         DeleteAllLinkMoreInfo = Commit
         If GCommit Then GGlobal.MDB.EndTransaction(Commit)
         DeleteAllLinkMoreInfo = Commit
