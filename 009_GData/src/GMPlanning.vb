@@ -792,6 +792,8 @@ Friend Class GMPlanning
 		
 		' MyPeriodTypeResult is left open on purpose so that FindNextPeriodType can continue from
 		' it.
+		If Not MyPeriodTypeResult Is Nothing Then MyPeriodTypeResult.Close()
+		MyPeriodTypeResult = Nothing
 		MyBool = GGlobal.MDB.ExecuteQueryWithResult(MyQuery, MyPeriodTypeResult, MyNbTradAg)
 		MyBool = MyBool And (MyNbTradAg > 0)
         If MyBool Then
@@ -853,6 +855,8 @@ Friend Class GMPlanning
 		MyQuery = MyQuery & " AND P.StartDate<=" & endDate.DateTimeVBtoSQL(UpgradeSupport.GDGlobal_definst.GD.BaseType) 
 		MyQuery = MyQuery & " ORDER BY PT.Code"
 		
+		If Not MyPeriodTypeResult Is Nothing Then MyPeriodTypeResult.Close()
+		MyPeriodTypeResult = Nothing
 		MyBool = GGlobal.MDB.ExecuteQueryWithResult(MyQuery, MyPeriodTypeResult, MyNbTradAg)
 		
         ' PeriodTypeList must already exist. It is emptied even when the query fails or returns
@@ -902,6 +906,8 @@ Friend Class GMPlanning
         MyQuery = MyQuery & " AND P.StartDate<=" & endDate.DateTimeVBtoSQL(UpgradeSupport.GDGlobal_definst.GD.BaseType)
         MyQuery = MyQuery & " ORDER BY P.StartDate"
 		
+		If Not MyPeriodTypeResult Is Nothing Then MyPeriodTypeResult.Close()
+		MyPeriodTypeResult = Nothing
 		MyBool = GGlobal.MDB.ExecuteQueryWithResult(MyQuery, MyPeriodTypeResult, MyNbTradAg)
 		
 		MyBool = MyBool And (MyNbTradAg <> 0)
@@ -969,6 +975,8 @@ Friend Class GMPlanning
 		
 		MyQuery = MyQuery & " ORDER BY StartDate"
 		
+		If Not MyPeriodResult Is Nothing Then MyPeriodResult.Close()
+		MyPeriodResult = Nothing
 		MyBool = GGlobal.MDB.ExecuteQueryWithResult(MyQuery, MyPeriodResult, MyNbTradAg)
         MyBool = MyBool And (MyNbTradAg > 0)
         If MyBool Then
