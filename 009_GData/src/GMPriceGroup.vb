@@ -786,14 +786,21 @@ Friend Class GMPriceGroup
         Dim MySQL As String
         Dim SortOrder As Long = 1
         Dim CompanyCode As New GBasic.GBString
-        ' The reset clears SortOrder on every row of the table, for all companies. It runs in its
-        ' own transaction before this one opens, so it stays applied even if the renumbering below
-        ' is rolled back.
-        If ResetPriceGroupSortOrder(GCommit) Then
-            Result = True
-            If GCommit Then
-                Result = GGlobal.MDB.BeginTransaction()
-            End If
+        ' The reset clears SortOrder on the rows of the companies in the list only. It runs inside
+        ' the same transaction as the renumbering below.
+        Result = True
+        If GCommit Then
+            Result = GGlobal.MDB.BeginTransaction()
+        End If
+        If Result Then
+            For Each PriceGroup In PriceGroups
+                MySQL = "UPDATE PriceGroup SET"
+                MySQL = MySQL & " SortOrder=0"
+                MySQL = MySQL & " WHERE CompanyCode" & PriceGroup.CompanyCode.VBtoSQLEgal
+                If Result Then
+                    Result = GGlobal.MDB.ExecuteQuery(MySQL)
+                End If
+            Next
             For Each PriceGroup In PriceGroups
                 MySQL = "UPDATE PriceGroup SET"
                 MySQL = MySQL & " SortOrder=" & SortOrder
@@ -1449,6 +1456,10 @@ Friend Class GMPriceGroup
                 priceGroupList.Add(MyPriceGroup)
                 Result.MoveNext()
             End While
+        End If
+        'Release result set from memory
+        If Not Result Is Nothing Then
+            Result.Close()
         End If
 
     End Function
@@ -2840,7 +2851,7 @@ Friend Class GMPriceGroup
             idValue.SQLToVB(data.rdoColumns("Id"))
             priceGroupCompanyCode.SQLToVB(data.rdoColumns("MyCompanyCode"))
             priceGroupKeyCode.SQLToVB(data.rdoColumns("MyCode"))
-            nameValue.SQLToVB(data.rdoColumns("Name"))
+            nameValue.SQLToVB(data.rdoColumns("Label"))
         Else
             'Error treatment
             Return -1
@@ -2882,7 +2893,7 @@ Friend Class GMPriceGroup
                 Select Case key
                     Case "MyCode" : sortValue = priceGroupKeyCode
                     Case "MyCompanyCode" : sortValue = priceGroupCompanyCode
-                    Case "Name" : sortValue = nameValue
+                    Case "Label" : sortValue = nameValue
                 End Select
                 filterValue = CStr(IIf(Not sortValue Is Nothing, sortValue.TranslateLikeCriteria(False), Nothing))
                 If Not filterValue Is Nothing AndAlso filterValue.Length = 1 Then
@@ -2904,7 +2915,7 @@ Friend Class GMPriceGroup
         ' every filtered row is counted, so the object is placed on the last page.
         If orValue.Length > 0 Then
             orValue.Append(" OR (" & innerSortCondition.ToString)
-            orValue.Append(" '" & GBasic.GGBasic.FormatId(New GBasic.GBString("' & RTRIM(" & tableName & ".CompanyCode) & '"), New GBasic.GBString("' & RTRIM(" & tableName & ".Code)")) & " <= " & idValue.TranslateLikeCriteria(False) & ")")
+            orValue.Append(" " & tableName & ".Id <= " & idValue.TranslateLikeCriteria(False) & ")")
             If whereClause.Length > 0 Then
                 whereClause.Append(" AND (" & orValue.ToString & ")")
             Else
@@ -2912,7 +2923,7 @@ Friend Class GMPriceGroup
             End If
         End If
 
-        pageRequest.Append("SELECT " & tableName & ".Code " _
+        pageRequest.Append("SELECT " & tableName & ".Id " _
             & fromClause.ToString & whereClause.ToString & pagesNumberRequest.ToString)
 
         filteredObjectsNumber = -1
@@ -2920,6 +2931,9 @@ Friend Class GMPriceGroup
         maxRows = -1
 
         If GGlobal.MDB.ExecuteQueryWithResult(pageRequest.ToString, pageData, maxRows) Then
+            If Not pageData Is Nothing Then
+                pageData.Close()
+            End If
             ' maxRows is the count of rows up to and including the object. A count of 0 gives page
             ' 1, 100 gives page 2, and 101 gives page 3.
             If maxRows = 0 Then

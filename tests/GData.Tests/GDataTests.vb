@@ -244,6 +244,13 @@ Public Class GDataTests
         Assert.Equal({GGBasic.FormatId(New GBString("1"), New GBString("SAJ"), 1), GGBasic.FormatId(New GBString("1"), New GBString("SAJ"), 2)}, From row As DataRow In page.Rows Select CStr(row("Id")))
     End Sub
 
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub PriceGroupPad_GivesThePageOfAPriceGroup(ByVal sqlServer As Boolean)
+        _fixture.UseEngine(sqlServer)
+        Dim byLabel As New Dictionary(Of String, GBasic.GDeclaration.ESortDirection) From {{"Label", GBasic.GDeclaration.ESortDirection.Ascending}}
+        Assert.Equal(1, _fixture.GD.GetPriceGroupsPadPage(_company, New GBString("00"), Nothing, byLabel, GGBasic.FormatId(New GBString("1"), New GBString("WINTER")), Nothing))
+    End Sub
+
     <Fact>
     Public Sub Company_WithACodeThatIsNoNumber_IsRefused()
         Dim company As New GCompany
@@ -267,6 +274,19 @@ Public Class GDataTests
             _fixture.GD.EuroCurrency = kept
         End Try
         Assert.Equal(2 / 3, rate.Value, 9)
+    End Sub
+
+    <Fact>
+    Public Sub PriceGroupSortOrder_OfOneCompany_LeavesTheOtherCompanysOrder()
+        Dim other As New GPriceGroup With {.PGType = GDeclaration.EPriceGroupType.EPGDescribed, .Calendar_Type = GDeclaration.ECalendarType.ECATPrice, .SortOrder = 5}
+        other.CompanyCode.Value = "2" : other.Code.Value = "AUTUMN" : other.Label.Value = "Autumn"
+        other.Calendar_CompanyCode.Value = "1" : other.Calendar_Code.Value = "STAND"
+        Assert.True(other.AddNew(True), GBGlobal.GB.Error.ToString())
+        Dim winter As New GPriceGroup, found As New GPriceGroup
+        Assert.True(_fixture.GD.FindPriceGroup(_company, New GBString("WINTER"), winter))
+        Assert.True(_fixture.GD.UpdatePriceGroupSortOrder(New List(Of GPriceGroup) From {winter}, True))
+        Assert.True(_fixture.GD.FindPriceGroup(New GBString("2"), New GBString("AUTUMN"), found))
+        Assert.Equal(5, CInt(found.SortOrder))
     End Sub
 
     <Fact>
