@@ -276,9 +276,10 @@ Friend Class GMPrinting
         Dim Nbr As Integer
 
 
-        ' The bar-code and key-card counters start at zero, so a usage with no PrintingFormat row
+        ' All three counters start at zero, so a usage with no PrintingFormat row
         ' reports zero.
         OPOSKeyCardNumber = 0
+        OPOSPaperNumber = 0
         OPOSBarCodeNumber = 0
 
         ' Returns one row per OPOSUsage value across all companies. Groups for values other than
@@ -458,12 +459,17 @@ Friend Class GMPrinting
         SQLQuery = SQLQuery & " ORDER BY XPos,YPos "
         ' After a successful call the result set stays open in TextField_Result. FindNextTextField
         ' reads from it and closes it when it reaches the end.
+        If Not TextField_Result Is Nothing Then
+            TextField_Result.Close()
+            TextField_Result = Nothing
+        End If
         MyResult = GGlobal.MDB.ExecuteQueryWithResult(SQLQuery, TextField_Result, NbrOfRow)
 
         ' With zero rows the result set is closed at once and False is returned, so
         ' FindNextTextField must not follow.
         If NbrOfRow = 0 And MyResult Then
             TextField_Result.Close()
+            TextField_Result = Nothing
             MyResult = False
         End If
 
@@ -502,10 +508,15 @@ Friend Class GMPrinting
         ' Bar codes come back ordered by XPos and then YPos, and FindNextBarCodeField continues
         ' from this result set.
         SQLQuery = SQLQuery & " ORDER BY XPos,YPos "
+        If Not BarCodeField_Result Is Nothing Then
+            BarCodeField_Result.Close()
+            BarCodeField_Result = Nothing
+        End If
         MyResult = GGlobal.MDB.ExecuteQueryWithResult(SQLQuery, BarCodeField_Result, NbrOfRow)
 
-        If NbrOfRow = 0 Then
+        If NbrOfRow = 0 And MyResult Then
             BarCodeField_Result.Close()
+            BarCodeField_Result = Nothing
             MyResult = False
         End If
 
@@ -544,10 +555,15 @@ Friend Class GMPrinting
         ' Pictures come back ordered by XPos and then YPos, and FindNextPictureField continues
         ' from this result set.
         SQLQuery = SQLQuery & " ORDER BY XPos,YPos "
+        If Not PictureField_Result Is Nothing Then
+            PictureField_Result.Close()
+            PictureField_Result = Nothing
+        End If
         MyResult = GGlobal.MDB.ExecuteQueryWithResult(SQLQuery, PictureField_Result, NbrOfRow)
 
-        If NbrOfRow = 0 Then
+        If NbrOfRow = 0 And MyResult Then
             PictureField_Result.Close()
+            PictureField_Result = Nothing
             MyResult = False
         End If
 
@@ -686,6 +702,7 @@ Friend Class GMPrinting
         If TextField_Result.EOF = True Then
             MyResult = False
             TextField_Result.Close()
+            TextField_Result = Nothing
         End If
 
         ' lecture et initialisation de l'objet
@@ -714,6 +731,7 @@ Friend Class GMPrinting
         ' fin de fichier ?
         If BarCodeField_Result.EOF = True Then
             BarCodeField_Result.Close()
+            BarCodeField_Result = Nothing
             MyResult = False
         End If
 
@@ -739,6 +757,7 @@ Friend Class GMPrinting
         ' fin de fichier ?
         If PictureField_Result.EOF = True Then
             PictureField_Result.Close()
+            PictureField_Result = Nothing
             MyResult = False
         End If
 
@@ -3252,7 +3271,7 @@ Friend Class GMPrinting
         Dim SQLQuery As String
 
         SQLQuery = " UPDATE SupportType SET "
-        SQLQuery &= "  Label = " & GBasic.GBString.VBtoSQLEgal(SupportType.Label)
+        SQLQuery &= "  Label = " & GBasic.GBString.VBtoSQL(SupportType.Label)
         SQLQuery &= ", Kind = " & SupportType.Kind.ToSQL()
         SQLQuery &= ", EraseLength = " & SupportType.EraseLength.ToString()
         SQLQuery &= " WHERE CompanyCode" & GBasic.GBString.VBtoSQLEgal(SupportType.CompanyCode)
