@@ -277,8 +277,8 @@ Partial Friend Class GMTicket
     End Function
 
     ''' <summary>
-    ''' Renumbers validities by their position in the list, starting at 1. It returns False without
-    ''' opening a transaction if the reset fails.
+    ''' Renumbers validities by their position in the list, starting at 1. The reset and the
+    ''' renumbering run in the same transaction.
     ''' </summary>
     Public Function UpdateValiditySortOrder(ByVal Validities As List(Of GValidity), ByVal GCommit As Boolean) As Boolean
         Dim lResult As Boolean = False
@@ -287,17 +287,24 @@ Partial Friend Class GMTicket
         Dim lIndex As Long = 1
         Dim lCompanyCode As GBString = New GBString
 
-        ' The reset zeroes every row, so after this step any validity missing from the list still
-        ' has SortOrder 0.
-        If ResetValiditySortOrder(GCommit) Then
+        ' The reset zeroes every row of the listed companies, so after this step any validity of
+        ' those companies missing from the list still has SortOrder 0.
+        lResult = True
 
-            lResult = True
+        If GCommit Then
+            ' With GCommit the reset and the renumbering share one transaction.
+            lResult = GGlobal.MDB.BeginTransaction
+        End If
 
-            If GCommit Then
-                ' With GCommit the reset has already been committed in its own transaction before
-                ' this one begins.
-                lResult = GGlobal.MDB.BeginTransaction
+        For Each lValidity As GValidity In Validities
+            lQuery = "UPDATE Validity SET"
+            lQuery &= " SortOrder=0"
+            lQuery &= " WHERE CompanyCode" & lValidity.CompanyCode.VBtoSQLEgal
+
+            If lResult Then
+                lResult = GGlobal.MDB.ExecuteQuery(lQuery)
             End If
+        Next
 
             ' Once lResult is False, the remaining items are not executed. The first such item
             ' records the error and stops the loop.
@@ -345,8 +352,6 @@ Partial Friend Class GMTicket
             If GCommit Then
                 GGlobal.MDB.EndTransaction(lResult)
             End If
-
-        End If
 
         UpdateValiditySortOrder = lResult
     End Function
