@@ -122,13 +122,16 @@ Partial Friend Class GMTicket
         LastCmpCd = New GBasic.GBString
 
         ' The reset clears SortOrder on every ticket of every company, not only the listed ones.
-        ' When GCommit is True it commits in its own transaction before the one opened below. On
-        ' failure the method returns False without opening a transaction, and the error details
+        ' It runs inside the transaction opened below, so it is undone with the renumbering. On
+        ' failure the method ends that transaction and returns False, and the error details
         ' are those set by the reset.
-        If Not ResetTicketSortOrder(GCommit) Then GoTo TheEnd
-
         GReturn = True
         If GCommit Then GReturn = GGlobal.MDB.BeginTransaction()
+        If GReturn AndAlso Not ResetTicketSortOrder(False) Then
+            If GCommit Then GGlobal.MDB.EndTransaction(False)
+            GReturn = False
+            GoTo TheEnd
+        End If
 
         For Each Ticket As GTicket In Tickets
             GSQLString = "UPDATE Ticket SET"
