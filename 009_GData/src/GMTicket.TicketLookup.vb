@@ -519,6 +519,10 @@ Partial Friend Class GMTicket
         SQLQuery = " Delete from TmpAllTicket "
 
         Result = GGlobal.MDB.ExecuteQuery(SQLQuery)
+        If Not Result Then
+            ExtractAllTicket = False
+            Exit Function
+        End If
 
         ' Cree la requete pour la recuperation du nombre de TICKETS
         SQLQuery = " SELECT CompanyCode,Code,MinUnit,MaxUnit,Label"
@@ -580,7 +584,7 @@ Partial Friend Class GMTicket
 
         If Not RS Is Nothing Then RS.Close()
 
-        ExtractAllTicket = True
+        ExtractAllTicket = Result
 
     End Function
 
