@@ -55,8 +55,6 @@ Partial Friend Class GMTicket
         query = query & " AND ParamTicket.Ticket_Code=Ticket.Code"
         query = query & " AND ParamTicket.Ticket_MinUnit=Ticket.MinUnit"
 
-        query = query & " ORDER BY Ticket.Code, Ticket.MinUnit"
-
         query = query & GGlobal.GDI.OrderByClause(CompanyCode, GDeclaration.EDataType.EDTProduct, "Ticket")
 
         ' This variant returns no row count, so the loop relies only on EOF.
@@ -74,6 +72,8 @@ Partial Friend Class GMTicket
                 mdrTic.MoveNext()
             Loop
         End If
+
+        If mdrTic IsNot Nothing Then mdrTic.Close()
     End Function
 
     ''' <summary>
