@@ -412,10 +412,11 @@ Partial Friend Class GMTicket
         If GGlobal.MDB.ExecuteQueryWithResult(Req, rs, Nb) Then
             If Nb = 1 Then
                 Code = GBasic.GBString.ConvertFromSQL(rs.rdoColumns("Code").Value)
-                Return True
-            Else
-                Return False
             End If
+            If rs Is Nothing = False Then
+                rs.Close()
+            End If
+            Return Nb = 1
         Else
             Return False
         End If
