@@ -459,7 +459,7 @@ Partial Friend Class GMTicket
     ''' <summary>
     ''' This passes the same LinkTicketResult field that FindNextLinkTicket walks, but it does not
     ''' update the stored price group codes. Calling it during a FindFirst/FindNext walk leaves that
-    ''' walk reading this query's result.
+    ''' walk on this query's closed result.
     ''' </summary>
     Public Function FindLinkTicket(ByVal PriceGroupKey As GBasic.GCodeAndCompany, ByVal MainKey As GBasic.GTicketCodeUsage, ByVal LinkKey As GBasic.GTicketCodeUsage, ByRef LinkTicketType As GDeclaration.ELinkTicketType, ByRef OnePrinting As GBasic.GBBoolean, ByRef FreeLink As GBasic.GBBoolean, ByRef QuantityDeducted As GBasic.GBBoolean, ByRef Quantity As Short, ByRef MoreInfoLink As GBasic.GBBoolean, ByRef SupportUsed As GBasic.GBBoolean) As Boolean
 
@@ -516,6 +516,7 @@ Partial Friend Class GMTicket
                 ' LECTURE
 
                 FindOK = InitLinkTicket(New GBasic.GBString(PriceGroupKey.CompanyCode), New GBasic.GBString(PriceGroupKey.Code), LTicket, LinkTicketType, OnePrinting, FreeLink, QuantityDeducted, Quantity, MoreInfoLink, SupportUsed)
+                LinkTicketResult.Close()
             End If
         End If
 
