@@ -416,12 +416,12 @@ Partial Class GMTicket
 
         NoError = True
 
-        SQLQuery = " UPDATE PriceGroupLinkMoreInfo SET Store=" & Store.VBtoSQL(MDB.BaseType)
+        SQLQuery = " UPDATE PriceGroupTicketMoreInfo SET Store=" & Store.VBtoSQL(MDB.BaseType)
         SQLQuery = SQLQuery & ", Obligatory=" & Obligatory.VBtoSQL(MDB.BaseType)
         SQLQuery = SQLQuery & ", StartDate= " & StartDate.DateVBtoSQL(MDB.BaseType)
         SQLQuery = SQLQuery & ", EndDate=" & EndDate.DateVBtoSQL(MDB.BaseType)
         SQLQuery = SQLQuery & ", [Use]=" & Use
-        SQLQuery = SQLQuery & ", Order=" & Order
+        SQLQuery = SQLQuery & ", MIOrder=" & Order
         SQLQuery = SQLQuery & ", ApplyForAll=" & ApplyForAll.VBtoSQL(MDB.BaseType)
         SQLQuery = SQLQuery & " WHERE CompanyCode" & ParamTicket.CompanyCode.VBtoSQLEgal
         SQLQuery = SQLQuery & " AND PriceGroup_Code" & ParamTicket.PriceGroup_Code.VBtoSQLEgal
