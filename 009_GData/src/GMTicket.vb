@@ -115,12 +115,11 @@ Partial Friend Class GMTicket
         Dim SortOrder As Long = 1
         Dim CompanyCode As New GBString
 
-        ' The reset sets SortOrder to 0 on every ProductType row of every company. With GCommit
-        ' True it ends its own transaction before the renumbering one begins, so a later failure
-        ' here cannot bring back the previous order.
-        If ResetProductTypeSortOrder(GCommit) Then
+        ' The reset sets SortOrder to 0 on the ProductType rows of the listed companies only. With
+        ' GCommit True it runs in the same transaction as the renumbering, so a later failure here
+        ' brings back the previous order.
+        If ResetListedProductTypeSortOrder(ProductTypes, GCommit) Then
             Flag = True
-            If GCommit Then Flag = MDB.BeginTransaction
             ' Items are numbered from 1 in list order. Example: a list of three gets 1, 2 and 3,
             ' and SortOrder ends at 4.
             For Each ProductType As GProductType In ProductTypes
@@ -146,8 +145,8 @@ Partial Friend Class GMTicket
             Next
             ' Rows of that company that were left out of the list are still at 0 after the reset,
             ' and they all get the next number. Example: after three listed items are numbered,
-            ' every remaining row gets 4, so those rows tie and follow the listed ones. Rows of
-            ' other companies keep 0.
+            ' every remaining row gets 4, so those rows tie and follow the listed ones. Unlisted
+            ' rows of other listed companies keep 0.
             If Flag Then
                 Query = "UPDATE ProductType SET"
                 Query &= " SortOrder=" & SortOrder
@@ -161,6 +160,39 @@ Partial Friend Class GMTicket
                 End If
             End If
             If GCommit Then MDB.EndTransaction(Flag)
+        End If
+        Return Flag
+    End Function
+
+    '*************************************************************************************
+    'Function: ResetListedProductTypeSortOrder
+    'Description: Open the transaction when GCommit is True and reset the sort order of the
+    ' ProductTypes of the listed companies. On failure the transaction is ended.
+    'Inputs: ProductTypes
+    'Outputs:
+    'Returns:
+    'Assumptions:
+    '*************************************************************************************
+    Private Function ResetListedProductTypeSortOrder _
+        (ByVal ProductTypes As List(Of GProductType), ByVal GCommit As Boolean) As Boolean
+        Dim Flag As Boolean = True
+        Dim Query As String
+        Dim ResetCompanies As New List(Of String)
+        If GCommit Then Flag = MDB.BeginTransaction
+        For Each ProductType As GProductType In ProductTypes
+            If Flag AndAlso Not ResetCompanies.Contains(ProductType.CompanyCode.Value) Then
+                ResetCompanies.Add(ProductType.CompanyCode.Value)
+                Query = "UPDATE ProductType SET"
+                Query &= " SortOrder=0"
+                Query &= " WHERE CompanyCode" & ProductType.CompanyCode.VBtoSQLEgal
+                Flag = MDB.ExecuteQuery(Query)
+            End If
+        Next
+        If Not Flag Then
+            If GCommit Then MDB.EndTransaction(Flag)
+            GDI.Error.Class = "GMTicket"
+            GDI.Error.Method = "ResetListedProductTypeSortOrder"
+            GDI.Error.Info = String.Empty
         End If
         Return Flag
     End Function
@@ -317,9 +349,12 @@ Partial Friend Class GMTicket
         Query &= GDI.OrderByClause(Company.Code, EDataType.EDTProductCategory, "")
         ' After a True return the result set stays open in ProductTypeResult so that
         ' FindNextProductType can continue. It is closed here only when no row came back.
+        If ProductTypeResult IsNot Nothing Then ProductTypeResult.Close()
+        ProductTypeResult = Nothing
         Flag = MDB.ExecuteQueryWithResult(Query, ProductTypeResult, NumRows)
         If NumRows = 0 Then
             If ProductTypeResult IsNot Nothing Then ProductTypeResult.Close()
+            ProductTypeResult = Nothing
             Flag = False
         End If
         If Flag Then _
@@ -349,6 +384,7 @@ Partial Friend Class GMTicket
         If ProductTypeResult.EOF Then
             Flag = False
             ProductTypeResult.Close()
+            ProductTypeResult = Nothing
         End If
         If Flag Then _
             InitProductTypeFromResultSet _
@@ -656,12 +692,11 @@ Partial Friend Class GMTicket
         Dim Query As String
         Dim SortOrder As Long = 1
         Dim CompanyCode As New GBString
-        ' This follows the same reset-then-renumber order as UpdateProductTypeSortOrder. Every
-        ' CustomerType row of every company goes to 0 first, in a separate transaction when
+        ' This follows the same reset-then-renumber order as UpdateProductTypeSortOrder. The
+        ' CustomerType rows of the listed companies go to 0 first, in the same transaction when
         ' GCommit is True.
-        If ResetCustomerTypeSortOrder(GCommit) Then
+        If ResetListedCustomerTypeSortOrder(CustomerTypes, GCommit) Then
             Flag = True
-            If GCommit Then Flag = MDB.BeginTransaction
             For Each CustomerType As GCustomerType In CustomerTypes
                 Query = "UPDATE CustomerType SET"
                 Query &= " SortOrder=" & SortOrder
@@ -682,7 +717,7 @@ Partial Friend Class GMTicket
             If Flag Then
                 Query = "UPDATE CustomerType SET"
                 ' Unlisted rows of the last item's company all get this one next number, so they
-                ' tie after the listed ones. Other companies keep 0.
+                ' tie after the listed ones. Unlisted rows of other listed companies keep 0.
                 Query &= " SortOrder=" & SortOrder
                 Query &= " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
                 Query &= " AND SortOrder=0"
@@ -694,6 +729,39 @@ Partial Friend Class GMTicket
                 End If
             End If
             If GCommit Then MDB.EndTransaction(Flag)
+        End If
+        Return Flag
+    End Function
+
+    '*************************************************************************************
+    'Function: ResetListedCustomerTypeSortOrder
+    'Description: Open the transaction when GCommit is True and reset the sort order of the
+    ' CustomerTypes of the listed companies. On failure the transaction is ended.
+    'Inputs: CustomerTypes
+    'Outputs:
+    'Returns:
+    'Assumptions:
+    '*************************************************************************************
+    Private Function ResetListedCustomerTypeSortOrder _
+        (ByVal CustomerTypes As List(Of GCustomerType), ByVal GCommit As Boolean) As Boolean
+        Dim Flag As Boolean = True
+        Dim Query As String
+        Dim ResetCompanies As New List(Of String)
+        If GCommit Then Flag = MDB.BeginTransaction
+        For Each CustomerType As GCustomerType In CustomerTypes
+            If Flag AndAlso Not ResetCompanies.Contains(CustomerType.CompanyCode.Value) Then
+                ResetCompanies.Add(CustomerType.CompanyCode.Value)
+                Query = "UPDATE CustomerType SET"
+                Query &= " SortOrder=0"
+                Query &= " WHERE CompanyCode" & CustomerType.CompanyCode.VBtoSQLEgal
+                Flag = MDB.ExecuteQuery(Query)
+            End If
+        Next
+        If Not Flag Then
+            If GCommit Then MDB.EndTransaction(Flag)
+            GDI.Error.Class = "GMTicket"
+            GDI.Error.Method = "ResetListedCustomerTypeSortOrder"
+            GDI.Error.Info = String.Empty
         End If
         Return Flag
     End Function
@@ -848,9 +916,12 @@ Partial Friend Class GMTicket
         Query &= GDI.OrderByClause(Company.Code, EDataType.EDTConsumerCategory, "")
         ' After a True return the result set stays open in CustomerTypeResult for
         ' FindNextCustomerType. It is closed here only when no row came back.
+        If CustomerTypeResult IsNot Nothing Then CustomerTypeResult.Close()
+        CustomerTypeResult = Nothing
         Flag = MDB.ExecuteQueryWithResult(Query, CustomerTypeResult, NumRows)
         If NumRows = 0 Then
             If CustomerTypeResult IsNot Nothing Then CustomerTypeResult.Close()
+            CustomerTypeResult = Nothing
             Flag = False
         End If
         If Flag Then _
@@ -879,6 +950,7 @@ Partial Friend Class GMTicket
         If CustomerTypeResult.EOF Then
             Flag = False
             CustomerTypeResult.Close()
+            CustomerTypeResult = Nothing
         End If
         If Flag Then _
             InitCustomerTypeFromResultSet _
