@@ -21,7 +21,7 @@ Public Class GPaper
     End Function
 
     Public Shared Function MakeItemListWithoutCode(ByVal Company As GCompany, ByVal WithSuppliers As Boolean) As GBasic.GItemList
-        Return GGData.MakeDefaultItemListWithoutCode("Paper",Company,False)
+        Return GGData.MakeDefaultItemListWithoutCode("Paper",Company,WithSuppliers)
     End Function
 
     Public Function AddNew(ByRef GCommit As Boolean) As Boolean
