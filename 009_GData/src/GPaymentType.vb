@@ -64,7 +64,7 @@ Public Class GPaymentType
     End Function
 
     Public Shared Function MakeItemListWithoutCode(ByVal Company As GCompany, ByVal WithSuppliers As Boolean) As GBasic.GItemList
-        MakeItemListWithoutCode = GGData.MakeDefaultItemListWithoutCode("PaymentType", Company, False)
+        MakeItemListWithoutCode = GGData.MakeDefaultItemListWithoutCode("PaymentType", Company, WithSuppliers)
     End Function
 
     Public Function Update(ByRef GCommit As Boolean) As Boolean
