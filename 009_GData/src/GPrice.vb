@@ -345,7 +345,7 @@ Option Explicit On
 
     Private Function ValidateCalendar(ByRef PG As GPriceGroup) As Boolean
         ValidateCalendar = True
-        If PG.Calendar_Code.Value <> mvarPeriodType_Cal.Value And PG.Calendar_CompanyCode.Value <> mvarPeriodType_CompanyCode.Value Then
+        If PG.Calendar_Code.Value <> mvarPeriodType_Cal.Value Or PG.Calendar_CompanyCode.Value <> mvarPeriodType_CompanyCode.Value Then
             GDI.Error.Init(MMessage, 35, EError.EValidateCalendar, GBasic.GDeclaration.EErrorLevel.ELError, _
             "GPrice", "ValidateCalendar", mvarPeriodType_Cal.Value, "", 0, "")
             ValidateCalendar = False
