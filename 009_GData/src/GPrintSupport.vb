@@ -222,7 +222,7 @@ Public Class GPrintSupport
         Dim sql As String
         sql = "SELECT DISTINCT Support_CompanyCode AS CompanyCode, Support_Code AS Code FROM ParamTicket WHERE Support_Code IS NOT NULL " & _
             "UNION " & _
-            "SELECT DISTINCT Support_CompanyCode, Support_Code FROM PriceGroupTicketSupport WHERE Support_Code IS NOT NULL AND TicketSupportType=" & GDevice.GDeclaration.SupportTypeEnum.ECancelSupport
+            "SELECT DISTINCT Support_CompanyCode, Support_Code FROM PriceGroupTicketSupport WHERE Support_Code IS NOT NULL AND TicketSupportType=" & GDevice.GDeclaration.SupportTypeEnum.EPrintSupport
         Dim oPrintUsed As Dictionary(Of GBasic.GCodeAndCompany, GBasic.GCodeAndCompany) = MakeListSupportsInUse(sql)
 
         sql = "SELECT DISTINCT CSupport_CompanyCode AS CompanyCode, CSupport_Code AS Code FROM ParamTicket WHERE CSupport_Code IS NOT NULL " & _
