@@ -100,7 +100,7 @@ Public Class GPrintingFormat
         AddNew = MPrinting.AddNewPrintingFormat(Me, GCommit)
     End Function
     Public Function Update(ByRef GCommit As Boolean) As Boolean
-        InsertDate.Value = Now
+        UpdateDate.Value = Now
         Update = MPrinting.UpdatePrintingFormat(Me, GCommit)
     End Function
 
