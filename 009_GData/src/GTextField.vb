@@ -144,6 +144,7 @@ Partial Public Class GTextField
 
         ' Avec macros
         Dim macros As String = Me.Info.Value
+        Dim savedDisplayFormat As EFieldDisplayFormat = Me.DisplayFormat
 
         Dim isNumericText As Boolean = False
         Dim numericTextFormat As Integer
@@ -153,7 +154,10 @@ Partial Public Class GTextField
         Dim txtfld As GDevice.GRField = Me.MakeTextField(r, test)
         If txtfld Is Nothing Then Return
 
-        If txtfld.FieldType = EFieldType.EFTNumText Then isNumericText = True
+        If txtfld.FieldType = EFieldType.EFTNumText Then
+            isNumericText = True
+            numericTextFormat = txtfld.Format
+        End If
         r.RFields.Add(txtfld)
         txtfld.Info = ""
 
@@ -173,8 +177,8 @@ Partial Public Class GTextField
             If p > pos Then txtfld.Info &= macros.Substring(pos, p - pos)
 
             pos = p + 1
-            If pos + 3 >= macros.Length Then
-                txtfld.Info &= macros.Substring(pos)
+            If pos >= macros.Length Then
+                txtfld.Info &= "^"
                 Exit Do
             End If
 
@@ -232,7 +236,6 @@ Partial Public Class GTextField
 noCode:
             If Not handled Then
                 ' Pas une macro
-                pos += 1
                 txtfld.Info &= "^"
             End If
         Loop While pos < macros.Length
@@ -244,7 +247,7 @@ noCode:
         ' Restores the borrowed settings, so the stored text keeps its macros.
         Me.Info.Value = macros
         Me.InfoCode = EInfoCode.EICNone
-        Me.DisplayFormat = EFieldDisplayFormat.EFDFNone
+        Me.DisplayFormat = savedDisplayFormat
     End Sub
 
     ''' <summary>
