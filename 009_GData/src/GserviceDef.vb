@@ -457,8 +457,8 @@ Friend Class GServiceDef
                 If allSrvMap.ContainsKey(SrvCode) = False Then
                     ' Both the links and the Service row of an unknown code are deleted here, so
                     ' the Service scan below never meets this code again.
-                    If .ExecuteQuery("DELETE FROM ProfileService WHERE Service_Code" & GBString.VBtoSQLEgal(SrvCode)) = False Then Return False
-                    If .ExecuteQuery("DELETE FROM Service WHERE Code" & GBString.VBtoSQLEgal(SrvCode)) = False Then Return False
+                    If .ExecuteQuery("DELETE FROM ProfileService WHERE Service_Code" & GBString.VBtoSQLEgal(SrvCode)) = False Then record.Close() : Return False
+                    If .ExecuteQuery("DELETE FROM Service WHERE Code" & GBString.VBtoSQLEgal(SrvCode)) = False Then record.Close() : Return False
                 End If
                 record.MoveNext()
             End While
@@ -477,13 +477,13 @@ Friend Class GServiceDef
                     ' Only the links are recreated. The existing Service row keeps its stored flag
                     ' and label, which this method does not rewrite; AddAllServices with
                     ' UpdateLabelOnly does that.
-                    If curService.AddAllCashDeskTypeProfileServices() = False Then Return False
+                    If curService.AddAllCashDeskTypeProfileServices() = False Then record.Close() : Return False
 
                 Else
                     ' An unknown code reaching this branch has no links left, because the previous
                     ' loop deleted the links of every unknown code found in ProfileService.
                     ' Deleting the Service row alone is enough.
-                    If .ExecuteQuery("DELETE FROM Service WHERE Code" & GBString.VBtoSQLEgal(SrvCode)) = False Then Return False
+                    If .ExecuteQuery("DELETE FROM Service WHERE Code" & GBString.VBtoSQLEgal(SrvCode)) = False Then record.Close() : Return False
                 End If
                 record.MoveNext()
             End While
