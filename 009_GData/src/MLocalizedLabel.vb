@@ -292,6 +292,7 @@ Module MLocalizedLabel
                     If GGlobal.GDI.FindCompany(companyCode, company) Then
                         company.Name.Value = label
                         If Not company.Update(True) Then
+                            o_Result.Close()
                             Return False
                         End If
                     End If
@@ -301,6 +302,7 @@ Module MLocalizedLabel
                     If GGlobal.GDI.FindCustomerType(companyCode, code, customerType) Then
                         customerType.Label.Value = label
                         If Not customerType.Update(True) Then
+                            o_Result.Close()
                             Return False
                         End If
                     End If
@@ -321,6 +323,7 @@ Module MLocalizedLabel
                     ) Then
                         infoListItem.Label.Value = label
                         If Not infoListItem.Update(True) Then
+                            o_Result.Close()
                             Return False
                         End If
                     End If
@@ -332,6 +335,7 @@ Module MLocalizedLabel
                     ) Then
                         moreInfo.Label.Value = label
                         If Not moreInfo.Update(True) Then
+                            o_Result.Close()
                             Return False
                         End If
                     End If
@@ -343,6 +347,7 @@ Module MLocalizedLabel
                     ) Then
                         priceGroup.Label.Value = label
                         If Not priceGroup.Update(True) Then
+                            o_Result.Close()
                             Return False
                         End If
                     End If
@@ -354,6 +359,7 @@ Module MLocalizedLabel
                     ) Then
                         productType.Label.Value = label
                         If Not productType.Update(True) Then
+                            o_Result.Close()
                             Return False
                         End If
                     End If
@@ -367,6 +373,7 @@ Module MLocalizedLabel
                     ) Then
                         ticket.Label.Value = label
                         If Not ticket.Update(True) Then
+                            o_Result.Close()
                             Return False
                         End If
                     End If
@@ -378,6 +385,7 @@ Module MLocalizedLabel
                     ) Then
                         unitObject.Label.Value = label
                         If Not unitObject.Update(True) Then
+                            o_Result.Close()
                             Return False
                         End If
                     End If
@@ -391,6 +399,7 @@ Module MLocalizedLabel
                     ) Then
                         validity.Label.Value = label
                         If Not validity.Update(True) Then
+                            o_Result.Close()
                             Return False
                         End If
                     End If
