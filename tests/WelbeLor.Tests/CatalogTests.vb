@@ -19,6 +19,8 @@ Public Class CatalogTests
         Dim p1 = Assert.IsType(Of TicketProduct)(back.Products(0))
         Assert.Equal("Erwachsene", p1.Name(0).Text)
         Assert.Equal("PL1", p1.PriceMaps(0).PriceListId(0))
+        Assert.True(p1.Coding)
+        Assert.True(p1.Printing)
         Assert.Equal("P2", Assert.IsType(Of MerchandizeProduct)(back.Products(1)).Id)
         Dim item = back.PriceLists(0).PriceListItem(0)
         Assert.Equal(54.5D, item.UnitPrice.Amount)

@@ -1214,6 +1214,10 @@ Namespace GDTACommon
         End Property
         Public Sub New(ByVal Id As String)
             MyBase.New(Id)
+            Me.codingField = True
+            Me.printingField = True
+            Me.photoRequiredField = NoOptionalMandatoryEnum.no
+            Me.depotPossibleField = False
         End Sub
     End Class
 
