@@ -49,8 +49,7 @@ Public Class GInquiryError
             success = XMLNode.AddAttribute(XMLAttribute)
         End If
 
-        ' An empty Text is left out. ConvertFromXMLNode, however, fails when the Text attribute is
-        ' absent.
+        ' An empty Text is left out. ConvertFromXMLNode reads a missing one as empty.
         If success And Text <> "" Then
             XMLAttribute = New GBasic.GBXMLNode
             XMLAttribute.Name = AttrNameText
@@ -66,8 +65,7 @@ Public Class GInquiryError
     End Function
 
     ''' <summary>
-    ''' Both No and Text attributes are required. No is assigned before Text is checked, so on
-    ''' failure No may already be overwritten.
+    ''' The No attribute is required. A missing Text is read as empty.
     ''' </summary>
     Public Function ConvertFromXMLNode(ByRef XMLInquiryError As GBasic.GBXMLNode) As Boolean
         Dim success As Boolean
@@ -105,8 +103,9 @@ Public Class GInquiryError
 
                 XMLAttribute = XMLInquiryError.GetNextAttribute()
             Loop
-            success = Not (XMLAttribute Is Nothing)
-            If success Then
+            If XMLAttribute Is Nothing Then
+                Text = ""
+            Else
                 Text = XMLAttribute.Value
             End If
         End If

@@ -188,6 +188,12 @@ Public Class HandShakeTests
         Assert.Equal(-1, permission.Time.Used)
     End Sub
 
+    ''' <summary>A node written without its optional parts (an empty text, name or receiver, no inquiry error) converts back.</summary>
+    <Fact>
+    Public Sub NodesWithoutOptionalPartsConvertBothWays()
+        Assert.True(New GInquiryError().ConvertFromXMLNode(New GInquiryError With {.No = 3}.ConvertToXMLNode()))
+    End Sub
+
     <Fact>
     Public Sub NothingListeningGivesTransmissionError()
         Dim config As GBasic.GConfig = Settings(EACHS2TransmitType.EACHS2TTSocket)
