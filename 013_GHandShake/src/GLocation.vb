@@ -60,8 +60,8 @@ Public Class GLocation
             success = XMLNode.AddAttribute(XMLAttribute)
         End If
 
-        ' An empty Name or Type attribute is left out. ConvertFromXMLNode, however, requires both
-        ' to be present.
+        ' An empty Name or Type attribute is left out. ConvertFromXMLNode reads a missing one as
+        ' empty.
         If success And Name <> "" Then
             XMLAttribute = New GBasic.GBXMLNode
             XMLAttribute.Name = NodeNameName
@@ -84,8 +84,8 @@ Public Class GLocation
     End Function
 
     ''' <summary>
-    ''' Id, Name and Type are all required, and reading stops at the first one missing. Values read
-    ''' before that point stay assigned.
+    ''' Id is required, and reading stops if it is missing. A missing Name or Type is read as empty.
+    ''' Values read before a failure stay assigned.
     ''' </summary>
     Public Function ConvertFromXMLNode(ByRef XMLLocation As GBasic.GBXMLNode) As Boolean
         Dim success As Boolean
@@ -107,16 +107,18 @@ Public Class GLocation
 
         If success Then
             XMLAttribute = XMLLocation.GetAttribute(NodeNameName)
-            success = Not (XMLAttribute Is Nothing)
-            If success Then
+            If XMLAttribute Is Nothing Then
+                Name = ""
+            Else
                 Name = XMLAttribute.Value
             End If
         End If
 
         If success Then
             XMLAttribute = XMLLocation.GetAttribute(NodeNameType)
-            success = Not (XMLAttribute Is Nothing)
-            If success Then
+            If XMLAttribute Is Nothing Then
+                TType = ""
+            Else
                 TType = XMLAttribute.Value
             End If
         End If

@@ -192,6 +192,7 @@ Public Class HandShakeTests
     <Fact>
     Public Sub NodesWithoutOptionalPartsConvertBothWays()
         Assert.True(New GInquiryError().ConvertFromXMLNode(New GInquiryError With {.No = 3}.ConvertToXMLNode()))
+        Assert.True(New GLocation().ConvertFromXMLNode(New GLocation With {.Id = 4}.ConvertToXMLNode()))
     End Sub
 
     <Fact>
