@@ -455,7 +455,7 @@ Public Class GPermission
             ' Reading does not set this flag, because ConvertFromXMLNode fills the existing object
             ' through the getter. A read InquiryError is therefore not written back unless it is
             ' assigned again.
-            If (bResult = True And Me.IsModifiedInquiryError = True) Then
+            If (bResult = True And Me.IsModifiedInquiryError = True And Not mvarInquiryError Is Nothing) Then
 				' InquiryError is optional, it's valid even if it is Nothing
 				Child = mvarInquiryError.ConvertToXMLNode
 				If Not Child Is Nothing Then
