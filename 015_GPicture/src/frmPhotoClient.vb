@@ -42,7 +42,9 @@ Inherits System.Windows.Forms.Form
         If bmp Is Nothing Then Exit Sub
         OKCapture = True
         modify = True
+        Dim oldImage As Image = picDisplay.Image
         picDisplay.Image = bmp
+        If Not oldImage Is Nothing Then oldImage.Dispose()
         UpdateContext()
         cmdOK.Focus()
     End Sub
@@ -110,6 +112,9 @@ Inherits System.Windows.Forms.Form
     End Sub
 
     Private Sub frmPhotoClient_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
+        Dim lastImage As Image = picDisplay.Image
+        picDisplay.Image = Nothing
+        If Not lastImage Is Nothing Then lastImage.Dispose()
         ' Stops the camera only if Closing has not already done so.
         If Not _webcam Is Nothing Then
             _webcam.Stop()
