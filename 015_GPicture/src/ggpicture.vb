@@ -38,7 +38,7 @@ Dim Path As String = ""
     
     ' The camera search runs even when an earlier step failed.
     Call GDeviceGDevGlobal_definst.GDev.FindCamera(MyCamera)
-    InitOK = True
+    If Init Then InitOK = True
 End Function
 
 Public Function Show(ByRef frm As System.Windows.Forms.Form, Title As String, PPrinterCode As Short, PObligatory As Boolean, PFileName As String) As EGPShowResult
