@@ -213,6 +213,7 @@ Public Class GGRideShiftMaker
             Dim valPGs As GCollectionGPriceGroup = getValPriceGroups(contractCustomer, contractFollowUp.Contract)
             If valPGs Is Nothing OrElse valPGs.Count = 0 Then
                 GGlobal.Log.Log(Me.GetMessage(ELabel.ErrNoValorizationPG) & contractCustomer.Name.Value, True, True)
+                EndTrans(False)
                 Return False
             End If
 
@@ -867,6 +868,7 @@ Public Class GGRideShiftMaker
             ' and tax from the sale written just before.
             sale.PriceGroupCode.Value = ""
             sale.CurrencyTicketPrice.Value = 0
+            sale.TicketPrice.Value = 0
             sale.TicketLabel.Value = paymentType.Label.Value
             sale.Quantity = 0
             sale.Amount.Value = price.Value
@@ -912,7 +914,7 @@ Public Class GGRideShiftMaker
 
             ' The next sale continues numbering after the newly opened transaction.
             sale.TransactionCode = lastOpT.TransactionCode
-            sale.InternalRef = lastOpT.InternalRef + 1
+            sale.InternalRef = lastOpT.InternalRef
 
 
         Next

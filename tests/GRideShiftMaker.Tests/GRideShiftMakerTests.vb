@@ -95,6 +95,14 @@ Public Class GRideShiftMakerTests
     End Sub
 
     <Fact>
+    Public Sub OperationsAreNumberedWithoutGapsAndPaymentsCarryNoTicketPrice()
+        Dim shift As String = Path.Combine(_runs.Root, "DB", "1", Today.AddDays(-1).ToString("yyyyMMdd"), "1-AUTO-ADJ--1.mdb")
+        Dim refs As List(Of String) = RideRuns.Query(shift, "InternalRef", "SELECT InternalRef FROM SOperation ORDER BY InternalRef")
+        Assert.Equal(Enumerable.Range(1, refs.Count).Select(Function(i) CStr(i)), refs)
+        Assert.Equal({"0", "0", "0", "0"}, RideRuns.Query(shift, "TicketPrice", "SELECT TicketPrice FROM SOperation WHERE OperationType = @p0", CInt(GSale.GDeclaration.EOperation.Payment)))
+    End Sub
+
+    <Fact>
     Public Sub CustomerWithoutRideContractIsSkipped()
         Assert.Contains("1.7HOTEL Hotel Alpina", _runs.Log)
         Assert.DoesNotContain("SCHOOL", _runs.Log)
