@@ -86,6 +86,7 @@ Module GGlobal
             End If
 
             'Sinon on charge les shifts
+            Success = False
 
             Dim Split() As String
             Dim Qty As Integer
