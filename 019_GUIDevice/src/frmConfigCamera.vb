@@ -17,7 +17,8 @@ Public Class frmConfigCamera
     Public Shared Function ShowConfig(ByVal webcamDevice As IWebCamDevice) As Boolean
         Dim bFormat As Boolean = TypeOf webcamDevice Is VfwDevice
 
-        With New frmConfigCamera
+        Using frm As New frmConfigCamera
+        With frm
             ._webcamDevice = webcamDevice
             .cmdFormat.Visible = bFormat
             .cmdSource.Visible = bFormat
@@ -26,6 +27,7 @@ Public Class frmConfigCamera
             ' the Cancel button still returns True.
             Return ._webcamOk
         End With
+        End Using
     End Function
 
     Private Function ConnectDevice() As Boolean
