@@ -65,9 +65,10 @@ Public Class ReaderLogManager
             End If
 
             Dim readerSerializer As New XmlSerializer(GetType(List(Of GReaderLog)))
-            Dim streamWriter As New FileStream(SaveFilename, FileMode.Create)
-            readerSerializer.Serialize(streamWriter, _pendingRecords)
-            streamWriter.Close()
+            Using streamWriter As New FileStream(SaveFilename, FileMode.Create)
+                readerSerializer.Serialize(streamWriter, _pendingRecords)
+                streamWriter.Close()
+            End Using
         Catch ex As Exception
             ' On a save error the records remain in memory only.
             ShowError("Error saving pending records to {0} : {1}", SaveFilename, ex.Message)
@@ -83,12 +84,13 @@ Public Class ReaderLogManager
             Return
         End If
 
-        Dim streamReader As New FileStream(SaveFilename, FileMode.Open)
-        Dim structureSerializer As New XmlSerializer(GetType(List(Of GReaderLog)))
-        Dim readerLogs As List(Of GReaderLog) = DirectCast(structureSerializer.Deserialize(streamReader), List(Of GReaderLog))
-        streamReader.Close()
+        Using streamReader As New FileStream(SaveFilename, FileMode.Open)
+            Dim structureSerializer As New XmlSerializer(GetType(List(Of GReaderLog)))
+            Dim readerLogs As List(Of GReaderLog) = DirectCast(structureSerializer.Deserialize(streamReader), List(Of GReaderLog))
+            streamReader.Close()
 
-        If Not readerLogs Is Nothing Then _pendingRecords = readerLogs
+            If Not readerLogs Is Nothing Then _pendingRecords = readerLogs
+        End Using
     End Sub
 
     Public Shared Sub AddNew(ByVal readerLog As GReaderLog)
