@@ -89,13 +89,16 @@ Public Class Trans
         DisconnectDatabases()
         GGlobal.WriteTrace(GBasicCS.TraceLevel.Verbose, "ReceiveData: Start")
         Try
-            Dim p As Process = Process.Start(Path.Combine(GBasic.GGBasic.GetExePath(), "GuiTransmission.exe"), "Auto:#GD,Recv,Local")
-            p.WaitForExit(30000)
+            Using p As Process = Process.Start(Path.Combine(GBasic.GGBasic.GetExePath(), "GuiTransmission.exe"), "Auto:#GD,Recv,Local")
+                p.WaitForExit(30000)
+            End Using
             GGlobal.WriteTrace(GBasicCS.TraceLevel.Verbose, "ReceiveData: Done")
         Catch ex As Exception
             GGlobal.WriteTrace(GBasicCS.TraceLevel.Error, "Error ReceiveData: " & ex.ToString)
         End Try
-        ReconnectDatabases()
+        If Not ReconnectDatabases() Then
+            GGlobal.WriteTrace(GBasicCS.TraceLevel.Error, "Error ReceiveData: database reconnect failed")
+        End If
     End Sub
 
     Private Shared Sub DisconnectDatabases()
