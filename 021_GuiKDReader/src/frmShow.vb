@@ -95,7 +95,9 @@ Public Class frmShow
 
             ' A picture that fails to load is traced, and the previous background stays.
             Try
+                Dim oldImage As Image = Me.BackgroundImage
                 Me.BackgroundImage = GBasicCS.Tool.BitmapFromFile(path)
+                If oldImage IsNot Nothing AndAlso oldImage IsNot _BackgroundPicture Then oldImage.Dispose()
             Catch ex
                 WriteTrace(GBasicCS.TraceLevel.Error, "Error Setting BackgroundImage <{0}> : {1}", path, ex)
             End Try
@@ -406,6 +408,7 @@ Public Class frmShow
         If String.IsNullOrEmpty(s) Then Exit Sub
         sf = MkStringFormat(alignment, lineAlignment)
         gr.DrawString(s, ft, brush, rc, sf)
+        sf.Dispose()
     End Sub
     Private Sub DrawStringWithBackground(ByVal gr As Graphics, ByVal s As String, ByVal foreBrush As Brush, ByVal backColor As Color, ByVal rc As RectangleF, ByVal alignment As StringAlignment, ByVal lineAlignment As StringAlignment)
         Dim ft As Font
@@ -456,7 +459,7 @@ Public Class frmShow
         ' Lines that do not fit are dropped from the end. With a height of 100, a font height of
         ' 30 and 5 texts, only 3 lines are drawn.
         If ft.Height * numLines > rc.Height Then
-            numLines = CInt(rc.Height / ft.Height)
+            numLines = CInt(Math.Floor(rc.Height / ft.Height))
             ' At least one line is drawn even when the font is taller than rc.
             If numLines = 0 Then numLines = 1
         End If
