@@ -38,6 +38,7 @@ Public Class GLogFile
     Public Function Log(ByVal strMessage As String) As Boolean
         ' Opens, appends and closes on every call, so lines already written survive a crash.
         File.AppendAllText(m_strFileName, strMessage + vbCrLf)
+        Return True
     End Function
 
     Public Sub Reset()
