@@ -109,7 +109,7 @@ Public Class frmWelcome
     ''' unchanged.
     ''' </summary>
     Private Sub CreateWebSiteIIS_7(ByVal portNumber As String)
-        Dim mgr As New ServerManager
+        Using mgr As New ServerManager
         Dim appPool As ApplicationPool
         Dim app As Microsoft.Web.Administration.Application
         Dim appName As String
@@ -130,6 +130,7 @@ Public Class frmWelcome
 
         Trace("Commit changes to IIS")
         mgr.CommitChanges()
+        End Using
     End Sub
 
     Private Sub CreateWebSiteIIS_6(ByVal portNumber As String)

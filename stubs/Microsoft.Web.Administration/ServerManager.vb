@@ -6,6 +6,7 @@
 
 ''' <summary>Opens the configuration; nothing is written before CommitChanges.</summary>
 Public Class ServerManager
+    Implements IDisposable
 
     Private ReadOnly m_doc As XDocument
     Private ReadOnly m_pools As New ApplicationPoolCollection(Me)
@@ -70,6 +71,10 @@ Public Class ServerManager
         m_sites.Added.Clear()
         Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(ConfigPath)))
         m_doc.Save(ConfigPath)
+    End Sub
+
+    ''' <summary>Nothing stays open between calls, so there is nothing to release.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
     End Sub
 
     ''' <summary>IIS refuses a second entry with the same name.</summary>
