@@ -160,9 +160,9 @@ Public Class GSydeLor
             CurRows.Add(SCurRow, Trim(Str(ESydeLorDomain.EGWGCDfrmFamilyList)))
             CurRows.Add(SCurRow, Trim(Str(ESydeLorDomain.EGWGCDmdiFamily)))
 
-            ' This is set whatever Init ended with, so every later call skips the whole block and
-            ' returns True.
-            InitOk = True
+            ' This is set only when Init succeeded, so a failed call runs the whole block again
+            ' on the next call.
+            InitOk = Init
 
         End If
 
@@ -273,7 +273,7 @@ Public Class GSydeLor
                 Else
                     ' With no current family, or during a shop trade, the plain family list opens.
                     ' Otherwise it opens preselected on the current family and shows its MDI form.
-                    If DallaBexGGCGlobal_definst.GGC.Family Is Nothing OrElse DallaBexGGCGlobal_definst.GGC.LastOperation.OperationType = GSale.GDeclaration.EOperation.ESDRECShopTrade Then
+                    If DallaBexGGCGlobal_definst.GGC.Family Is Nothing OrElse (DallaBexGGCGlobal_definst.GGC.LastOperation IsNot Nothing AndAlso DallaBexGGCGlobal_definst.GGC.LastOperation.OperationType = GSale.GDeclaration.EOperation.ESDRECShopTrade) Then
 
                         Dim FFamilyList As New frmFamilyList
                         AllowUpd = AU
@@ -719,7 +719,8 @@ Public Class GSydeLor
 
         Req = "SELECT COUNT(*) AS TotalClient FROM Client WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
 
-        ' On failure, NULL or zero, nbTotalClient keeps its previous value instead of being reset.
+        ' On failure, NULL or zero, nbTotalClient stays at zero.
+        nbTotalClient = 0
         If DallaBexGGCGlobal_definst.GGC.ExecuteQueryWithResult(Req, rds, NbCol) And NbCol Then
             If Not IsDBNull(rds.rdoColumns("TotalClient").Value) Then
                 If Not rds.rdoColumns("TotalClient").Value = 0 Then

@@ -180,6 +180,11 @@ Public Class Script
         End If
     End Sub
 
+    ''' <summary>Ends the waiting once the test is over, so that no later test's window is closed.</summary>
+    Public Sub [Stop]()
+        Clock.Stop()
+    End Sub
+
     Public Shared Function Find(Of T As Control)(ByVal f As Form, ByVal name As String) As T
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
@@ -200,7 +205,7 @@ Public Class Script
 End Class
 
 Public Class SydeLorTests
-    Implements IClassFixture(Of SydeLorFixture)
+    Implements IClassFixture(Of SydeLorFixture), IDisposable
 
     Private ReadOnly _fixture As SydeLorFixture
     Private ReadOnly _script As New Script
@@ -208,6 +213,10 @@ Public Class SydeLorTests
     Public Sub New(ByVal fixture As SydeLorFixture)
         _fixture = fixture
         Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _script.Stop()
     End Sub
 
     Private Sub ShowList()

@@ -1,0 +1,22 @@
+' Windows met in a state that their code must bear: a current family without a sale operation, a
+' date half typed, an amount cleared; on the workstation of SydeLorTests' fixture.
+Partial Public Class SydeLorTests
+
+    <Fact>
+    Public Sub FamilyView_OfTheCurrentFamily_WithoutASaleOperation_OpensTheFamilyList()
+        Dim opened As Boolean
+        _script.On("frmFamilyList", Sub(f)
+                                        opened = True
+                                        Script.Click(f, "cmdClose")
+                                    End Sub)
+        _fixture.GGC.Family = New DallaBex.GFamily
+        _fixture.GGC.Family.Code.Value = "F09"
+        Try
+            _fixture.GWGC.ShowClient(Nothing, _fixture.GGC.CompanyCode, True, True, True, True, True, True, New GBString, DallaBex.GDeclaration.ECallMode.ECMSearch, UseOfFamily:=1)
+        Finally
+            _fixture.GGC.Family = Nothing
+        End Try
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.True(opened)
+    End Sub
+End Class
