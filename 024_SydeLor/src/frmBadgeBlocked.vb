@@ -163,6 +163,8 @@ Partial Friend Class frmBadgeBlocked
                     Dim BC As ValidationView = GAccessControl.CurrentAccessControl.BlockDataCarrier(CompanyCode.Value, BCI, Now, EndValidity, cboBlockLabel.defText)
                     DallaBexGGCGlobal_definst.GGC.EndTransaction(BC.Value)
                     BadgeIsBlocked = BC.Value
+                Else
+                    DallaBexGGCGlobal_definst.GGC.EndTransaction(HistoUpdated)
                 End If
             ElseIf MB = MsgBoxResult.Cancel Then
                 DallaBexGGCGlobal_definst.GGC.EndTransaction(False)
