@@ -470,6 +470,7 @@ Friend Class frmBadgeUpdateMulti
 			ContractCode.Value = Trim(Strings.Left(VB6.GetItemString(Me.cboContract, Me.cboContract.SelectedIndex), 5))
 			
 			' Recherche du model de gestion et des tickets associés: uniquement si c'est un des nouveau contrat
+			PriceGroup = Nothing
 			If UpgradeSupport.GCardGCGlobal_definst.GC.FindManagementModel(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CompanyCode.Value, CardType, ContractCode.Value, ManagementModel) Then
 				' Get the Date min of end validity date
 				If ManagementModel.GetEndValidityDate(EndDate, EndDateIsNull) Then
