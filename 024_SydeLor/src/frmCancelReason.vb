@@ -51,7 +51,7 @@ Friend Class frmCancelReason
     Private Sub UpdateContext()
 
         '** If the user did not select a reason, do not allows this cancellation
-        cmdOK.Enabled = (GcboReason.BoundText <> "")
+        cmdOK.Enabled = (Trim(GcboReason.BoundText) <> "")
 
     End Sub
 
