@@ -137,6 +137,8 @@ Partial Friend Class frmClientList
 	Private Sub CmdDelete_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDelete.Click
 		Dim myClient As GClient
 		Dim result As Boolean
+		Dim rowResult As Boolean
+		Dim skipped As Boolean
 		Dim code As GBString
         Dim companyCode As GBString
         Dim subListKey As Object
@@ -165,17 +167,19 @@ Partial Friend Class frmClientList
 				
 				' A customer is deleted only when FindClient succeeds and column 10 is empty. Rows
 				' with a value in column 10 are skipped and reported below with DelMess.
-				result = DallaBexGGCGlobal_definst.GGC.FindClient(DallaBexGGCGlobal_definst.GGC.CompanyCode, code, myClient)
-                If result And companyCode.Value = "" Then 'On peut seulement supprimer les clients chez soi
-                    result = myClient.Delete(True)
+				rowResult = DallaBexGGCGlobal_definst.GGC.FindClient(DallaBexGGCGlobal_definst.GGC.CompanyCode, code, myClient)
+                If rowResult And companyCode.Value = "" Then 'On peut seulement supprimer les clients chez soi
+                    rowResult = myClient.Delete(True)
                 End If
+                result = result And rowResult
+                skipped = skipped Or companyCode.Value <> ""
 			Next subListKey
 			
 			If Not result Then
 				GErrorMessage.Display(DallaBexGGCGlobal_definst.GGC.Error)
 			End If
 			
-            If companyCode.Value <> "" Then
+            If skipped Then
                 MsgBox(DelMess, MsgBoxStyle.Information, DelTitle)
             End If
 			
@@ -306,6 +310,10 @@ Partial Friend Class frmClientList
                 If gReturn Then
                     gReturn = myMailingClient.AddNew(True)
                 End If
+
+                If Not gReturn Then
+                    Exit For
+                End If
             Next
         End If
 
@@ -350,6 +358,10 @@ Partial Friend Class frmClientList
                 gReturn = DallaBexGGCGlobal_definst.GGC.FindClient(DallaBexGGCGlobal_definst.GGC.CompanyCode, myClientCode, myClient)
             End If
 
+            If Not gReturn Then
+                Exit For
+            End If
+
             archiveOrderClient.Add(myClient)
             myClient = Nothing
             myClient = New GClient
@@ -357,6 +369,8 @@ Partial Friend Class frmClientList
 
         If gReturn And archiveOrderClient IsNot Nothing Then
             GWGCI.ShowArchiveOrder(archiveOrderClient)
+        Else
+            GErrorMessage.Display(DallaBexGGCGlobal_definst.GGC.Error)
         End If
     End Sub
 
@@ -472,7 +486,7 @@ Partial Friend Class frmClientList
                         End If
                     Else
                         If MyList.SelBookmarks.Count > 0 Then
-                            GUI.GErrorMessage.Display(GReportClientGRCGlobal_definst.GRC.Error)
+                            GUI.GErrorMessage.Display(DallaBexGGCGlobal_definst.GGC.Error)
                         End If
                     End If
                 End If
@@ -525,7 +539,7 @@ Partial Friend Class frmClientList
                 MsgBox(milesResetSuccessText, MsgBoxStyle.Information, milesResetTitle)
             Else
                 If MyList.SelBookmarks.Count > 0 Then
-                    GUI.GErrorMessage.Display(GReportClientGRCGlobal_definst.GRC.Error)
+                    GUI.GErrorMessage.Display(DallaBexGGCGlobal_definst.GGC.Error)
                 End If
             End If
         End If
