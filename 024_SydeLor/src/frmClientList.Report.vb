@@ -217,7 +217,7 @@ Partial Friend Class frmClientList
                     ' joined to the report's {@Quote} formula.
                     nb = InStr(1, FrameInfo, "'")
                     If nb <> 0 Then
-                        CR1.FFormulas(21) = "IdentityType='" & Mid(FrameInfo, 1, nb - 1) & "' + {@Quote} + " & Mid(FrameInfo, nb, Len(FrameInfo)) & "'"
+                        CR1.FFormulas(21) = "IdentityType='" & Mid(FrameInfo, 1, nb - 1) & "' + {@Quote} + '" & GB.VBtoCR(Mid(FrameInfo, nb + 1)) & "'"
                     Else
                         CR1.FFormulas(21) = "IdentityType='" & GB.VBtoCR(FrameInfo) & "'"
                     End If
@@ -268,7 +268,7 @@ Partial Friend Class frmClientList
                 sSql = sSql & " AND Code" & myCClient.ClientType.VBtoSQLEgal
 
                 If GD.ExecuteQueryWithResultNoNbr(sSql, rdoTmp) And Not (rdoTmp.EOF) Then
-                    FrameInfo = GB.VBtoCR(rdoTmp.rdoColumns("LLabel").Value)
+                    FrameInfo = rdoTmp.rdoColumns("LLabel").Value
                 Else
                     FrameInfo = ""
                 End If
