@@ -133,6 +133,7 @@ Friend Class frmMember
 		Dim Child As New GMember
 		Dim mFamily As New GFamily
 		Dim MemberChef As GMember
+		Dim Refused As Boolean
         Dim Rc As Boolean
 
         MemberChef = Nothing
@@ -148,24 +149,25 @@ Friend Class frmMember
 			
 			' Becoming head of family first clears the flag on the current head, inside the same
 			' transaction.
-			If Member.FamilyChef.Value Then
-				Rc = DallaBexGGCGlobal_definst.GGC.FindFamilyChef(Member.CompanyCode, Member.Family_Code, Child)
-				If Rc Then
+			If Rc And Member.FamilyChef.Value Then
+				If DallaBexGGCGlobal_definst.GGC.FindFamilyChef(Member.CompanyCode, Member.Family_Code, Child) Then
 					Child.FamilyChef.Value = False
 					Rc = Child.Update(False, Nothing)
 				End If
 			End If
 			' A client who already belongs to a family is refused here as well, because the code
 			' can be typed instead of searched.
-			If Create Then
+			If Rc And Create Then
 				If DallaBexGGCGlobal_definst.GGC.FindFamilyFromClient(DallaBexGGCGlobal_definst.GGC.CompanyCode, Member.Client_Code, mFamily) Then
 					MsgBox(FamilyMess & " " & mFamily.Label.Value & " (" & mFamily.Code.Value & ").", MsgBoxStyle.Exclamation, FamilyTitle)
+					Refused = True
+					Rc = False
 					txtClientName.Text = ""
 					txtClientCode.Text = ""
 				Else
 					Rc = Member.AddNew(False)
 				End If
-			Else
+			ElseIf Rc Then
 				' When the client code has changed, Update is given the record stored under the
 				' old client code, not the edited one.
 				If m_oldCode.Value <> Member.Client_Code.Value Then
@@ -187,7 +189,7 @@ Friend Class frmMember
 		
 		If Rc Then
             Me.Close()
-        Else
+        ElseIf Not Refused Then
             GUI.GErrorMessage.Display(DallaBexGGCGlobal_definst.GGC.Error, True, "", "", Nothing)
         End If
 	End Sub
