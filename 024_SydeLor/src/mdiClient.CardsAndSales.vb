@@ -118,13 +118,15 @@ Partial Friend Class mdiClient
                             sOwnerCompanyCode = BadgeHisto.MilesOwner_CompanyCode.Value
                         End If
 
-                        ' The first owner codes seen are kept. FindClient runs again whenever this
+                        ' The last owner codes looked up are kept. FindClient runs again whenever this
                         ' record's owner differs from them or no name has been found yet. Name A,
                         ' surname B and code 42 give "A B (42)".
                         If sOwnerCode <> BadgeHisto.MilesOwner_Code.Value OrElse _
                             sOwnerCompanyCode <> BadgeHisto.MilesOwner_CompanyCode.Value OrElse _
                             String.IsNullOrEmpty(sName) Then
 
+                            sOwnerCode = BadgeHisto.MilesOwner_Code.Value
+                            sOwnerCompanyCode = BadgeHisto.MilesOwner_CompanyCode.Value
                             MilesClient = New DallaBex.GClient
                             If DallaBexGGCGlobal_definst.GGC.FindClient(BadgeHisto.MilesOwner_CompanyCode, BadgeHisto.MilesOwner_Code, MilesClient) Then
                                 sName = MilesClient.Name.Value
