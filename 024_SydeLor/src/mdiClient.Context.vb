@@ -425,7 +425,7 @@ Partial Friend Class mdiClient
             End Try
             Modify = True
             ModifyPicture = True
-            UpdateContextMandatoryFields()
+            UpdateContextCmdOk()
         End If
 
 
