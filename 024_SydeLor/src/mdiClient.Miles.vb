@@ -354,6 +354,7 @@ Partial Friend Class mdiClient
     End Sub
 
     Private Sub TDBGridMiles_HeadClick(ByVal sender As Object, ByVal eventArgs As C1.Win.C1TrueDBGrid.ColEventArgs) Handles TDBGridMiles.HeadClick
+        If Not String.IsNullOrEmpty(Trim(mskMOpeDate.Text)) And mskMOpeDate.Text <> GUIGUIGlobal_definst.GU.NODATE And Not IsDate(Trim(mskMOpeDate.Text)) Then Exit Sub
 
         If eventArgs.ColIndex = 0 Or eventArgs.ColIndex = 1 Then
             If eventArgs.ColIndex = ColMOrder Then

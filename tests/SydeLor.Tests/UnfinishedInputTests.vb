@@ -19,4 +19,22 @@ Partial Public Class SydeLorTests
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
         Assert.True(opened)
     End Sub
+
+    ''' <summary>A click on a column header of the grid, as the mouse gives it.</summary>
+    Private Shared Sub ClickHeader(ByVal grid As DataGridView)
+        GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(grid, {New DataGridViewCellMouseEventArgs(0, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))})
+    End Sub
+
+    <Fact>
+    Public Sub SaleAndMilesHeaders_WithADateHalfTyped_KeepTheSheetOpen()
+        _script.On("mdiClient", Sub(f)
+                                    For Each field As String In {"mskOpeDate", "mskMOpeDate"}
+                                        Script.Find(Of Control)(f, field).Text = "12/0"
+                                    Next
+                                    ClickHeader(Script.Find(Of DataGridView)(f, "TDBGridMiles"))
+                                    Script.Click(f, "cmdCancel")
+                                End Sub)
+        ShowSheet("010000001")
+    End Sub
 End Class
