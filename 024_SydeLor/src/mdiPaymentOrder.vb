@@ -333,6 +333,14 @@ Friend Class mdiPaymentOrder
 			' PayOrderCode and PaymentTable must be set before the form loads. The client is then
 			' reloaded from the pay order's Client_Code, replacing the current GGC.Client.
 			Success = UpgradeSupport.DallaBexGGCGlobal_definst.GGC.PayOrder.Find(PaymentTable, UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CompanyCode, PayOrderCode)
+			If Not Success Then
+				Me.Cursor = System.Windows.Forms.Cursors.Default
+				GUI.GErrorMessage.Display(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.Error, True, "", "", Nothing)
+				Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+				UpgradeSupport.DallaBexGGCGlobal_definst.GGC.PayOrder = Nothing
+				Me.Close()
+				Exit Sub
+			End If
 			UpgradeSupport.DallaBexGGCGlobal_definst.GGC.Client = New DallaBex.GClient
 			Success = UpgradeSupport.DallaBexGGCGlobal_definst.GGC.FindClient(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CompanyCode, UpgradeSupport.DallaBexGGCGlobal_definst.GGC.PayOrder.Client_Code, UpgradeSupport.DallaBexGGCGlobal_definst.GGC.Client)
 			Call LoadPayOrder()
@@ -496,7 +504,9 @@ Friend Class mdiPaymentOrder
 			CompanyCode = New GBasic.GBString
 			CurrencyCode.Value = GcboCurrency.GetSelectedCode
 			CompanyCode.Value = GcboCurrency.GetSelectedSuffix
-			Amount = CDbl(mskAmount.Text)
+			If IsNumeric(mskAmount.Text) Then
+				Amount = CDbl(mskAmount.Text)
+			End If
 			If UpgradeSupport.GDataGDGlobal_definst.GD.FindCurrency(CompanyCode, CurrencyCode, PayCurrency) Then
 				PayCurrency.Convert(Amount, UpgradeSupport.GDataGDGlobal_definst.GD.MainCurrency, EquivCurr)
 				Me.Amount.Value = EquivCurr

@@ -37,4 +37,26 @@ Partial Public Class SydeLorTests
                                 End Sub)
         ShowSheet("010000001")
     End Sub
+
+    <Fact>
+    Public Sub PaymentOrderSheet_AmountCleared_ThenACurrencyChosen()
+        Dim amount As String = Nothing
+        _script.On("frmPaymentOrderList", Sub(f)
+                                              Script.Find(Of Control)(f, "mskClientCode").Text = "010000002"
+                                              Script.Click(f, "cmdNew")
+                                          End Sub) _
+               .On("mdiPaymentOrder", Sub(f)
+                                          Dim currency As GXComboBox.GComboBox = Script.Find(Of GXComboBox.GComboBox)(f, "GcboCurrency")
+                                          Script.Find(Of Control)(f, "mskAmount").Text = ""
+                                          currency.SelectedIndex = -1
+                                          currency.SelectedIndex = 0
+                                          amount = Script.Find(Of Control)(f, "mskAmount").Text
+                                          Script.Click(f, "cmdCancel")
+                                      End Sub) _
+               .On("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes) _
+               .On("frmPaymentOrderList", Sub(f) Script.Click(f, "cmdClose"))
+        _fixture.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMModification, _fixture.GGC.CompanyCode, New GBString, Cashier(), True)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal("0", amount)
+    End Sub
 End Class
