@@ -21,6 +21,7 @@ Public Module GDeclaration
         BlockPermissions
         UnblockPermissions
         GetVersion
+        GetContractorData
     End Enum
 
     ''' <summary>The kind of an audit-log entry.</summary>

@@ -105,6 +105,12 @@ Public Class ContractorServiceTests
     End Sub
 
     <Fact>
+    Public Sub RefusalIsLoggedUnderItsOperation()
+        Assert.Contains("Login refused", _service.Soap("GetContractorData", "", "wrong"))
+        Assert.Contains(" GetContractorData WEB: Exception Login refused", IO.File.ReadAllText(Path.Combine(_service.Root, "Log", "GWSDTAService.log")))
+    End Sub
+
+    <Fact>
     Public Sub GetProductCatalogListsTicketsAndPrices()
         Dim catalog As String = _service.Soap("GetProductCatalog", "")
         Assert.Contains("<Text>Adult day pass</Text>", catalog)

@@ -72,7 +72,7 @@ Namespace GWSDTA
             Dim Session As ISession = GGlobal.GetSession()
 
             Try
-                Call Session.Open(GDeclaration.EContractorService.GetProductCatalog, AuthenticationHeaderValue)
+                Call Session.Open(GDeclaration.EContractorService.GetContractorData, AuthenticationHeaderValue)
 
                 Contractor = GGlobal.GetService(Session).GetContractorData()
 
