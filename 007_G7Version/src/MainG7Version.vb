@@ -68,6 +68,7 @@ Module MainG7Version
                 .SetValue("GPath", path)
                 .SetValue("GCurrentPath", path)
                 .SetValue("GSharedPath", path)
+                .Close()
             End With
 
         Catch ex As Exception
