@@ -186,7 +186,7 @@
         '
         'frmAccountingExport
         '
-        Me.AcceptButton = Me.CmdClose
+        Me.AcceptButton = Me.cmdSend
         Me.BackColor = System.Drawing.SystemColors.Control
         Me.CancelButton = Me.CmdClose
         Me.ClientSize = New System.Drawing.Size(585, 162)
