@@ -91,9 +91,19 @@ Friend Class frmSendingDC
 			lstCashDesk.SetSelected(0, True)
 		End If
         If TWType = GDeclaration.ETypeWindow.ETWModem Then
-            picSendingDC.Image = System.Drawing.Image.FromFile(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\Picture\telecom.ico")
+            Using Img As System.Drawing.Image = System.Drawing.Image.FromFile(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\Picture\telecom.ico")
+                picSendingDC.Image = New System.Drawing.Bitmap(Img)
+            End Using
         End If
 	End Sub
+
+    Private Sub frmSendingDC_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If TWType = GDeclaration.ETypeWindow.ETWModem AndAlso picSendingDC.Image IsNot Nothing Then
+            Dim Img As System.Drawing.Image = picSendingDC.Image
+            picSendingDC.Image = Nothing
+            Img.Dispose()
+        End If
+    End Sub
 	
     Private Sub LoadMessage()
         '========================
