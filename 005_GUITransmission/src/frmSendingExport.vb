@@ -110,10 +110,20 @@ Friend Class frmSendingExport
             Case GDeclaration.ETypeWindow.ETWModem
                 ' The modem icon is loaded from disk at run time. The network case keeps the
                 ' designer image.
-                picSendingExport.Image = System.Drawing.Image.FromFile(GBasicGBGlobal_definst.GB.G7Path & "\Picture\telecom.ico")
+                Using Img As System.Drawing.Image = System.Drawing.Image.FromFile(GBasicGBGlobal_definst.GB.G7Path & "\Picture\telecom.ico")
+                    picSendingExport.Image = New System.Drawing.Bitmap(Img)
+                End Using
             Case GDeclaration.ETypeWindow.ETWNetwork
         End Select
 	End Sub
+
+    Private Sub frmSendingExport_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If TWType = GDeclaration.ETypeWindow.ETWModem AndAlso picSendingExport.Image IsNot Nothing Then
+            Dim Img As System.Drawing.Image = picSendingExport.Image
+            picSendingExport.Image = Nothing
+            Img.Dispose()
+        End If
+    End Sub
 	
 	Private Sub LoadMessage()
 		If TWType = GDeclaration.ETypeWindow.ETWNetwork Then
