@@ -192,7 +192,9 @@ Friend Class frmSendingSC
                 If lstCashDesk.Items.Count Then
                     lstCashDesk.SetSelected(0, True)
                 End If
-                Me.picSendingSC.Image = Drawing.Image.FromFile(GBasicGBGlobal_definst.GB.G7Path & "\Picture\telecom.ico")
+                Using Img As System.Drawing.Image = Drawing.Image.FromFile(GBasicGBGlobal_definst.GB.G7Path & "\Picture\telecom.ico")
+                    Me.picSendingSC.Image = New System.Drawing.Bitmap(Img)
+                End Using
         End Select
         ' The size reached for this mode becomes the minimum. Normal anchors are restored only
         ' after that, so they take effect for the user's own resizing.
@@ -205,6 +207,14 @@ Friend Class frmSendingSC
         Me.cmdHelp.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right
         LoadList()
         UpdateContext()
+    End Sub
+
+    Private Sub frmSendingSC_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If Me.TWType = ETypeWindow.ETWModem AndAlso Me.picSendingSC.Image IsNot Nothing Then
+            Dim Img As System.Drawing.Image = Me.picSendingSC.Image
+            Me.picSendingSC.Image = Nothing
+            Img.Dispose()
+        End If
     End Sub
 	
 	Private Sub LoadMessage()
