@@ -420,6 +420,7 @@ Module MainG7Version
         dest = GLocalPath & "\" & SubDirectory & "\" & File
 
         FileCopy(source, dest)
+        If Err.Number <> 0 Then WriteLog("CopyModelLocal Error: " & Err.Description)
         On Error GoTo 0
 
     End Sub
