@@ -762,7 +762,7 @@ Public Class GMOrder
     ''' <remarks></remarks>
     Public Function GetOrderTotal(ByVal Client As GClient, ByVal Edited As Boolean, ByRef Amount As GBasic.GBDouble) As Boolean
         ' Amount is created if it is Nothing, then reset to 0. SUM over no rows returns NULL,
-        ' which leaves it at 0. Rows are selected by client code only, not by company, and quotes
+        ' which leaves it at 0. Rows are selected by the client's company and code, and quotes
         ' are included.
         If Amount Is Nothing Then Amount = New GBasic.GBDouble()
         Amount.Value = 0
@@ -771,6 +771,7 @@ Public Class GMOrder
         Dim _query As String = "SELECT SUM(TotalAmount)" & " FROM " & IIf(Edited = True, GGlobal.GGCI.GetOrderTableName(EOrderWorkTable.EOWTEdit), GGlobal.GGCI.GetOrderTableName(EOrderWorkTable.EOWTCurrent))
 
         _query += " WHERE Client_Code" & Client.Code.VBtoSQLEgal()
+        _query += " AND CompanyCode" & Client.CompanyCode.VBtoSQLEgal()
 
         'Création du résultset
         Dim _dataTable As New DataTable()

@@ -182,10 +182,12 @@ Public Class DallaBexTests
         Dim payment As New GPaymentOrder
         payment.CompanyCode.Value = "1" : payment.Code.Value = "260000001" : payment.Client_Code.Value = client.Code.Value : payment.Amount.Value = 50
         Assert.True(payment.AddNew(True), GBGlobal.GB.Error.ToString())
-        ' A payment of another company's customer with the same code is not counted.
+        ' An order and a payment of another company's customer with the same code are not counted.
+        Dim other As New GOrder
+        other.CompanyCode.Value = "2" : other.Code.Value = "260000002" : other.Client_Code.Value = client.Code.Value : other.TotalAmount.Value = 20
         Dim otherPayment As New GPaymentOrder
         otherPayment.CompanyCode.Value = "2" : otherPayment.Code.Value = "260000002" : otherPayment.Client_Code.Value = client.Code.Value : otherPayment.Amount.Value = 20
-        Assert.True(otherPayment.AddNew(True), GBGlobal.GB.Error.ToString())
+        Assert.True(other.AddNew(True) AndAlso otherPayment.AddNew(True), GBGlobal.GB.Error.ToString())
         Dim orders As New GBDouble, payments As New GBDouble
         Assert.True(_fixture.GGC.GetOrderTotal(client, False, orders) AndAlso _fixture.GGC.GetPaymentTotal(client, False, payments))
         Assert.Equal("75 50", orders.Value & " " & payments.Value)
