@@ -784,7 +784,7 @@ Public Class GDallaBex
         ' The cash-desk models come from GData's database and are copied into tmpInfoLabel.
         Result = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(SQLStr, RS, nbr)
 
-        While Result And Not RS.EOF
+        While Result AndAlso Not RS.EOF
 
             CompCode.SQLToVB(RS.rdoColumns("CompanyCode").Value)
             CashDeskCode.SQLToVB(RS.rdoColumns("Code").Value)
@@ -854,7 +854,7 @@ Public Class GDallaBex
         SQLStr = SQLStr & " FROM ContractCustomer"
         Result = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(SQLStr, RS, nbr)
 
-        While Result And Not RS.EOF
+        While Result AndAlso Not RS.EOF
 
             CompCode.SQLToVB(RS.rdoColumns("CompanyCode").Value)
             ContractCustomerCode.SQLToVB(RS.rdoColumns("Code").Value)
@@ -1021,7 +1021,7 @@ Public Class GDallaBex
 		SQLStr = SQLStr & " AND CompanyCode" & CompanyCode.VBtoSQLEgal
 		Result = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(SQLStr, RS, nbr)
 
-		While Result And Not RS.EOF
+		While Result AndAlso Not RS.EOF
 
 			CompCode.SQLToVB(RS.rdoColumns("Companycode"))
 			InfoCode.SQLToVB(RS.rdoColumns("InfoList_Code"))
