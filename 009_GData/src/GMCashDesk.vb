@@ -1933,6 +1933,7 @@ Friend Class GMCashDesk
                   ' not closed here.
                   MyReturnValue = LoadTicket(Tickets, MyNbr, MyDBResult)
                End If
+               If MyReturnValue = False Then Exit For
             Next C
          Else
             ' at least 1 group defined
@@ -2025,6 +2026,7 @@ Friend Class GMCashDesk
                      ' this step.
                      MyReturnValue = LoadContractCustomer(PriceGroups, ContractCustomers, MyNb, MyDBResult)
                   End If
+                  If MyReturnValue = False Then Exit For
                End If
             Next C
          ElseIf MyReturnValue = True Then
