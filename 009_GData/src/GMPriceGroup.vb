@@ -2911,16 +2911,17 @@ Friend Class GMPriceGroup
         If innerSortCondition.Length > 0 Then
             innerSortCondition.Append(" AND")
         End If
-        ' The Id tie-break is added only when at least one sort key exists. Without sort keys
-        ' every filtered row is counted, so the object is placed on the last page.
+        ' The Id tie-break closes the condition, also without sort keys, where the rows are in Id
+        ' order alone.
         If orValue.Length > 0 Then
-            orValue.Append(" OR (" & innerSortCondition.ToString)
-            orValue.Append(" " & tableName & ".Id <= " & idValue.TranslateLikeCriteria(False) & ")")
-            If whereClause.Length > 0 Then
-                whereClause.Append(" AND (" & orValue.ToString & ")")
-            Else
-                whereClause.Append(orValue.ToString)
-            End If
+            orValue.Append(" OR ")
+        End If
+        orValue.Append("(" & innerSortCondition.ToString)
+        orValue.Append(" " & tableName & ".Id <= " & idValue.TranslateLikeCriteria(False) & ")")
+        If whereClause.Length > 0 Then
+            whereClause.Append(" AND (" & orValue.ToString & ")")
+        Else
+            whereClause.Append(orValue.ToString)
         End If
 
         pageRequest.Append("SELECT " & tableName & ".Id " _
