@@ -369,20 +369,21 @@ Partial Friend Class GMTicket
         End If
 
         If additionalOrderClause.Length > 0 Then
-            additionalOrderClause.Append(" OR (" & fileNameCriteriaInClauseClause.ToString)
-            ' The final term breaks ties on the composed Id with "<=". This matches the trailing
-            ' Id ASC of every ORDER BY, so the count includes the ticket itself and gives its
-            ' 1-based position.
-            additionalOrderClause.Append(" '" & GBasic.GGBasic.FormatId(New GBString("' & RTRIM(" & tableName & ".CompanyCode) & '"), New GBString("' & RTRIM(" & tableName & ".Code)"), New GBString("' & tableName.Ticket_Usage")) & " <= " & idValue.TranslateLikeCriteria(False) & ")")
+            additionalOrderClause.Append(" OR ")
+        End If
+        additionalOrderClause.Append("(" & fileNameCriteriaInClauseClause.ToString)
+        ' The final term breaks ties on the view's Id with "<=", also without sort keys. This
+        ' matches the trailing Id ASC of every ORDER BY, so the count includes the ticket itself
+        ' and gives its 1-based position.
+        additionalOrderClause.Append(" " & tableName & ".Id <= " & idValue.TranslateLikeCriteria(False) & ")")
 
-            If whereClause.Length > 0 Then
-                whereClause.Append(" AND (" + additionalOrderClause.ToString + ")")
-            Else
-                whereClause.Append(additionalOrderClause.ToString)
-            End If
+        If whereClause.Length > 0 Then
+            whereClause.Append(" AND (" + additionalOrderClause.ToString + ")")
+        Else
+            whereClause.Append(additionalOrderClause.ToString)
         End If
 
-        positionQuery.Append("SELECT " & tableName & ".Code " & fromClause.ToString & whereClause.ToString & minResultNumber.ToString)
+        positionQuery.Append("SELECT " & tableName & ".Id " & fromClause.ToString & whereClause.ToString & minResultNumber.ToString)
 
         Dim idx As Integer
         Dim rst As GBasic.GMDBResultSet
@@ -394,6 +395,7 @@ Partial Friend Class GMTicket
         ' maxRes receives the number of rows returned, that is, how many filtered rows sort at or
         ' before the ticket. No rows maps to page 1, and a failed query returns -1.
         If GGlobal.MDB.ExecuteQueryWithResult(positionQuery.ToString, rst, maxRes) Then
+            If rst IsNot Nothing Then rst.Close()
             If maxRes = 0 Then
                 Return 1
             End If

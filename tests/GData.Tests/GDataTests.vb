@@ -245,6 +245,13 @@ Public Class GDataTests
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
+    Public Sub TicketPad_GivesThePageOfATicket(ByVal sqlServer As Boolean)
+        _fixture.UseEngine(sqlServer)
+        Assert.True(_fixture.GD.ExtractAllTicket(_company, False))
+        Assert.Equal(1, _fixture.GD.GetTicketsPadPage(_company, New GBString("00"), Nothing, Nothing, Nothing, Nothing, New Dictionary(Of String, GBasic.GDeclaration.ESortDirection), GGBasic.FormatId(New GBString("1"), New GBString("SAJ"), 2), Nothing))
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
     Public Sub PriceGroupPad_GivesThePageOfAPriceGroup(ByVal sqlServer As Boolean)
         _fixture.UseEngine(sqlServer)
         Dim byLabel As New Dictionary(Of String, GBasic.GDeclaration.ESortDirection) From {{"Label", GBasic.GDeclaration.ESortDirection.Ascending}}
