@@ -110,7 +110,7 @@ Partial Friend Class GMTicket
     ''' <summary>
     ''' Renumbers SortOrder as 1, 2, 3... in the order of Tickets. For example, three listed tickets
     ''' get 1, 2 and 3, and the unlisted tickets of the last listed company then share 4. Tickets of
-    ''' other companies that are not in the list keep SortOrder 0.
+    ''' companies that have no ticket in the list keep their SortOrder.
     ''' </summary>
     Public Function UpdateTicketSortOrder(ByVal Tickets As List(Of GTicket), ByVal GCommit As Boolean) As Boolean
         Dim GReturn As Boolean = False
@@ -121,15 +121,22 @@ Partial Friend Class GMTicket
         SortOrder = 1
         LastCmpCd = New GBasic.GBString
 
-        ' The reset clears SortOrder on every ticket of every company, not only the listed ones.
-        ' It runs inside the transaction opened below, so it is undone with the renumbering. On
-        ' failure the method ends that transaction and returns False, and the error details
-        ' are those set by the reset.
+        ' The reset clears SortOrder on every ticket of the listed companies. It runs inside the
+        ' transaction opened below, so it is undone with the renumbering. On failure the method
+        ' ends that transaction and returns False.
         GReturn = True
         If GCommit Then GReturn = GGlobal.MDB.BeginTransaction()
-        If GReturn AndAlso Not ResetTicketSortOrder(False) Then
+        For Each Ticket As GTicket In Tickets
+            GSQLString = "UPDATE Ticket SET"
+            GSQLString = GSQLString & " SortOrder=0"
+            GSQLString = GSQLString & " WHERE CompanyCode" & Ticket.CompanyCode.VBtoSQLEgal
+            If GReturn Then GReturn = GGlobal.MDB.ExecuteQuery(GSQLString)
+        Next
+        If Not GReturn Then
+            GGlobal.GDI.Error.Class = "GMTicket"
+            GGlobal.GDI.Error.Method = "UpdateTicketSortOrder"
+            GGlobal.GDI.Error.Info = String.Empty
             If GCommit Then GGlobal.MDB.EndTransaction(False)
-            GReturn = False
             GoTo TheEnd
         End If
 
