@@ -133,7 +133,7 @@ Public Class GInfoListItem
         Dim SQLText As String
         SQLText = "SELECT CompanyCode,Code,Label"
         SQLText = SQLText & " FROM InfoListItem"
-        SQLText = SQLText & " WHERE CompanyCode" & Company.ConfigCompanys.VBToSQLEgal()
+        SQLText = SQLText & " WHERE CompanyCode" & Company.ConfigCodeToSQLEgal(WithSuppliers)
         SQLText = SQLText & " AND InfoList_Code" & InfoListCode.VBtoSQLEgal()
 
         'sort by code and compay : Primary Key
