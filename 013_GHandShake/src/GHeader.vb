@@ -73,8 +73,8 @@ Public Class GHeader
 
 
     ''' <summary>
-    ''' Reading is stricter than writing: Receiver must be present here. A header written with an
-    ''' empty Receiver therefore does not read back.
+    ''' Version and Issuer are required. An empty Receiver is left out on writing and a missing one
+    ''' is read as empty.
     ''' </summary>
     Public Function ConvertFromXMLNode(ByRef XMLHeader As GBasic.GBXMLNode) As Boolean
         Dim bOK As Boolean
@@ -108,8 +108,9 @@ Public Class GHeader
         ' Receiver
         If bOK Then
             XMLNodeChild = XMLHeader.GetChildFromName(NodeNameReceiver)
-            bOK = (Not (XMLNodeChild Is Nothing))
-            If bOK Then
+            If XMLNodeChild Is Nothing Then
+                Receiver = ""
+            Else
                 Receiver = XMLNodeChild.Value
             End If
         End If

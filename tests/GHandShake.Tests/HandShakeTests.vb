@@ -193,6 +193,7 @@ Public Class HandShakeTests
     Public Sub NodesWithoutOptionalPartsConvertBothWays()
         Assert.True(New GInquiryError().ConvertFromXMLNode(New GInquiryError With {.No = 3}.ConvertToXMLNode()))
         Assert.True(New GLocation().ConvertFromXMLNode(New GLocation With {.Id = 4}.ConvertToXMLNode()))
+        Assert.True(New GHeader().ConvertFromXMLNode(New GHeader With {.Version = "1", .Issuer = "1"}.ConvertToXMLNode()))
         Assert.NotNull(New GPermission With {.UPId = "1-2-3", .InquiryError = Nothing}.ConvertToXMLNode())
     End Sub
 
