@@ -67,7 +67,9 @@ Friend Class frmPhoto
         Bmp = Helper.CaptureBitmap(_webcam)
         ' A failed capture changes nothing, and OKCapture keeps its previous value.
         If Bmp Is Nothing Then Return
+        Dim oldImage As Image = picControl.Image
         picControl.Image = Bmp
+        If Not oldImage Is Nothing Then oldImage.Dispose()
         ' Dither a copy only, so picControl keeps the undithered capture that OK saves as the
         ' JPEG.
         Dim BmpClone As New Bitmap(Bmp)
@@ -76,7 +78,9 @@ Friend Class frmPhoto
                 GBasicCS.BitmapDither.FloydSteinbergDither(BmpClone, 1)
             End If
         End If
+        oldImage = picShow.Image
         picShow.Image = BmpClone
+        If Not oldImage Is Nothing Then oldImage.Dispose()
         OKCapture = True
         UpdateContext()
         cmdOk.Focus()
