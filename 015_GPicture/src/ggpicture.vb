@@ -56,6 +56,7 @@ Dim frmPhoto1 As New frmPhoto
       ' The result is the shared ShowResult, read after the modal dialog returns, not the
       ' DialogResult.
       Show = ShowResult
+      .Dispose()
   End With
 End Function
 
@@ -66,6 +67,7 @@ Dim frmPhotoClient1 As New frmPhotoClient
         .PathFile = PathFile
         .frmMain = frmMain
         .ShowDialog()
+        .Dispose()
   End With
 
 End Sub
