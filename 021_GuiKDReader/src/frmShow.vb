@@ -177,7 +177,9 @@ Public Class frmShow
         If readResult = EReadKC.OK Then
             WriteTrace(GBasicCS.TraceLevel.Verbose, "Keycard read OK : {0}", _currentKC.Descriptor.ToStringWithLuhnNumber)
 
+            Dim oldImage As Image = Me.BackgroundImage
             Me.BackgroundImage = _BackgroundPicture
+            If oldImage IsNot Nothing AndAlso oldImage IsNot _BackgroundPicture Then oldImage.Dispose()
             _dtLastKeycard = Date.Now
             _allPermissionsShown = False
             _permissions = ReadPermissions(_currentKC)
@@ -426,6 +428,7 @@ Public Class frmShow
         End If
         sf = MkStringFormat(alignment, lineAlignment)
         gr.DrawString(s, ft, foreBrush, rc, sf)
+        sf.Dispose()
     End Sub
 
     ''' <summary>
