@@ -201,6 +201,8 @@ Partial Friend Class mdiClient
     End Sub
 
     Private Sub TDBGridSale_HeadClick(ByVal eventSender As Object, ByVal eventArgs As C1.Win.C1TrueDBGrid.ColEventArgs) Handles TDBGridSale.HeadClick
+        If Not String.IsNullOrEmpty(Trim(mskOpeDate.Text)) And mskOpeDate.Text <> GUIGUIGlobal_definst.GU.NODATE And Not IsDate(Trim(mskOpeDate.Text)) Then Exit Sub
+        If Not String.IsNullOrEmpty(Trim(mskAccDate.Text)) And mskAccDate.Text <> GUIGUIGlobal_definst.GU.NODATE And Not IsDate(Trim(mskAccDate.Text)) Then Exit Sub
         ' Only these columns can be sorted. Clicking the same header again flips the direction,
         ' and a new column always starts ascending.
         If eventArgs.ColIndex = 0 Or eventArgs.ColIndex = 1 Or eventArgs.ColIndex = 2 Or eventArgs.ColIndex = 3 Or eventArgs.ColIndex = 6 Or eventArgs.ColIndex = 7 Then

@@ -32,6 +32,7 @@ Partial Public Class SydeLorTests
                                     For Each field As String In {"mskOpeDate", "mskMOpeDate"}
                                         Script.Find(Of Control)(f, field).Text = "12/0"
                                     Next
+                                    ClickHeader(Script.Find(Of DataGridView)(f, "TDBGridSale"))
                                     ClickHeader(Script.Find(Of DataGridView)(f, "TDBGridMiles"))
                                     Script.Click(f, "cmdCancel")
                                 End Sub)
