@@ -1515,6 +1515,8 @@ Turn:
   ''' two clicks on the client name header give C.Name ASC, then C.Name DESC.
   ''' </summary>
   Private Sub TDBGrid1_HeadClick(ByVal eventSender As System.Object, ByVal eventArgs As C1.Win.C1TrueDBGrid.ColEventArgs) Handles TDBGrid1.HeadClick
+    If (Trim(mskOrderDate.Text) <> "") And (mskOrderDate.Text <> GU.NODATE) And Not IsDate(Trim(mskOrderDate.Text)) Then Exit Sub
+    If (Trim(mskBeforeDate.Text) <> "") And (mskBeforeDate.Text <> GU.NODATE) And Not IsDate(Trim(mskBeforeDate.Text)) Then Exit Sub
     Me.Cursor = Cursors.WaitCursor
     If (eventArgs.ColIndex = ColOrder) Then
       DescOrder = Not (DescOrder)
