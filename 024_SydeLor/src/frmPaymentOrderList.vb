@@ -1440,6 +1440,7 @@ Err_notactivrow:
     'Outputs : None
     'Called by : Each time a column is clicked
     Private Sub TDBGrid1_HeadClick(ByVal eventSender As System.Object, ByVal eventArgs As C1.Win.C1TrueDBGrid.ColEventArgs) Handles TDBGrid1.HeadClick
+        If Trim(mskPayDate.Text) <> "" And mskPayDate.Text <> GU.NODATE And Not IsDate(Trim(mskPayDate.Text)) Then Exit Sub
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
         ' Clicking the current sort column flips the direction. Any other column starts ascending.
