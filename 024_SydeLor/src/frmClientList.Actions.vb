@@ -300,6 +300,7 @@ Partial Friend Class frmClientList
                 If ClientCode.Value <> "" Then
 
                     gReturn = DallaBexGGCGlobal_definst.GGC.FindClient(DallaBexGGCGlobal_definst.GGC.CompanyCode, ClientCode, myClient)
+                    If Not gReturn Then GReportClientGRCGlobal_definst.GRC.Error = DallaBexGGCGlobal_definst.GGC.Error
 
                 End If
 
