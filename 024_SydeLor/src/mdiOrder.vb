@@ -364,9 +364,17 @@ Friend Class mdiOrder
                 If i Then lblB2BValue.Text = CContractCustomer.Code.Value & "  " & CContractCustomer.Name.Value
             End If
         Else
-            ' The client is reloaded from the found order's Client_Code. The results of Find and
-            ' FindClient are not checked.
+            ' The client is reloaded from the found order's Client_Code. An order that is not
+            ' found closes the sheet; the result of FindClient is not checked.
             i = DallaBexGGCGlobal_definst.GGC.Order.Find(WorkTable, DallaBexGGCGlobal_definst.GGC.CompanyCode, OrderCode)
+            If Not i Then
+                Cursor = Windows.Forms.Cursors.Default
+                GUI.GErrorMessage.Display(DallaBexGGCGlobal_definst.GGC.Error, True, "", "", Nothing)
+                DialogResult = Windows.Forms.DialogResult.Cancel
+                DallaBexGGCGlobal_definst.GGC.Order = Nothing
+                Me.Close()
+                Exit Sub
+            End If
             DallaBexGGCGlobal_definst.GGC.Client = New DallaBex.GClient
             i = DallaBexGGCGlobal_definst.GGC.FindClient(DallaBexGGCGlobal_definst.GGC.CompanyCode, DallaBexGGCGlobal_definst.GGC.Order.Client_Code, DallaBexGGCGlobal_definst.GGC.Client)
             loadOrder()
