@@ -76,9 +76,8 @@ Public Class frmNewInstall
             Directory.CreateDirectory(InstallPath)
         End If
 
-        Dim DRIVE_REMOVABLE As Short = &H2  'DriveType.Removable
         Dim driveType As IO.DriveType = GBasicCS.Tool.GetDriveType(InstallPath)
-        If driveType = DRIVE_REMOVABLE Then
+        If driveType = IO.DriveType.Removable Then
             ShowErrorInvalidPath("Lecteur amovible")
             Return False
         End If
