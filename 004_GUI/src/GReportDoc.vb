@@ -504,8 +504,7 @@ Public Class GReportDoc
     End Property
     Private Function CleanStringForSelection(ByVal Source As String) As String
         'Cleanfield
-        Dim _tmp As String = String.Empty
-        _tmp = CleanDateFormat(Source)
+        Dim _tmp As String = CleanDateFormat(Source)
 
         ' Single quotes become double quotes only after the date escapes are rewritten.
         ' CleanDateFormat splits on the apostrophe, so reversing these two steps would stop it
