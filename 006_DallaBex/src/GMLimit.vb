@@ -168,29 +168,26 @@ Option Explicit On
     End Function
 
     Private Function CreateSQLLimitationNumeric(ByRef Comparison As EComparison, ByRef Criteria As String, ByRef Value As String, Optional ByRef NumValue As Boolean = False) As String
-        Dim CreateSQLLimitationNumeric_Renamed As String
-
-        CreateSQLLimitationNumeric_Renamed = ""
+        CreateSQLLimitationNumeric = ""
 
         If Comparison = EComparison.ECEgal Then
-            CreateSQLLimitationNumeric_Renamed = Criteria & "=" & Value
+            CreateSQLLimitationNumeric = Criteria & "=" & Value
         Else
 
             Select Case Comparison
                 Case EComparison.ECDiff
-                    CreateSQLLimitationNumeric_Renamed = CreateSQLLimitationNumeric_Renamed & Criteria & "<>" & Value
+                    CreateSQLLimitationNumeric = CreateSQLLimitationNumeric & Criteria & "<>" & Value
                 Case EComparison.ECGreater
-                    CreateSQLLimitationNumeric_Renamed = CreateSQLLimitationNumeric_Renamed & Criteria & ">" & Value
+                    CreateSQLLimitationNumeric = CreateSQLLimitationNumeric & Criteria & ">" & Value
                 Case EComparison.ECLower
-                    CreateSQLLimitationNumeric_Renamed = CreateSQLLimitationNumeric_Renamed & Criteria & "<" & Value
+                    CreateSQLLimitationNumeric = CreateSQLLimitationNumeric & Criteria & "<" & Value
                 Case EComparison.ECGreaterEgal
-                    CreateSQLLimitationNumeric_Renamed = CreateSQLLimitationNumeric_Renamed & Criteria & ">=" & Value
+                    CreateSQLLimitationNumeric = CreateSQLLimitationNumeric & Criteria & ">=" & Value
                 Case EComparison.ECLowerEgal
-                    CreateSQLLimitationNumeric_Renamed = CreateSQLLimitationNumeric_Renamed & Criteria & "<=" & Value
+                    CreateSQLLimitationNumeric = CreateSQLLimitationNumeric & Criteria & "<=" & Value
             End Select
         End If
 
-        CreateSQLLimitationNumeric = CreateSQLLimitationNumeric_Renamed
     End Function
 
     Private Function NumericSQLValue(ByVal Value As String) As String
