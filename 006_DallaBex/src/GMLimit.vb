@@ -295,7 +295,7 @@ Option Explicit On
                         FieldD = GBasicGBGlobal_definst.GB.SQLConverter.GDatePart(BaseType, Interval(Limit.CriteriaList.Item(Ind).LCType, False), Field)
 
                     End If
-                    CriteriaSt = CriteriaSt & CreateSQLLimitationNumeric(Limit.CriteriaList.Item(Ind).Comparison, FieldD, CStr(IIf(sepVal2 <> "", sepVal2, Val_Renamed.Value)))
+                    CriteriaSt = CriteriaSt & CreateSQLLimitationNumeric(Limit.CriteriaList.Item(Ind).Comparison, FieldD, If(sepVal2 <> "", sepVal2, Val_Renamed.Value))
 
                 End If
             Next Ind
