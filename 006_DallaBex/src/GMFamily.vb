@@ -81,7 +81,7 @@ Imports GBasic.GDeclaration
         ' The result starts True, so without GCommit the query runs directly. If BeginTransaction
         ' fails, the query is skipped and EndTransaction receives the False outcome.
         If GCommit Then AddNewFamily = GGCI.BeginTransaction
-        If AddNewFamily Then AddNewFamily = GGCI.ExecuteQuery((sSQl))
+        If AddNewFamily Then AddNewFamily = GGCI.ExecuteQuery(sSQl)
         If GCommit Then Call GGCI.EndTransaction(AddNewFamily)
 
         If AddNewFamily = False Then
@@ -131,7 +131,7 @@ Imports GBasic.GDeclaration
         sSQl = sSQl & " AND Code" & Family.Code.VBtoSQLEgal
 
         If GCommit Then UpdateFamily = GGCI.BeginTransaction
-        If UpdateFamily Then UpdateFamily = GGCI.ExecuteQuery((sSQl))
+        If UpdateFamily Then UpdateFamily = GGCI.ExecuteQuery(sSQl)
         If GCommit Then Call GGCI.EndTransaction(UpdateFamily)
 
         If UpdateFamily = False Then
@@ -157,7 +157,7 @@ Imports GBasic.GDeclaration
         ' Member rows are removed before the family row they belong to.
         sSQl = sSQl & " WHERE CompanyCode" & Family.CompanyCode.VBtoSQLEgal
         sSQl = sSQl & " AND Family_Code" & Family.Code.VBtoSQLEgal
-        If DeleteFamily Then DeleteFamily = GGCI.ExecuteQuery((sSQl))
+        If DeleteFamily Then DeleteFamily = GGCI.ExecuteQuery(sSQl)
 
         ' Delete clients
         If All Then
@@ -173,7 +173,7 @@ Imports GBasic.GDeclaration
         sSQl = sSQl & " WHERE CompanyCode" & Family.CompanyCode.VBtoSQLEgal
         sSQl = sSQl & " AND Code" & Family.Code.VBtoSQLEgal
         ' The family row is deleted only while the earlier steps still report success.
-        If DeleteFamily Then DeleteFamily = GGCI.ExecuteQuery((sSQl))
+        If DeleteFamily Then DeleteFamily = GGCI.ExecuteQuery(sSQl)
 
         If GCommit Then Call GGCI.EndTransaction(DeleteFamily)
 
@@ -417,7 +417,7 @@ Imports GBasic.GDeclaration
         sSQl = sSQl & ")"
 
         If GCommit Then AddNewMember = GGCI.BeginTransaction
-        If AddNewMember Then AddNewMember = GGCI.ExecuteQuery((sSQl))
+        If AddNewMember Then AddNewMember = GGCI.ExecuteQuery(sSQl)
         If GCommit Then Call GGCI.EndTransaction(AddNewMember)
 
         If AddNewMember = False Then
@@ -441,7 +441,7 @@ Imports GBasic.GDeclaration
                     ' With GCommit set, this update runs in its own transaction, after the
                     ' insert's transaction has ended.
                     If GCommit Then AddNewMember = GGCI.BeginTransaction
-                    If AddNewMember Then AddNewMember = GGCI.ExecuteQuery((sSQl))
+                    If AddNewMember Then AddNewMember = GGCI.ExecuteQuery(sSQl)
                     If GCommit Then Call GGCI.EndTransaction(AddNewMember)
                 End If
             End If
@@ -476,7 +476,7 @@ Imports GBasic.GDeclaration
             sSQl = sSQl & " AND Client_Code" & Member.Client_Code.VBtoSQLEgal
 
             If GCommit Then UpdateMember = GGCI.BeginTransaction
-            If UpdateMember Then UpdateMember = GGCI.ExecuteQuery((sSQl))
+            If UpdateMember Then UpdateMember = GGCI.ExecuteQuery(sSQl)
             If GCommit Then Call GGCI.EndTransaction(UpdateMember)
         End If
 
@@ -503,7 +503,7 @@ Imports GBasic.GDeclaration
         sSQl = sSQl & " AND Client_Code" & Member.Client_Code.VBtoSQLEgal
 
         If GCommit Then DeleteMember = GGCI.BeginTransaction
-        If DeleteMember Then DeleteMember = GGCI.ExecuteQuery((sSQl))
+        If DeleteMember Then DeleteMember = GGCI.ExecuteQuery(sSQl)
         If GCommit Then Call GGCI.EndTransaction(DeleteMember)
 
         If DeleteMember = False Then
@@ -527,7 +527,7 @@ Imports GBasic.GDeclaration
                 sSQl = sSQl & " AND Code" & Family.Code.VBtoSQLEgal
                 ' With GCommit set, this runs in a transaction separate from the delete.
                 If GCommit Then DeleteMember = GGCI.BeginTransaction
-                If DeleteMember Then DeleteMember = GGCI.ExecuteQuery((sSQl))
+                If DeleteMember Then DeleteMember = GGCI.ExecuteQuery(sSQl)
                 If GCommit Then Call GGCI.EndTransaction(DeleteMember)
             End If
         End If
