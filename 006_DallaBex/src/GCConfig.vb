@@ -790,8 +790,8 @@ Public Class GCConfig
         mvarOrderPrintingSupport.Value = ""
         mvarOPrintSupport_CompanyCode.Value = ""
         mvarOrderInvoice = GDeclaration.EOrderInvoice.EOIAlways
-        mvarSmallOrderInvoice = CType(0, GData.GDeclaration.EDeliveryNoteProperties)
-        mvarBigOrderInvoice = CType(0, GData.GDeclaration.EDeliveryNoteProperties)
+        mvarSmallOrderInvoice = GData.GDeclaration.EDeliveryNoteProperties.EDNPNone
+        mvarBigOrderInvoice = GData.GDeclaration.EDeliveryNoteProperties.EDNPNone
         mvarOrderInvoiceCopyQuantity = 0
         mvarOrderInvoiceTitle.Value = String.Empty
         mvarFamilyTypeList.Value = ""
@@ -801,8 +801,7 @@ Public Class GCConfig
         mvarQuoteInvoiceTitle.Value = String.Empty
         mvarQuoteBodyText.Value = String.Empty
         mvarQuoteValidityNumberOfRU = 0
-        ' Nothing assigned to an enum gives its zero value.
-        mvarQuoteValidityRefUnit = Nothing
+        mvarQuoteValidityRefUnit = GData.GDeclaration.ERefUnit.ERUNone
     End Sub
     ''' <summary>
     ''' The wrappers must be created before Class_Initialize_Renamed runs, because it sets .Value on
