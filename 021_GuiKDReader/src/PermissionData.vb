@@ -75,7 +75,7 @@ Friend Class PermissionData
 
         ''----- Manage validity
         If dc.Descriptor.ChipId = 26 And Not level.IsValid(Now) Then
-            strValiditysDesc = GGlobal.MMessage.FindMessage(0, 19)
+            strValiditysDesc = GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.EChipEconomyUsed))
         Else
             Dim msgValidity As GGlobal.EMsgValid
             ' The start date is checked before IsValid, so a future permission shows NotValidYet
@@ -94,7 +94,7 @@ Friend Class PermissionData
         End If
 
         If level.IsCapableLastUse AndAlso level.IsAlreadyUsed Then
-            strLastUsage = GGlobal.MMessage.FindMessage(0, 9) + " : " + level.LastUseDate.ToString("dd/MM/yyyy")
+            strLastUsage = GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.ELastUsage)) + " : " + level.LastUseDate.ToString("dd/MM/yyyy")
         End If
 
         ''----- According to level type
@@ -103,19 +103,19 @@ Friend Class PermissionData
             If kc.IsValid(Now) Then
                 If kc.TimeType = 3 And kc.TimeValue = 1 Then
                     ''Day ticket : if a usage is done, the ticket is totally consumed.
-                    strValiditysDesc = GGlobal.MMessage.FindMessage(0, 13)
+                    strValiditysDesc = GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.EValidToday))
                 ElseIf kc.TimeType = 2 Then
                     ' The window runs from the issue time plus TimeValue hours. Issued at 09:30
                     ' with TimeValue 4, it shows 09:30 to 13:30. Only HH:mm is printed, so a
                     ' window crossing midnight shows the earlier clock time as its end.
                     Dim timeStart As DateTime = TimeSerial(kc.IssueTimeHour, kc.IssueTimeMinute, 0)
                     Dim timeEnd As DateTime = DateAdd(DateInterval.Hour, kc.TimeValue, timeStart)
-                    strValiditysDesc = GGlobal.MMessage.FindMessage(0, 14) + " " + timeStart.ToString("HH:mm") + " " + GGlobal.MMessage.FindMessage(0, 15) + " " + timeEnd.ToString("HH:mm")
+                    strValiditysDesc = GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.EValidTodayFromHour)) + " " + timeStart.ToString("HH:mm") + " " + GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.EValidTodayToHour)) + " " + timeEnd.ToString("HH:mm")
                 End If
             End If
         ElseIf TypeOf level Is GACSki370.GPermissionSkiLimited Then
             Dim kl As GACSki370.GPermissionSkiLimited = DirectCast(level, GACSki370.GPermissionSkiLimited)
-            pd.AddConso(GGlobal.MMessage.FindMessage(0, 4), kl.RemainingDays.ToString)
+            pd.AddConso(GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.ERemainingDays)), kl.RemainingDays.ToString)
             If kl.SDHourByDay > 0 Then
                 If kl.IsUsedThisDay(Date.Today) Then
                     ' FirstEntry counts 10-minute steps from midnight. TimeSerial rolls extra
@@ -123,10 +123,10 @@ Friend Class PermissionData
                     ' SDHourByDay 3, the window shown is 09:30 to 12:30.
                     Dim timeStart As DateTime = TimeSerial(0, kl.FirstEntry * 10, 0)
                     Dim timeEnd As DateTime = DateAdd(DateInterval.Hour, kl.SDHourByDay, timeStart)
-                    strLastUsage = GGlobal.MMessage.FindMessage(0, 17) + " " + timeStart.ToString("HH:mm") + " " + GGlobal.MMessage.FindMessage(0, 18) + " " + timeEnd.ToString("HH:mm")
+                    strLastUsage = GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.EUsedTodayValidFromHour)) + " " + timeStart.ToString("HH:mm") + " " + GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.EUsedTodayValidToHour)) + " " + timeEnd.ToString("HH:mm")
                 End If
             ElseIf kl.IsUsedThisDay(Date.Today) Then
-                strLastUsage = GGlobal.MMessage.FindMessage(0, 16)
+                strLastUsage = GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.EUsedToday))
             End If
 
         ElseIf TypeOf level Is GACSki370.GPermissionSkiSections Then
@@ -134,17 +134,17 @@ Friend Class PermissionData
             For Each ds As GACSki370.GPermissionSkiSections.DataSection In ks.Sections
                 ' Entries without a name are not displayed.
                 If Not String.IsNullOrEmpty(ds.SectionName) Then
-                    pd.AddConso(ds.SectionName, ds.Counter & " " & GGlobal.MMessage.FindMessage(0, 12))
+                    pd.AddConso(ds.SectionName, ds.Counter & " " & GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.EPassages)))
                 End If
             Next
         ElseIf TypeOf level Is GACSki370.GPermissionSkiAreaLimited Then
             Dim ka As GACSki370.GPermissionSkiAreaLimited = DirectCast(level, GACSki370.GPermissionSkiAreaLimited)
             If ka.IsUsedThisDay(Date.Today) Then
-                strLastUsage = GGlobal.MMessage.FindMessage(0, 16)
+                strLastUsage = GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.EUsedToday))
             End If
             For Each ds As GACSki370.GPermissionSkiAreaLimited.DataSkiAreaLimited In ka.Areas
                 If Not String.IsNullOrEmpty(ds.PoolName) Then
-                    pd.AddConso(ds.PoolName, ds.Days & " " & GGlobal.MMessage.FindMessage(0, 11))
+                    pd.AddConso(ds.PoolName, ds.Days & " " & GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.EDays)))
                 End If
             Next
         Else
@@ -202,9 +202,9 @@ Friend Class PermissionData
             pd.LinkTickets = tickets.ToArray
         End If
         If resa.IsDepotTicket Then
-            pd.strValidity = GGlobal.MMessage.FindMessage(0, 23)
+            pd.strValidity = GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.msgReservationPending))
         Else
-            pd.strValidity = GGlobal.MMessage.FindMessage(0, 24) & " " & resa.ValidityStartDate.ToString("dd/MM/yyyy")
+            pd.strValidity = GGlobal.MMessage.FindMessage(0, CInt(GGlobal.EMsgMain.msgReservationValidFrom)) & " " & resa.ValidityStartDate.ToString("dd/MM/yyyy")
         End If
         Dim comp = PermissionData.GetCompanyIdFromPsnr(resa.PermissionSerialNumber)
         Dim gcompsd = New GACSkiDomain

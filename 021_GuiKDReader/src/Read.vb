@@ -78,7 +78,7 @@ Friend Class Read
             ' the operator is warned and a reconnect is attempted, but the lookup below still
             ' runs.
             If Not (IsGDtaConnected And GGlobal.Is370Connected) Then
-                ShowMessageImmediate(MMessage.FindMessage(0, 26))
+                ShowMessageImmediate(MMessage.FindMessage(0, CInt(EMsgMain.msgCheckingReservation)))
                 GGlobal.ReconnectServers()
             End If
             Dim pview = GetPermissionFromReservations(dc, lPsnrs)

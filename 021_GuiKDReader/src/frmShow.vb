@@ -37,7 +37,7 @@ Public Class frmShow
     Private Sub frmMain_KeyDown(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Windows.Forms.Keys.Escape Then
             ' Escape asks for confirmation, whereas a right mouse click closes at once.
-            If MessageBox.Show(MMessage.FindMessage(0, 28), Me.Text, MessageBoxButtons.YesNo) = DialogResult.Yes Then
+            If MessageBox.Show(MMessage.FindMessage(0, CInt(EMsgMain.msgQuit)), Me.Text, MessageBoxButtons.YesNo) = DialogResult.Yes Then
                 Me.Close()
             End If
             Exit Sub
