@@ -213,8 +213,7 @@ namespace Torvozo.WebCam
                         // The bitmap above only wraps m_ipBuffer, which the finally block frees,
                         // so its pixels are copied into a bitmap that owns its own memory before
                         // returning.
-                        Bitmap resultBitmap = bitmap.Clone(new Rectangle(Point.Empty, bitmap.Size), bitmap.PixelFormat);
-                        return resultBitmap;
+                        return bitmap.Clone(new Rectangle(Point.Empty, bitmap.Size), bitmap.PixelFormat);
                     }
                 }
                 finally
