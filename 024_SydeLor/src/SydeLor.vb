@@ -262,9 +262,9 @@ Public Class GSydeLor
 
                     Call FClientList.ShowDialog()
 
-                    ' Mode 12 is the only mode that returns an owner code, and an empty selection
-                    ' leaves the caller's value unchanged.
-                    If WindowMode = 12 AndAlso Not String.IsNullOrEmpty(FClientList.SelectedMilesAccountOwnerCode) Then
+                    ' The miles owner's selection is the only mode that returns an owner code, and an
+                    ' empty selection leaves the caller's value unchanged.
+                    If WindowMode = DallaBex.GDeclaration.ECallMode.ECMMilesAccountOwnerSelection AndAlso Not String.IsNullOrEmpty(FClientList.SelectedMilesAccountOwnerCode) Then
                         SelectedMilesAccountOwnerCode = FClientList.SelectedMilesAccountOwnerCode
                     End If
 
