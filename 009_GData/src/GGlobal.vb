@@ -41,4 +41,16 @@ Module GGlobal
 
     Public FType As GDevice.GDeclaration.EFieldType
 
+    ''' <summary>Sets SortOrder to 0 on the rows of Table of each of the given companies, one statement a company.</summary>
+    Public Function ResetCompaniesSortOrder(ByVal Table As String, ByVal CompanyCodes As IEnumerable(Of GBasic.GBString)) As Boolean
+        Dim ResetCompanies As New List(Of String)
+        For Each CompanyCode As GBasic.GBString In CompanyCodes
+            If Not ResetCompanies.Contains(CompanyCode.Value) Then
+                ResetCompanies.Add(CompanyCode.Value)
+                If Not MDB.ExecuteQuery("UPDATE " & Table & " SET SortOrder=0 WHERE CompanyCode" & CompanyCode.VBtoSQLEgal) Then Return False
+            End If
+        Next
+        Return True
+    End Function
+
 End Module

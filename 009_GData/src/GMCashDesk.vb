@@ -817,14 +817,9 @@ Friend Class GMCashDesk
          If GCommit = True Then
             MyReturnValue = MDB.BeginTransaction
          End If
-         For Each cdm As GCashDeskModel In CashDeskModels
-            MySt = "UPDATE CashDeskModel SET"
-            MySt = MySt & " SortOrder=0"
-            MySt = MySt & " WHERE CompanyCode" & cdm.CompanyCode.VBtoSQLEgal
-            If MyReturnValue = True Then
-               MyReturnValue = MDB.ExecuteQuery(MySt)
-            End If
-         Next
+         If MyReturnValue = True Then
+            MyReturnValue = ResetCompaniesSortOrder("CashDeskModel", CashDeskModels.Select(Function(Model) Model.CompanyCode))
+         End If
          ' Models get 1, 2, 3… in list order. Example: a list of three models gives them 1, 2 and
          ' 3. The follow-up update then gives the value 4 to every other model of that company
          ' still at 0.

@@ -766,9 +766,8 @@ Friend Class GMContractCustomer
     ' Sets SortOrder to 0 on the rows of the given company only.
     Private Function ResetCompanyContractCustomerSortOrder(ByVal companyCode As GBasic.GBString, ByVal GCommit As Boolean) As Boolean
         Dim result As Boolean = True
-        Dim command As String = "UPDATE ContractCustomer SET SortOrder=0 WHERE CompanyCode" & companyCode.VBtoSQLEgal
         If GCommit Then result = GGlobal.MDB.BeginTransaction()
-        If result Then result = GGlobal.MDB.ExecuteQuery(command)
+        If result Then result = GGlobal.ResetCompaniesSortOrder("ContractCustomer", {companyCode})
         If GCommit Then GGlobal.MDB.EndTransaction(result)
         If Not result Then
             GGlobal.GDI.Error.Class = "GMContractCustomer"

@@ -1075,11 +1075,7 @@ Friend Class GMPayment
         ' The reset sets SortOrder to 0 for every row of the listed companies, inside the same
         ' transaction as the numbering.
         If GCommit Then Commit = GGlobal.MDB.BeginTransaction()
-        For Each resetPaymentType As GData.GPaymentType In PaymentTypes
-            Query = "UPDATE PaymentType SET SortOrder=0"
-            Query = Query & " WHERE CompanyCode" & resetPaymentType.CompanyCode.VBtoSQLEgal
-            If Commit Then Commit = GGlobal.MDB.ExecuteQuery(Query)
-        Next
+        If Commit Then Commit = GGlobal.ResetCompaniesSortOrder("PaymentType", PaymentTypes.Select(Function(PaymentType) PaymentType.CompanyCode))
         For Each currentPaymentType As GData.GPaymentType In PaymentTypes
             Query = "UPDATE PaymentType SET"
             Query = Query & " SortOrder=" & SortOrder

@@ -793,14 +793,7 @@ Friend Class GMPriceGroup
             Result = GGlobal.MDB.BeginTransaction()
         End If
         If Result Then
-            For Each PriceGroup In PriceGroups
-                MySQL = "UPDATE PriceGroup SET"
-                MySQL = MySQL & " SortOrder=0"
-                MySQL = MySQL & " WHERE CompanyCode" & PriceGroup.CompanyCode.VBtoSQLEgal
-                If Result Then
-                    Result = GGlobal.MDB.ExecuteQuery(MySQL)
-                End If
-            Next
+            Result = GGlobal.ResetCompaniesSortOrder("PriceGroup", PriceGroups.Select(Function(Group) Group.CompanyCode))
             For Each PriceGroup In PriceGroups
                 MySQL = "UPDATE PriceGroup SET"
                 MySQL = MySQL & " SortOrder=" & SortOrder

@@ -296,15 +296,9 @@ Partial Friend Class GMTicket
             lResult = GGlobal.MDB.BeginTransaction
         End If
 
-        For Each lValidity As GValidity In Validities
-            lQuery = "UPDATE Validity SET"
-            lQuery &= " SortOrder=0"
-            lQuery &= " WHERE CompanyCode" & lValidity.CompanyCode.VBtoSQLEgal
-
-            If lResult Then
-                lResult = GGlobal.MDB.ExecuteQuery(lQuery)
-            End If
-        Next
+        If lResult Then
+            lResult = GGlobal.ResetCompaniesSortOrder("Validity", Validities.Select(Function(Validity) Validity.CompanyCode))
+        End If
 
             ' Once lResult is False, the remaining items are not executed. The first such item
             ' records the error and stops the loop.

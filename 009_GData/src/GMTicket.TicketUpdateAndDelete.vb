@@ -122,23 +122,10 @@ Partial Friend Class GMTicket
         LastCmpCd = New GBasic.GBString
 
         ' The reset clears SortOrder on every ticket of the listed companies. It runs inside the
-        ' transaction opened below, so it is undone with the renumbering. On failure the method
-        ' ends that transaction and returns False.
-        GReturn = True
-        If GCommit Then GReturn = GGlobal.MDB.BeginTransaction()
-        For Each Ticket As GTicket In Tickets
-            GSQLString = "UPDATE Ticket SET"
-            GSQLString = GSQLString & " SortOrder=0"
-            GSQLString = GSQLString & " WHERE CompanyCode" & Ticket.CompanyCode.VBtoSQLEgal
-            If GReturn Then GReturn = GGlobal.MDB.ExecuteQuery(GSQLString)
-        Next
-        If Not GReturn Then
-            GGlobal.GDI.Error.Class = "GMTicket"
-            GGlobal.GDI.Error.Method = "UpdateTicketSortOrder"
-            GGlobal.GDI.Error.Info = String.Empty
-            If GCommit Then GGlobal.MDB.EndTransaction(False)
-            GoTo TheEnd
-        End If
+        ' transaction it opens, so it is undone with the renumbering. On failure that transaction
+        ' is ended and the method returns False.
+        GReturn = ResetListedSortOrder("Ticket", Tickets.Select(Function(Ticket) Ticket.CompanyCode), GCommit)
+        If Not GReturn Then GoTo TheEnd
 
         For Each Ticket As GTicket In Tickets
             GSQLString = "UPDATE Ticket SET"

@@ -118,7 +118,7 @@ Partial Friend Class GMTicket
         ' The reset sets SortOrder to 0 on the ProductType rows of the listed companies only. With
         ' GCommit True it runs in the same transaction as the renumbering, so a later failure here
         ' brings back the previous order.
-        If ResetListedProductTypeSortOrder(ProductTypes, GCommit) Then
+        If ResetListedSortOrder("ProductType", ProductTypes.Select(Function(ProductType) ProductType.CompanyCode), GCommit) Then
             Flag = True
             ' Items are numbered from 1 in list order. Example: a list of three gets 1, 2 and 3,
             ' and SortOrder ends at 4.
@@ -165,34 +165,24 @@ Partial Friend Class GMTicket
     End Function
 
     '*************************************************************************************
-    'Function: ResetListedProductTypeSortOrder
+    'Function: ResetListedSortOrder
     'Description: Open the transaction when GCommit is True and reset the sort order of the
-    ' ProductTypes of the listed companies. On failure the transaction is ended.
-    'Inputs: ProductTypes
+    ' rows of Table of the listed companies. On failure the transaction is ended.
+    'Inputs: Table, CompanyCodes
     'Outputs:
     'Returns:
     'Assumptions:
     '*************************************************************************************
-    Private Function ResetListedProductTypeSortOrder _
-        (ByVal ProductTypes As List(Of GProductType), ByVal GCommit As Boolean) As Boolean
+    Private Function ResetListedSortOrder _
+        (ByVal Table As String, ByVal CompanyCodes As IEnumerable(Of GBString), ByVal GCommit As Boolean) As Boolean
         Dim Flag As Boolean = True
-        Dim Query As String
-        Dim ResetCompanies As New List(Of String)
         If GCommit Then Flag = MDB.BeginTransaction
-        For Each ProductType As GProductType In ProductTypes
-            If Flag AndAlso Not ResetCompanies.Contains(ProductType.CompanyCode.Value) Then
-                ResetCompanies.Add(ProductType.CompanyCode.Value)
-                Query = "UPDATE ProductType SET"
-                Query &= " SortOrder=0"
-                Query &= " WHERE CompanyCode" & ProductType.CompanyCode.VBtoSQLEgal
-                Flag = MDB.ExecuteQuery(Query)
-            End If
-        Next
+        If Flag Then Flag = ResetCompaniesSortOrder(Table, CompanyCodes)
         If Not Flag Then
             If GCommit Then MDB.EndTransaction(Flag)
             GDI.Error.Class = "GMTicket"
-            GDI.Error.Method = "ResetListedProductTypeSortOrder"
-            GDI.Error.Info = String.Empty
+            GDI.Error.Method = "ResetListedSortOrder"
+            GDI.Error.Info = Table
         End If
         Return Flag
     End Function
@@ -695,7 +685,7 @@ Partial Friend Class GMTicket
         ' This follows the same reset-then-renumber order as UpdateProductTypeSortOrder. The
         ' CustomerType rows of the listed companies go to 0 first, in the same transaction when
         ' GCommit is True.
-        If ResetListedCustomerTypeSortOrder(CustomerTypes, GCommit) Then
+        If ResetListedSortOrder("CustomerType", CustomerTypes.Select(Function(CustomerType) CustomerType.CompanyCode), GCommit) Then
             Flag = True
             For Each CustomerType As GCustomerType In CustomerTypes
                 Query = "UPDATE CustomerType SET"
@@ -729,39 +719,6 @@ Partial Friend Class GMTicket
                 End If
             End If
             If GCommit Then MDB.EndTransaction(Flag)
-        End If
-        Return Flag
-    End Function
-
-    '*************************************************************************************
-    'Function: ResetListedCustomerTypeSortOrder
-    'Description: Open the transaction when GCommit is True and reset the sort order of the
-    ' CustomerTypes of the listed companies. On failure the transaction is ended.
-    'Inputs: CustomerTypes
-    'Outputs:
-    'Returns:
-    'Assumptions:
-    '*************************************************************************************
-    Private Function ResetListedCustomerTypeSortOrder _
-        (ByVal CustomerTypes As List(Of GCustomerType), ByVal GCommit As Boolean) As Boolean
-        Dim Flag As Boolean = True
-        Dim Query As String
-        Dim ResetCompanies As New List(Of String)
-        If GCommit Then Flag = MDB.BeginTransaction
-        For Each CustomerType As GCustomerType In CustomerTypes
-            If Flag AndAlso Not ResetCompanies.Contains(CustomerType.CompanyCode.Value) Then
-                ResetCompanies.Add(CustomerType.CompanyCode.Value)
-                Query = "UPDATE CustomerType SET"
-                Query &= " SortOrder=0"
-                Query &= " WHERE CompanyCode" & CustomerType.CompanyCode.VBtoSQLEgal
-                Flag = MDB.ExecuteQuery(Query)
-            End If
-        Next
-        If Not Flag Then
-            If GCommit Then MDB.EndTransaction(Flag)
-            GDI.Error.Class = "GMTicket"
-            GDI.Error.Method = "ResetListedCustomerTypeSortOrder"
-            GDI.Error.Info = String.Empty
         End If
         Return Flag
     End Function
