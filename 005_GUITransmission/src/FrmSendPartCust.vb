@@ -114,9 +114,7 @@ Friend Class FrmSendPartCust
 		Select Case SubMediaType
 			Case GDeclaration.ETypeWindow.ETWModem
 				' Only the modem case swaps the icon; the network case keeps the designer image.
-				Using Img As System.Drawing.Image = System.Drawing.Image.FromFile(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\Picture\" & "telecom.ico")
-					picSendingExport.Image = New System.Drawing.Bitmap(Img)
-				End Using
+				picSendingExport.Image = GBasicCS.Tool.BitmapFromFile(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\Picture\" & "telecom.ico")
 			Case GDeclaration.ETypeWindow.ETWNetwork
 		End Select
 		

@@ -91,9 +91,7 @@ Friend Class frmSendingDC
 			lstCashDesk.SetSelected(0, True)
 		End If
         If TWType = GDeclaration.ETypeWindow.ETWModem Then
-            Using Img As System.Drawing.Image = System.Drawing.Image.FromFile(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\Picture\telecom.ico")
-                picSendingDC.Image = New System.Drawing.Bitmap(Img)
-            End Using
+            picSendingDC.Image = GBasicCS.Tool.BitmapFromFile(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\Picture\telecom.ico")
         End If
 	End Sub
 

@@ -110,9 +110,7 @@ Friend Class frmSendingExport
             Case GDeclaration.ETypeWindow.ETWModem
                 ' The modem icon is loaded from disk at run time. The network case keeps the
                 ' designer image.
-                Using Img As System.Drawing.Image = System.Drawing.Image.FromFile(GBasicGBGlobal_definst.GB.G7Path & "\Picture\telecom.ico")
-                    picSendingExport.Image = New System.Drawing.Bitmap(Img)
-                End Using
+                picSendingExport.Image = GBasicCS.Tool.BitmapFromFile(GBasicGBGlobal_definst.GB.G7Path & "\Picture\telecom.ico")
             Case GDeclaration.ETypeWindow.ETWNetwork
         End Select
 	End Sub

@@ -192,9 +192,7 @@ Friend Class frmSendingSC
                 If lstCashDesk.Items.Count Then
                     lstCashDesk.SetSelected(0, True)
                 End If
-                Using Img As System.Drawing.Image = Drawing.Image.FromFile(GBasicGBGlobal_definst.GB.G7Path & "\Picture\telecom.ico")
-                    Me.picSendingSC.Image = New System.Drawing.Bitmap(Img)
-                End Using
+                Me.picSendingSC.Image = GBasicCS.Tool.BitmapFromFile(GBasicGBGlobal_definst.GB.G7Path & "\Picture\telecom.ico")
         End Select
         ' The size reached for this mode becomes the minimum. Normal anchors are restored only
         ' after that, so they take effect for the user's own resizing.
