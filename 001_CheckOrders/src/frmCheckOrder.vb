@@ -297,6 +297,7 @@ Public Class frmCheckOrder
         res = MyDallaBex.GGC.BeginTransaction()
         If Not res Then
             Me.txtResult.AppendText("Erreur de la base de données" & vbCrLf)
+            Me.cmdQuit.Enabled = True
             Return
         End If
 
@@ -309,6 +310,7 @@ Public Class frmCheckOrder
         Else
             Me.txtResult.AppendText("Erreur de la base de données" & vbCrLf)
             MyDallaBex.GGC.EndTransaction(False)
+            Me.cmdQuit.Enabled = True
             Return
         End If
 
@@ -319,6 +321,7 @@ Public Class frmCheckOrder
         Else
             Me.txtResult.AppendText("Erreur de la base de données" & vbCrLf)
             MyDallaBex.GGC.EndTransaction(False)
+            Me.cmdQuit.Enabled = True
             Return
         End If
 
@@ -327,6 +330,7 @@ Public Class frmCheckOrder
         If Not res Then
             Me.txtResult.AppendText("Erreur de la base de données" & vbCrLf)
             MyDallaBex.GGC.EndTransaction(False)
+            Me.cmdQuit.Enabled = True
             Return
         End If
 

@@ -112,6 +112,22 @@ Public Class CheckOrdersTests
         Assert.Equal(CheckOrdersWorkstation.Unpaid, _fixture.Rows(dsn & "Dta", "SELECT ConfirmationNumber FROM [Order] WHERE AccountingDate IS NULL"))
     End Sub
 
+    ''' <summary>A failed step gives Abandon back (cmdBegin_Click disables it before), else the wait for Continue never ends.</summary>
+    <Fact>
+    Public Sub RestoreOrders_PaymentsNotDeleted_EnablesAbandon()
+        _fixture.UseEngine(False)
+        _fixture.Form.Controls("cmdQuit").Enabled = False
+        Using db As New GMDB
+            Assert.True(db.Init(CheckOrdersFixture.Dsn) AndAlso db.ExecuteQuery("ALTER TABLE EncashPaymentOrder RENAME TO EncashPaymentOrderAside"))
+            Try
+                _fixture.Invoke("RestoreOrders", New List(Of String)(CheckOrdersWorkstation.Unpaid))
+            Finally
+                Assert.True(db.ExecuteQuery("ALTER TABLE EncashPaymentOrderAside RENAME TO EncashPaymentOrder"))
+            End Try
+        End Using
+        Assert.True(_fixture.Form.Controls("cmdQuit").Enabled)
+    End Sub
+
     <Fact>
     Public Sub DeleteCash_RemovesTheNewPositionsOfTheOrdersCashDeskOnly()
         _fixture.UseEngine(False)
