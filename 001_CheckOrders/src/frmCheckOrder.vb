@@ -15,7 +15,8 @@ Public Class frmCheckOrder
     ''' </summary>
     Private _step As Integer
 
-    Private companyCode As String
+    ' Stays empty when no order finds its partner and contract: no company folder is then read or purged.
+    Private companyCode As String = String.Empty
 
     Private Sub frmCheckOrder_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Res As Boolean

@@ -128,6 +128,19 @@ Public Class CheckOrdersTests
         Assert.True(_fixture.Form.Controls("cmdQuit").Enabled)
     End Sub
 
+    ''' <summary>Orders whose partner is not found give no company: its positions are not listed (a form of its own, as the program has one).</summary>
+    <Fact>
+    Public Sub GetCashStates_NoOrderFindsItsPartner_ListsNothing()
+        _fixture.UseEngine(False)
+        Using db As New GMDB
+            Assert.True(db.Init(CheckOrdersFixture.Dsn & "Dta") AndAlso db.ExecuteQuery("DELETE FROM Partner"))
+        End Using
+        Using form As New frmCheckOrder
+            Assert.Empty(GetType(frmCheckOrder).GetMethod("getCashDeskCode", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {New List(Of String)(CheckOrdersWorkstation.Unpaid)}))
+            Assert.Null(GetType(frmCheckOrder).GetMethod("getCashStates", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, Nothing))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DeleteCash_RemovesTheNewPositionsOfTheOrdersCashDeskOnly()
         _fixture.UseEngine(False)
