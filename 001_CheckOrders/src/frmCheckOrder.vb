@@ -61,11 +61,11 @@ Public Class frmCheckOrder
 
         'Recherche des commandes sans paiement
         OrderReferences = GetEmptyOrders()
-        ' Nothing means the query failed. cmdBegin stays disabled, so the check cannot be run
+        ' Nothing means the query failed: a database error. cmdBegin stays disabled, so the check cannot be run
         ' again on this form. A non-empty list is also required by the IN lists built later, since
         ' an empty one would give "IN ()".
         If OrderReferences Is Nothing OrElse OrderReferences.Count = 0 Then
-            Me.txtResult.AppendText("Il n'y a pas de commandes en erreur" & vbCrLf)
+            Me.txtResult.AppendText(If(OrderReferences Is Nothing, "Erreur de la base de données", "Il n'y a pas de commandes en erreur") & vbCrLf)
             Exit Sub
         End If
 

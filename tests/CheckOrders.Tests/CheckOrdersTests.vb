@@ -101,6 +101,20 @@ Public Class CheckOrdersTests
         Assert.Equal(CheckOrdersWorkstation.Unpaid, found.ToArray())
     End Sub
 
+    <Fact>
+    Public Sub CmdBegin_OrdersNotRead_TellsTheDatabaseError()
+        _fixture.UseEngine(False)
+        Using db As New GMDB
+            Assert.True(db.Init(CheckOrdersFixture.Dsn) AndAlso db.ExecuteQuery("ALTER TABLE CurrentOrder RENAME TO CurrentOrderAside"))
+            Try
+                _fixture.Invoke("cmdBegin_Click", Nothing, EventArgs.Empty)
+            Finally
+                Assert.True(db.ExecuteQuery("ALTER TABLE CurrentOrderAside RENAME TO CurrentOrder"))
+            End Try
+        End Using
+        Assert.Equal("Erreur de la base de données" & vbCrLf, _fixture.Form.Controls("txtResult").Text)
+    End Sub
+
     <Theory, InlineData(False), InlineData(True)>
     Public Sub RestoreOrders_DeletesOrdersAndPayments_ClearsTheirAccountingDate(ByVal sqlServer As Boolean)
         _fixture.UseEngine(sqlServer)
