@@ -303,9 +303,6 @@
         blnValidate = ValidateUpdate()
 
         If blnValidate Then
-            ' CreationDate is reset to the current time on every update, so it holds the time of
-            ' the last save rather than the first.
-            CreationDate.Value = Now()
             Update = GGlobal.MClient.UpdateBadgeHisto(Me, GCommit)
 
         End If

@@ -148,6 +148,21 @@ Public Class DallaBexTests
         Assert.False(_fixture.GGC.IsClone(_company, client.Code, New GBString("9999")))
     End Sub
 
+    <Fact>
+    Public Sub CardUpdate_KeepsTheStoredCreationDate()
+        _fixture.AddClient("240000011", "Faure", "2421")
+        Dim created As New GBDate(Today.AddDays(-30))
+        Assert.True(_fixture.GGC.ExecuteQuery("UPDATE BadgeHisto SET CreationDate=" & created.DateTimeVBtoSQL(_fixture.GGC.BaseType) & " WHERE NumBadge='2421'"))
+        Dim badge As New GBadgeHisto
+        Assert.True(_fixture.GGC.FindBadgeHistoFromSerialNumber(_company, New GBString("2421"), False, badge))
+        ' As frmBadgeBlocked does: the card is blocked through Update.
+        badge.Valid.Value = False : badge.Cause_ListCode.Value = "LOST"
+        Assert.True(badge.Update(True), GBGlobal.GB.Error.ToString())
+        Dim stored As New GBadgeHisto
+        Assert.True(_fixture.GGC.FindBadgeHistoFromSerialNumber(_company, New GBString("2421"), False, stored))
+        Assert.Equal("LOST " & created.Value, stored.Cause_ListCode.Value & " " & stored.CreationDate.Value)
+    End Sub
+
     <Theory, InlineData(False), InlineData(True)>
     Public Sub Miles_AmountBeforeADate_LeavesOutLaterCredits(ByVal sqlServer As Boolean)
         _fixture.UseEngine(sqlServer)
