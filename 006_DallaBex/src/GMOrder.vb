@@ -1747,7 +1747,7 @@ Public Class GMOrder
                     Case "Amount" : valueString = amount
                 End Select
 
-                Dim stringValue As String = IIf(valueString IsNot Nothing, valueString.TranslateLikeCriteria(False), Nothing)
+                Dim stringValue As String = If(valueString IsNot Nothing, valueString.TranslateLikeCriteria(False), Nothing)
                 If stringValue IsNot Nothing AndAlso stringValue.Length = 1 Then
                     stringValue = "'" & stringValue & "'"
                 End If
@@ -1757,14 +1757,14 @@ Public Class GMOrder
                 Dim subValueClause As String = _
                     valueField + _
                     IIf(sortDirections.Item(sortedField) = GBasic.GDeclaration.ESortDirection.Ascending, "<", ">") + _
-                    IIf(stringValue IsNot Nothing, stringValue, valueDate)
+                    If(stringValue IsNot Nothing, stringValue, valueDate.DateTimeVBtoSQL(GGlobal.GGCI.BaseType))
 
                 If subWhereClause2.Length > 0 Then
                     subValueClause = " OR (" & subWhereClause.ToString() & subValueClause & ")"
                 End If
                 subWhereClause2.Append(subValueClause)
 
-                subWhereClause.Append(valueField.ToString & valueString.VBtoSQLEgal)
+                subWhereClause.Append(valueField.ToString & If(valueString IsNot Nothing, valueString.VBtoSQLEgal, "=" & valueDate.DateTimeVBtoSQL(GGlobal.GGCI.BaseType)))
             Next sortedField
         End If
         If subWhereClause.Length > 0 Then
