@@ -2751,15 +2751,15 @@ notDefined:
                 AndAlso Not String.IsNullOrEmpty(familyCodeAndCompany.CompanyCode)) OrElse isMilesAccountLimitation = False Then
             countSql = "SELECT COUNT(*) FROM Client WHERE CompanyCode" + companyCode.VBtoSQLEgal
         ElseIf isMilesAccountLimitation = True Then
-            countSql = "SELECT COUNT(*) FROM Client WHERE CompanyCode" + companyCode.VBtoSQL
+            countSql = "SELECT COUNT(*) FROM Client WHERE CompanyCode" + companyCode.VBtoSQLEgal
             countSql = countSql & " AND NOT EXISTS (SELECT * FROM BadgeHisto"
             countSql = countSql & " WHERE BadgeHisto.CompanyCode=Client.CompanyCode"
             countSql = countSql & " AND BadgeHisto.Client_Code=Client.Code"
             countSql = countSql & " AND BadgeHisto.CardType =" & CInt(GData.GDeclaration.ECardType.CT_MILE)
             countSql = countSql & " AND BadgeHisto.MilesOwner_CompanyCode IS NULL"
             countSql = countSql & " AND BadgeHisto.MilesOwner_Code IS NULL)"
-            countSql = countSql & " AND MileHisto.CompanyCode=Client.CompanyCode"
-            countSql = countSql & " AND MileHisto.ClientCode=Client.Code"
+            countSql = countSql & " AND EXISTS (SELECT * FROM MileHisto WHERE MileHisto.CompanyCode=Client.CompanyCode"
+            countSql = countSql & " AND MileHisto.ClientCode=Client.Code)"
         Else
             countSql = "SELECT COUNT(*) FROM Client AS c, [Member] AS m WHERE c.CompanyCode" + companyCode.VBtoSQLEgal
             countSql = countSql & " AND c.Code = m.Client_Code"

@@ -178,6 +178,21 @@ Public Class DallaBexTests
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
+    Public Sub TotalClients_WithAFamilyAndTheMilesLimitation_CountsEachClientWithMilesOnce(ByVal sqlServer As Boolean)
+        _fixture.UseEngine(sqlServer)
+        Dim cashier As New GData.GCashier
+        cashier.CompanyCode.Value = "5" : cashier.Code.Value = "ANNA"
+        Dim client As New GClient
+        client.CompanyCode.Value = "5" : client.Code.Value = "250000011" : client.Name.Value = "Mercier"
+        Assert.True(client.AddNew(True), GBGlobal.GB.Error.ToString())
+        Assert.True(New GMileHisto(client, cashier, "First", 10).Add(True) AndAlso New GMileHisto(client, cashier, "Second", 20).Add(True), GBGlobal.GB.Error.ToString())
+        Dim withoutMiles As New GClient
+        withoutMiles.CompanyCode.Value = "5" : withoutMiles.Code.Value = "250000012" : withoutMiles.Name.Value = "Mercier"
+        Assert.True(withoutMiles.AddNew(True), GBGlobal.GB.Error.ToString())
+        Assert.Equal(1, _fixture.GGC.GetTotalClientsNumber(New GBString("5"), New GCodeAndCompany("250000011", "5"), True))
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
     Public Sub Totals_OfOrdersAndPayments_AndTheSaleBalance(ByVal sqlServer As Boolean)
         _fixture.UseEngine(sqlServer)
         Dim client As GClient = _fixture.AddClient("260000001", "Moreau")
