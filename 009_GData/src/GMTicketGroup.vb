@@ -694,11 +694,11 @@ Friend Class GMTicketGroup
         MySQLQuery = MySQLQuery & " AND A.Ticket_CompanyCode = B.Ticket_CompanyCode "
         MySQLQuery = MySQLQuery & " AND A.Ticket_Code = B.Ticket_Code "
         MySQLQuery = MySQLQuery & " AND A.Ticket_MinUnit=B.Ticket_MinUnit "
-        ' Each of the three key columns has its own inequality, joined by AND. A row of B
-        ' qualifies only when it differs from the group in company, type and code alike.
-        MySQLQuery = MySQLQuery & " AND B.Group_CompanyCode" & Group.CompanyCode.VBtoSQLDiff
-        MySQLQuery = MySQLQuery & " AND B.Group_Type" & Group.GroupType_Code.VBtoSQLDiff
-        MySQLQuery = MySQLQuery & " AND B.Group_Code" & Group.Code.VBtoSQLDiff
+        ' Each of the three key columns has its own inequality, joined by OR. A row of B
+        ' qualifies when it is another group than the given one.
+        MySQLQuery = MySQLQuery & " AND (B.Group_CompanyCode" & Group.CompanyCode.VBtoSQLDiff
+        MySQLQuery = MySQLQuery & " OR B.Group_Type" & Group.GroupType_Code.VBtoSQLDiff
+        MySQLQuery = MySQLQuery & " OR B.Group_Code" & Group.Code.VBtoSQLDiff & ")"
         MySQLQuery = MySQLQuery & " AND B.Group_CompanyCode=C.CompanyCode "
         MySQLQuery = MySQLQuery & " AND B.Group_Type=C.GroupType_Code"
         MySQLQuery = MySQLQuery & " AND B.Group_Code=C.Code"

@@ -296,6 +296,27 @@ Public Class GDataTests
         Assert.Equal(5, CInt(found.SortOrder))
     End Sub
 
+    ''' <summary>Ticket SAJ in groups SKI1 and SKI2 of type PASS, which is made exclusive after the links.</summary>
+    <Fact>
+    Public Sub ExclusiveGroup_IsNotSavedWhileATicketIsInAnotherGroupOfItsType()
+        Dim pass As New GGroupType
+        pass.Code.Value = "PASS" : pass.Label.Value = "Passes"
+        Assert.True(pass.AddNew(True), GBGlobal.GB.Error.ToString())
+        Dim ticket As New GTicket, groups As New List(Of GGroup)
+        Assert.True(_fixture.GD.FindTicket(_company, New GBString("SAJ"), 1, ticket))
+        For Each code As String In {"SKI1", "SKI2"}
+            Dim g As New GGroup
+            g.CompanyCode.Value = "1" : g.GroupType_Code.Value = "PASS" : g.Code.Value = code : g.Label.Value = code
+            Assert.True(g.AddNew(True) AndAlso g.LinkTicket(ticket, True), GBGlobal.GB.Error.ToString())
+            groups.Add(g)
+        Next
+        pass.Exclusive.Value = True
+        Assert.True(pass.Update(True), GBGlobal.GB.Error.ToString())
+        Assert.False(groups(0).Update(True))
+        Assert.True(groups(1).UnLinkTicket(ticket, True))
+        Assert.True(groups(0).Update(True), GBGlobal.GB.Error.ToString())
+    End Sub
+
     <Fact>
     Public Sub CodeGenerator_GivesTheNextFreeCode()
         Dim company As New GCompany
