@@ -60,10 +60,11 @@ Friend Class GMMoreInfo
 
         rc = GGlobal.MDB.ExecuteQueryWithResultNoNbr(SQLQuery, RS)
 
-        Do While Not RS.EOF
+        Do While rc AndAlso Not RS.EOF
             List.Add(prefix & " : " & RS.rdoColumns("Code").Value, Nothing, Nothing, Nothing)
             RS.MoveNext()
         Loop
+        If rc Then RS.Close()
 
     End Sub
 
