@@ -168,7 +168,7 @@ Public Class GPaylaterLinearContract
             ' Both parts of the ticket key are required. Ticket_MinUnit and the Max_ ticket fields
             ' are not checked.
             If mvarTicket_CompanyCode.Value = "" OrElse mvarTicket_Code.Value = "" Then
-                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.Critical, "GPaylaterLinearContract", "Mandatory", "", "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EMandatoryTicket, GBasic.GDeclaration.EErrorLevel.Critical, "GPaylaterLinearContract", "Mandatory", "", "", 0, "")
                 Valid = False
             End If
         End If

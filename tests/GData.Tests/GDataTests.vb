@@ -318,6 +318,15 @@ Public Class GDataTests
     End Sub
 
     <Fact>
+    Public Sub LinearContract_WithALabelButNoTicket_IsRefusedForTheMissingTicket()
+        Dim contract As New GPaylaterLinearContract
+        contract.CompanyCode.Value = "1" : contract.Code.Value = "RIDES" : contract.Label.Value = "Pay per ride"
+        Assert.False(contract.AddNew(True))
+        ' Message 3 of the contract's domain: EMandatoryTicket (2 is EMandatoryLabel).
+        Assert.Equal(3, GBGlobal.GB.Error.Number)
+    End Sub
+
+    <Fact>
     Public Sub CodeGenerator_GivesTheNextFreeCode()
         Dim company As New GCompany
         Dim taken As New GPriceGroup With {.PGType = GDeclaration.EPriceGroupType.EPGDescribed, .Calendar_Type = GDeclaration.ECalendarType.ECATPrice}
