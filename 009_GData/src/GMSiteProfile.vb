@@ -201,6 +201,7 @@ Friend Class GMSiteProfile
 
         If Result.EOF Then
             GGlobal.GDI.Error.InitWithString("SiteProfile not found!", GBasic.GDeclaration.EErrorLevel.EErrorWarning, Me.GetType.ToString, System.Reflection.MethodBase.GetCurrentMethod.ToString, Code)
+            Result.Close()
             Return Nothing
         Else
             siteProfile = InitSiteProfile(Result)
