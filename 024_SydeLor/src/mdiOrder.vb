@@ -287,8 +287,9 @@ Friend Class mdiOrder
     End Function
 
     Private Sub cmdPayment_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdPayment.Click
-        ' The global WindowMode is left at ECMCancel after the dialog closes. The mode checks in
-        ' cmdModify_Click and updateContextTicket see that value from then on.
+        ' The payment list runs in ECMCancel; the sheet's mode comes back once it closes, so
+        ' cmdModify_Click still saves.
+        Dim SheetMode As DallaBex.GDeclaration.ECallMode = GGlobal.WindowMode
         GGlobal.WindowMode = DallaBex.GDeclaration.ECallMode.ECMCancel
 
         Dim FormPaymentOrderList As frmPaymentOrderList = New frmPaymentOrderList
@@ -297,6 +298,7 @@ Friend Class mdiOrder
             FormPaymentOrderList.ClientCode.Value = DallaBexGGCGlobal_definst.GGC.Client.Code.Value
         End If
         FormPaymentOrderList.ShowDialog()
+        GGlobal.WindowMode = SheetMode
     End Sub
 #End Region
 

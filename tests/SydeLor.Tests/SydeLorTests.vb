@@ -436,6 +436,30 @@ Public Class SydeLorTests
     End Sub
 
     <Fact>
+    Public Sub OrderSheet_AfterThePaymentList_CmdModifySavesTheOrder()
+        ' The payment list closed by its window's box, then the order changed and modified.
+        _script.On("frmOrderList", Sub(f) Script.Click(f, "cmdOpen")) _
+               .On("mdiOrder", Sub(f)
+                                   Dim tabs As TabControl = Script.Find(Of TabControl)(f, "SSTab1")
+                                   tabs.SelectedIndex = tabs.TabCount - 1
+                                   Script.Click(f, "cmdPayment")
+                               End Sub) _
+               .On("frmPaymentOrderList", Sub(f) f.Close()) _
+               .On("mdiOrder", Sub(f)
+                                   Script.Find(Of Control)(f, "mskComment").Text = "Paid at the desk"
+                                   Script.Click(f, "cmdModify")
+                               End Sub)
+        Try
+            _fixture.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSale, _fixture.GGC.CompanyCode, New GBString, Cashier(), True, "", False)
+        Finally
+            ' The order that Modify hands to the host for its sale, which the next order list would open.
+            _fixture.GWGC.WorderCode = ""
+        End Try
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({"010000000001"}, _fixture.Query(_fixture.GGC.DSN, "SELECT Code FROM CurrentOrder WHERE Comment='Paid at the desk'"))
+    End Sub
+
+    <Fact>
     Public Sub FamilyList_CmdNew_OpensTheFamilySheet_WhichSavesTheFamilyAndItsHead_TypedOrPickedInTheList()
         _fixture.AddClient("010000006", "Morel", "Jean")
         _fixture.AddClient("010000004", "Garnier", "Luc")
