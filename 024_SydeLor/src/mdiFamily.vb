@@ -467,7 +467,7 @@ Friend Class mdiFamily
         End If
 
         If bUpDate Then
-            Ret = Client.Update(True)
+            Ret = Ret And Client.Update(True)
         End If
 
         ' In EComMode the dialog acts as a picker: the current row's client becomes GGC.Client.
@@ -475,11 +475,11 @@ Friend Class mdiFamily
             Dim cliCode As New GBasic.GBString
             cliCode.Value = TL.Columns.Item(CMCODE).Text
             GGC.Client = New GClient
-            Ret = GGC.FindClient(GGC.CompanyCode, cliCode, GGC.Client)
+            Ret = Ret And GGC.FindClient(GGC.CompanyCode, cliCode, GGC.Client)
         End If
 
-        ' Ret is overwritten by each step that ran, so the close decision follows the last of
-        ' them. A dialog with no edits on an existing family always closes.
+        ' Ret is False when any step that ran failed, so a failed save keeps the dialog open. A
+        ' dialog with no edits on an existing family always closes.
         If Ret Or (Modify = False And Create = False) Then
             bOKClose = True
             Me.Close()

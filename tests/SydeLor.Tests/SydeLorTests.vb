@@ -107,6 +107,15 @@ Public Class SydeLorFixture
         Next
     End Sub
 
+    ''' <summary>The family of that code, label and type (* for none), the customer its head.</summary>
+    Public Sub AddFamily(ByVal code As String, ByVal label As String, ByVal type As String, ByVal head As String)
+        Dim family As New DallaBex.GFamily
+        family.CompanyCode.Value = "1" : family.Code.Value = code : family.Label.Value = label : family.FamilyType_ListCode.Value = type
+        Dim member As New DallaBex.GMember
+        member.CompanyCode.Value = "1" : member.Family_Code.Value = code : member.Client_Code.Value = head : member.FamilyChef.Value = True
+        Assert.True(family.AddNew(True) AndAlso member.AddNew(True), GBGlobal.GB.Error.ToString())
+    End Sub
+
     Public Sub Execute(ByVal dsn As String, ByVal sql As String, ByVal ParamArray values() As Object)
         Using db As New GMDB
             Assert.True(db.Init(dsn) AndAlso db.ExecuteQueryWithParameters(sql, values), GBGlobal.GB.Error.ToString())
@@ -491,6 +500,35 @@ Public Class SydeLorTests
             Assert.True(_script.Stuck Is Nothing, _script.Stuck)
         Next
         Assert.Equal({"Garnier|1", "Morel|1"}, _fixture.Query(_fixture.GGC.DSN, "SELECT F.Label || '|' || M.FamilyChef FROM Family F, Member M WHERE M.Family_Code = F.Code AND M.Client_Code IN ('010000004', '010000006') ORDER BY F.Label"))
+    End Sub
+
+    <Fact>
+    Public Sub FamilySheet_ASaveThatFails_ShowsItsErrorAndStaysOpen()
+        ' The family Roche, Luc Roche its head; the database refuses the family's update.
+        _fixture.AddClient("010000021", "Roche", "Luc")
+        _fixture.AddFamily("F21", "Roche", "*", "010000021")
+        _script.On("frmFamilyList", Sub(f)
+                                        Script.Find(Of Control)(f, "mskFamilyCode").Text = "F21"
+                                        Script.Click(f, "cmdList")
+                                        Script.Click(f, "cmdOpen")
+                                    End Sub) _
+               .On("mdiFamily", Sub(f)
+                                    Script.Find(Of Control)(f, "mskLabel").Text = "Roche-Blanc"
+                                    Script.Find(Of CheckBox)(f, "chkMailing").Checked = True
+                                    Script.Click(f, "cmdOK")
+                                End Sub) _
+               .On("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.OK) _
+               .On("mdiFamily", Sub(f) Script.Click(f, "cmdCancel")) _
+               .On("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes) _
+               .On("frmFamilyList", Sub(f) Script.Click(f, "cmdClose"))
+        _fixture.Execute(_fixture.GGC.DSN, "CREATE TRIGGER FamilyRefused BEFORE UPDATE ON Family BEGIN SELECT RAISE(ABORT, 'refused'); END")
+        Try
+            _fixture.GWGC.ShowFamily(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, Cashier(), True)
+        Finally
+            _fixture.Execute(_fixture.GGC.DSN, "DROP TRIGGER FamilyRefused")
+        End Try
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({"Roche"}, _fixture.Query(_fixture.GGC.DSN, "SELECT Label FROM Family WHERE Code='F21'"))
     End Sub
 
     <Fact>
