@@ -396,8 +396,8 @@ Friend Class frmOrderList
 
     mySQL = ""
     EmptyCriteria = True
-    ' AdvancedCriteria is recomputed only when a limit code is entered; with an empty code it
-    ' keeps its last value.
+    ' AdvancedCriteria is recomputed on each listing; with an empty limit code it is False.
+    AdvancedCriteria = False
     If GSelLimit.Code <> "" Then
       myLimit.Code.Value = GSelLimit.Code
       ' An unknown code makes Find return False, which puts the query back on the criteria fields.

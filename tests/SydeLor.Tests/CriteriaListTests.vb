@@ -138,4 +138,34 @@ Partial Public Class SydeLorTests
         Assert.Equal({"1.4", "010000000001", "1.0", "", "3.1", "010000000001"}, orders)
         Assert.Equal({"1.4", "010000000001", "1.2", ""}, payments)
     End Sub
+
+    <Fact>
+    Public Sub OrderAndPaymentLists_AfterTheirSavedSearchIsCleaned_FilterByTheFields()
+        ' The order list's saved search of Martin Anna: her orders (ORD).
+        For Each search As Object() In {New Object() {"ORD", DallaBex.GDeclaration.ERefCriteriaType.ERCTOrder, DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderClientCode}}
+            Dim limit As New DallaBex.GLimit
+            limit.CompanyCode.Value = "1" : limit.Code.Value = search(0) : limit.Label.Value = "Martin" : limit.CriteriaTypeCode = search(1)
+            Assert.True(limit.AddNew(True), GBGlobal.GB.Error.ToString())
+            Dim criterion As New DallaBex.GLimitCriteria
+            criterion.CompanyCode.Value = "1" : criterion.Limit_Code.Value = search(0) : criterion.Criteria = search(2)
+            criterion.Comparison = DallaBex.GDeclaration.EComparison.ECEgal : criterion.Val.Value = "010000001"
+            Assert.True(_fixture.GGC.AddNewLimitCriteria(criterion, True), GBGlobal.GB.Error.ToString())
+        Next
+        ' Then, the search cleaned, a customer who has none; the list, which keeps its fields, is left cleaned.
+        Dim orders As New List(Of String)
+        _script.On("frmOrderList", Sub(f)
+                                       CType(Script.Find(Of Control)(f, "GSelLimit"), GXSelector.GSelector).Code = "ORD"
+                                       Script.Click(f, "cmdList")
+                                       orders.Add(String.Join(",", Script.Rows(f, "TDBGrid1", 1)))
+                                       Script.Click(f, "cmdClean")
+                                       Script.Find(Of Control)(f, "mskClientCode").Text = "010000003"
+                                       Script.Click(f, "cmdList")
+                                       orders.Add(String.Join(",", Script.Rows(f, "TDBGrid1", 1)))
+                                       Script.Click(f, "cmdClean")
+                                       Script.Click(f, "cmdClose")
+                                   End Sub)
+        _fixture.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, New GBString, New GData.GCashier, True, "", False)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({"010000000001", ""}, orders)
+    End Sub
 End Class
