@@ -241,7 +241,8 @@ Friend Class frmPaymentOrderList
         EmptyCriteria = True
 
         ' AdvancedCriteria decides in WhereClause whether the limit replaces the simple criteria,
-        ' so it has to be set before the query is built.
+        ' so it has to be set before the query is built; with an empty limit code it is False.
+        AdvancedCriteria = False
         If GSelLimit.Code <> "" Then
             myLimit.Code.Value = GSelLimit.Code
             AdvancedCriteria = myLimit.Find(GGC.CompanyCode, myLimit.Code, DallaBex.GDeclaration.ERefCriteriaType.ERCTPaymentOrder)

@@ -141,8 +141,9 @@ Partial Public Class SydeLorTests
 
     <Fact>
     Public Sub OrderAndPaymentLists_AfterTheirSavedSearchIsCleaned_FilterByTheFields()
-        ' The order list's saved search of Martin Anna: her orders (ORD).
-        For Each search As Object() In {New Object() {"ORD", DallaBex.GDeclaration.ERefCriteriaType.ERCTOrder, DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderClientCode}}
+        ' Each list's saved search of Martin Anna: her orders (ORD), then her payment orders (PAY).
+        For Each search As Object() In {New Object() {"ORD", DallaBex.GDeclaration.ERefCriteriaType.ERCTOrder, DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderClientCode},
+                                        New Object() {"PAY", DallaBex.GDeclaration.ERefCriteriaType.ERCTPaymentOrder, DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPayOrderClientCode}}
             Dim limit As New DallaBex.GLimit
             limit.CompanyCode.Value = "1" : limit.Code.Value = search(0) : limit.Label.Value = "Martin" : limit.CriteriaTypeCode = search(1)
             Assert.True(limit.AddNew(True), GBGlobal.GB.Error.ToString())
@@ -152,20 +153,24 @@ Partial Public Class SydeLorTests
             Assert.True(_fixture.GGC.AddNewLimitCriteria(criterion, True), GBGlobal.GB.Error.ToString())
         Next
         ' Then, the search cleaned, a customer who has none; the list, which keeps its fields, is left cleaned.
-        Dim orders As New List(Of String)
-        _script.On("frmOrderList", Sub(f)
-                                       CType(Script.Find(Of Control)(f, "GSelLimit"), GXSelector.GSelector).Code = "ORD"
-                                       Script.Click(f, "cmdList")
-                                       orders.Add(String.Join(",", Script.Rows(f, "TDBGrid1", 1)))
-                                       Script.Click(f, "cmdClean")
-                                       Script.Find(Of Control)(f, "mskClientCode").Text = "010000003"
-                                       Script.Click(f, "cmdList")
-                                       orders.Add(String.Join(",", Script.Rows(f, "TDBGrid1", 1)))
-                                       Script.Click(f, "cmdClean")
-                                       Script.Click(f, "cmdClose")
-                                   End Sub)
+        Dim listed As New List(Of String)
+        For Each list As String() In {New String() {"frmOrderList", "ORD"}, New String() {"frmPaymentOrderList", "PAY"}}
+            Dim search As String = list(1)
+            _script.On(list(0), Sub(f)
+                                    CType(Script.Find(Of Control)(f, "GSelLimit"), GXSelector.GSelector).Code = search
+                                    Script.Click(f, "cmdList")
+                                    listed.Add(String.Join(",", Script.Rows(f, "TDBGrid1", 1)))
+                                    Script.Click(f, "cmdClean")
+                                    Script.Find(Of Control)(f, "mskClientCode").Text = "010000003"
+                                    Script.Click(f, "cmdList")
+                                    listed.Add(String.Join(",", Script.Rows(f, "TDBGrid1", 1)))
+                                    Script.Click(f, "cmdClean")
+                                    Script.Click(f, "cmdClose")
+                                End Sub)
+        Next
         _fixture.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, New GBString, New GData.GCashier, True, "", False)
+        _fixture.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, New GBString, New GData.GCashier, True)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
-        Assert.Equal({"010000000001", ""}, orders)
+        Assert.Equal({"010000000001", "", "010000000001", ""}, listed)
     End Sub
 End Class
