@@ -1578,6 +1578,14 @@ Err_notactivrow:
                 & GB.CreateSQLLimitation(True, "P.Code", CritField.Value, False)
         End If
 
+        If mskRef.Text <> "" Then
+            EmptyCriteria = False
+            CritField.Value = mskRef.Text
+            CritField.Value = CritField.TranslateLikeCriteria(False)
+            SelectCriteria = SelectCriteria & " AND " _
+                & GB.CreateSQLLimitation(True, "P.ExternalRef", CritField.Value, False)
+        End If
+
         Return SelectCriteria
 
     End Function

@@ -152,11 +152,13 @@ Partial Public Class SydeLorTests
             criterion.Comparison = DallaBex.GDeclaration.EComparison.ECEgal : criterion.Val.Value = "010000001"
             Assert.True(_fixture.GGC.AddNewLimitCriteria(criterion, True), GBGlobal.GB.Error.ToString())
         Next
-        ' Then, the search cleaned, a customer who has none; the list, which keeps its fields, is left cleaned.
+        ' Then, the search cleaned, a customer who has none. Each list keeps its fields from one opening to the next:
+        ' it is cleaned first and last.
         Dim listed As New List(Of String)
         For Each list As String() In {New String() {"frmOrderList", "ORD"}, New String() {"frmPaymentOrderList", "PAY"}}
             Dim search As String = list(1)
             _script.On(list(0), Sub(f)
+                                    Script.Click(f, "cmdClean")
                                     CType(Script.Find(Of Control)(f, "GSelLimit"), GXSelector.GSelector).Code = search
                                     Script.Click(f, "cmdList")
                                     listed.Add(String.Join(",", Script.Rows(f, "TDBGrid1", 1)))
@@ -172,5 +174,25 @@ Partial Public Class SydeLorTests
         _fixture.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, New GBString, New GData.GCashier, True)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
         Assert.Equal({"010000000001", "", "010000000001", ""}, listed)
+    End Sub
+
+    <Fact>
+    Public Sub PaymentOrderList_AnExternalReferenceAlone_ListsItsPaymentOrder()
+        Dim payment As New DallaBex.GPaymentOrder
+        payment.CompanyCode.Value = "1" : payment.Code.Value = "010000000018" : payment.Client_Code.Value = "010000002" : payment.Amount.Value = 30 : payment.PaymentDate.Value = Today
+        payment.CurrencyCode.Value = "EUR" : payment.Currency_CompanyCode.Value = "1" : payment.ExternalRef.Value = "WEB-18"
+        Assert.True(payment.AddNew(True), GBGlobal.GB.Error.ToString())
+        Dim found() As String = Nothing
+        _script.On("frmPaymentOrderList", Sub(f)
+                                              Script.Click(f, "cmdClean")
+                                              Script.Find(Of Control)(f, "mskRef").Text = "WEB-18"
+                                              Script.Click(f, "cmdList")
+                                              found = Script.Rows(f, "TDBGrid1", 1)
+                                              Script.Click(f, "cmdClean")
+                                              Script.Click(f, "cmdClose")
+                                          End Sub)
+        _fixture.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, New GBString, New GData.GCashier, True)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({"010000000018"}, found)
     End Sub
 End Class
