@@ -343,7 +343,7 @@ Friend Class frmFamilyList
 		If GcboType.BoundText <> "" Then
 			
 			EmptyCriteria = False
-			valeur.Value = GcboType.Text
+			valeur.Value = GcboType.BoundText
 			valeur.Value = valeur.TranslateLikeCriteria(False)
 			WHEREClaus = WHEREClaus & " AND " & GB.CreateSQLLimitation(True, "F.FamilyType_ListCode", valeur.Value, False)
 			

@@ -532,6 +532,31 @@ Public Class SydeLorTests
     End Sub
 
     <Fact>
+    Public Sub FamilyList_ListsTheFamiliesOfTheTypeChosen()
+        ' The family types are the list FTYPE of company 1, its item ski as tmpInfoLabel holds it.
+        _fixture.AddClient("010000015", "Perrin", "Zoe")
+        _fixture.AddFamily("F15", "Perrin", "ski", "010000015")
+        _fixture.Execute(_fixture.GGC.DSN, "INSERT INTO tmpInfoLabel (InfoType, CompanyCode, InfoList_Code, Code, Label) VALUES (@p0, '1', 'FTYPE', 'ski', 'Ski club')", CInt(DallaBex.GDeclaration.EInfoLabelType.EILTList))
+        Dim listed() As String = Nothing
+        _script.On("frmFamilyList", Sub(f)
+                                        Script.Find(Of GXCombo.GCombo)(f, "GcboType").BoundText = "ski"
+                                        Script.Click(f, "cmdList")
+                                        listed = Script.Rows(f, "TDBGrid1", 0)
+                                        Script.Click(f, "cmdClose")
+                                    End Sub)
+        Dim types As GBString = _fixture.GGC.CConfig.FamilyTypeList, company As GBString = _fixture.GGC.CConfig.FamilyType_CompanyCode
+        Dim before() As String = {types.Value, company.Value}
+        types.Value = "FTYPE" : company.Value = "1"
+        Try
+            _fixture.GWGC.ShowFamily(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, Cashier(), True)
+        Finally
+            types.Value = before(0) : company.Value = before(1)
+        End Try
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({"F15"}, listed)
+    End Sub
+
+    <Fact>
     Public Sub PaymentOrderList_CmdNew_MakesAnOrder_ForATypedCode_AndForACustomerPickedInTheList()
         _fixture.AddClient("010000007", "Roux", "Lea")
         For Each pick As String() In {New String() {"010000002", "55"}, New String() {"", "70"}}
