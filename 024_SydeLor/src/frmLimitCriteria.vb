@@ -109,9 +109,8 @@ Friend Class frmLimitCriteria
 	End Sub
 
     Private Sub GNumVal_Change(ByVal eventSender As System.Object, ByVal eventArgs As GXNumeric.GNumeric.ChangeEventArgs) Handles GNumVal.Change
-        ' Unlike the other handlers this does not call UpdateContext. An amount edit only sets the
-        ' flag, and cmdOK is recomputed on the next other change.
         LimitCriteria.Modified = True
+        UpdateContext()
     End Sub
 
 	Private Sub txtVal_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtVal.TextChanged

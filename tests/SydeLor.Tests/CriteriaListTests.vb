@@ -105,6 +105,35 @@ Partial Public Class SydeLorTests
     End Sub
 
     <Fact>
+    Public Sub LimitCriteria_AnAmountAloneChanged_CanBeConfirmed()
+        ' The order amount as a criterion of the amount kind (the criteria that GGC's Init defines have none), in the
+        ' saved search AMT of the order list: 100.
+        _fixture.Execute(_fixture.GGC.DSN, "INSERT INTO RefCriteria (Code, DataType, ComparisonFlag) VALUES (@p0, @p1, 63)", CInt(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderAmount), CInt(DallaBex.GDeclaration.EDataType.EDTAmount))
+        _fixture.Execute(_fixture.GGC.DSN, "INSERT INTO CriteriaType (Code, RefCriteriaCode) VALUES (@p0, @p1)", CInt(DallaBex.GDeclaration.ERefCriteriaType.ERCTOrder), CInt(DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderAmount))
+        Dim limit As New DallaBex.GLimit
+        limit.CompanyCode.Value = "1" : limit.Code.Value = "AMT" : limit.Label.Value = "Amount" : limit.CriteriaTypeCode = DallaBex.GDeclaration.ERefCriteriaType.ERCTOrder
+        Assert.True(limit.AddNew(True), GBGlobal.GB.Error.ToString())
+        Dim criterion As New DallaBex.GLimitCriteria
+        criterion.CompanyCode.Value = "1" : criterion.Limit_Code.Value = "AMT" : criterion.Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderAmount
+        criterion.Comparison = DallaBex.GDeclaration.EComparison.ECEgal : criterion.Val.Value = "100"
+        Assert.True(_fixture.GGC.AddNewLimitCriteria(criterion, True), GBGlobal.GB.Error.ToString())
+        Dim ok As Boolean
+        _script.On("frmLimitList", Sub(f) Script.Click(f, "cmdOpen")) _
+               .On("frmLimit", Sub(f) Script.Click(f, "cmdOpen")) _
+               .On("frmLimitCriteria", Sub(f)
+                                           Script.Find(Of Control)(f, "GNumVal").Text = "150"
+                                           ok = Script.Find(Of Button)(f, "cmdOK").Enabled
+                                           Script.Click(f, If(ok, "cmdOK", "cmdCancel"))
+                                       End Sub) _
+               .On("frmLimit", Sub(f) Script.Click(f, "cmdOK")) _
+               .On("frmLimitList", Sub(f) Script.Click(f, "cmdClose"))
+        _fixture.GWGC.ShowLimitList(_fixture.GGC.CompanyCode, True, DallaBex.GDeclaration.ERefCriteriaType.ERCTOrder)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.True(ok)
+        Assert.Equal({"150"}, _fixture.Query(_fixture.GGC.DSN, "SELECT Val FROM LimitCriteria WHERE Limit_Code='AMT'"))
+    End Sub
+
+    <Fact>
     Public Sub OrderAndPaymentLists_CriteriaListsFilterByTheDate_AndBySendingToHome()
         Dim orders As New List(Of String), payments As New List(Of String)
         Dim cashier As New GData.GCashier
