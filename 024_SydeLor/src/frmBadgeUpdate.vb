@@ -159,8 +159,8 @@ Friend Class frmBadgeUpdate
     Private Sub DoOkUpdate()
 
         With BadgeHisto
-            ' The creation date is reset to now on every save, edits included.
-            .CreationDate.Value = Now
+            ' An edit keeps the card's creation date.
+            If bCreate Then .CreationDate.Value = Now
             'UPGRADE_WARNING: Couldn't resolve default property of object cboCardSystem.ItemData(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
             .CardSystemCode = CType(Microsoft.VisualBasic.Compatibility.VB6.GetItemData(cboCardSystem, cboCardSystem.SelectedIndex), GGCardSystem.GDeclaration.ECardSystem)
             'UPGRADE_WARNING: Couldn't resolve default property of object cboCardType.ItemData(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'

@@ -330,6 +330,24 @@ Public Class SydeLorTests
     End Sub
 
     <Fact>
+    Public Sub CmdUpdate_SavesACardEdit_AndKeepsItsCreationDate()
+        Dim endDate As New GBDate(Today.AddYears(2))
+        _script.On("mdiClient", Sub(f)
+                                    Script.Find(Of TabControl)(f, "SSTab").SelectedIndex = 2
+                                    Script.Click(f, "cmdUpdate")
+                                End Sub) _
+               .On("frmBadgeUpdate", Sub(f)
+                                         Script.Find(Of Control)(f, "mskEndDate").Text = endDate.DateFormatString
+                                         Script.Click(f, "cmdOK")
+                                     End Sub) _
+               .On("mdiClient", Sub(f) Script.Click(f, "cmdCancel"))
+        _fixture.AddClient("010000011", "Faure", "Marc", "3-4002001111")
+        _fixture.Execute(_fixture.GGC.DSN, "UPDATE BadgeHisto SET CreationDate=? WHERE NumBadge='3-4002001111'", Today.AddDays(-30))
+        ShowSheet("010000011")
+        Assert.Equal({"1|1"}, _fixture.Query(_fixture.GGC.DSN, "SELECT (CreationDate<?) || '|' || (EndValidityDate>?) FROM BadgeHisto WHERE NumBadge='3-4002001111'", Today, Today.AddYears(1)))
+    End Sub
+
+    <Fact>
     Public Sub CmdDelete_RemovesACard()
         _script.On("mdiClient", Sub(f)
                                     Script.Find(Of TabControl)(f, "SSTab").SelectedIndex = 2
