@@ -302,13 +302,13 @@ Error_Handler:
 
     ''' <summary>
     ''' Checks that baseFolder joined with relativeName still lies inside baseFolder once
-    ''' GetFullPath has resolved any ".." parts. A trailing "\" is added to the root so that
+    ''' GetFullPath has resolved any ".." parts. A trailing separator is added to the root so that
     ''' "C:\Data" does not match "C:\Data2\x.mdb". An empty base stands for the current folder. Any
     ''' exception, such as illegal path characters, returns False.
     ''' </summary>
     Private Function StaysInFolder(ByVal baseFolder As String, ByVal relativeName As String) As Boolean
         Try
-            Dim root As String = System.IO.Path.GetFullPath(If(baseFolder = "", ".", baseFolder)).TrimEnd("\"c, "/"c) & "\"
+            Dim root As String = System.IO.Path.GetFullPath(If(baseFolder = "", ".", baseFolder)).TrimEnd("\"c, "/"c) & System.IO.Path.DirectorySeparatorChar
             Dim target As String = System.IO.Path.GetFullPath(root & relativeName)
             Return target.StartsWith(root, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception

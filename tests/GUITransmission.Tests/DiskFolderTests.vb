@@ -79,4 +79,23 @@ Partial Public Class WorkstationTests
             _site.UseSite("02")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub PartialGeneralDataCommandsRunOnTheDatabasesOfTheirFolders()
+        ' The command file of the set Snow of the partial import deletes GPath's DBSnowOld.mdb.
+        Dim transfer As String = Path.Combine(_site.Root, "g7", "Model", "PartialDataTransfer")
+        Directory.CreateDirectory(transfer)
+        File.WriteAllText(Path.Combine(transfer, "ImpSnow.txt"), "SYSTEM=KILL DBSnowOld" & vbCrLf & "==" & vbCrLf)
+        File.WriteAllText(Path.Combine(_site.Root, "02-local", "LocalIni", "GImport.ini"), "[French]" & vbCrLf & "Snow=ImpSnow.txt" & vbCrLf)
+        File.WriteAllText(Path.Combine(_site.Root, "02", "DBSnowOld.mdb"), "snow")
+        InTheWindow(Sub(frm)
+                        ' The import offers the sets that the archive names; Snow is chosen as offered.
+                        Using import As New frmImport With {.TransmisionType = GDeclaration.ETypeImport.ETYDirect}
+                            import.Show()
+                            import.ListImportin.Items.Add("Snow")
+                            import.cmdImport.PerformClick()
+                        End Using
+                    End Sub)
+        Assert.False(File.Exists(Path.Combine(_site.Root, "02", "DBSnowOld.mdb")))
+    End Sub
 End Class
