@@ -382,7 +382,7 @@ Friend Class frmExport
                 End If
 
                 IndEgal2 = InStr(1, MyPath2, "\")
-                If InStr(1, UCase(Mid(MyPath2, 1, IndEgal2 - 1)), "DB") Then
+                If InStr(1, UCase(Mid(MyPath2, 1, 2)), "DB") Then
                     MyPath2 = GBasicGBGlobal_definst.GB.GPath & "\" & MyPath2
                 Else
                     MyPath2 = GBasicGBGlobal_definst.GB.G7Path & "\" & MyPath2

@@ -82,13 +82,26 @@ Partial Public Class WorkstationTests
 
     <Fact>
     Public Sub PartialGeneralDataCommandsRunOnTheDatabasesOfTheirFolders()
-        ' The command file of the set Snow of the partial import deletes GPath's DBSnowOld.mdb.
+        ' The set Snow of the partial export (to the disk folder) and of the partial import: both
+        ' command files copy GPath's DBSnow.mdb to a name given without a folder, the import's also
+        ' deletes GPath's DBSnowOld.mdb.
         Dim transfer As String = Path.Combine(_site.Root, "g7", "Model", "PartialDataTransfer")
         Directory.CreateDirectory(transfer)
-        File.WriteAllText(Path.Combine(transfer, "ImpSnow.txt"), "SYSTEM=KILL DBSnowOld" & vbCrLf & "==" & vbCrLf)
+        File.WriteAllText(Path.Combine(transfer, "ExpSnow.txt"), "SYSTEM=COPY DBSnow DBSnowOut" & vbCrLf & "==+" & vbCrLf, System.Text.Encoding.Unicode)
+        File.WriteAllText(Path.Combine(transfer, "ImpSnow.txt"), "SYSTEM=KILL DBSnowOld" & vbCrLf & "==" & vbCrLf & "SYSTEM=COPY DBSnow DBSnowIn" & vbCrLf & "==" & vbCrLf)
+        File.WriteAllText(Path.Combine(_site.Root, "02-local", "LocalIni", "GExport.ini"), "[French]" & vbCrLf & "Snow=ExpSnow.txt" & vbCrLf)
         File.WriteAllText(Path.Combine(_site.Root, "02-local", "LocalIni", "GImport.ini"), "[French]" & vbCrLf & "Snow=ImpSnow.txt" & vbCrLf)
         File.WriteAllText(Path.Combine(_site.Root, "02", "DBSnowOld.mdb"), "snow")
+        File.WriteAllText(Path.Combine(_site.Root, "02", "DBSnow.mdb"), "snow")
+        GBGlobal.GB.Drive = Path.Combine(_site.Root, "disk")
+        Directory.CreateDirectory(GBGlobal.GB.Drive)
         InTheWindow(Sub(frm)
+                        Using export As New frmExport With {.TransmisionType = GDeclaration.ETypeWindow.ETWDisk}
+                            export.Show()
+                            export.ListExportOut.SelectedIndex = 0
+                            export.cmdAdd.PerformClick()
+                            export.cmdSend.PerformClick()
+                        End Using
                         ' The import offers the sets that the archive names; Snow is chosen as offered.
                         Using import As New frmImport With {.TransmisionType = GDeclaration.ETypeImport.ETYDirect}
                             import.Show()
@@ -97,5 +110,7 @@ Partial Public Class WorkstationTests
                         End Using
                     End Sub)
         Assert.False(File.Exists(Path.Combine(_site.Root, "02", "DBSnowOld.mdb")))
+        Assert.Equal("snow", File.ReadAllText(Path.Combine(_site.Root, "02", "DBSnowOut.mdb")))
+        Assert.Equal("snow", File.ReadAllText(Path.Combine(_site.Root, "02", "DBSnowIn.mdb")))
     End Sub
 End Class
