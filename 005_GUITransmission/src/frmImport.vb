@@ -224,7 +224,7 @@ Friend Class frmImport
                     PrintLine(numLogFile, "Kill " & UpgradeSupport.GBasicGBGlobal_definst.GB.GPath & "\" & StrCmd & ".mdb")
                 Else
                     If Not StaysInFolder(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path, Mid(StrCmd, IndNT + 1, Len(StrCmd)) & ".mdb") Then GoTo Error_Handler
-                    Kill(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & Mid(StrCmd, IndNT + 1, Len(StrCmd)) & ".mdb")
+                    Kill(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\" & Mid(StrCmd, IndNT + 1, Len(StrCmd)) & ".mdb")
                     PrintLine(numLogFile, "Kill " & UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\" & StrCmd & ".mdb")
                 End If
             Case "COPY"

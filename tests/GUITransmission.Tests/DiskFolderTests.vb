@@ -84,15 +84,16 @@ Partial Public Class WorkstationTests
     Public Sub PartialGeneralDataCommandsRunOnTheDatabasesOfTheirFolders()
         ' The set Snow of the partial export (to the disk folder) and of the partial import: both
         ' command files copy GPath's DBSnow.mdb to a name given without a folder, the import's also
-        ' deletes GPath's DBSnowOld.mdb.
+        ' deletes GPath's DBSnowOld.mdb and G7Path's Snow.mdb.
         Dim transfer As String = Path.Combine(_site.Root, "g7", "Model", "PartialDataTransfer")
         Directory.CreateDirectory(transfer)
         File.WriteAllText(Path.Combine(transfer, "ExpSnow.txt"), "SYSTEM=COPY DBSnow DBSnowOut" & vbCrLf & "==+" & vbCrLf, System.Text.Encoding.Unicode)
-        File.WriteAllText(Path.Combine(transfer, "ImpSnow.txt"), "SYSTEM=KILL DBSnowOld" & vbCrLf & "==" & vbCrLf & "SYSTEM=COPY DBSnow DBSnowIn" & vbCrLf & "==" & vbCrLf)
+        File.WriteAllText(Path.Combine(transfer, "ImpSnow.txt"), "SYSTEM=KILL DBSnowOld" & vbCrLf & "==" & vbCrLf & "SYSTEM=KILL Snow" & vbCrLf & "==" & vbCrLf & "SYSTEM=COPY DBSnow DBSnowIn" & vbCrLf & "==" & vbCrLf)
         File.WriteAllText(Path.Combine(_site.Root, "02-local", "LocalIni", "GExport.ini"), "[French]" & vbCrLf & "Snow=ExpSnow.txt" & vbCrLf)
         File.WriteAllText(Path.Combine(_site.Root, "02-local", "LocalIni", "GImport.ini"), "[French]" & vbCrLf & "Snow=ImpSnow.txt" & vbCrLf)
         File.WriteAllText(Path.Combine(_site.Root, "02", "DBSnowOld.mdb"), "snow")
         File.WriteAllText(Path.Combine(_site.Root, "02", "DBSnow.mdb"), "snow")
+        File.WriteAllText(Path.Combine(_site.Root, "g7", "Snow.mdb"), "snow")
         GBGlobal.GB.Drive = Path.Combine(_site.Root, "disk")
         Directory.CreateDirectory(GBGlobal.GB.Drive)
         InTheWindow(Sub(frm)
@@ -110,6 +111,7 @@ Partial Public Class WorkstationTests
                         End Using
                     End Sub)
         Assert.False(File.Exists(Path.Combine(_site.Root, "02", "DBSnowOld.mdb")))
+        Assert.False(File.Exists(Path.Combine(_site.Root, "g7", "Snow.mdb")))
         Assert.Equal("snow", File.ReadAllText(Path.Combine(_site.Root, "02", "DBSnowOut.mdb")))
         Assert.Equal("snow", File.ReadAllText(Path.Combine(_site.Root, "02", "DBSnowIn.mdb")))
     End Sub
