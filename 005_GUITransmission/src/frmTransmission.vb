@@ -305,7 +305,7 @@ Friend Class frmTransmission
         '***************************************************************
 
         MyStatusBar.State(1, MMessage.FindMessage(EUIDataDomain.EUIDDUITransmission, CInt(ELabel.EstbReceiving)) & "...")
-        bOK = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.G7Path + "\worktrans\client.zip", GBasicGBGlobal_definst.GB.Temp, "*.*", True, szTemp, False)
+        bOK = GBasicGBGlobal_definst.GB.UnZIPInTemp(GBasicGBGlobal_definst.GB.G7Path + "\worktrans\client.zip", GBasicGBGlobal_definst.GB.Temp + "\geski7\expcli", "*.*", True, szTemp, False)
         MyStatusBar.State(1, "")
 
         bOK = Impcli2()

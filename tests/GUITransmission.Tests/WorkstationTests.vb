@@ -237,6 +237,22 @@ Public Class WorkstationTests
                 Dim rs As GMDBResultSet = Nothing
                 Assert.True(mdb.Init("DallaBex") AndAlso mdb.ExecuteQueryWithParameters("SELECT Name FROM Client WHERE Code = @p0", rs, 0, "C42"))
                 Assert.Equal("Frost", CStr(rs.rdoColumns("Name").Value))
+                Assert.True(mdb.ExecuteQueryWithParameters("DELETE FROM Client WHERE Code = @p0", "C42"))
+            End Using
+            ' The same file in the local transfer folder (partial customer import, local) brings the
+            ' deleted customer back.
+            GBGlobal.GB.DeleteAllDirectory(GBGlobal.GB.Temp & "\geski7")
+            Directory.CreateDirectory(Path.Combine(_site.Root, "g7", "worktrans"))
+            File.Copy(disk & "client.zip", Path.Combine(_site.Root, "g7", "worktrans", "client.zip"))
+            GGlobal.GTrans = New GTransGlobal
+            Using frm As New frmTransmission
+                frm.Show()
+                WorkstationFixture.Answering(Sub() frm.mnuRcvPartCustLoc_Click(Nothing, Nothing))
+            End Using
+            Using mdb As New GMDB
+                Dim rs As GMDBResultSet = Nothing
+                Assert.True(mdb.Init("DallaBex") AndAlso mdb.ExecuteQueryWithParameters("SELECT Name FROM Client WHERE Code = @p0", rs, 0, "C42"))
+                Assert.Equal("Frost", CStr(rs.rdoColumns("Name").Value))
             End Using
         Finally
             _site.UseSite("02")
