@@ -692,7 +692,7 @@ Public Class GGBasic
     ''' <summary>
     ''' Zips the files of Files into ZipFile. A file under BasePath is stored with its path relative
     ''' to it (so UnZIPInTemp into BasePath puts it back), any other file under its name.
-    ''' Factor EZFStore stores without compression. The other options are accepted as callers pass them.
+    ''' Factor EZFStore stores without compression; Comment becomes the archive's comment. The other options are accepted as callers pass them.
     ''' </summary>
     Public Function ZIPFiles(ByVal BasePath As String, ByVal Files As GCollectionString, ByVal ZipFile As Object, Optional ByVal MultiVolume As Boolean = False, Optional ByVal KeepPath As Boolean = True, Optional ByVal Recurse As Boolean = False, Optional ByVal Password As String = "", Optional ByVal Comment As String = "", Optional ByVal Factor As GDeclaration.EZipFactor = GDeclaration.EZipFactor.EZFMin, Optional ByVal Encrypt As Boolean = False) As Boolean
         Dim zipName As String = LocalPath(CStr(ZipFile))
@@ -713,6 +713,13 @@ Public Class GGBasic
                                                                     End Using
                                                                 Next
                                                             End Using
+                                                            If Comment <> "" Then
+                                                                Using zip As New ICSharpCode.SharpZipLib.Zip.ZipFile(zipName)
+                                                                    zip.BeginUpdate()
+                                                                    zip.SetComment(Comment)
+                                                                    zip.CommitUpdate()
+                                                                End Using
+                                                            End If
                                                         End Sub)
     End Function
 
@@ -722,10 +729,14 @@ Public Class GGBasic
         Return Extract(CStr(ZipFile), CStr(Destination), Pattern, Overwrite)
     End Function
 
-    ''' <summary>Extracts the entries of ZipFile that match Pattern into Destination (overwriting).</summary>
+    ''' <summary>Extracts the entries of ZipFile that match Pattern into Destination (overwriting); Comment gives the archive's comment.</summary>
     Public Function UnZIPFiles(ByVal ZipFile As String, ByVal Destination As Object, ByVal Pattern As String, Optional ByRef Comment As String = "") As Boolean
         Comment = ""
-        Return Extract(ZipFile, CStr(Destination), Pattern, True)
+        If Not Extract(ZipFile, CStr(Destination), Pattern, True) Then Return False
+        Using zip As New ICSharpCode.SharpZipLib.Zip.ZipFile(LocalPath(ZipFile))
+            Comment = zip.ZipFileComment
+        End Using
+        Return True
     End Function
 
     Private Function Extract(ByVal ZipFile As String, ByVal Destination As String, ByVal Pattern As String, ByVal Overwrite As Boolean) As Boolean

@@ -975,7 +975,7 @@ Err:
         ' zip runs whatever the compaction returns.
         bOK = GBasicGBGlobal_definst.GB.CompactDatabase(strFile, False)
         Call filenames.Add(strFile, Nothing, Nothing, Nothing)
-        ZipExport = GBasicGBGlobal_definst.GB.ZIPFiles(strComment, filenames, strZipFile, multivolume, False, True, "", "", GBasic.GDeclaration.EZipFactor.EZFMin, False)
+        ZipExport = GBasicGBGlobal_definst.GB.ZIPFiles("", filenames, strZipFile, multivolume, False, True, "", strComment, GBasic.GDeclaration.EZipFactor.EZFMin, False)
     End Function
     Public Function UnzipImport(ByVal strZipFile As String, _
                                 Optional ByRef strComment As String = "") As Boolean

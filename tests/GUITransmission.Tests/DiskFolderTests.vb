@@ -103,10 +103,11 @@ Partial Public Class WorkstationTests
                             export.cmdAdd.PerformClick()
                             export.cmdSend.PerformClick()
                         End Using
-                        ' The import offers the sets that the archive names; Snow is chosen as offered.
-                        Using import As New frmImport With {.TransmisionType = GDeclaration.ETypeImport.ETYDirect}
+                        ' The import from the disk offers the sets that the archive's comment names; Snow is chosen.
+                        Using import As New frmImport With {.TransmisionType = GDeclaration.ETypeImport.ETYDisk}
                             import.Show()
-                            import.ListImportin.Items.Add("Snow")
+                            import.ListImportout.SelectedIndex = 0
+                            import.CmdAdd.PerformClick()
                             import.cmdImport.PerformClick()
                         End Using
                     End Sub)
