@@ -381,7 +381,6 @@ Friend Class frmExport
                     MyPath1 = GBasicGBGlobal_definst.GB.G7Path & "\" & MyPath1
                 End If
 
-                IndEgal2 = InStr(1, MyPath2, "\")
                 If InStr(1, UCase(Mid(MyPath2, 1, 2)), "DB") Then
                     MyPath2 = GBasicGBGlobal_definst.GB.GPath & "\" & MyPath2
                 Else

@@ -242,7 +242,6 @@ Friend Class frmImport
                     If Not StaysInFolder(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path, Namefile_in_copy) Then GoTo Error_Handler
                     Namefile_in_copy = UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\" & Namefile_in_copy
                 End If
-                IndNT = InStr(1, Namefile_out_copy, "\")
                 If InStr(1, UCase(Mid(Namefile_out_copy, 1, 2)), "DB") <> 0 Then
                     If Not StaysInFolder(UpgradeSupport.GBasicGBGlobal_definst.GB.GPath, Namefile_out_copy) Then GoTo Error_Handler
                     Namefile_out_copy = UpgradeSupport.GBasicGBGlobal_definst.GB.GPath & "\" & Namefile_out_copy
