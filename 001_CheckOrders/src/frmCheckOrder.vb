@@ -222,8 +222,8 @@ Public Class frmCheckOrder
             ShortName = longName.Remove(0, path.Length + 1)
             If existingCashs IsNot Nothing AndAlso existingCashs.Contains(ShortName) Then Continue For
             For Each pattern As String In patterns
-                ' Substring test on the full path against "company-user-model-desk".
-                If longName.Contains(pattern) Then
+                ' The file name starts with "company-user-model-desk-", so a desk whose code only begins alike keeps its files.
+                If ShortName.StartsWith(pattern & "-") Then
                     Me.txtResult.AppendText("Suppression de la position : " & longName & vbCrLf)
                     File.Delete(System.IO.Path.Combine(path, longName))
                 End If

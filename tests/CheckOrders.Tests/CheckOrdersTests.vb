@@ -161,12 +161,14 @@ Public Class CheckOrdersTests
         Dim patterns As Object = _fixture.Invoke("getCashDeskCode", New List(Of String)(CheckOrdersWorkstation.Unpaid))
         Dim existing As Object = _fixture.Invoke("getCashStates")
         CheckOrdersWorkstation.NewRun(_fixture.Root)
+        ' A desk whose code begins as the web desk's (900 and 90) keeps its new position.
+        File.WriteAllText(Path.Combine(CheckOrdersWorkstation.PositionFolder(_fixture.Root), CheckOrdersWorkstation.WebDesk & "0-2.pos"), "")
         _fixture.Invoke("deleteCash", existing, patterns)
         Dim left As New List(Of String)
         For Each file As String In Directory.GetFiles(CheckOrdersWorkstation.PositionFolder(_fixture.Root))
             left.Add(Path.GetFileName(file))
         Next
-        left.Sort()
-        Assert.Equal({CheckOrdersWorkstation.OtherDesk & "-1.pos", CheckOrdersWorkstation.OtherDesk & "-2.pos", CheckOrdersWorkstation.WebDesk & "-1.pos"}, left.ToArray())
+        left.Sort(StringComparer.Ordinal)
+        Assert.Equal({CheckOrdersWorkstation.OtherDesk & "-1.pos", CheckOrdersWorkstation.OtherDesk & "-2.pos", CheckOrdersWorkstation.WebDesk & "-1.pos", CheckOrdersWorkstation.WebDesk & "0-2.pos"}, left.ToArray())
     End Sub
 End Class
