@@ -252,8 +252,8 @@ Public Class frmWelcome
 
             Trace("Setup completed")
         Catch ex As Exception
-            ' Stops the remaining steps. The file helpers catch their own errors, so those never
-            ' reach here.
+            ' Stops the remaining steps. A failed copy reaches here too; the other file helpers
+            ' catch their own errors.
             Trace(ex.ToString())
             Trace("Setup failed")
         Finally
@@ -291,8 +291,9 @@ Public Class frmWelcome
                 Trace("Copy file to " + destFileName)
             End If
         Catch ex As Exception
-            ' Logged and swallowed; deployment goes on with the next file.
+            ' Logged, then passed on: the deploy stops and reports its failure.
             Trace(ex.Message)
+            Throw
         End Try
     End Sub
 

@@ -68,6 +68,20 @@ Public Class SetupTests
         Assert.Contains("Setup completed", File.ReadAllText("/Ixnorel7/Log/GUISetupWSDTA.log"))
     End Sub
 
+    ''' <summary>A file that can't be copied (here the release's version.txt is missing) stops the deploy, which says it failed.</summary>
+    <Fact>
+    Public Sub UpdateWithAFileNotCopiedReportsFailure()
+        Directory.CreateDirectory(ServicePath)
+        File.Delete(Path.Combine(exeDir, "Ressources/version.txt"))
+        Using f As New frmWelcome
+            f.Show()
+            ClickDeploy(f)
+        End Using
+        Dim log = File.ReadAllText("/Ixnorel7/Log/GUISetupWSDTA.log")
+        Assert.Contains("Setup failed", log)
+        Assert.DoesNotContain("Setup completed", log)
+    End Sub
+
     <Fact>
     Public Sub NewInstallAsksThePortAndCreatesPoolSiteAndApplication()
         Dim answer As New Timer With {.Interval = 200}
