@@ -354,9 +354,11 @@ namespace GBasicCS
 			var asm = System.Reflection.Assembly.GetExecutingAssembly();
 
 			// Note: Case is significant
+			// A bitmap read from a stream needs that stream as long as it lives, so the one returned is a copy.
 			using (var s = asm.GetManifestResourceStream(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Namespace + '.' + name))
+			using (var b = new Bitmap(s))
 			{
-				return new Bitmap(s);
+				return new Bitmap(b);
 			}
 		}
 
