@@ -2745,10 +2745,11 @@ notDefined:
         Dim recCounter As DataTable = Nothing
         Dim countSql As String
 
-        ' The first branch is taken unless a family is given and isMilesAccountLimitation is True.
+        ' The first branch is taken unless a family is given; with one, the second branch is taken
+        ' when isMilesAccountLimitation is True and the third (the family's members) otherwise.
         If Not (Not familyCodeAndCompany Is Nothing _
                 AndAlso Not String.IsNullOrEmpty(familyCodeAndCompany.Code) _
-                AndAlso Not String.IsNullOrEmpty(familyCodeAndCompany.CompanyCode)) OrElse isMilesAccountLimitation = False Then
+                AndAlso Not String.IsNullOrEmpty(familyCodeAndCompany.CompanyCode)) Then
             countSql = "SELECT COUNT(*) FROM Client WHERE CompanyCode" + companyCode.VBtoSQLEgal
         ElseIf isMilesAccountLimitation = True Then
             countSql = "SELECT COUNT(*) FROM Client WHERE CompanyCode" + companyCode.VBtoSQLEgal

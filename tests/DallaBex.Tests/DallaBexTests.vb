@@ -178,7 +178,7 @@ Public Class DallaBexTests
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
-    Public Sub TotalClients_WithAFamilyAndTheMilesLimitation_CountsEachClientWithMilesOnce(ByVal sqlServer As Boolean)
+    Public Sub TotalClients_OfAFamily_CountsItsMembers_OrWithTheMilesLimitationEachClientWithMilesOnce(ByVal sqlServer As Boolean)
         _fixture.UseEngine(sqlServer)
         Dim cashier As New GData.GCashier
         cashier.CompanyCode.Value = "5" : cashier.Code.Value = "ANNA"
@@ -190,6 +190,12 @@ Public Class DallaBexTests
         withoutMiles.CompanyCode.Value = "5" : withoutMiles.Code.Value = "250000012" : withoutMiles.Name.Value = "Mercier"
         Assert.True(withoutMiles.AddNew(True), GBGlobal.GB.Error.ToString())
         Assert.Equal(1, _fixture.GGC.GetTotalClientsNumber(New GBString("5"), New GCodeAndCompany("250000011", "5"), True))
+        Dim family As New GFamily
+        family.CompanyCode.Value = "5" : family.Code.Value = "250000012" : family.Label.Value = "Mercier"
+        Dim member As New GMember
+        member.CompanyCode.Value = "5" : member.Family_Code.Value = family.Code.Value : member.Client_Code.Value = withoutMiles.Code.Value : member.FamilyChef.Value = True
+        Assert.True(family.AddNew(True) AndAlso member.AddNew(True), GBGlobal.GB.Error.ToString())
+        Assert.Equal(1, _fixture.GGC.GetTotalClientsNumber(New GBString("5"), New GCodeAndCompany("250000012", "5"), False))
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
