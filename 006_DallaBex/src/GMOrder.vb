@@ -640,7 +640,7 @@ Public Class GMOrder
             _query = _query & ",InternalStatus=" & SaleDestinationTable
             _query = _query & " WHERE InternalStatus=" & SaleSourceTable
 
-            _ok = GGlobal.GGCI.ExecuteQuery(_query)
+            If _ok Then _ok = GGlobal.GGCI.ExecuteQuery(_query)
         End If
 
         If _ok Then

@@ -270,6 +270,19 @@ Public Class DallaBexTests
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
+    Public Sub Archive_OfAnOrderWhoseCodeTheArchiveHolds_FailsAndKeepsTheOrder(ByVal sqlServer As Boolean)
+        _fixture.UseEngine(sqlServer)
+        Dim client As GClient = _fixture.AddClient(If(sqlServer, "320000022", "320000021"), "Perrin")
+        For Each table As EOrderWorkTable In {EOrderWorkTable.EOWTArchive, EOrderWorkTable.EOWTEdit}
+            Dim order As New GOrder With {.WorkTable = table}
+            order.CompanyCode.Value = "1" : order.Code.Value = client.Code.Value : order.Client_Code.Value = client.Code.Value : order.OrderDate.Value = Today.AddDays(-1)
+            Assert.True(order.AddNew(True), GBGlobal.GB.Error.ToString())
+        Next
+        Assert.False(client.TransferSaleAndPayment(New GBDate(Today), EOrderWorkTable.EOWTEdit, EOrderWorkTable.EOWTArchive, EPaymentOrderWorkTable.EPOWTEncash, EPaymentOrderWorkTable.EPOWTArchive, True))
+        Assert.True(New GOrder().Find(EOrderWorkTable.EOWTEdit, _company, client.Code))
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
     Public Sub Limit_NameCriterion_BecomesTheWhereClause(ByVal sqlServer As Boolean)
         _fixture.UseEngine(sqlServer)
         _fixture.AddClient("270000001", "Marchand")
