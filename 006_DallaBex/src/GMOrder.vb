@@ -621,6 +621,11 @@ Public Class GMOrder
         Dim _ok As Boolean = True
         Dim _query As String
 
+        'Begin transaction
+        If GCommit Then
+            _ok = GGlobal.GGCI.BeginTransaction()
+        End If
+
         If _ok Then
             'Copie order-customer settlement and order-pre order settlement into destination table
             _query = "INSERT INTO " & GGlobal.MOrder.GetTableName(SaleDestinationTable) & " (" & Me.GetFieldList & ")"
@@ -653,6 +658,11 @@ Public Class GMOrder
         If _ok Then
             'Delete orders from old table
             _ok = Me.DeleteAllFromClient(Client, SaleSourceTable, ArchiveDate, False)
+        End If
+
+        'End transaction
+        If GCommit Then
+            GGlobal.GGCI.EndTransaction(_ok)
         End If
 
         Return _ok
