@@ -574,8 +574,8 @@ Friend Class GMTicketGroup
         sqlQuery = sqlQuery & " AND GT.Group_Type" & GGlobal.GDI.GetGroupTypeCode(GroupType).VBtoSQLEgal
         sqlQuery = sqlQuery & " AND T.CompanyCode" & New GBasic.GBString(ticket.CompanyCode).VBtoSQLEgal
         sqlQuery = sqlQuery & " AND T.Code" & New GBasic.GBString(ticket.Code).VBtoSQLEgal
-        sqlQuery = sqlQuery & " AND T.MinUnit >=" & ticket.Usage
-        sqlQuery = sqlQuery & " AND T.MaxUnit <=" & ticket.Usage
+        sqlQuery = sqlQuery & " AND T.MinUnit <=" & ticket.Usage
+        sqlQuery = sqlQuery & " AND T.MaxUnit >=" & ticket.Usage
 
         Dim result As GMDBResultSet = Nothing
         If GGlobal.MDB.ExecuteQueryWithResultNoNbr(sqlQuery, result) Then

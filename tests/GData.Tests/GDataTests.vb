@@ -317,6 +317,16 @@ Public Class GDataTests
         Assert.True(groups(0).Update(True), GBGlobal.GB.Error.ToString())
     End Sub
 
+    ''' <summary>Ticket SAJ (units 1 to 2) in group ALPINE of type STAT, looked up by its usage 2.</summary>
+    <Fact>
+    Public Sub GroupFromTicket_FindsTheGroupOfATicketWhoseRangeHoldsTheUsage()
+        Dim stat As New GGroupType, group As New GGroup, ticket As New GTicket
+        stat.Code.Value = "STAT" : stat.Label.Value = "Statistics"
+        group.CompanyCode.Value = "1" : group.GroupType_Code.Value = "STAT" : group.Code.Value = "ALPINE" : group.Label.Value = "Alpine"
+        Assert.True(stat.AddNew(True) AndAlso _fixture.GD.FindTicket(_company, New GBString("SAJ"), 1, ticket) AndAlso group.AddNew(True) AndAlso group.LinkTicket(ticket, True), GBGlobal.GB.Error.ToString())
+        Assert.Equal({"ALPINE"}, From g As GGroup In _fixture.GD.GetGroupFromTicket(New GTicketCodeUsage("1", "SAJ", 2), GDeclaration.EGroupTypeCode.EGTCSTAT) Select g.Code.Value)
+    End Sub
+
     <Fact>
     Public Sub LinearContract_WithALabelButNoTicket_IsRefusedForTheMissingTicket()
         Dim contract As New GPaylaterLinearContract
