@@ -1533,8 +1533,8 @@ Public Class GGData
 
     ''' <summary>
     ''' Creates the optional contract components by reflection, keeps those whose IsAllowed is True
-    ''' and initialises them. A component that is not allowed is set to Nothing, so every user of
-    ''' GDCB, GDCRide, GDCBedDay, GDCReservation and GDCComm must handle Nothing. Stops at the first
+    ''' and initialises them. A component that is missing or not allowed is set to Nothing, so every
+    ''' user of GDCB, GDCRide, GDCBedDay, GDCReservation and GDCComm must handle Nothing. Stops at the first
     ''' Init failure; the components after it are not created.
     ''' </summary>
     Private Function InitGDCComponents() As Boolean
@@ -1546,7 +1546,7 @@ Public Class GGData
             ' name.
             GDCB = CreateInstanceObject("GDCBlock", "GGDCBlock")
         End If
-        If GDCB.IsAllowed Then
+        If GDCB IsNot Nothing AndAlso GDCB.IsAllowed Then
             ok = GDCB.Init
         Else
             GDCB = Nothing
@@ -1554,7 +1554,7 @@ Public Class GGData
 
         If ok Then
             GDCRide = CreateInstanceObject("GDCRide", "GGDCRide")
-            If GDCRide.IsAllowed Then
+            If GDCRide IsNot Nothing AndAlso GDCRide.IsAllowed Then
                 ok = GDCRide.Init
             Else
                 GDCRide = Nothing
@@ -1563,7 +1563,7 @@ Public Class GGData
 
         If ok Then
             GDCBedDay = CreateInstanceObject("GDCBedDay", "GGDCBedDay")
-            If GDCBedDay.IsAllowed Then
+            If GDCBedDay IsNot Nothing AndAlso GDCBedDay.IsAllowed Then
                 ok = GDCBedDay.Init
             Else
                 GDCBedDay = Nothing
@@ -1572,7 +1572,7 @@ Public Class GGData
 
         If ok Then
             GDCReservation = CreateInstanceObject("GDCReservation", "GGDCReservation")
-            If GDCReservation.IsAllowed Then
+            If GDCReservation IsNot Nothing AndAlso GDCReservation.IsAllowed Then
                 ok = GDCReservation.Init
             Else
                 GDCReservation = Nothing
@@ -1581,7 +1581,7 @@ Public Class GGData
 
         If ok Then
             GDCComm = CreateInstanceObject("GDCComm", "GGDCComm")
-            If GDCComm.IsAllowed Then
+            If GDCComm IsNot Nothing AndAlso GDCComm.IsAllowed Then
                 ok = GDCComm.Init
             Else
                 GDCComm = Nothing

@@ -188,6 +188,30 @@ Public Class GDataTests
         AppDomain.CurrentDomain.SetData("result", ok & " " & String.Join(" ", kept))
     End Sub
 
+    ''' <summary>GD.Init where the assembly GDCComm holds no GDCComm.GGDCComm, so CreateInstanceObject gives Nothing.</summary>
+    <Fact>
+    Public Sub Init_SkipsAContractComponentThatCannotBeCreated()
+        Dim folder As String = Path.Combine(_fixture.Root, "bin"), setup As AppDomainSetup = AppDomain.CurrentDomain.SetupInformation
+        For Each file As String In Directory.GetFiles(setup.ApplicationBase, "*", SearchOption.AllDirectories)
+            Dim target As String = Path.Combine(folder, file.Substring(setup.ApplicationBase.Length).TrimStart(Path.DirectorySeparatorChar))
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            If Path.GetFileName(file) <> "GDCComm.dll" Then IO.File.Copy(file, target)
+        Next
+        setup.ApplicationBase = folder
+        Dim domain As AppDomain = AppDomain.CreateDomain("Init", Nothing, setup)
+        Try
+            domain.DoCallBack(AddressOf InitWithAnEmptyGDCComm)
+            Assert.Equal("True GDCBlock GDCBedDay - GDCRide -", CStr(domain.GetData("result")))
+        Finally
+            AppDomain.Unload(domain)
+        End Try
+    End Sub
+
+    Private Shared Sub InitWithAnEmptyGDCComm()
+        AddHandler AppDomain.CurrentDomain.AssemblyResolve, Function(sender, e) If(e.Name.StartsWith("GDCComm"), AppDomain.CurrentDomain.DefineDynamicAssembly(New Reflection.AssemblyName("GDCComm"), Reflection.Emit.AssemblyBuilderAccess.Run), Nothing)
+        InitInThisDomain()
+    End Sub
+
     <Fact>
     Public Sub CashierLogin_RightAndWrongPassword_AndActivityOutsideTheCalendar()
         Dim anna As New GCashier
