@@ -2738,7 +2738,8 @@ Public Class GGData
 
                     ' Block and commission contracts read their ContractPriceGroup links through
                     ' their component's connection. Bed-day and reservation contracts carry a
-                    ' single price group on the contract itself.
+                    ' single price group on the contract itself. A contract whose component is not
+                    ' loaded, or that is not found, adds no condition.
                     Select Case rs.rdoColumns("contracttype").Value
                         Case EContractCUType.ECCUTBlockContract
                             gdcComponent = GDI.GDCB
@@ -2749,8 +2750,8 @@ Public Class GGData
                         Case EContractCUType.ECCUTReservationContract
                             gdcComponent = GDI.GDCReservation
                     End Select
-                    found = gdcComponent.FindContract(CompanyCode, ContractCode, C)
-                    If rs.rdoColumns("contracttype").Value <> EContractCUType.ECCUTBedDayContract And rs.rdoColumns("contracttype").Value <> EContractCUType.ECCUTReservationContract Then
+                    found = gdcComponent IsNot Nothing AndAlso gdcComponent.FindContract(CompanyCode, ContractCode, C)
+                    If found And rs.rdoColumns("contracttype").Value <> EContractCUType.ECCUTBedDayContract And rs.rdoColumns("contracttype").Value <> EContractCUType.ECCUTReservationContract Then
 
                         sSQL = "SELECT PriceGroup_CompanyCode,PriceGroup_Code FROM ContractPriceGroup"
                         sSQL &= " WHERE CompanyCode " & C.CompanyCode.VBtoSQLEgal
@@ -2778,7 +2779,7 @@ Public Class GGData
                             rs2.Close()
 
                         End If
-                    Else
+                    ElseIf found Then
                         ' Read late-bound through CObj, so the property is resolved at run time on
                         ' the concrete contract object.
                         cond = " AND Code = " & CObj(C).PriceGroup_Code.VBtoSQL

@@ -360,6 +360,15 @@ Public Class GDataTests
         Assert.Equal(3, GBGlobal.GB.Error.Number)
     End Sub
 
+    ''' <summary>Contract customer BLK with a block contract, while GD.Init (run before company 1 had its rights) dropped the block component.</summary>
+    <Fact>
+    Public Sub PriceGroupsOfAContractCustomer_WhoseContractComponentIsNotLoaded_AreListed()
+        Dim customer As New GContractCustomer With {.ContractType = GDeclaration.EContractCUType.ECCUTBlockContract}
+        customer.CompanyCode.Value = "1" : customer.Code.Value = "BLK" : customer.Name.Value = "Tour operator" : customer.Contract_Code.Value = "B1"
+        Assert.True(customer.AddNew(True), GBGlobal.GB.Error.ToString())
+        Assert.True(_fixture.GD.ExecuteQueryWithResult(_fixture.GD.MakeReqPriceGroupOfContractCustomer(_company, New GBString("BLK")), Nothing, 0), GBGlobal.GB.Error.ToString())
+    End Sub
+
     <Fact>
     Public Sub CodeGenerator_GivesTheNextFreeCode()
         Dim company As New GCompany
