@@ -644,9 +644,14 @@ ErrLabel:
 		
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 		
+        ' The codes are read before any deletion: the grid reloads after each one.
+        Dim Codes As New Collection
         For Each Itm In MyList.SelBookmarks
+            Codes.Add(TL.Columns(0).CellText(Itm))
+        Next Itm
+        For Each Code As String In Codes
 			
-			CKey.Value = TL.Columns(0).CellText(Itm)
+			CKey.Value = Code
 			
 			CDelete = GGC.FindFamily(GGC.CompanyCode, CKey, F)
 			
@@ -708,7 +713,7 @@ ErrLabel:
                     End If
                 End If
             End If
-		Next Itm
+		Next Code
 		
 		If Not CDelete And Not Cancelled Then
 			

@@ -575,6 +575,32 @@ Public Class SydeLorTests
     End Sub
 
     <Fact>
+    Public Sub FamilyList_CmdDelete_DeletesTheFamiliesSelected()
+        ' Three families, the first two selected; the list reloads after each deletion.
+        For Each family As String() In {New String() {"F35", "010000035", "Blanc"}, New String() {"F36", "010000036", "Brun"}, New String() {"F37", "010000037", "Bauer"}}
+            _fixture.AddClient(family(1), family(2), "Eva")
+            _fixture.AddFamily(family(0), family(2), "*", family(1))
+        Next
+        _script.On("frmFamilyList", Sub(f)
+                                        Script.Find(Of Control)(f, "mskFamilyCode").Text = "F3*"
+                                        Script.Click(f, "cmdList")
+                                        Dim grid As C1TrueDBGrid = Script.Find(Of C1TrueDBGrid)(f, "TDBGrid1")
+                                        grid.ClearSelection()
+                                        grid.Rows(0).Selected = True : grid.Rows(1).Selected = True
+                                        Script.Click(f, "cmdDelete")
+                                    End Sub)
+        For i As Integer = 1 To 2
+            ' The members that the deletion lists, then its confirmation.
+            _script.On("Form", Sub(f) f.DialogResult = DialogResult.OK) _
+                   .On("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes)
+        Next
+        _script.On("frmFamilyList", Sub(f) Script.Click(f, "cmdClose"))
+        _fixture.GWGC.ShowFamily(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, Cashier(), True)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({"F37"}, _fixture.Query(_fixture.GGC.DSN, "SELECT Code FROM Family WHERE Code LIKE 'F3%'"))
+    End Sub
+
+    <Fact>
     Public Sub PaymentOrderList_CmdNew_MakesAnOrder_ForATypedCode_AndForACustomerPickedInTheList()
         _fixture.AddClient("010000007", "Roux", "Lea")
         For Each pick As String() In {New String() {"010000002", "55"}, New String() {"", "70"}}
