@@ -375,9 +375,9 @@ Friend Class mdiFamily
             Ret = GGC.Family.Delete(False, True)
         End If
 
-        ' Ret stays False unless the delete above ran and succeeded, so the counter is lowered
-        ' only in that case.
-        If Ret Then GGC.LastFamilyCode = GGC.LastFamilyCode - 1
+        ' Ret stays False unless the delete above ran and succeeded; the counter is lowered only
+        ' when the deleted family held its last code (the new family made at Load).
+        If Ret And GGC.Family.Code.Value = VB6.Format(GGC.CashDeskCode.Value, "0#") & VB6.Format(GGC.LastFamilyCode, "000000#") Then GGC.LastFamilyCode = GGC.LastFamilyCode - 1
 
         If GGlobal.WindowMode = ECallMode.ECMSelect Then
             GGC.Family = Nothing

@@ -601,6 +601,39 @@ Public Class SydeLorTests
     End Sub
 
     <Fact>
+    Public Sub FamilySheet_CancelOfAnEmptyFamily_GivesBackTheFamilyCounterOnlyForTheNewFamily()
+        ' The older family F38, its head deleted and the sheet cancelled; then a new family cancelled.
+        _fixture.AddClient("010000038", "Faure", "Ines")
+        _fixture.AddFamily("F38", "Faure", "*", "010000038")
+        Dim last As Integer = _fixture.GGC.LastFamilyCode
+        Dim counters As New List(Of Integer)
+        _script.On("frmFamilyList", Sub(f)
+                                        Script.Find(Of Control)(f, "mskFamilyCode").Text = "F38"
+                                        Script.Click(f, "cmdList")
+                                        Script.Click(f, "cmdOpen")
+                                    End Sub) _
+               .On("mdiFamily", Sub(f)
+                                    Script.Find(Of C1TrueDBGrid)(f, "TDBGrid1").Rows(0).Selected = True
+                                    Script.Click(f, "cmdDelete")
+                                End Sub) _
+               .On("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes) _
+               .On("mdiFamily", Sub(f) Script.Click(f, "cmdCancel")) _
+               .On("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes) _
+               .On("frmFamilyList", Sub(f)
+                                        counters.Add(_fixture.GGC.LastFamilyCode)
+                                        Script.Click(f, "cmdNew")
+                                    End Sub) _
+               .On("mdiFamily", Sub(f) Script.Click(f, "cmdCancel")) _
+               .On("frmFamilyList", Sub(f)
+                                        counters.Add(_fixture.GGC.LastFamilyCode)
+                                        Script.Click(f, "cmdClose")
+                                    End Sub)
+        _fixture.GWGC.ShowFamily(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, Cashier(), True)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({last, last}, counters)
+    End Sub
+
+    <Fact>
     Public Sub PaymentOrderList_CmdNew_MakesAnOrder_ForATypedCode_AndForACustomerPickedInTheList()
         _fixture.AddClient("010000007", "Roux", "Lea")
         For Each pick As String() In {New String() {"010000002", "55"}, New String() {"", "70"}}
