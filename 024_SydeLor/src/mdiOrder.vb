@@ -261,12 +261,9 @@ Friend Class mdiOrder
             DallaBexGGCGlobal_definst.GGC.Order.CancelDate.SetDateTimeNull()
         End If
 
-        ' TotalAmount is only computed when the Tickets tab or its buttons ran, so it is still 0
-        ' if the user never opened that tab. UpdateAmount sums only the rows that match the
-        ' Tickets tab filters (start date, tax). The stored total therefore follows those filters.
-        If TotalAmount.Value = 0 Then UpdateAmount()
-
-        DallaBexGGCGlobal_definst.GGC.Order.TotalAmount.Value = TotalAmount.Value
+        ' The stored total is the sum of all the order's lines, whatever the Tickets tab filters
+        ' (start date, tax) show.
+        Success = DallaBexGGCGlobal_definst.GGC.Order.CalculateTotalAmount(DallaBexGGCGlobal_definst.GGC.Order.TotalAmount)
         DallaBexGGCGlobal_definst.GGC.Order.ExternalRef.Value = mskExternalRef.Text
         DallaBexGGCGlobal_definst.GGC.Order.Comment.Value = mskComment.Text
         DallaBexGGCGlobal_definst.GGC.Order.Status_ListCode.Value = CStr(IIf(Trim(GcboStatus.BoundText) = "", "*", GcboStatus.BoundText))

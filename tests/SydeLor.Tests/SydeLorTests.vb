@@ -487,6 +487,42 @@ Public Class SydeLorTests
     End Sub
 
     <Fact>
+    Public Sub OrderSheet_WithItsTicketsFiltered_SavesTheTotalOfAllItsLines()
+        ' An order of two lines, 40 from today and 60 from tomorrow; the Tickets tab lists today's.
+        _fixture.AddClient("010000039", "Garcia", "Ana")
+        Dim order As New DallaBex.GOrder
+        order.CompanyCode.Value = "1" : order.Code.Value = "010000000039" : order.Client_Code.Value = "010000039" : order.OrderDate.Value = Today
+        Assert.True(order.AddNew(True), GBGlobal.GB.Error.ToString())
+        For Each l As Integer() In {New Integer() {40, 0}, New Integer() {60, 1}}
+            Dim line As New DallaBex.GSOOrder
+            line.CompanyCode.Value = "1" : line.InternalRef = GBGlobal.GB.InternalRef() : line.OrderCompanyCode.Value = "1" : line.Order_Code.Value = order.Code.Value
+            line.ClientCompanyCode.Value = "1" : line.Client_Code.Value = "010000039" : line.Quantity = 1 : line.Amount.Value = l(0) : line.StartValidityDate.Value = Today.AddDays(l(1))
+            Assert.True(line.AddNew(True), GBGlobal.GB.Error.ToString())
+        Next
+        Dim listed As Integer
+        _script.On("frmOrderList", Sub(f)
+                                       Script.Find(Of Control)(f, "mskClientCode").Text = "010000039"
+                                       Script.Click(f, "cmdList")
+                                       Script.Click(f, "cmdOpen")
+                                   End Sub) _
+               .On("mdiOrder", Sub(f)
+                                   Dim tabs As TabControl = Script.Find(Of TabControl)(f, "SSTab1")
+                                   tabs.SelectedIndex = tabs.TabCount - 1
+                                   Script.Find(Of Control)(f, "mskStartDate").Text = New GBDate(Today).DateFormatString
+                                   CObj(Script.Find(Of Control)(f, "GEcboStartCrit")).BoundText = "4"
+                                   Script.Click(f, "cmdList")
+                                   listed = Script.Find(Of C1TrueDBGrid)(f, "TList").VisibleRows
+                                   Script.Find(Of Control)(f, "mskComment").Text = "Two days"
+                                   Script.Click(f, "cmdOK")
+                               End Sub) _
+               .On("frmOrderList", Sub(f) Script.Click(f, "cmdClose"))
+        _fixture.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSale, _fixture.GGC.CompanyCode, New GBString, Cashier(), True, "", False)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal(1, listed)
+        Assert.Equal({"Two days|100"}, _fixture.Query(_fixture.GGC.DSN, "SELECT Comment || '|' || CAST(TotalAmount AS INTEGER) FROM CurrentOrder WHERE Code='010000000039'"))
+    End Sub
+
+    <Fact>
     Public Sub FamilyList_CmdNew_OpensTheFamilySheet_WhichSavesTheFamilyAndItsHead_TypedOrPickedInTheList()
         _fixture.AddClient("010000006", "Morel", "Jean")
         _fixture.AddClient("010000004", "Garnier", "Luc")
