@@ -783,8 +783,8 @@ ErrorHandler:
     Dim myOrderCode As New GBasic.GBString
 
     ' SelBookmarks is a VB Collection, whose items start at index 1, so this is the first selected
-    ' row.
-    myOrderCode.Value = Trim(TL.Columns(COCODE).CellText(MyList.SelBookmarks(1))) 'current selected row orderCode
+    ' row; with none selected, the current row.
+    myOrderCode.Value = Trim(TL.Columns(COCODE).CellText(If(MyList.SelBookmarks.Count > 0, MyList.SelBookmarks(1), TL.Bookmark))) 'current selected row orderCode
 
     ' An empty code is passed on as Nothing, so the detail report and Edit receive no order.
     If myOrderCode.Value = "" Then

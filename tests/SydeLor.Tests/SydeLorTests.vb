@@ -523,6 +523,23 @@ Public Class SydeLorTests
     End Sub
 
     <Fact>
+    Public Sub OrderList_CmdPrint_WithNoRowSelected_OffersItsReports()
+        Dim offered As Boolean
+        _script.On("frmOrderList", Sub(f)
+                                       Script.Find(Of C1TrueDBGrid)(f, "TDBGrid1").ClearSelection()
+                                       Script.Click(f, "cmdPrint")
+                                   End Sub) _
+               .On("Form", Sub(f)
+                               offered = True
+                               f.DialogResult = DialogResult.Cancel
+                           End Sub) _
+               .On("frmOrderList", Sub(f) Script.Click(f, "cmdClose"))
+        _fixture.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSale, _fixture.GGC.CompanyCode, New GBString, Cashier(), True, "", False)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.True(offered)
+    End Sub
+
+    <Fact>
     Public Sub FamilyList_CmdNew_OpensTheFamilySheet_WhichSavesTheFamilyAndItsHead_TypedOrPickedInTheList()
         _fixture.AddClient("010000006", "Morel", "Jean")
         _fixture.AddClient("010000004", "Garnier", "Luc")
