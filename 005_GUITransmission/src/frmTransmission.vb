@@ -1365,8 +1365,8 @@ Friend Class frmTransmission
     ''' Merges customer data from the unzipped cli.mdb into the database behind the dallabex DSN. It
     ''' works table by table through Client, BadgeHisto, ClientSaleOperation and ClientSaleMoreInfo,
     ''' then copies the photos. On an early exit it shows its own message and returns False, the
-    ''' Boolean default. Otherwise it returns only the photo-copy result, because every step
-    ''' overwrites bOK.
+    ''' Boolean default. Otherwise it returns True when every table was merged and the photos were
+    ''' copied.
     ''' </summary>
     Public Function Impcli2() As Boolean
         ' importer la base client dans la base courante par le DataControl
@@ -1374,6 +1374,7 @@ Friend Class frmTransmission
         Dim TargetDatabase, Path As String
         Dim Dsn As New GBasic.GDsn
         Dim bOK As Boolean
+        Dim bMerged As Boolean
         Dim mdao As GBasic.GMDBDAO
         Dim Driver As GBasic.GDeclaration.EDBDriverType
 
@@ -1476,8 +1477,8 @@ Friend Class frmTransmission
         End If
 
         ' The staging table is dropped whatever happened above, so the next import's SELECT INTO
-        ' does not meet an existing table. Doing so also overwrites the failure flag of the
-        ' earlier steps.
+        ' does not meet an existing table. bMerged keeps the result of the merge steps.
+        bMerged = bOK
         Req = "DROP TABLE GClient"
         bOK = mdao.ExecuteQuery(Req)
 
@@ -1517,6 +1518,7 @@ Friend Class frmTransmission
             bOK = mdao.ExecuteQuery(Req)
         End If
 
+        bMerged = bMerged And bOK
         Req = "DROP TABLE GBadgeHisto"
         bOK = mdao.ExecuteQuery(Req)
 
@@ -1586,6 +1588,7 @@ Friend Class frmTransmission
             bOK = mdao.ExecuteQuery(Req)
         End If
 
+        bMerged = bMerged And bOK
         Req = "DROP TABLE GClientSaleOperation"
         bOK = mdao.ExecuteQuery(Req)
 
@@ -1624,15 +1627,16 @@ Friend Class frmTransmission
             bOK = mdao.ExecuteQuery(Req)
         End If
 
+        bMerged = bMerged And bOK
         Req = "DROP TABLE GClientSaleMoreInfo"
         bOK = mdao.ExecuteQuery(Req)
 
         ' Path is reused here as the photo destination.
         Path = DallaBexGGCGlobal_definst.GGC.PathPhoto
 
-        ' Copies every .jpg in the unzipped folder, and its result becomes the return value.
+        ' Copies every .jpg in the unzipped folder.
         bOK = GBasicGBGlobal_definst.GB.CopyAllDirectory((GBasicGBGlobal_definst.GB.Temp & "\geski7\expcli"), Path, "*.jpg", True)
-        Impcli2 = bOK
+        Impcli2 = bMerged And bOK
 
     End Function
 

@@ -254,6 +254,17 @@ Public Class WorkstationTests
                 Assert.True(mdb.Init("DallaBex") AndAlso mdb.ExecuteQueryWithParameters("SELECT Name FROM Client WHERE Code = @p0", rs, 0, "C42"))
                 Assert.Equal("Frost", CStr(rs.rdoColumns("Name").Value))
             End Using
+            ' A master whose Client table lacks a column that the merge sets: the import fails.
+            Using mdb As New GMDB
+                Assert.True(mdb.Init("DallaBex") AndAlso mdb.ExecuteQuery("ALTER TABLE Client DROP COLUMN CExternalRef"))
+            End Using
+            GGlobal.GTrans = New GTransGlobal
+            Using frm As New frmTransmission
+                frm.Show()
+                Dim merged As Boolean = True
+                WorkstationFixture.Answering(Sub() merged = frm.Impcli2())
+                Assert.False(merged)
+            End Using
         Finally
             _site.UseSite("02")
             ' The reception unzipped the disk's customers into the temporary folder.
