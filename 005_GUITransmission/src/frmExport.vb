@@ -288,7 +288,8 @@ Friend Class frmExport
                     End While
                     stream.Close()
                 Catch ex As Exception
-
+                    myAnswer = False
+                    GTransmissionGTGlobal_definst.GT.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ELError, "frmExport", "Selected_Export", MyTmpPath, "", 0, "")
                 End Try
 
                 FileLog.Flush()

@@ -84,12 +84,14 @@ Partial Public Class WorkstationTests
     Public Sub PartialGeneralDataCommandsRunOnTheDatabasesOfTheirFolders()
         ' The set Snow of the partial export (to the disk folder) and of the partial import: both
         ' command files copy GPath's DBSnow.mdb to a name given without a folder, the import's also
-        ' deletes GPath's DBSnowOld.mdb and G7Path's Snow.mdb.
+        ' deletes GPath's DBSnowOld.mdb and G7Path's Snow.mdb. The set Ice's command lacks its "=":
+        ' its export fails and writes no archive.
         Dim transfer As String = Path.Combine(_site.Root, "g7", "Model", "PartialDataTransfer")
         Directory.CreateDirectory(transfer)
         File.WriteAllText(Path.Combine(transfer, "ExpSnow.txt"), "SYSTEM=COPY DBSnow DBSnowOut" & vbCrLf & "==+" & vbCrLf, System.Text.Encoding.Unicode)
+        File.WriteAllText(Path.Combine(transfer, "ExpIce.txt"), "DBSnow DELETE FROM Ice" & vbCrLf & "==" & vbCrLf, System.Text.Encoding.Unicode)
         File.WriteAllText(Path.Combine(transfer, "ImpSnow.txt"), "SYSTEM=KILL DBSnowOld" & vbCrLf & "==" & vbCrLf & "SYSTEM=KILL Snow" & vbCrLf & "==" & vbCrLf & "SYSTEM=COPY DBSnow DBSnowIn" & vbCrLf & "==" & vbCrLf)
-        File.WriteAllText(Path.Combine(_site.Root, "02-local", "LocalIni", "GExport.ini"), "[French]" & vbCrLf & "Snow=ExpSnow.txt" & vbCrLf)
+        File.WriteAllText(Path.Combine(_site.Root, "02-local", "LocalIni", "GExport.ini"), "[French]" & vbCrLf & "Snow=ExpSnow.txt" & vbCrLf & "Ice=ExpIce.txt" & vbCrLf)
         File.WriteAllText(Path.Combine(_site.Root, "02-local", "LocalIni", "GImport.ini"), "[French]" & vbCrLf & "Snow=ImpSnow.txt" & vbCrLf)
         File.WriteAllText(Path.Combine(_site.Root, "02", "DBSnowOld.mdb"), "snow")
         File.WriteAllText(Path.Combine(_site.Root, "02", "DBSnow.mdb"), "snow")
@@ -97,6 +99,13 @@ Partial Public Class WorkstationTests
         GBGlobal.GB.Drive = Path.Combine(_site.Root, "disk")
         Directory.CreateDirectory(GBGlobal.GB.Drive)
         InTheWindow(Sub(frm)
+                        Using export As New frmExport With {.TransmisionType = GDeclaration.ETypeWindow.ETWDisk}
+                            export.Show()
+                            export.ListExportOut.SelectedIndex = 1
+                            export.cmdAdd.PerformClick()
+                            export.cmdSend.PerformClick()
+                        End Using
+                        Assert.False(File.Exists(Path.Combine(GBGlobal.GB.Drive, "GImportExport.zip")))
                         Using export As New frmExport With {.TransmisionType = GDeclaration.ETypeWindow.ETWDisk}
                             export.Show()
                             export.ListExportOut.SelectedIndex = 0
