@@ -85,9 +85,13 @@ Friend Class GMSendAD
                         End If
                     End If
                 Next
-                ' If only already transmitted statements are ticked, or none at all, this returns
-                ' here with no result message.
+                ' If only already transmitted statements are ticked, or none at all, this closes the
+                ' session and returns here with no result message.
                 If CashStatesToSend.Count = 0 Then
+                    GTransmissionGTGlobal_definst.GT.TransNet.CloseSession()
+                    If destinationSites.Current = GTransmission.GDeclaration.ECurrentTransmission.CTModem Then
+                        GGlobal.GTrans.DisconnectModem()
+                    End If
                     Exit Sub
                 End If
                 GGlobal.GTrans.DisplayInStatusBar(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDSendingAD, 3) & "...")

@@ -183,6 +183,9 @@ Public Class WorkstationTests
             Call New GBatchTrans().InitModel("#CASH", TD.ETransDir.ETransDirSend, TD.ETransMode.ETransModeNetwork, chosen)
             Dim workTrans As String = Path.Combine(_site.Root, "master", "WorkTrans")
             Assert.Equal({"1-CashState-01-2026-20261201-1-ANNA-M1-02-1.g7data"}, Directory.GetFiles(workTrans).Select(Function(f) Path.GetFileName(f)))
+            ' Sent again, the transmitted shift is left out: nothing to send, and the session closes.
+            Call New GBatchTrans().InitModel("#CASH", TD.ETransDir.ETransDirSend, TD.ETransMode.ETransModeNetwork, chosen)
+            Assert.False(GTransmissionGTGlobal_definst.GT.TransNet.IsDestinationOK(TD.EPathType.EPTWorkTrans, "", ""))
 
             ' On the master: Reception, accounting data, local folder.
             _site.UseSite("master")
