@@ -225,7 +225,7 @@ Friend Class frmImport
                 Else
                     If Not StaysInFolder(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path, Mid(StrCmd, IndNT + 1, Len(StrCmd)) & ".mdb") Then GoTo Error_Handler
                     Kill(UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\" & Mid(StrCmd, IndNT + 1, Len(StrCmd)) & ".mdb")
-                    PrintLine(numLogFile, "Kill " & UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\" & StrCmd & ".mdb")
+                    PrintLine(numLogFile, "Kill " & UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\" & Mid(StrCmd, IndNT + 1, Len(StrCmd)) & ".mdb")
                 End If
             Case "COPY"
                 StrCmd = Mid(StrCmd, 6, Len(StrCmd))
