@@ -257,6 +257,8 @@ Friend Class frmExport
                                 ' lines must carry its own spaces.
                                 StrCmd = StrCmd & ligne
                             End If
+                            ' The end of the file also ends a command.
+                            If stream.EndOfStream Then Exit While
                             ligne = stream.ReadLine
                         End While
 
@@ -268,7 +270,7 @@ Friend Class frmExport
                         Else
                             Cmt = False
                         End If
-                        If myAnswer Then
+                        If myAnswer And StrCmd <> "" Then
                             'Recherche du signe =
                             IndEgal = InStr(1, StrCmd, "=")
                             ' Commands whose target starts with "SYST" are file operations rather

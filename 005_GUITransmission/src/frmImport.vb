@@ -139,6 +139,8 @@ Friend Class frmImport
                             End If
                             StrCmd = StrCmd & ligne
                         End If
+                        ' The end of the file also ends a command.
+                        If EOF(NumFile) Then Exit While
                         ligne = LineInput(NumFile)
                     End While
                     ' A terminator of "==+" makes a failure of this command stop the rest of the
@@ -149,7 +151,7 @@ Friend Class frmImport
                         Mode = False
                     End If
                     GGlobal.MDIMainWindow.Cursor = System.Windows.Forms.Cursors.WaitCursor
-                    If [Continue] = True Then
+                    If [Continue] = True And StrCmd <> "" Then
 
                         IndEgal = InStr(1, StrCmd, "=")
                         ' "SYST" in the first four characters marks a file operation; anything

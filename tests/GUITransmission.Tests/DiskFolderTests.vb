@@ -84,13 +84,14 @@ Partial Public Class WorkstationTests
     Public Sub PartialGeneralDataCommandsRunOnTheDatabasesOfTheirFolders()
         ' The set Snow of the partial export (to the disk folder) and of the partial import: both
         ' command files copy GPath's DBSnow.mdb to a name given without a folder, the import's also
-        ' deletes GPath's DBSnowOld.mdb and G7Path's Snow.mdb (named Old\Snow), and logs that path.
+        ' deletes GPath's DBSnowOld.mdb and G7Path's Snow.mdb (named Old\Snow), and logs that path;
+        ' both end with an empty line.
         ' The set Ice's command lacks its "=": its export fails and writes no archive.
         Dim transfer As String = Path.Combine(_site.Root, "g7", "Model", "PartialDataTransfer")
         Directory.CreateDirectory(transfer)
-        File.WriteAllText(Path.Combine(transfer, "ExpSnow.txt"), "SYSTEM=COPY DBSnow DBSnowOut" & vbCrLf & "==+" & vbCrLf, System.Text.Encoding.Unicode)
+        File.WriteAllText(Path.Combine(transfer, "ExpSnow.txt"), "SYSTEM=COPY DBSnow DBSnowOut" & vbCrLf & "==+" & vbCrLf & vbCrLf, System.Text.Encoding.Unicode)
         File.WriteAllText(Path.Combine(transfer, "ExpIce.txt"), "DBSnow DELETE FROM Ice" & vbCrLf & "==" & vbCrLf, System.Text.Encoding.Unicode)
-        File.WriteAllText(Path.Combine(transfer, "ImpSnow.txt"), "SYSTEM=KILL DBSnowOld" & vbCrLf & "==" & vbCrLf & "SYSTEM=KILL Old\Snow" & vbCrLf & "==" & vbCrLf & "SYSTEM=COPY DBSnow DBSnowIn" & vbCrLf & "==" & vbCrLf)
+        File.WriteAllText(Path.Combine(transfer, "ImpSnow.txt"), "SYSTEM=KILL DBSnowOld" & vbCrLf & "==" & vbCrLf & "SYSTEM=KILL Old\Snow" & vbCrLf & "==" & vbCrLf & "SYSTEM=COPY DBSnow DBSnowIn" & vbCrLf & "==" & vbCrLf & vbCrLf)
         File.WriteAllText(Path.Combine(_site.Root, "02-local", "LocalIni", "GExport.ini"), "[French]" & vbCrLf & "Snow=ExpSnow.txt" & vbCrLf & "Ice=ExpIce.txt" & vbCrLf)
         File.WriteAllText(Path.Combine(_site.Root, "02-local", "LocalIni", "GImport.ini"), "[French]" & vbCrLf & "Snow=ImpSnow.txt" & vbCrLf)
         File.WriteAllText(Path.Combine(_site.Root, "02", "DBSnowOld.mdb"), "snow")
