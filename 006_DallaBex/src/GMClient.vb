@@ -2369,7 +2369,7 @@ notDefined:
         If solded Then
             ' Any non-zero row count counts as found.
             If NbrOfrows Then
-                dateAnnulation.Value = rs.rdoColumns("CauseDate").Value
+                dateAnnulation.SQLToVB(rs.rdoColumns("CauseDate"))
                 If Not dateAnnulation.DateIsNull() Then
                     rs.Close()
                     strSQL &= " AND CauseDate>=" & OperationDate.DateTimeVBtoSQL(GGCI.BaseType)

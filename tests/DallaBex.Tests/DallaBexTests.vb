@@ -164,6 +164,15 @@ Public Class DallaBexTests
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
+    Public Sub ClientFromOperationDate_IsTheCardHolder(ByVal sqlServer As Boolean)
+        _fixture.UseEngine(sqlServer)
+        _fixture.AddClient("240000021", "Lucas", "2431")
+        Dim holder As New GBString
+        Assert.True(_fixture.GGC.FindClientFromOperationDate(_company, New GBString("2431"), New GBDate(Now), holder))
+        Assert.Equal("240000021", holder.Value)
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
     Public Sub Miles_AmountBeforeADate_LeavesOutLaterCredits(ByVal sqlServer As Boolean)
         _fixture.UseEngine(sqlServer)
         Dim client As GClient = _fixture.AddClient("250000001", "Petit")
