@@ -2346,8 +2346,8 @@ notDefined:
     ''' <summary>
     ''' Finds which client held card NumBadge on OperationDate, starting from a valid row delivered
     ''' on or before that date. If that row has a CauseDate, the query is repeated keeping only rows
-    ''' whose CauseDate is on or after OperationDate. Client_Code is empty when the first query
-    ''' finds no row.
+    ''' whose CauseDate is on or after OperationDate. Client_Code is empty when the query finds no
+    ''' row.
     ''' </summary>
     Public Function FindClientFromOperationDate(ByVal CompanyCode As GBasic.GBString, ByVal NumBadge As GBasic.GBString, ByVal OperationDate As GBasic.GBDate, ByRef Client_Code As GBasic.GBString) As Boolean
         Dim strSQL As String
@@ -2375,7 +2375,11 @@ notDefined:
                     strSQL &= " AND CauseDate>=" & OperationDate.DateTimeVBtoSQL(GGCI.BaseType)
                     solded = GGCI.ExecuteQueryWithResult(strSQL, rs, NbrOfrows)
                 End If
-                Client_Code.SQLToVB(rs.rdoColumns("Client_Code").Value)
+                If solded AndAlso NbrOfrows > 0 Then
+                    Client_Code.SQLToVB(rs.rdoColumns("Client_Code").Value)
+                Else
+                    Client_Code.Value = ""
+                End If
             Else
                 Client_Code.Value = ""
             End If

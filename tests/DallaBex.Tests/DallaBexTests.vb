@@ -164,12 +164,16 @@ Public Class DallaBexTests
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
-    Public Sub ClientFromOperationDate_IsTheCardHolder(ByVal sqlServer As Boolean)
+    Public Sub ClientFromOperationDate_IsTheCardHolder_AndNobodyAfterItsCauseDate(ByVal sqlServer As Boolean)
         _fixture.UseEngine(sqlServer)
         _fixture.AddClient("240000021", "Lucas", "2431")
         Dim holder As New GBString
         Assert.True(_fixture.GGC.FindClientFromOperationDate(_company, New GBString("2431"), New GBDate(Now), holder))
         Assert.Equal("240000021", holder.Value)
+        ' Its cause date before the operation's: nobody held it then.
+        Assert.True(_fixture.GGC.ExecuteQuery("UPDATE BadgeHisto SET CauseDate=" & New GBDate(Today.AddDays(-1)).DateTimeVBtoSQL(_fixture.GGC.BaseType) & " WHERE NumBadge='2431'"))
+        Assert.True(_fixture.GGC.FindClientFromOperationDate(_company, New GBString("2431"), New GBDate(Now), holder))
+        Assert.Equal("", holder.Value)
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
