@@ -2901,15 +2901,16 @@ notDefined:
                     Case "CExternalRef"
                         leftOrderBySql = targetExternalRef
                     Case "BirthDate"
+                        leftOrderBySql = Nothing
                         leftOrderByDate = targetBirthDate
                 End Select
-                Dim leftOrderByCriteria As String = IIf(Not leftOrderBySql Is Nothing, leftOrderBySql.TranslateLikeCriteria(False), Nothing)
+                Dim leftOrderByCriteria As String = If(Not leftOrderBySql Is Nothing, leftOrderBySql.TranslateLikeCriteria(False), Nothing)
                 ' A one-character criterion is wrapped in quotes before it is used in the
                 ' comparison.
                 If Not leftOrderByCriteria Is Nothing AndAlso leftOrderByCriteria.Length = 1 Then
                     leftOrderByCriteria = "'" & leftOrderByCriteria & "'"
                 End If
-                Dim reverseOrderSentence As String = CStr(orderSentence + IIf(sortDirections(sort) = GBasic.GDeclaration.ESortDirection.Ascending, "<", ">") + IIf(Not leftOrderByCriteria Is Nothing, leftOrderByCriteria, leftOrderByDate))
+                Dim reverseOrderSentence As String = CStr(orderSentence + IIf(sortDirections(sort) = GBasic.GDeclaration.ESortDirection.Ascending, "<", ">") + If(Not leftOrderByCriteria Is Nothing, leftOrderByCriteria, leftOrderByDate.DateTimeVBtoSQL(GGCI.BaseType)))
 
                 If tempWhereSql.Length > 0 Then
                     reverseOrderSentence = " OR (" + tempOrderBySql.ToString() + reverseOrderSentence + ")"
@@ -2918,7 +2919,7 @@ notDefined:
 
                 ' tempOrderBySql accumulates the equality prefix k1=v1 AND k2=v2, which the next
                 ' key and the final Id tie-break build on.
-                tempOrderBySql.Append(orderSentence.ToString() + leftOrderBySql.VBtoSQLEgal())
+                tempOrderBySql.Append(orderSentence.ToString() + If(Not leftOrderBySql Is Nothing, leftOrderBySql.VBtoSQLEgal(), "=" & leftOrderByDate.DateTimeVBtoSQL(GGCI.BaseType)))
             Next
         End If
         'Add and end the where clause

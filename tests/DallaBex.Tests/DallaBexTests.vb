@@ -36,6 +36,10 @@ Public Class DallaBexFixture
         UseEngine(True)
         GGC.FalseInitOK()
         Assert.True(GGC.Init(False, "DallaBex.Tests"), GBGlobal.GB.Error.ToString())
+        ' GData's list of contract-customer types, which a new company gets: the clients view reads it.
+        Dim types As New GData.GInfoList With {.Type = GData.GDeclaration.EInfoListType.ESysContractCustomerType}
+        types.CompanyCode.Value = "1" : types.Code.Value = "CCTYP" : types.Label.Value = "Types"
+        Assert.True(types.AddNew(True), GBGlobal.GB.Error.ToString())
     End Sub
 
     ''' <summary>DallaBex's DSN: the MariaDB database DallaBex (SQL Server DSN), or DallaBex.MDB (Access DSN).</summary>
@@ -263,6 +267,23 @@ Public Class DallaBexTests
         Dim sort As New Dictionary(Of String, GBasic.GDeclaration.ESortDirection) From {{"OrderDate", GBasic.GDeclaration.ESortDirection.Descending}}
         Dim id As String = GGBasic.FormatId(New GBString("Order"), New GBString("Pending"), company, New GBString("330000051"))
         Assert.Equal(2, _fixture.GGC.GetOrdersPadPage(company, New Dictionary(Of String, GBString), New Dictionary(Of String, GBString), New Dictionary(Of String, GBTimePeriod), sort, id))
+    End Sub
+
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub ClientsPad_SortedByBirthDate_GivesThePageOfAClient(ByVal sqlServer As Boolean)
+        _fixture.UseEngine(sqlServer)
+        Dim company As New GBString("7")
+        Assert.True(_fixture.GGC.CopyInfoLabel(company), GBGlobal.GB.Error.ToString())
+        ' 51 clients born a day apart: the youngest is the 51st, on page 2, when the oldest come first.
+        For day As Integer = 1 To 51
+            Dim client As New GClient
+            client.CompanyCode.Value = "7" : client.Code.Value = (340000000 + day).ToString() : client.Name.Value = "Vidal"
+            client.BirthDate.Value = New Date(1980, 1, 1).AddDays(day)
+            Assert.True(client.AddNew(True), GBGlobal.GB.Error.ToString())
+        Next
+        Dim sort As New Dictionary(Of String, GBasic.GDeclaration.ESortDirection) From {{"BirthDate", GBasic.GDeclaration.ESortDirection.Ascending}}
+        Dim id As String = GGBasic.FormatId(company, New GBString("340000051"))
+        Assert.Equal(2, _fixture.GGC.GetClientsPadPage(company, New Dictionary(Of String, GBString), New Dictionary(Of String, GBString), New Dictionary(Of String, GBTimePeriod), sort, Nothing, False, id))
     End Sub
 
     <Theory, InlineData(False), InlineData(True)>
