@@ -1670,7 +1670,7 @@ Public Class GMOrder
         Dim deliveryDate As New GBasic.GBDate
         Dim locationLabel As New GBasic.GBString
         Dim rejectionLabel As New GBasic.GBString
-        Dim amount As New GBasic.GBString
+        Dim amount As New GBasic.GBDouble
         Dim companyCode_ As New GBasic.GBString
 
         If GGlobal.GGCI.ExecuteQueryWithResult(getOrderInfoClause.ToString, result, rowsNb) AndAlso rowsNb = 1 Then
@@ -1696,7 +1696,7 @@ Public Class GMOrder
             GGlobal.SetListCode(locationLabel)
             rejectionLabel.SQLToVB(result.rdoColumns("RejectionLabel"))
             GGlobal.SetListCode(rejectionLabel)
-            amount.SQLToVB(result.rdoColumns("Amount"))
+            amount.SQLToVB(result.rdoColumns("DecimalAmount"))
             companyCode_.SQLToVB(result.rdoColumns("CompanyCode"))
         Else
             Return -1
@@ -1741,6 +1741,7 @@ Public Class GMOrder
 
                 Dim valueString As GBasic.GBString = Nothing
                 Dim valueDate As GBasic.GBDate = Nothing
+                Dim valueNumber As String = Nothing
                 Select Case sortedField
                     Case "Id" : valueString = order_Id
                     Case "StatusLabel" : valueString = orderStatusLabel
@@ -1754,7 +1755,8 @@ Public Class GMOrder
                     Case "DeliveryDate" : valueDate = deliveryDate
                     Case "LocationLabel" : valueString = locationLabel
                     Case "RejectionLabel" : valueString = rejectionLabel
-                    Case "Amount" : valueString = amount
+                    ' The list sorts by the number DecimalAmount, not by the text Amount.
+                    Case "Amount" : valueField = viewTable & ".DecimalAmount" : valueNumber = amount.VBtoSQL()
                 End Select
 
                 Dim stringValue As String = If(valueString IsNot Nothing, valueString.TranslateLikeCriteria(False), Nothing)
@@ -1767,14 +1769,14 @@ Public Class GMOrder
                 Dim subValueClause As String = _
                     valueField + _
                     IIf(sortDirections.Item(sortedField) = GBasic.GDeclaration.ESortDirection.Ascending, "<", ">") + _
-                    If(stringValue IsNot Nothing, stringValue, valueDate.DateTimeVBtoSQL(GGlobal.GGCI.BaseType))
+                    If(stringValue IsNot Nothing, stringValue, If(valueNumber, valueDate.DateTimeVBtoSQL(GGlobal.GGCI.BaseType)))
 
                 If subWhereClause2.Length > 0 Then
                     subValueClause = " OR (" & subWhereClause.ToString() & subValueClause & ")"
                 End If
                 subWhereClause2.Append(subValueClause)
 
-                subWhereClause.Append(valueField.ToString & If(valueString IsNot Nothing, valueString.VBtoSQLEgal, "=" & valueDate.DateTimeVBtoSQL(GGlobal.GGCI.BaseType)))
+                subWhereClause.Append(valueField.ToString & If(valueString IsNot Nothing, valueString.VBtoSQLEgal, "=" & If(valueNumber, valueDate.DateTimeVBtoSQL(GGlobal.GGCI.BaseType))))
             Next sortedField
         End If
         If subWhereClause.Length > 0 Then

@@ -247,9 +247,9 @@ Public Class DallaBexTests
         Assert.Equal(45.0, _fixture.GGC.CalculateSaleBalance(client, EOrderWorkTable.EOWTCurrent, New GBDate(Today.AddDays(7))).Value)
     End Sub
 
-    <Fact>
-    Public Sub OrdersPad_SortedByOrderDate_GivesThePageOfAnOrder()
-        _fixture.UseEngine(True)
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub OrdersPad_SortedByOrderDateOrAmount_GivesThePageOfAnOrder(ByVal sqlServer As Boolean)
+        _fixture.UseEngine(sqlServer)
         Dim company As New GBString("6")
         ' The labels that the orders view joins: GData's (cash desk models, customers) and the default currency.
         Assert.True(_fixture.GGC.CopyInfoLabel(company), GBGlobal.GB.Error.ToString())
@@ -257,15 +257,19 @@ Public Class DallaBexTests
         Dim client As New GClient
         client.CompanyCode.Value = "6" : client.Code.Value = "330000001" : client.Name.Value = "Lambert"
         Assert.True(client.AddNew(True), GBGlobal.GB.Error.ToString())
-        ' 51 orders, one a day: the oldest is the 51st, on page 2, when the newest come first.
+        ' 51 orders, one a day, the older the dearer: the oldest is the 51st, on page 2, when the newest
+        ' come first, and so is the newest when the dearest come first.
         For day As Integer = 1 To 51
             Dim order As New GOrder
             order.CompanyCode.Value = "6" : order.Code.Value = (330000000 + day).ToString() : order.Client_Code.Value = client.Code.Value
-            order.OrderDate.Value = Today.AddDays(-day) : order.SaleCashDeskModel.Value = "*"
+            order.OrderDate.Value = Today.AddDays(-day) : order.SaleCashDeskModel.Value = "*" : order.TotalAmount.Value = day
             Assert.True(order.AddNew(True), GBGlobal.GB.Error.ToString())
         Next
         Dim sort As New Dictionary(Of String, GBasic.GDeclaration.ESortDirection) From {{"OrderDate", GBasic.GDeclaration.ESortDirection.Descending}}
         Dim id As String = GGBasic.FormatId(New GBString("Order"), New GBString("Pending"), company, New GBString("330000051"))
+        Assert.Equal(2, _fixture.GGC.GetOrdersPadPage(company, New Dictionary(Of String, GBString), New Dictionary(Of String, GBString), New Dictionary(Of String, GBTimePeriod), sort, id))
+        sort = New Dictionary(Of String, GBasic.GDeclaration.ESortDirection) From {{"Amount", GBasic.GDeclaration.ESortDirection.Descending}}
+        id = GGBasic.FormatId(New GBString("Order"), New GBString("Pending"), company, New GBString("330000001"))
         Assert.Equal(2, _fixture.GGC.GetOrdersPadPage(company, New Dictionary(Of String, GBString), New Dictionary(Of String, GBString), New Dictionary(Of String, GBTimePeriod), sort, id))
     End Sub
 
