@@ -1559,8 +1559,7 @@ Public Class GMOrder
 
         Dim viewTableName As String = GetOrdersViewTableName(companyCode)
         ' The drop result is ignored, so a view that does not exist yet does not stop its
-        ' creation. Access uses DROP TABLE and the multi-user Access driver uses DROP VIEW; other
-        ' drivers drop nothing here.
+        ' creation. Access uses DROP TABLE and SQL Server uses DROP VIEW.
         If GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.EDDriverADOAccess Then
             GGlobal.GGCI.ExecuteQuery("DROP TABLE " & viewTableName)
         ElseIf GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.EDBSQLServer Then
