@@ -90,7 +90,7 @@ Friend Class GMTicketGroup
             ' Ticket links are removed before the TGroup row. Each step runs only if the previous
             ' one succeeded, so the first failure skips the rest.
             MySQLQuery = "DELETE FROM GroupTicket"
-            MySQLQuery = MySQLQuery & " WHERE CompanyCode" & Group.CompanyCode.VBtoSQLEgal
+            MySQLQuery = MySQLQuery & " WHERE Group_CompanyCode" & Group.CompanyCode.VBtoSQLEgal
             MySQLQuery = MySQLQuery & " AND Group_Type" & Group.GroupType_Code.VBtoSQLEgal
             MySQLQuery = MySQLQuery & " AND Group_Code" & Group.Code.VBtoSQLEgal
             MyExit = GGlobal.MDB.ExecuteQuery(MySQLQuery)

@@ -351,6 +351,23 @@ Public Class GDataTests
         Assert.Equal({"ALPINE"}, From g As GGroup In _fixture.GD.GetGroupFromTicket(New GTicketCodeUsage("1", "SAJ", 2), GDeclaration.EGroupTypeCode.EGTCSTAT) Select g.Code.Value)
     End Sub
 
+    ''' <summary>Groups TOUR of type AREA in companies 1 and 2, each linked to ticket SAJ by a link that the other company owns.</summary>
+    <Fact>
+    Public Sub DeletedGroup_TakesAllItsLinks_AndLeavesTheLinksOfAnotherCompanysGroupOfItsCode()
+        Dim area As New GGroupType, ticket As New GTicket, groups As New List(Of GGroup)
+        area.Code.Value = "AREA" : area.Label.Value = "Areas"
+        Assert.True(area.AddNew(True) AndAlso _fixture.GD.FindTicket(_company, New GBString("SAJ"), 1, ticket), GBGlobal.GB.Error.ToString())
+        For Each company As String In {"1", "2"}
+            Dim g As New GGroup
+            g.CompanyCode.Value = company : g.GroupType_Code.Value = "AREA" : g.Code.Value = "TOUR" : g.Label.Value = "Tour"
+            Assert.True(g.AddNew(True) AndAlso g.LinkTicket(ticket, True, If(company = "1", "2", "1")), GBGlobal.GB.Error.ToString())
+            groups.Add(g)
+        Next
+        Assert.True(groups(0).Delete(True), GBGlobal.GB.Error.ToString())
+        Assert.False(groups(0).FindLinkTicket(ticket))
+        Assert.True(groups(1).FindLinkTicket(ticket), GBGlobal.GB.Error.ToString())
+    End Sub
+
     <Fact>
     Public Sub LinearContract_WithALabelButNoTicket_IsRefusedForTheMissingTicket()
         Dim contract As New GPaylaterLinearContract
