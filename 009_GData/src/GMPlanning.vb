@@ -262,9 +262,9 @@ Friend Class GMPlanning
 				MyCalendar = New GCalendar
 				
 				InitCalendar(MyResult, MyCalendar)
-                ' The collection key is the calendar Code alone, and CompanyCode is not part of
-                ' it.
-                FindAllCalendar.Add(MyCalendar, MyCalendar.Code.Value)
+                ' The collection key is the calendar's CompanyCode and Code, as all companies are
+                ' listed.
+                FindAllCalendar.Add(MyCalendar, GBasic.GGBasic.FormatId(MyCalendar.CompanyCode, MyCalendar.Code))
 				MyResult.MoveNext()
 			Loop 
 		End If

@@ -368,6 +368,17 @@ Public Class GDataTests
         Assert.True(groups(1).FindLinkTicket(ticket), GBGlobal.GB.Error.ToString())
     End Sub
 
+    ''' <summary>Calendars SHOW of type show in companies 1 and 2.</summary>
+    <Fact>
+    Public Sub AllCalendarsOfAType_ListTheSameCodeOfTwoCompanies()
+        For Each company As String In {"1", "2"}
+            Dim calendar As New GCalendar With {.CType = GDeclaration.ECalendarType.ECATShow}
+            calendar.CompanyCode.Value = company : calendar.Code.Value = "SHOW" : calendar.Label.Value = "Shows" : calendar.PeriodType_Code.Value = "EVE"
+            Assert.True(calendar.AddNew(True), GBGlobal.GB.Error.ToString())
+        Next
+        Assert.Equal({"1", "2"}, From c As GCalendar In _fixture.GD.FindAllCalendar(GDeclaration.ECalendarType.ECATShow) Order By c.CompanyCode.Value Select c.CompanyCode.Value)
+    End Sub
+
     <Fact>
     Public Sub LinearContract_WithALabelButNoTicket_IsRefusedForTheMissingTicket()
         Dim contract As New GPaylaterLinearContract
