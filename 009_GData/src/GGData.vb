@@ -2325,7 +2325,8 @@ Public Class GGData
 
             Found = MDB.ExecuteQueryWithResult(sSQL, rs, Nbr)
             If Found Then
-                While Not rs.EOF
+                ' The first assigned range that is not covered ends the check.
+                While Not rs.EOF And CanContinue
                     TempNum2 = rs.rdoColumns("StartNum").Value
                     ' NbFailed holds the assigned range's EndNum here, not a count; TempNum2 holds
                     ' its StartNum.

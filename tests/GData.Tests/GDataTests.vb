@@ -379,6 +379,16 @@ Public Class GDataTests
         Assert.Equal({"1", "2"}, From c As GCalendar In _fixture.GD.FindAllCalendar(GDeclaration.ECalendarType.ECATShow) Order By c.CompanyCode.Value Select c.CompanyCode.Value)
     End Sub
 
+    ''' <summary>Sequential paper ROLL in stock from 1 to 100; model FRONT is given 500 to 600, then 10 to 50.</summary>
+    <Fact>
+    Public Sub SequentialPaper_WithAnAssignedRangeOutOfStock_IsNotCovered_ThoughALaterOneIs()
+        Dim roll As New GPaper, front As New GCashDeskModel
+        roll.CompanyCode.Value = "1" : roll.Code.Value = "ROLL" : roll.Label.Value = "Roll" : roll.SequentialPaper.Value = True
+        front.CompanyCode.Value = "1" : front.Code.Value = "FRONT" : front.Label.Value = "Front desk"
+        Assert.True(roll.LinkStock(New GBDate(Today), 1, 100, 100, True) AndAlso front.LinkPaper(New GBDate(Today), 500, 600, 101, roll, True) AndAlso front.LinkPaper(New GBDate(Today), 10, 50, 41, roll, True), GBGlobal.GB.Error.ToString())
+        Assert.False(_fixture.GD.TestCashDeskModelPaper(_company, roll, front, False))
+    End Sub
+
     <Fact>
     Public Sub LinearContract_WithALabelButNoTicket_IsRefusedForTheMissingTicket()
         Dim contract As New GPaylaterLinearContract
