@@ -2690,7 +2690,7 @@ Public Class GGData
     ''' <summary>
     ''' Builds, but does not run, the SQL listing the price groups a contract customer may use.
     ''' Result columns are CCode and CodeLabel. Which price groups are listed depends on the
-    ''' customer's contract type.
+    ''' customer's contract type. A customer that is not found gives an empty string.
     ''' </summary>
     Public Function MakeReqPriceGroupOfContractCustomer(ByVal CompanyCode As GBString, ByVal ContractCustomerCode As GBString) As String
         Dim sSQL As String = ""
@@ -2709,6 +2709,7 @@ Public Class GGData
         sSQL &= " WHERE CompanyCode " & CompanyCode.VBtoSQLEgal
         sSQL &= " AND  Code" & ContractCustomerCode.VBtoSQLEgal
         found = MDB.ExecuteQueryWithResult(sSQL, rs, Nbr)
+        sSQL = ""
         If found And Nbr = 1 Then
             CCCode.Value = ContractCustomerCode.Value
             If Not IsDBNull(rs.rdoColumns("Contract_Code").Value) Then
@@ -2735,12 +2736,12 @@ Public Class GGData
                     sSQL = sSQL & " AND PriceGroup.CompanyCode = ContractPriceGroup.PriceGroup_CompanyCode"
                     sSQL = sSQL & " AND PriceGroup.Code = ContractPriceGroup.PriceGroup_Code"
                     sSQL = sSQL & " ORDER BY PriceGroup.Code"
-                Case EContractCUType.ECCUTBlockContract, EContractCUType.ECCUTCommContract, EContractCUType.ECCUTBedDayContract, EContractCUType.ECCUTReservationContract
+                Case EContractCUType.ECCUTBlockContract, EContractCUType.ECCUTCommContract, EContractCUType.ECCUTBedDayContract, EContractCUType.ECCUTReservationContract, EContractCUType.ECCUTRideContract
 
-                    ' Block and commission contracts read their ContractPriceGroup links through
-                    ' their component's connection. Bed-day and reservation contracts carry a
-                    ' single price group on the contract itself. A contract whose component is not
-                    ' loaded, or that is not found, adds no condition.
+                    ' Block, commission and ride contracts read their ContractPriceGroup links
+                    ' through their component's connection. Bed-day and reservation contracts carry
+                    ' a single price group on the contract itself. A contract whose component is
+                    ' not loaded, or that is not found, adds no condition.
                     Select Case rs.rdoColumns("contracttype").Value
                         Case EContractCUType.ECCUTBlockContract
                             gdcComponent = GDI.GDCB
@@ -2750,6 +2751,8 @@ Public Class GGData
                             gdcComponent = GDI.GDCBedDay
                         Case EContractCUType.ECCUTReservationContract
                             gdcComponent = GDI.GDCReservation
+                        Case EContractCUType.ECCUTRideContract
+                            gdcComponent = GDI.GDCRide
                     End Select
                     found = gdcComponent IsNot Nothing AndAlso gdcComponent.FindContract(CompanyCode, ContractCode, C)
                     If found And rs.rdoColumns("contracttype").Value <> EContractCUType.ECCUTBedDayContract And rs.rdoColumns("contracttype").Value <> EContractCUType.ECCUTReservationContract Then

@@ -407,6 +407,21 @@ Public Class GDataTests
         Assert.True(_fixture.GD.ExecuteQueryWithResult(_fixture.GD.MakeReqPriceGroupOfContractCustomer(_company, New GBString("BLK")), Nothing, 0), GBGlobal.GB.Error.ToString())
     End Sub
 
+    ''' <summary>Supplier price group RIDER; contract customer RID with a ride contract, and a customer code that does not exist.</summary>
+    <Fact>
+    Public Sub PriceGroupsOfARideContractCustomer_AreListed_AndAnUnknownCustomerGetsNoQuery()
+        Dim rider As New GPriceGroup With {.PGType = GDeclaration.EPriceGroupType.EPGTSupplier, .Calendar_Type = GDeclaration.ECalendarType.ECATPrice}
+        rider.CompanyCode.Value = "1" : rider.Code.Value = "RIDER" : rider.Label.Value = "Rides"
+        rider.Calendar_CompanyCode.Value = "1" : rider.Calendar_Code.Value = "STAND"
+        Dim customer As New GContractCustomer With {.ContractType = GDeclaration.EContractCUType.ECCUTRideContract}
+        customer.CompanyCode.Value = "1" : customer.Code.Value = "RID" : customer.Name.Value = "Ski school" : customer.Contract_Code.Value = "R1"
+        Assert.True(rider.AddNew(True) AndAlso customer.AddNew(True), GBGlobal.GB.Error.ToString())
+        Dim rs As GMDBResultSet = Nothing
+        Assert.True(_fixture.GD.ExecuteQueryWithResult(_fixture.GD.MakeReqPriceGroupOfContractCustomer(_company, New GBString("RID")), rs, 0), GBGlobal.GB.Error.ToString())
+        Assert.Equal("RIDER", CStr(rs.rdoColumns("CCode").Value))
+        Assert.Equal("", _fixture.GD.MakeReqPriceGroupOfContractCustomer(_company, New GBString("NOBODY")))
+    End Sub
+
     <Fact>
     Public Sub CodeGenerator_GivesTheNextFreeCode()
         Dim company As New GCompany
