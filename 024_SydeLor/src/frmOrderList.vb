@@ -688,6 +688,8 @@ Friend Class frmOrderList
 
     myPrint = New GBasic.GBString
     myPrint.Value = ""
+    ' Cleared first so that a non-Nothing value after ShowClient means a client was chosen.
+    GGC.Client = Nothing
     GWGCI.ShowClient(GWGCI.FuncDisplayStatus, GGC.CompanyCode, GGC.AllowUpd, GGC.AllowUpdLoyalty, GGC.AllowBlock, GGC.AllowDelete, GGC.AllowClone, GGC.AllowCreate, myPrint, GGlobal.WindowMode, Nothing, "", True, 0, Nothing)
     Me.Cursor = Cursors.Default
 

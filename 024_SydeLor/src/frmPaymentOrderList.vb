@@ -575,6 +575,8 @@ Friend Class frmPaymentOrderList
         Else
             'Find or Create a client
             myClientCode.Value = ""
+            ' Cleared first so that a non-Nothing value after ShowClient means a client was chosen.
+            GGC.Client = Nothing
             GGlobal.GWGCI.ShowClient(GGlobal.GWGCI.FuncDisplayStatus, GGC.CompanyCode, GGC.AllowUpd, GGC.AllowUpdLoyalty, _
             GGC.AllowBlock, GGC.AllowDelete, GGC.AllowClone, GGC.AllowCreate, myClientCode, DallaBex.GDeclaration.ECallMode.ECMWithoutCriteria, Nothing, _
             "", True, 0, Nothing)

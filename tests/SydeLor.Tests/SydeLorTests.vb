@@ -712,6 +712,29 @@ Public Class SydeLorTests
     End Sub
 
     <Fact>
+    Public Sub OrderAndPaymentLists_CmdNew_WithTheCustomerListClosedUnpicked_OpenNoOrder()
+        ' Durand Paul was the customer of an earlier job; the customer list is closed from its window's box.
+        For Each list As String In {"frmOrderList", "frmPaymentOrderList"}
+            _script.On(list, Sub(f) Script.Click(f, "cmdNew")) _
+                   .On("frmClientList", Sub(f) f.Close()) _
+                   .On(list, Sub(f) Script.Click(f, "cmdClose"))
+        Next
+        Dim loadDurand As Action = Sub()
+                                       _fixture.GGC.Client = New DallaBex.GClient
+                                       Assert.True(_fixture.GGC.FindClient(_fixture.GGC.CompanyCode, New GBString("010000002"), _fixture.GGC.Client))
+                                   End Sub
+        Try
+            loadDurand()
+            _fixture.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSale, _fixture.GGC.CompanyCode, New GBString, Cashier(), True, "", False)
+            loadDurand()
+            _fixture.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMModification, _fixture.GGC.CompanyCode, New GBString, Cashier(), True)
+        Finally
+            _fixture.GGC.Client = Nothing
+        End Try
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+    End Sub
+
+    <Fact>
     Public Sub Sheet_ShowsWhole_AndCmdCaptureOpensThePhotoWindow()
         Dim outside As New List(Of String)
         Dim photo As String = Nothing
