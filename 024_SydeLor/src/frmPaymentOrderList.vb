@@ -235,9 +235,9 @@ Friend Class frmPaymentOrderList
         Dim MyReq As String
         MyReq = ""
 
-        ' This must be reset before MakeReq runs. SelectCriteria and SelectAdvancedCriteria clear
-        ' it as a side effect while the WHERE clause is built. If it is still True afterwards, the
-        ' grid request is set to an empty string instead of being run.
+        ' This must be reset before MakeReq runs. The payment date, SelectCriteria and
+        ' SelectAdvancedCriteria clear it as a side effect while the WHERE clause is built. If it
+        ' is still True afterwards, the grid request is set to an empty string instead of being run.
         EmptyCriteria = True
 
         ' AdvancedCriteria decides in WhereClause whether the limit replaces the simple criteria,
@@ -1485,9 +1485,9 @@ Err_notactivrow:
         WhereClause = WhereClause & " AND P.CompanyCode" & GGC.CompanyCode.VBtoSQLEgal
 
         ' The date filter applies in both simple and advanced mode, and its comparison comes from
-        ' GEcboPayCrit. It does not clear EmptyCriteria: only SelectCriteria or the advanced mode
-        ' do.
+        ' GEcboPayCrit. Like any other criterion it clears EmptyCriteria, so a date alone lists.
         If Trim(mskPayDate.Text) <> "" And mskPayDate.Text <> GU.NODATE Then
+            EmptyCriteria = False
             DateWork.Value = CDate(Trim(mskPayDate.Text))
             WhereClause = WhereClause & " AND P.PaymentDate "
             WhereClause = WhereClause & GGlobal.GWGCI.CriteriaChoiced(CShort(GEcboPayCrit.BoundText)) & DateWork.DateVBtoSQL(GGC.BaseType)

@@ -151,7 +151,7 @@ Partial Public Class SydeLorTests
                                        Script.Click(f, "cmdClose")
                                    End Sub) _
                .On("frmPaymentOrderList", Sub(f)
-                                              ' A date alone is no criterion there: with the customer's code.
+                                              ' With the customer's code, so that other customers' payment orders of today stay out.
                                               Script.Find(Of Control)(f, "mskClientCode").Text = "010000001"
                                               Script.Find(Of Control)(f, "mskPayDate").Text = New GBDate(Today).DateFormatString
                                               For Each code As String In {"4", "2"}
@@ -206,22 +206,27 @@ Partial Public Class SydeLorTests
     End Sub
 
     <Fact>
-    Public Sub PaymentOrderList_AnExternalReferenceAlone_ListsItsPaymentOrder()
+    Public Sub PaymentOrderList_AnExternalReferenceAlone_OrAPaymentDateAlone_ListsItsPaymentOrder()
         Dim payment As New DallaBex.GPaymentOrder
-        payment.CompanyCode.Value = "1" : payment.Code.Value = "010000000018" : payment.Client_Code.Value = "010000002" : payment.Amount.Value = 30 : payment.PaymentDate.Value = Today
+        payment.CompanyCode.Value = "1" : payment.Code.Value = "010000000018" : payment.Client_Code.Value = "010000002" : payment.Amount.Value = 30 : payment.PaymentDate.Value = Today.AddDays(-400)
         payment.CurrencyCode.Value = "EUR" : payment.Currency_CompanyCode.Value = "1" : payment.ExternalRef.Value = "WEB-18"
         Assert.True(payment.AddNew(True), GBGlobal.GB.Error.ToString())
-        Dim found() As String = Nothing
+        Dim found() As String = Nothing, byDate() As String = Nothing
         _script.On("frmPaymentOrderList", Sub(f)
                                               Script.Click(f, "cmdClean")
                                               Script.Find(Of Control)(f, "mskRef").Text = "WEB-18"
                                               Script.Click(f, "cmdList")
                                               found = Script.Rows(f, "TDBGrid1", 1)
                                               Script.Click(f, "cmdClean")
+                                              Script.Find(Of Control)(f, "mskPayDate").Text = New GBDate(Today.AddDays(-400)).DateFormatString
+                                              Script.Click(f, "cmdList")
+                                              byDate = Script.Rows(f, "TDBGrid1", 1)
+                                              Script.Click(f, "cmdClean")
                                               Script.Click(f, "cmdClose")
                                           End Sub)
         _fixture.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, New GBString, New GData.GCashier, True)
         Assert.True(_script.Stuck Is Nothing, _script.Stuck)
         Assert.Equal({"010000000018"}, found)
+        Assert.Equal({"010000000018"}, byDate)
     End Sub
 End Class
