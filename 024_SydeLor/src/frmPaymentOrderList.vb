@@ -215,8 +215,12 @@ Friend Class frmPaymentOrderList
                 Request = Request & " C.Name"
             Case CPAYM
                 Request = Request & " P.PaymentTypeCode"
+            Case CPCOMP
+                Request = Request & " P.Payment_CompanyCode"
             Case CCURR
                 Request = Request & " P.CurrencyCode"
+            Case CCURCOMP
+                Request = Request & " P.Currency_CompanyCode"
             Case CREF
                 Request = Request & " P.ExternalRef"
             Case CAMO

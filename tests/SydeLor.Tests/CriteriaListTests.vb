@@ -229,4 +229,23 @@ Partial Public Class SydeLorTests
         Assert.Equal({"010000000018"}, found)
         Assert.Equal({"010000000018"}, byDate)
     End Sub
+
+    <Fact>
+    Public Sub PaymentOrderList_SortedByEitherCompanyColumn_KeepsItsPaymentOrders()
+        Dim sorted As New List(Of String)
+        _script.On("frmPaymentOrderList", Sub(f)
+                                              Script.Find(Of Control)(f, "mskClientCode").Text = "010000001"
+                                              Script.Click(f, "cmdList")
+                                              ' The payment type's company (5), then the currency's (3).
+                                              For Each column As Integer In {5, 3}
+                                                  ClickHeader(Script.Find(Of DataGridView)(f, "TDBGrid1"), column)
+                                                  sorted.Add(String.Join(",", Script.Rows(f, "TDBGrid1", 1)))
+                                              Next
+                                              Script.Click(f, "cmdClean")
+                                              Script.Click(f, "cmdClose")
+                                          End Sub)
+        _fixture.GWGC.ShowPayOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, New GBString, New GData.GCashier, True)
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({"010000000001", "010000000001"}, sorted)
+    End Sub
 End Class

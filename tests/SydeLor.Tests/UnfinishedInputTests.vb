@@ -20,10 +20,10 @@ Partial Public Class SydeLorTests
         Assert.True(opened)
     End Sub
 
-    ''' <summary>A click on a column header of the grid, as the mouse gives it.</summary>
-    Private Shared Sub ClickHeader(ByVal grid As DataGridView)
+    ''' <summary>A click on a column header of the grid (the first by default), as the mouse gives it.</summary>
+    Private Shared Sub ClickHeader(ByVal grid As DataGridView, Optional ByVal column As Integer = 0)
         GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-            .Invoke(grid, {New DataGridViewCellMouseEventArgs(0, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))})
+            .Invoke(grid, {New DataGridViewCellMouseEventArgs(column, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))})
     End Sub
 
     <Fact>
