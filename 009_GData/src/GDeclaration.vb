@@ -183,9 +183,9 @@ Public Module GDeclaration
         ESysSaleDiscount = 8
     End Enum
 
-    ''' <summary>InfoType of the info list items that hold the order statuses.</summary>
+    ''' <summary>InfoType of the info list items that hold the order statuses: tmpInfoLabel's list rows, as DallaBex copies them (EILTList).</summary>
     Public Enum EInfoListMenbers
-        EILOrderStatus = 1
+        EILOrderStatus = 0
     End Enum
 
     ''' <summary>PFType column of the ticket/printing format links: a sale or a cancel format.</summary>

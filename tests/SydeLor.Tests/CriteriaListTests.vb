@@ -169,6 +169,31 @@ Partial Public Class SydeLorTests
     End Sub
 
     <Fact>
+    Public Sub OrderList_OfACompanyWithAnOrderStatusList_ListsTheOrdersOfTheStatusChosen()
+        ' The status list OST, as GGC's Init copies it into tmpInfoLabel, and Martin Anna's order confirmed (CF).
+        _fixture.Execute(_fixture.GGC.DSN, "INSERT INTO tmpInfoLabel (InfoType, CompanyCode, InfoList_Code, Code, Label) VALUES (@p0, '1', 'OST', 'CF', 'Confirmed')", CInt(DallaBex.GDeclaration.EInfoLabelType.EILTList))
+        Dim status As String = _fixture.Query(_fixture.GGC.DSN, "SELECT Status_ListCode FROM CurrentOrder WHERE Code='010000000001'")(0)
+        _fixture.Execute(_fixture.GGC.DSN, "UPDATE CurrentOrder SET Status_ListCode='CF' WHERE Code='010000000001'")
+        Dim listed() As String = Nothing
+        _script.On("frmOrderList", Sub(f)
+                                       Choose(f, "GcboStatus", "CF")
+                                       Script.Click(f, "cmdList")
+                                       listed = Script.Rows(f, "TDBGrid1", 1)
+                                       Script.Click(f, "cmdClean")
+                                       Script.Click(f, "cmdClose")
+                                   End Sub)
+        _fixture.GGC.CConfig.OrderStatusList.Value = "OST"
+        Try
+            _fixture.GWGC.ShowOrderList(Nothing, DallaBex.GDeclaration.ECallMode.ECMSearch, _fixture.GGC.CompanyCode, New GBString, New GData.GCashier, True, "", False)
+        Finally
+            _fixture.GGC.CConfig.OrderStatusList.Value = ""
+            _fixture.Execute(_fixture.GGC.DSN, "UPDATE CurrentOrder SET Status_ListCode=@p0 WHERE Code='010000000001'", status)
+        End Try
+        Assert.True(_script.Stuck Is Nothing, _script.Stuck)
+        Assert.Equal({"010000000001"}, listed)
+    End Sub
+
+    <Fact>
     Public Sub OrderAndPaymentLists_AfterTheirSavedSearchIsCleaned_FilterByTheFields()
         ' Each list's saved search of Martin Anna: her orders (ORD), then her payment orders (PAY).
         For Each search As Object() In {New Object() {"ORD", DallaBex.GDeclaration.ERefCriteriaType.ERCTOrder, DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAOrderClientCode},
